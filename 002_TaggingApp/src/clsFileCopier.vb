@@ -1,0 +1,2 @@
+Public Class clsFileCopier
+End Class

@@ -1,0 +1,6 @@
+''' <summary>
+''' Declares no members or events.
+''' </summary>
+Public Class clsRunCLIEXEwithProgress
+
+End Class

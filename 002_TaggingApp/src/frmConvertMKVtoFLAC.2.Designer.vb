@@ -1,0 +1,51 @@
+Partial Class frmConvertMKVtoFLAC
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents btnPaste As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnRename As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents ProgressBar1 As DevExpress.XtraEditors.ProgressBarControl
+    Friend WithEvents btnStop As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents XtraOpenMKVFile As DevExpress.XtraEditors.XtraOpenFileDialog
+    Friend WithEvents XtraFolderBrowserDialog1 As DevExpress.XtraEditors.XtraFolderBrowserDialog
+    Friend WithEvents BarManager1 As DevExpress.XtraBars.BarManager
+    Friend WithEvents Bar2 As DevExpress.XtraBars.Bar
+    Friend WithEvents BaBtnPreferences As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents barDockControlTop As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlBottom As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlLeft As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlRight As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barBtnPreferences As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents barBtnAbout As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarSubItem1 As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents SkinBarSubItem1 As DevExpress.XtraBars.SkinBarSubItem
+    Friend WithEvents BarSubItem2 As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents BarButtonItem1 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem2 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem3 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem4 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem5 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem6 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem7 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem8 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem9 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnCheckForUpdate As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem10 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnSaveCue As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents bbtnEditSelctedTags As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnPlay As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents bbtnRemoveTrack As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbtnClearList As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents bbGetTracksFromMusicBrainz As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents PictureEdit1 As DevExpress.XtraEditors.PictureEdit
+    Friend WithEvents btnGetArtwork As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents bbFindReplace As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents SplitContainerControl1 As DevExpress.XtraEditors.SplitContainerControl
+    Friend WithEvents UcntrlTagEditor1 As ucntrlTagEditor
+    Friend WithEvents GridControl1 As DevExpress.XtraGrid.GridControl
+    Friend WithEvents GridView1 As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents cboOutputFormat As DevExpress.XtraEditors.ComboBoxEdit
+    Friend WithEvents LabelControl2 As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents btnOpenMKVFile As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents lblAudioStream As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents lblStatus As DevExpress.XtraEditors.LabelControl
+End Class

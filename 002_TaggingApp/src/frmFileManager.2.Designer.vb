@@ -1,0 +1,49 @@
+Partial Class frmFileManager
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents btnExportCSV As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnScan As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnCopy As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnCancel As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnExit As DevExpress.XtraEditors.SimpleButton
+    Private WithEvents lblDest As DevExpress.XtraEditors.LabelControl
+    Private WithEvents txtDestination As DevExpress.XtraEditors.TextEdit
+    Private WithEvents btnBrowse As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents ProgressBar1 As DevExpress.XtraEditors.ProgressBarControl
+    Friend WithEvents lblDriveSpace As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents chkShowAlreadyInDestination As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents cboSetSourceType As DevExpress.XtraEditors.ComboBoxEdit
+    Friend WithEvents lblSourceType As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents pnlBottom As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents chkGetCodecInfo As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents GridControl1 As DevExpress.XtraGrid.GridControl
+    Friend WithEvents GridView1 As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents FormAssistant1 As DevExpress.XtraBars.FormAssistant
+    Friend WithEvents AlertControl1 As DevExpress.XtraBars.Alerter.AlertControl
+    Friend WithEvents lblProgressInfo As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents BarManager1 As DevExpress.XtraBars.BarManager
+    Friend WithEvents Bar2 As DevExpress.XtraBars.Bar
+    Friend WithEvents barBtnSources As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarSubItem1 As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents bnarBtnImportCSV As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents barBtnDeleteSelectedFromDest As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents barBtnPreferences As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents barDockControlTop As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlBottom As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlLeft As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlRight As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barBtnSelect As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents PopupMenu1 As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents BarButtonItem1 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btnExportToExcel As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents XtraFolderBrowserDialog1 As DevExpress.XtraEditors.XtraFolderBrowserDialog
+    Friend WithEvents XtraOpenExcelFileDialog As DevExpress.XtraEditors.XtraOpenFileDialog
+    Friend WithEvents chkHideColumns As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents btnExportToPDF As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents chkShowSearchBox As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents lblCurrentFolder As DevExpress.XtraEditors.LabelControl
+    Friend WithEvents chkAddFolderFiles As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents btnRenameFolders As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents chkOnlyForFirstFileInFolder As DevExpress.XtraEditors.CheckEdit
+    Friend WithEvents MarqueeProgressBarControl1 As DevExpress.XtraEditors.MarqueeProgressBarControl
+End Class

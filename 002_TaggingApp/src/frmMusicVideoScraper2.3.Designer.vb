@@ -1,0 +1,4 @@
+Partial Class frmMusicVideoScraper2
+    Inherits DevExpress.XtraEditors.XtraForm
+
+End Class
