@@ -1,0 +1,3 @@
+' Helpers that both programs (TaggingApp and PriraVan) share; each helper adds only its own members here.
+Partial Public Module modUtils
+End Module
