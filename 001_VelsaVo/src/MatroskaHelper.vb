@@ -317,7 +317,7 @@ Public Class MatroskaHelper
         Try
             Await objRunMKVMergeWithProgress.RunRunMKVExtractAndGetOutputAsync(strCommand)
             If File.Exists(strTrueHD) Then
-                File.Move(strTrueHD, strMLP, True)
+                FileIO.FileSystem.MoveFile(strTrueHD, strMLP, True)
             End If
             Return True
         Catch ex As Exception

@@ -286,7 +286,7 @@ Public Class clsTagging
           IValue = GetInt(pTags.DiscCount)
           tag.DiscCount = If(IValue > 0, CUInt(IValue), 0)
           If Ext <> ".wav" And Ext <> ".w64" Then
-            tag.DiscSubtitle = pTags.DiscSubTitle
+            tag.SetDiscSubtitle(pTags.DiscSubTitle)
           End If
           tag.RemixedBy = pTags.Remixed
           tag.MusicBrainzArtistId = pTags.MUSICBRAINZ_ARTISTID

@@ -8,7 +8,7 @@ Imports System.Xml
 ''' <summary>
 ''' Nothing as a Single is 0, so null, DBNull and any failed conversion all return 0.
 ''' </summary>
-Module modUtils
+Partial Public Module modUtils
     Public gFilenameTrackSeparator As String = "."
 
     ''' <summary>
@@ -201,11 +201,11 @@ Module modUtils
     Public Function GetEscapedXMLstring(ByVal pInput As String) As String
         Return Security.SecurityElement.Escape(pInput)
     End Function
-    Friend Function GetLeadingDigits(ByVal pText As String) As String
+    Public Function GetLeadingDigits(ByVal pText As String) As String
         ' Stops at the first non-digit, e.g. "07 Intro" gives "07" and "Intro" gives "".
         Return New String(pText.TakeWhile(Function(c) Char.IsDigit(c)).ToArray)
     End Function
-    Friend Function GetYearFromString(ByVal pInputString As String) As String
+    Public Function GetYearFromString(ByVal pInputString As String) As String
         ' Takes the first run of four digits anywhere, even inside a longer number, e.g. "12345"
         ' gives "1234".
         Dim MatchResults As MatchCollection = Regex.Matches(pInputString, "[0-9]{4}")
@@ -215,7 +215,7 @@ Module modUtils
             Return ""
         End If
     End Function
-    Friend Sub GetArtistTitleAndYearFromFileFolderName(ByVal pFolderOrFileName As String, ByRef pArtistName As String, ByRef pTitle As String, ByRef pYear As String, Optional ByRef pType As String = "")
+    Public Sub GetArtistTitleAndYearFromFileFolderName(ByVal pFolderOrFileName As String, ByRef pArtistName As String, ByRef pTitle As String, ByRef pYear As String, Optional ByRef pType As String = "")
         Dim strSplit() As String
         ' The hyphen, en dash, minus sign and em dash are tried in that order, and the first one
         ' present wins. Splitting into at most two parts keeps later separators in the title, e.g.
@@ -369,7 +369,7 @@ Module modUtils
         End Try
         GetValueFromNFOFile = strReturn
     End Function
-    Friend Function RemoveLeadingNumbers(ByVal pString As String) As String
+    Public Function RemoveLeadingNumbers(ByVal pString As String) As String
         'strip off any leading 'track number'
         If pString.Length = 0 Then Return ""
         Dim tRegex As New Regex("[0-9]")
@@ -397,7 +397,7 @@ Module modUtils
         End If
     End Function
 
-    Friend Function StripLanguagePrefix(ByVal pTitle As String) As String
+    Public Function StripLanguagePrefix(ByVal pTitle As String) As String
         If pTitle.Length = 0 Then Return ""
         Try
             ' A colon as the third character marks a two-character prefix, e.g. "en:Title" gives
@@ -429,7 +429,7 @@ Module modUtils
         End Try
         Return ""
     End Function
-    Friend Function GetMediaFileDurationInMMSS(ByVal pMusicFile As String) As String
+    Public Function GetMediaFileDurationInMMSS(ByVal pMusicFile As String) As String
         Dim lngDuration As Long = 0
 
         Try
@@ -457,7 +457,7 @@ Module modUtils
         ' "00:00.000".
         Return "00:00"
     End Function
-    Friend Function GetMediaAudioBitDepthOfStream(ByVal pMusicFile As String, ByVal pStreamNo As Integer) As String
+    Public Function GetMediaAudioBitDepthOfStream(ByVal pMusicFile As String, ByVal pStreamNo As Integer) As String
         Try
             Using MI As New MediaInfo(pMusicFile)
                 ' Returns MediaInfo's text as is, e.g. "16" or "24". Any exception gives "".
