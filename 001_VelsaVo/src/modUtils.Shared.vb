@@ -88,4 +88,234 @@ Partial Public Module modUtils
         Return pFileName.Replace("<", "").Replace(">", "").Replace(":", "").Replace("/", "").Replace("\", "").Replace("|", "").Replace("?", "").Replace("*", "").Replace("""", "")
     End Function
 
+    ' ---- added for TaggingApp (helper "tagging"); generic helpers that use no program type ----
+
+    ''' <summary>Work folder for conversions under the temp folder; created when missing.</summary>
+    Public Function GetConversionTempFolder() As String
+        Dim lFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "MMHConversionTemp")
+        IO.Directory.CreateDirectory(lFolder)
+        Return lFolder
+    End Function
+
+    Public Function GetFilesIfDraggedObjectIsFolderAsync(ByVal pPath As String, ByVal pExtensions As String) As Task(Of List(Of String))
+        Return Task.Run(Function() GetFilesIfDraggedObjectIsFolder(pPath, pExtensions))
+    End Function
+
+    ''' <summary>Audio duration (else general duration) in seconds; 0 on failure.</summary>
+    Public Function GetMediaFileDurationInSeconds(ByVal pMusicFile As String) As Decimal
+        Return GetMediaFileDurationInMllliSeconds(pMusicFile) * 0.001D
+    End Function
+
+    ''' <summary>Audio duration (else general duration) in milliseconds; 0 on failure.</summary>
+    Public Function GetMediaFileDurationInMllliSeconds(ByVal pMusicFile As String) As Long
+        Try
+            Using MI As New MediaInfo(pMusicFile)
+                Dim lDuration As Decimal = GetDecimal(MI.Get_(StreamKind.Audio, 0, "Duration", InfoKind.Text, InfoKind.Name))
+                If lDuration = 0 Then lDuration = GetDecimal(MI.Get_(StreamKind.General, 0, "Duration", InfoKind.Text, InfoKind.Name))
+                Return CLng(lDuration)
+            End Using
+        Catch ex As Exception
+        End Try
+        Return 0
+    End Function
+
+    ''' <summary>Index of the audio stream flagged Default (0 when none is).</summary>
+    Public Function GetDefaultAudioStream(ByVal pFileName As String) As Integer
+        Try
+            Using MI As New MediaInfo(pFileName)
+                Dim lCount As Integer = GetInt(MI.Get_(StreamKind.General, 0, "AudioCount", InfoKind.Text, InfoKind.Name))
+                For i As Integer = 0 To lCount - 1
+                    If MI.Get_(StreamKind.Audio, i, "Default", InfoKind.Text, InfoKind.Name) = "Yes" Then Return i
+                Next
+            End Using
+        Catch ex As Exception
+        End Try
+        Return 0
+    End Function
+
+    ''' <summary>Format of the default audio stream, e.g. "FLAC".</summary>
+    Public Function GetDefaultAudioStreamCodec(ByVal pFileName As String) As String
+        Try
+            Dim lStream As Integer = GetDefaultAudioStream(pFileName)
+            Using MI As New MediaInfo(pFileName)
+                Return MI.Get_(StreamKind.Audio, lStream, "Format", InfoKind.Text, InfoKind.Name)
+            End Using
+        Catch ex As Exception
+        End Try
+        Return ""
+    End Function
+
+    ''' <summary>True when MediaInfo finds a video stream.</summary>
+    Public Function DoesMediaHaveVideoStream(ByVal pFileName As String) As Boolean
+        Try
+            Using MI As New MediaInfo(pFileName)
+                Return GetInt(MI.Get_(StreamKind.General, 0, "VideoCount", InfoKind.Text, InfoKind.Name)) > 0
+            End Using
+        Catch ex As Exception
+        End Try
+        Return False
+    End Function
+
+    ''' <summary>"48000" gives "48kHz", "44100" gives "44.1kHz"; text that is no number comes back as it is.</summary>
+    Public Function ConvertTokHz(ByVal pSampleRate As String) As String
+        Dim lRate As Decimal
+        If Not Decimal.TryParse(GetString(pSampleRate).Trim, Globalization.NumberStyles.Any, Globalization.CultureInfo.InvariantCulture, lRate) Then Return GetString(pSampleRate)
+        Return (lRate / 1000D).ToString("0.###", Globalization.CultureInfo.InvariantCulture) & "kHz"
+    End Function
+
+    ''' <summary>Bits per second as text in kb/s, e.g. 1411200 gives "1411 kb/s"; "" for 0.</summary>
+    Public Function ConvertBitrateString(ByVal pBitrate As Long) As String
+        If pBitrate <= 0 Then Return ""
+        Return Math.Round(pBitrate / 1000).ToString & " kb/s"
+    End Function
+
+    ''' <summary>CUE time "mm:ss:ff" (or "hh:mm:ss:ff"; 75 frames a second) in milliseconds.</summary>
+    Public Function GetMilliSecondsFromHHMMSSFF(ByVal pTime As String) As Long
+        Dim lParts() As String = GetString(pTime).Trim.Split(":"c)
+        Dim lMs As Double = 0
+        If lParts.Length >= 3 Then
+            lMs = GetInt(lParts(lParts.Length - 1)) * 1000.0 / 75.0
+            lMs += GetInt(lParts(lParts.Length - 2)) * 1000.0
+            lMs += GetInt(lParts(lParts.Length - 3)) * 60000.0
+            If lParts.Length >= 4 Then lMs += GetInt(lParts(lParts.Length - 4)) * 3600000.0
+        End If
+        Return CLng(lMs)
+    End Function
+
+    ''' <summary>Seconds as a CUE index time "mm:ss:ff" (minutes may pass 59).</summary>
+    Public Function GetTimeFromSecsInCueFileFormatWithFrames(ByVal pSeconds As Double) As String
+        Dim lWhole As Integer = CInt(Math.Floor(pSeconds))
+        Dim lFrames As Integer = Math.Min(74, CInt(Math.Floor((pSeconds - lWhole) * 75)))
+        Return (lWhole \ 60).ToString.PadLeft(2, "0"c) & ":" & (lWhole Mod 60).ToString.PadLeft(2, "0"c) & ":" & lFrames.ToString.PadLeft(2, "0"c)
+    End Function
+
+    ''' <summary>Milliseconds as "hh:mm:ss.fff".</summary>
+    Public Function ConvertSecondstoFormattedString(ByVal pMilliSeconds As Long) As String
+        Return TimeSpan.FromMilliseconds(pMilliSeconds).ToString("hh\:mm\:ss\.fff")
+    End Function
+
+    ''' <summary>A time span as "hh:mm:ss.ffffff" (hours may pass 23).</summary>
+    Public Function ConvertStartTimeToStringWithHours(ByVal pTime As TimeSpan) As String
+        Return Math.Floor(pTime.TotalHours).ToString.PadLeft(2, "0"c) & pTime.ToString("\:mm\:ss\.ffffff")
+    End Function
+
+    ''' <summary>Play time text ("mm:ss" or "hh:mm:ss", optional ".fff") in whole seconds, as #EXTINF wants.</summary>
+    Public Function ConvertPlayTimeInMilliSeconds(ByVal pPlayTime As String) As String
+        Dim lSeconds As Double = 0
+        For Each lPart As String In GetString(pPlayTime).Trim.Split(":"c)
+            lSeconds = lSeconds * 60 + GetDouble(lPart)
+        Next
+        Return CLng(Math.Round(lSeconds)).ToString
+    End Function
+
+    ''' <summary>"D:\Music\a.flac" gives "\Music\a.flac".</summary>
+    Public Function RemoveDriveLetter(ByVal pPath As String) As String
+        If GetString(pPath).Length >= 2 AndAlso pPath(1) = ":"c Then Return pPath.Substring(2)
+        Return GetString(pPath)
+    End Function
+
+    ''' <summary>The number at the start of the text, e.g. "226.5Kb/s" gives 226.5.</summary>
+    Public Function GetLeadingDecimal(ByVal pText As String) As Decimal
+        Dim lMatch = Text.RegularExpressions.Regex.Match(GetString(pText).Trim, "^\d+([.,]\d+)?")
+        Return If(lMatch.Success, Decimal.Parse(lMatch.Value.Replace(",", "."), Globalization.CultureInfo.InvariantCulture), 0D)
+    End Function
+
+    ''' <summary>Removes the characters Windows disallows in file names; a double quote becomes an apostrophe.
+    ''' With pKeepPathSeparators the backslash and a drive colon stay.</summary>
+    Public Function RemoveIllegalCharacters(ByVal pInput As String, Optional ByVal pKeepPathSeparators As Boolean = False) As String
+        Dim lOut As String = GetString(pInput).Replace("<", "").Replace(">", "").Replace("/", "").Replace("|", "").Replace("?", "").Replace("*", "").Replace("""", "'")
+        If pKeepPathSeparators Then Return If(lOut.Length > 2, lOut.Substring(0, 2) & lOut.Substring(2).Replace(":", ""), lOut)
+        Return lOut.Replace(":", "").Replace("\", "")
+    End Function
+
+    Public Function DoesStringStartWithANumber(ByVal pText As String) As Boolean
+        Return GetString(pText).Length > 0 AndAlso Char.IsDigit(pText(0))
+    End Function
+
+    ''' <summary>When every non-empty line starts with a number, the leading numbers are removed from each line.</summary>
+    Public Function RemoveLeadingNumbersIfAllTextStartWithANumber(ByVal pText As String) As String
+        Dim lLines() As String = GetString(pText).Replace(vbCrLf, vbLf).Split(ChrW(10))
+        If Not lLines.Where(Function(l) l.Trim <> "").All(Function(l) DoesStringStartWithANumber(l.Trim)) Then Return pText
+        Return String.Join(vbCrLf, lLines.Select(Function(l) If(l.Trim = "", l, RemoveLeadingNumbers(l.Trim))))
+    End Function
+
+    ''' <summary>Removes text in round or square brackets, e.g. "Album (Remastered) [2CD]" gives "Album".</summary>
+    Public Function RemoveBracketedText(ByVal pText As String) As String
+        Return Text.RegularExpressions.Regex.Replace(GetString(pText), "\s*(\([^)]*\)|\[[^\]]*\])", "").Trim
+    End Function
+
+    Public Function RemoveBracketedTextFromString(ByVal pText As String) As String
+        Return RemoveBracketedText(pText)
+    End Function
+
+    ''' <summary>"Title 03" gives "Title".</summary>
+    Public Function RemoveTrailingDigits(ByVal pText As String) As String
+        Return GetString(pText).TrimEnd("0"c, "1"c, "2"c, "3"c, "4"c, "5"c, "6"c, "7"c, "8"c, "9"c).TrimEnd
+    End Function
+
+    ''' <summary>The year in brackets in a folder name, e.g. "Album (1999)" gives "1999".</summary>
+    Public Function GetYearFromStringWithBrackets(ByVal pText As String) As String
+        Dim lAlbum As String = "", lYear As String = ""
+        GetYearWithinBrackets(GetString(pText), lAlbum, lYear)
+        Return lYear
+    End Function
+
+    ''' <summary>"Artist - Title (Year)" gives artist and title.</summary>
+    Public Sub GetArtistAndTitleFromFileFolderName(ByVal pName As String, ByRef pArtist As String, ByRef pTitle As String)
+        Dim lYear As String = ""
+        GetArtistTitleAndYearFromFileFolderName(pName, pArtist, pTitle, lYear)
+    End Sub
+
+    ''' <summary>Album artist (else artist) and album from the file's tags; else from the folder name "Artist - Album".</summary>
+    Public Sub GetArtistAndAlbumName(ByVal pFileName As String, ByRef pArtist As String, ByRef pAlbum As String)
+        pArtist = "" : pAlbum = ""
+        Try
+            Using lFile = TagLib.File.Create(pFileName)
+                pArtist = GetString(If(lFile.Tag.FirstAlbumArtist, lFile.Tag.FirstPerformer))
+                pAlbum = GetString(lFile.Tag.Album)
+            End Using
+        Catch ex As Exception
+        End Try
+        If pArtist.Trim = "" OrElse pAlbum.Trim = "" Then
+            Dim lArtist As String = "", lAlbum As String = ""
+            GetArtistAndTitleFromFileFolderName(New IO.FileInfo(pFileName).Directory.Name, lArtist, lAlbum)
+            If pArtist.Trim = "" Then pArtist = GetString(lArtist)
+            If pAlbum.Trim = "" Then pAlbum = GetString(lAlbum)
+        End If
+    End Sub
+
+    ''' <summary>The text cut or padded with spaces to pLength characters.</summary>
+    Public Function FixedLengthString(ByVal pIn As String, ByVal pLength As Integer) As String
+        Return GetString(pIn).PadRight(pLength).Substring(0, pLength)
+    End Function
+
+    ''' <summary>Runs a program, waits for it and returns its exit code (-1 when it cannot start).</summary>
+    Public Function RunProcessAndWait(ByVal pApplication As String, ByVal pArguments As String) As Integer
+        Try
+            Using lProcess As New Process
+                lProcess.StartInfo = New ProcessStartInfo(pApplication, pArguments) With {.UseShellExecute = False, .CreateNoWindow = True}
+                lProcess.Start()
+                lProcess.WaitForExit()
+                Return lProcess.ExitCode
+            End Using
+        Catch ex As Exception
+            Return -1
+        End Try
+    End Function
+
+    ''' <summary>Runs a command line whose first word is the (possibly quoted) program path; returns the exit code.</summary>
+    Public Function ExecuteFFMpegCommand(ByVal pCommandLine As String) As Integer
+        Dim lLine As String = GetString(pCommandLine).Trim
+        Dim lExe As String = lLine, lArgs As String = ""
+        If lLine.StartsWith("""") AndAlso lLine.IndexOf(""""c, 1) > 0 Then
+            lExe = lLine.Substring(1, lLine.IndexOf(""""c, 1) - 1)
+            lArgs = lLine.Substring(lLine.IndexOf(""""c, 1) + 1).Trim
+        ElseIf lLine.Contains(" ") Then
+            lExe = lLine.Substring(0, lLine.IndexOf(" "c))
+            lArgs = lLine.Substring(lLine.IndexOf(" "c) + 1)
+        End If
+        Return RunProcessAndWait(lExe, lArgs)
+    End Function
+    ' ---- end of TaggingApp's additions ----
+
 End Module
