@@ -318,4 +318,10 @@ Partial Public Module modUtils
     End Function
     ' ---- end of TaggingApp's additions ----
 
+    ''' <summary>File.Move with the overwrite flag of newer .NET (Mono 6.8 has only the two-argument File.Move).</summary>
+    Public Sub FileMove(ByVal pSourceFileName As String, ByVal pDestFileName As String, ByVal pOverwrite As Boolean)
+        If pOverwrite AndAlso IO.File.Exists(pDestFileName) AndAlso IO.Path.GetFullPath(pSourceFileName) <> IO.Path.GetFullPath(pDestFileName) Then IO.File.Delete(pDestFileName)
+        IO.File.Move(pSourceFileName, pDestFileName)
+    End Sub
+
 End Module
