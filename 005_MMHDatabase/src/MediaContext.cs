@@ -3,8 +3,10 @@ using System.Collections.Generic;
 using System.ComponentModel.DataAnnotations;
 using System.ComponentModel.DataAnnotations.Schema;
 using System.IO;
+using System.Linq;
 
 using Microsoft.EntityFrameworkCore;
+using Microsoft.EntityFrameworkCore.Storage.ValueConversion;
 
 namespace MMHDatabase
 {
@@ -65,13 +67,25 @@ namespace MMHDatabase
       optionsBuilder.UseSqlite($"Data Source={DbPath}")
           .UseQueryTrackingBehavior(QueryTrackingBehavior.NoTracking);
     }
+
+    /// <summary>
+    /// EF Core 3.1 has no [Keyless] attribute and no DateOnly mapping: MediaSource is made keyless
+    /// here, and every DateOnly property is stored as "yyyy-MM-dd" text.
+    /// </summary>
+    protected override void OnModelCreating(ModelBuilder modelBuilder)
+    {
+      modelBuilder.Entity<MediaSource>().HasNoKey();
+      var dateOnly = new ValueConverter<DateOnly, string>(d => d.ToString(), s => DateOnly.Parse(s));
+      foreach (var entityType in modelBuilder.Model.GetEntityTypes().ToList())
+        foreach (var property in entityType.ClrType.GetProperties().Where(p => p.PropertyType == typeof(DateOnly)))
+          modelBuilder.Entity(entityType.ClrType).Property(property.Name).HasConversion(dateOnly);
+    }
   }
 
   /// <summary>
   /// Keyless, so rows can be queried but EF Core cannot insert, update or delete them through this
   /// set.
   /// </summary>
-  [Keyless]
   public class MediaSource
   {
     public string Folder { get; set; }
