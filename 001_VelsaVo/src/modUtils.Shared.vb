@@ -316,6 +316,24 @@ Partial Public Module modUtils
         End If
         Return RunProcessAndWait(lExe, lArgs)
     End Function
+    ''' <summary>The album DR from the folder's foo_dr.txt (foobar2000) or mmh_dr.txt ("Official DR value:" line, "DR" prefixed); "" when neither has one.</summary>
+    Public Function ImportDRfromFileOld(ByVal pDirectory As IO.DirectoryInfo) As String
+        Try
+            For Each lName As String In {"foo_dr.txt", "mmh_dr.txt"}
+                Dim lFile As String = IO.Path.Combine(pDirectory.FullName, lName)
+                If IO.File.Exists(lFile) Then
+                    For Each lLine As String In IO.File.ReadLines(lFile)
+                        If lLine.ToLower.StartsWith("official dr value:") Then
+                            Dim lDR As String = lLine.Substring(18).Trim
+                            Return If(lDR.Contains("DR"), lDR, "DR" & lDR)
+                        End If
+                    Next
+                End If
+            Next
+        Catch ex As Exception
+        End Try
+        Return ""
+    End Function
     ' ---- end of TaggingApp's additions ----
 
     ''' <summary>File.Move with the overwrite flag of newer .NET (Mono 6.8 has only the two-argument File.Move).</summary>
