@@ -4,7 +4,7 @@ Imports System.IO.Compression
 Module Program
     Sub Main(args As String())
         Try
-            Dim pZipFile As String = args(0)
+            Dim pZipFile As String = If(args.Length > 0, args(0), "")
             Dim pDir As New DirectoryInfo("c:\")
             If pZipFile = "" Then
                 For Each sFile As FileInfo In pDir.EnumerateFiles("MMHUpdate-*.zip").OrderBy(Function(x) x.Name)
