@@ -384,7 +384,7 @@ Public Class DolbyDecodeFileProcess
             If File.Exists(Path.Combine(_TempFolder, vNewFileName)) Then
                 ' After extraction, the underscore name is renamed to the sanitised name,
                 ' overwriting any earlier file of that name.
-                File.Move(Path.Combine(_TempFolder, vNewFileName), Path.Combine(_TempFolder, vNewFile), True)
+                FileMove(Path.Combine(_TempFolder, vNewFileName), Path.Combine(_TempFolder, vNewFile), True)
                 Return Path.Combine(_TempFolder, vNewFile)
             End If
         Catch ex As Exception
@@ -400,7 +400,7 @@ Public Class DolbyDecodeFileProcess
             Dim vNewFileName As String = vFI.Name.Replace(vFI.Extension, "").Replace(" ", "_") & ".truehd"
             Dim vNewFile As String = RemoveIllegalFileNameCharacters(vFI.Name.Replace(vFI.Extension, "") & ".mlp")
             If vFI.Extension.ToLower = ".thd" Or vFI.Extension.ToLower = ".truehd" Then
-                File.Move(pInputFile, Path.Combine(_TempFolder, vNewFile), True)
+                FileMove(pInputFile, Path.Combine(_TempFolder, vNewFile), True)
                 Return Path.Combine(_TempFolder, vNewFile)
             End If
             If File.Exists(vNewFileName) Then File.Delete(vNewFileName)
@@ -409,7 +409,7 @@ Public Class DolbyDecodeFileProcess
 
             Await RunExeBGAndGetOutput(vEXE, vParams)
             If File.Exists(Path.Combine(_TempFolder, vNewFileName)) Then
-                File.Move(Path.Combine(_TempFolder, vNewFileName), Path.Combine(_TempFolder, vNewFile), True)
+                FileMove(Path.Combine(_TempFolder, vNewFileName), Path.Combine(_TempFolder, vNewFile), True)
                 Return Path.Combine(_TempFolder, vNewFile)
             End If
 

@@ -204,7 +204,7 @@ Public Class DolbyEncodeFileProcess
                 ' raised only if what remains parses as an integer.
                 Dim vbpProgress As String = vbOut.Substring(InStr(vbOut, "Overall progress: ") + 17)
                 Dim intProgress As Integer
-                If Integer.TryParse(vbpProgress.AsSpan(0, (vbpProgress.Length - 3)), intProgress) Then
+                If Integer.TryParse(vbpProgress.Substring(0, (vbpProgress.Length - 3)), intProgress) Then
                     RaiseEvent UpdateProgressBar(intProgress)
                 End If
             End If
@@ -528,7 +528,7 @@ Public Class DolbyEncodeFileProcess
                     Dim lvOutputFileTemp As String = lvM4AOutputFilename.Replace(".m4a", "-temp.mp4")
                     Await ConvertToMP4Async(lvEncodedFile.FullName, lvOutputFileTemp, False)
                     If IO.File.Exists(lvOutputFileTemp) Then
-                        System.IO.File.Move(lvOutputFileTemp, lvM4AOutputFilename, True)
+                        FileMove(lvOutputFileTemp, lvM4AOutputFilename, True)
                     End If
 
                     If Not (lvFileExtention = ".wav" Or lvFileExtention = ".w64") Then

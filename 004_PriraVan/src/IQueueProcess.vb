@@ -9,7 +9,7 @@ Public Interface IQueueProcess
   Event ProcessCompleted()
 
   ReadOnly Property Progress As Integer
-  Property ProcessProgressControl As UserControls.utrlProcessProgress
+  Property ProcessProgressControl As utrlProcessProgress
   ReadOnly Property ProcessName As String
 
   Sub Start()

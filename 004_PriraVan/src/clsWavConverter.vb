@@ -763,7 +763,7 @@ Public Class clsWavConverter
         ' Split files found in the temp folder under the same base name are moved to the output
         ' folder, replacing any files with the same name.
         For Each OriginalFileName As FileInfo In TempFolder.GetFiles(FileNameNoExtension & ".*.wav")
-            File.Move(OriginalFileName.FullName, Path.Combine(pOutputFolder, OriginalFileName.Name), True)
+            FileMove(OriginalFileName.FullName, Path.Combine(pOutputFolder, OriginalFileName.Name), True)
         Next
 
         Directory.SetCurrentDirectory(CurrentFolder)

@@ -322,7 +322,7 @@ Partial Public Class frmAtmosEncode
 
             End Using
 
-            Dim oTimeSpan As TimeSpan = TimeSpan.FromMilliseconds(pDurationMS, 0)
+            Dim oTimeSpan As TimeSpan = TimeSpan.FromMilliseconds(pDurationMS)
             Dim lhours As Integer = oTimeSpan.Hours
 
             If lhours > 0 Then

@@ -182,7 +182,7 @@ Partial Public Class frmAtmosEncode
                     ' If MP4Box produced nothing, for example for an extension other than .mlp or
                     ' .ec3, no M4A is made and no error is shown.
                     If File.Exists(sOutputM4ATemp) Then
-                        File.Move(sOutputM4ATemp, sOutputM4AFile, True)
+                        FileMove(sOutputM4ATemp, sOutputM4AFile, True)
 
                     End If
                 End If

@@ -248,7 +248,7 @@ Partial Public Class frmAtmosEncode
                 Return False
             End If
             ' The caf is renamed to the .atmos.audio name, overwriting any earlier file.
-            File.Move(lCafOutputFileName, Path.Combine(lPath, lStrippedFilename & ".atmos.audio"), True)
+            FileMove(lCafOutputFileName, Path.Combine(lPath, lStrippedFilename & ".atmos.audio"), True)
 
 
             ' now copy required files from defs to Encoded folder and update Atmos metadata file

@@ -75,10 +75,7 @@ Partial Public Class frmAtmosEncode
     ''' These settings fields are only declared here, so until assigned the strings are Nothing, the
     ''' Booleans False and _NoOfProcesses 0; readers must cope with those defaults.
     ''' </summary>
-    Dim _LastFolderSelected As String, _LastChannelLayoutUsed As String, _ChannelLayoutDefsFolder As String, _LastEncodeFrameRate As String,
-        _DolbyEncoderFolder As String, _LastEncodeFormat As String, _LastOpimisedDatarate As Boolean, _LastEncodeDatarate As String,
-        _LastEncodePrePend As String, _LastDEE_DRC As String, _LastDEE_Dialnorm As String, _LastDEE_OutputFolder As String, _LastOutputMKV As Boolean,
-        _LastOutputM4A As Boolean, _LastOutputMP4 As Boolean, _NoOfProcesses As Integer
+    Dim _NoOfProcesses As Integer ' the other settings fields are declared in frmAtmosEncode.2.vb
 
     Private _drmEncoderJobQueue As frmEncoderQueue
     Private _frmEncoderJobQueue As frmProcessQueue

@@ -1,4 +1,5 @@
 Imports PriraVan.IsolatedStorage
+Imports System.Threading
 
 
 Public Class frmProcessQueue

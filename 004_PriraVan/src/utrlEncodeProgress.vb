@@ -447,7 +447,7 @@ Public Class utrlEncodeProgress
                     Await Task.Delay(50)
 
                     If IO.File.Exists(OutputFileM4ATemp) = True Then
-                        IO.File.Move(OutputFileM4ATemp, OutputFileM4A, True)
+                        FileMove(OutputFileM4ATemp, OutputFileM4A, True)
                     End If
 
                     CopyTags(_FileName, OutputFileM4A, False)
