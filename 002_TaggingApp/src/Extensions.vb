@@ -15,6 +15,7 @@ Module Extensions
 
 
 
+    <Runtime.CompilerServices.Extension>
     Public Function ToProper(s As String) As String 'for strings
 
         If String.IsNullOrEmpty(s) Then
@@ -77,6 +78,7 @@ Module Extensions
     ''' ' Output: I01, I1a, I1b, I10, I10a, I19, I1000
     ''' </code>
     ''' </example>
+    <Runtime.CompilerServices.Extension>
     Public Function OrderByNatural(Of T)(items As IEnumerable(Of T), selector As Func(Of T, String), Optional stringComparer As StringComparer = Nothing) As IEnumerable(Of T)
         ' Every digit run is zero-padded to the longest run found in any item, so a string compare
         ' matches numeric order. For example, with runs "9" and "10" the width is 2 and "09" sorts

@@ -378,7 +378,7 @@ Public Class clsCUEfiles
             ' is kept as "<name>_Old", replacing any earlier backup of that name.
             If lFileRead Then  ' write out edited file
                 If File.Exists(lCueFileNameWithPath) Then
-                    File.Move(lCueFileNameWithPath, lCueFileNameWithPath + "_Old", True)
+                    FileIO.FileSystem.MoveFile(lCueFileNameWithPath, lCueFileNameWithPath + "_Old", True)
                 End If
 
                 ' File.AppendText creates a new file here because the old one was just moved away.
@@ -747,7 +747,7 @@ Public Class clsCUEfiles
                 ' In multi-chapter-only mode the existing sheet is kept as "<name>_Old"; otherwise
                 ' it is deleted outright.
                 If _CUEOnlyProcessMultipleChapteredMedia Then
-                    File.Move(pCUEFileName, pCUEFileName + "_Old", True)
+                    FileIO.FileSystem.MoveFile(pCUEFileName, pCUEFileName + "_Old", True)
                 Else
                     File.Delete(pCUEFileName)
                 End If

@@ -450,7 +450,7 @@ Public Class clsConvertToHEVC
                         ' Overwrites any same-named file in the library folder. For an .mkv source
                         ' that is the original's own name, while the original now sits in
                         ' TempFolder.
-                        IO.File.Move(IO.Path.Combine(TempFolder, lTempFile), IO.Path.Combine(lDirectory, lMKVOutputFileName), True)
+                        FileIO.FileSystem.MoveFile(IO.Path.Combine(TempFolder, lTempFile), IO.Path.Combine(lDirectory, lMKVOutputFileName), True)
                         Await Task.Delay(10)
 
                     Else
@@ -517,7 +517,7 @@ Public Class clsConvertToHEVC
                         Await Task.Delay(1000)
 
                         RaiseEvent ProgreessMsg("Copying converted file to: " & lDirectory)
-                        IO.File.Move(IO.Path.Combine(TempFolder, lTempFile), IO.Path.Combine(lDirectory, lMKVOutputFileName), True)
+                        FileIO.FileSystem.MoveFile(IO.Path.Combine(TempFolder, lTempFile), IO.Path.Combine(lDirectory, lMKVOutputFileName), True)
                         Await Task.Delay(10)
 
                     Else
@@ -539,7 +539,7 @@ Public Class clsConvertToHEVC
                         Await Task.Delay(1500)
 
                         RaiseEvent ProgreessMsg("Copying converted file to: " & lDirectory)
-                        IO.File.Move(IO.Path.Combine(TempFolder, lTempFile), IO.Path.Combine(lDirectory, lMKVOutputFileName), True)
+                        FileIO.FileSystem.MoveFile(IO.Path.Combine(TempFolder, lTempFile), IO.Path.Combine(lDirectory, lMKVOutputFileName), True)
                         Await Task.Delay(10)
 
                     End If

@@ -53,7 +53,7 @@ Public Class clsDRFolderProcessor
             WriteHeaderToDRFile(DRFile, tAlbumArtist, tAlbum)
             WriteTracksToDRFile(DRFile)
             WriteFooterToDRFile(DRFile, Me._FolderFileStats.Count.ToString, _AlbumDR, _FolderFileStats(0).Samplerate, _FolderFileStats(0).NumberOfChannels, _FolderFileStats(0).BitDepth, _FolderFileStats(0).BitRate, tCodec)
-            If modUtils.gSaveChannelLevelsToDRFile = True Then
+            If gSaveChannelLevelsToDRFile = True Then
                 WriteTracksLevelsToDRFile(DRFile)
             End If
         Catch ex As Exception

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports VelsaVo
 Imports DevExpress.XtraEditors
 
 Public Class clsFfplayPlayer

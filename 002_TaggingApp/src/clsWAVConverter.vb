@@ -601,7 +601,7 @@ Public Class clsWavConverter
         ' same name are overwritten.
         larrFiles = ldirDecodeTemp.GetFiles(lstrFileNameNoExtension & ".*.wav")
         For Each lFileObject In larrFiles
-            File.Move(lFileObject.FullName, Path.Combine(pOutputFolder, lFileObject.Name), True)
+            FileIO.FileSystem.MoveFile(lFileObject.FullName, Path.Combine(pOutputFolder, lFileObject.Name), True)
 
         Next
 

@@ -271,7 +271,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
         mStopProcessing = False
         Try
             XtraFolderBrowserDialog1.RootFolder = System.Environment.SpecialFolder.MyComputer
-            XtraFolderBrowserDialog1.DialogStyle = modUtils.gFolderDialogStyle
+            XtraFolderBrowserDialog1.DialogStyle = gFolderDialogStyle
             _LastJoinFolderSelected = modUtils.GetInitialDirectory(_LastJoinFolderSelected)
             If _LastJoinFolderSelected <> "" Then XtraFolderBrowserDialog1.SelectedPath = _LastJoinFolderSelected
             If XtraFolderBrowserDialog1.ShowDialog(Me) = DialogResult.OK Then

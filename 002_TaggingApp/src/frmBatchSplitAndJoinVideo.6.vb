@@ -3,7 +3,6 @@ Imports DevExpress.XtraEditors
 Imports DevExpress.XtraGrid.Columns
 Imports DevExpress.XtraGrid.Views.Base
 Imports System.IO.Path
-Imports taglib = TagLib
 Imports VelsaVo
 Imports System.Xml
 

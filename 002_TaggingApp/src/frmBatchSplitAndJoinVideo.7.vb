@@ -4,8 +4,8 @@ Imports System.IO
 Partial Public Class frmBatchSplitAndJoinVideo
     Inherits XtraForm
 
-    Private Delegate Sub DebugPrintEventHandler(ptext As String)
-    Private Delegate Sub ProgressChangedEventHandler(pProgress As Integer)
+    Public Delegate Sub DebugPrintEventHandler(ptext As String)
+    Public Delegate Sub ProgressChangedEventHandler(pProgress As Integer)
 
 #Region " Private Methods "
 

@@ -305,7 +305,7 @@ BYPASS_PROCESSING_FOLDERS:
             Dim sbJoinedCheckSums As New StringBuilder()
 
             If tmpListOfMediaFiles.Count = 1 Then
-                Dim hashBytes = SHA1.HashData(Encoding.UTF8.GetBytes(tmpListOfMediaFiles.First & sJPGfiles))
+                Dim hashBytes = SHA1.Create().ComputeHash(Encoding.UTF8.GetBytes(tmpListOfMediaFiles.First & sJPGfiles))
                 ' Only this path awaits; the multi-file path has no await and completes
                 ' synchronously.
                 Await Task.Delay(1) ' allow multi-threading                  
@@ -322,14 +322,14 @@ BYPASS_PROCESSING_FOLDERS:
                     ' Entries are hashed in groups of 12, so a folder with 12 or fewer media files
                     ' yields a single digest that is returned unchanged below.
                     If iFileCount = 12 Then
-                        Dim hashBytes = SHA1.HashData(Encoding.UTF8.GetBytes(sbJoinedCheckSums.ToString))
+                        Dim hashBytes = SHA1.Create().ComputeHash(Encoding.UTF8.GetBytes(sbJoinedCheckSums.ToString))
                         sbFinalCheckSum.Append(BytesToStringConverted(hashBytes))
                         sbJoinedCheckSums.Clear()
                         iFileCount = 0
                     End If
                 Next
                 If iFileCount > 0 Then
-                    Dim hashBytes = SHA1.HashData(Encoding.UTF8.GetBytes(sbJoinedCheckSums.ToString))
+                    Dim hashBytes = SHA1.Create().ComputeHash(Encoding.UTF8.GetBytes(sbJoinedCheckSums.ToString))
                     sbFinalCheckSum.Append(BytesToStringConverted(hashBytes))
                 End If
             End If
@@ -339,7 +339,7 @@ BYPASS_PROCESSING_FOLDERS:
             ' files), which is 120 characters, hashed down to 40.
             If sbFinalCheckSum.ToString.Length > 40 Then
                 ' If there are lots of files we end up with many digests, so just re-calculate a new digest for the digests already created
-                Dim hashBytes = SHA1.HashData(Encoding.UTF8.GetBytes(sbFinalCheckSum.ToString))
+                Dim hashBytes = SHA1.Create().ComputeHash(Encoding.UTF8.GetBytes(sbFinalCheckSum.ToString))
                 Return BytesToStringConverted(hashBytes)
             ElseIf sbFinalCheckSum.Length = 40 Then
                 Return sbFinalCheckSum.ToString

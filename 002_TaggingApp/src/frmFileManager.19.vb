@@ -2,7 +2,7 @@ Imports DevExpress.XtraEditors
 
 Partial Public Class frmFileManager
     Inherits DevExpress.XtraEditors.XtraForm
-    Private Delegate Sub AddNewRowEventHandler(ByVal pInfo As List(Of String))
+    Public Delegate Sub AddNewRowEventHandler(ByVal pInfo As List(Of String))
     Public Delegate Sub AddNewSongToPlayListEventHandler(ByVal pfilePath As String)
 
     Private Structure MusicFileInfo

@@ -486,7 +486,7 @@ Partial Public Class frmMediaFileChapterEditor
                 lDurationMs = GetInt(oMediaInfo.Get_(StreamKind.General, 0, "Duration", InfoKind.Text, InfoKind.Name))
                 If lDurationMs = 0 Then lDurationMs = GetInt(oMediaInfo.Get_(StreamKind.Audio, 0, "Duration", InfoKind.Text, InfoKind.Name))
             End Using
-            Dim t As TimeSpan = TimeSpan.FromMilliseconds(lDurationMs, 0)
+            Dim t As TimeSpan = TimeSpan.FromMilliseconds(lDurationMs)
             Dim ttt As TimeSpan = TimeSpan.FromMilliseconds(CDec(lDurationMs))
 
             Dim lStartMain As TimeSpan = TimeSpan.FromMilliseconds(CDec(lDurationMs))

@@ -16,8 +16,8 @@ Imports TaggingApp.frmMMH
 Partial Public Class frmMediaFileChapterEditor
     Inherits DevExpress.XtraEditors.XtraForm
 
-    Private Delegate Sub DebugPrintEventHandler(ByVal ptext As String)
-    Private Delegate Sub ProgressChangedEventHandler(ByVal pProgress As Integer)
+    Public Delegate Sub DebugPrintEventHandler(ByVal ptext As String)
+    Public Delegate Sub ProgressChangedEventHandler(ByVal pProgress As Integer)
 
 
 

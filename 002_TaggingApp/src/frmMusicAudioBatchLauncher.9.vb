@@ -62,6 +62,6 @@ Partial Public Class frmMusicAudioBatchLauncher
         Return True
     End Function
 
-    Private Delegate Sub AddNewRowEventHandler(ByVal pInfo As List(Of String))
+    Public Delegate Sub AddNewRowEventHandler(ByVal pInfo As List(Of String))
 
 End Class

@@ -472,9 +472,9 @@ Public Class frmMusicBrainzTagging
         ' Settings are persisted only here. Closing discards stored changes, but the global flags
         ' were already changed by the check box handlers.
         Try
-            modUtils.gShowOnlyFirstGenre = mShowFirstGenreOnly
+            gShowOnlyFirstGenre = mShowFirstGenreOnly
             ConfigManager.Write("ShowFirstGenreOnly", CStr(mShowFirstGenreOnly))
-            modUtils.gUseFirstReleaseYear = mUseFirstReleaseYear
+            gUseFirstReleaseYear = mUseFirstReleaseYear
             ConfigManager.Write("UseFirstReleaseYear", CStr(mUseFirstReleaseYear))
             ConfigManager.Write("UseReleaseFormat", Me.cboReleaseFormat.Text)
             ConfigManager.Persist()

@@ -329,7 +329,7 @@ Partial Public Class frmMusicVideoScraper2
             Dim lvPerformerImagePath As String = Path.Combine(lvMediaFolder, ".actors")
             Try
                 ' The ".actors" folder is created only when the first performer image is written.
-                If Not Path.Exists(lvPerformerImagePath) Then
+                If Not (File.Exists(lvPerformerImagePath) OrElse Directory.Exists(lvPerformerImagePath)) Then
                     Directory.CreateDirectory(lvPerformerImagePath)
                 End If
                 If File.Exists(Path.Combine(lvPerformerImagePath, lvFileName & ".jpg")) Then

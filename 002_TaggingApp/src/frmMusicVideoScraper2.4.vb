@@ -10,6 +10,7 @@ Imports TMDbLib.Objects.People
 Imports DevExpress.XtraEditors
 Imports TMDbLib.Objects.General
 Imports TMDbLib.Objects.Movies
+Imports Movie = TMDbLib.Objects.Movies.Movie
 Imports DevExpress.XtraBars.Ribbon.Gallery
 Imports TMDbLib.Objects.Search
 Imports TMDbLib.Objects.Find

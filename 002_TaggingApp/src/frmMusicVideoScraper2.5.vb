@@ -7,7 +7,7 @@ Imports VelsaVo
 Partial Public Class frmMusicVideoScraper2
     Inherits XtraForm
 
-    Private Delegate Sub ShowTagEditorEventHandler(pListBoxTMDBdata As clsListBoxTMDBdata)
+    Public Delegate Sub ShowTagEditorEventHandler(pListBoxTMDBdata As clsListBoxTMDBdata)
 
     ''' <summary>
     ''' Adds one item to the first gallery group for each performer or poster tag whose picture

@@ -7,8 +7,8 @@ Imports System.Runtime.CompilerServices
 Partial Public Class frmRemixAudio
     Inherits DevExpress.XtraEditors.XtraForm
 
-    Private Delegate Sub UpdateGridWithNewRecordEventHandler(pDataRow As DataRow)
-    Private Delegate Sub UpdateLabel1EventHandler(pText As String)
+    Public Delegate Sub UpdateGridWithNewRecordEventHandler(pDataRow As DataRow)
+    Public Delegate Sub UpdateLabel1EventHandler(pText As String)
 
     Private Async Function DoSpecialRemixResampleReencode(pFileName As String, pInputSamplingingRate As String, pOutputSamplingingRate As String, pInputChannels As String, pCompression As Integer) As Task(Of Integer)
         ' Runs the re-encode on a dedicated long-running thread so the UI stays responsive.

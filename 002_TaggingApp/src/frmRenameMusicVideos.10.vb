@@ -83,7 +83,7 @@ Partial Public Class frmRenameMusicVideos
         Dim sMKVPropEditCmdLine As String = Chr(34) & Path.Combine(AppContext.BaseDirectory, "mkvpropedit.exe") & Chr(34)
         Dim sMKVPropEditCmdLineArgs1 As String
         'for mkv files, run MKVPropedit to change default stream
-        Dim streams As List(Of clsAudioStream) = modUtils.GetMediaAudioStreamInfo(pFilename)
+        Dim streams As List(Of clsAudioStream) = GetMediaAudioStreamInfo(pFilename)
         If streams IsNot Nothing Then
             Dim i As Integer = 1
             sMKVPropEditCmdLineArgs1 = Chr(34) & pFilename & Chr(34)

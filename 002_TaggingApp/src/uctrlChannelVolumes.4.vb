@@ -11,7 +11,6 @@ Imports VelsaVo
 Partial Public Class uctrlChannelVolumes
     Inherits DevExpress.XtraEditors.XtraUserControl
 
-    Friend Property FileName As String
 
     Private Sub UpdateFFmpegOutput()
         Try

@@ -202,7 +202,7 @@ Partial Public Class uctrlChannelVolumes
             Dim lNoOfChans As Integer = _ChannelControls.Count
 
 
-            If modUtils.gCorrcetedDR AndAlso lNoOfChans > Me._ValidZoneLFE + 1 Then 'for more than a 5.0 file the average source DR 
+            If gCorrcetedDR AndAlso lNoOfChans > Me._ValidZoneLFE + 1 Then 'for more than a 5.0 file the average source DR 
                 'rebuild the _Dr as some channel may have been muted after changing gains.
                 'so add the new non muted channels again.
 

@@ -18,8 +18,8 @@ Partial Public Class uctrlChannelVolumes
     Inherits DevExpress.XtraEditors.XtraUserControl
 
     Public Delegate Sub ChannelPlayStartedEventHandler(ByVal pFileName As String)
-    Private Delegate Sub ShowMarqueProgressBarEventHandler(ByVal pValue As Boolean, ByVal pText As String)
-    Private Delegate Sub UpdateProgressBarEventHandler(ByVal pValue As Integer)
+    Public Delegate Sub ShowMarqueProgressBarEventHandler(ByVal pValue As Boolean, ByVal pText As String)
+    Public Delegate Sub UpdateProgressBarEventHandler(ByVal pValue As Integer)
 
 
     ''' <summary>
