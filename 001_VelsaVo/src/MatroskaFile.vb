@@ -337,7 +337,7 @@ Public Class MatroskaFile
         Dim oneLine As String
         ' Each line is trimmed below, so leftover line-ending characters do not affect the prefix
         ' tests.
-        Dim lines As String() = _ffprobeChapterInfo.Split(vbCrLf)
+        Dim lines As String() = _ffprobeChapterInfo.Split(vbLf)
         Dim InChapter As Boolean = False
 
         ' Parses ffprobe's [CHAPTER] blocks: an "id=" line opens a chapter, "[/CHAPTER]" commits
@@ -585,7 +585,7 @@ Public Class MatroskaFile
             pct.ArgumentList.Add("-i")
             pct.ArgumentList.Add(pMatroskaFileName)
             Using pctr As New Process
-                pctr.StartInfo = pct
+                pctr.StartInfo = pct.ForMono()
                 pctr.Start()
                 pctr.BeginErrorReadLine()
                 ' The -show_chapters sections go to standard output, which is read here. Standard
@@ -620,7 +620,7 @@ Public Class MatroskaFile
             pct.ArgumentList.Add(pMatroskaFileName)
 
             Using pctr As New Process
-                pctr.StartInfo = pct
+                pctr.StartInfo = pct.ForMono()
                 pctr.Start()
                 pctr.BeginOutputReadLine()
                 ' ffprobe prints its container, stream and tag summary on standard error, so that
@@ -1071,7 +1071,7 @@ Public Class MatroskaFile
             Next
             Using pctr As New Process
                 pctr.EnableRaisingEvents = True
-                pctr.StartInfo = pct
+                pctr.StartInfo = pct.ForMono()
                 pctr.Start()
                 ' Output is drained in the background so mkvpropedit cannot block on a full pipe.
                 ' Failures are reported through ErrorEvent and not rethrown.

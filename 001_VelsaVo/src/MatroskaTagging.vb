@@ -437,7 +437,7 @@ Public Class MatroskaTagging
         Dim ffprobeLine As String
         Dim chapterTagValue As String
         Dim chapterTag As clsMKVChapterTags = Nothing
-        Dim lstffprobeLines() As String = pffprobeInfo.Split(vbCrLf)
+        Dim lstffprobeLines() As String = pffprobeInfo.Split(vbLf)
         Dim bolStartChapters As Boolean = False
         Dim intChapterNo As Integer = 0
         Dim bolOneOrMoreChaptersExits As Boolean = False
@@ -542,7 +542,7 @@ Public Class MatroskaTagging
 
             '* Run it.
             Using proc As New Process
-                proc.StartInfo = pi
+                proc.StartInfo = pi.ForMono()
                 proc.Start()
                 proc.BeginOutputReadLine()
                 ' ffprobe prints its readable dump of tags and chapters to stderr, so that is the
@@ -587,7 +587,7 @@ Public Class MatroskaTagging
                 proc.EnableRaisingEvents = True
 
                 ' Assign start information to the process.
-                proc.StartInfo = pi
+                proc.StartInfo = pi.ForMono()
 
                 ' Start the process.
                 proc.Start()

@@ -359,7 +359,7 @@ Public Class clsTagging
         Information = MI.Inform
       End Using
 
-      Dim Lines As String() = Information.Split(vbCrLf)
+      Dim Lines As String() = Information.Split(vbLf)
       For Each Line In Lines
         If Line.Contains("Number of objects") Then
           ' Val reads the leading number after the first colon, so "Number of objects : 10" gives

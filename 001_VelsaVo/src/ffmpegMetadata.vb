@@ -85,7 +85,7 @@ Public Class ffmpegMetadata
             ' argument.
             psi.ArgumentList.Add(pFileName)
             Using p As New Process()
-                p.StartInfo = psi
+                p.StartInfo = psi.ForMono()
                 p.Start()
                 ' Draining stderr in the background keeps ffprobe from blocking on a full stderr
                 ' pipe while stdout is read to the end.
@@ -103,8 +103,8 @@ Public Class ffmpegMetadata
     Private Function GetAudioStreamProperties(pFileName As String)
         Dim currentStream As AudioStreamProperties = Nothing
         Dim currentLine As String
-        ' Splits on the two-character CRLF sequence, not on single line-break characters.
-        Dim probeOut = RunFFprobeAndGeAudioMetaData(pFileName).Split(vbCrLf)
+        ' Splits on line feeds (ffprobe ends lines with LF on Linux, CRLF on Windows); Trim drops a CR.
+        Dim probeOut = RunFFprobeAndGeAudioMetaData(pFileName).Split(vbLf)
         Dim isAudioStream As Boolean = False
         For i = 0 To probeOut.Length - 1
             currentLine = probeOut(i).Trim()

@@ -11,6 +11,21 @@ Public Module modExtensions
         Return Task.Run(Sub() pProcess.WaitForExit(), pCancellationToken)
     End Function
 
+    ''' <summary>
+    ''' Mono 6.8 ignores ProcessStartInfo.ArgumentList and takes a quoted FileName literally, so before
+    ''' a start the quotes come off FileName and the ArgumentList entries move into Arguments, each
+    ''' quoted the way Mono splits them. Returns the same start info.
+    ''' </summary>
+    <Extension>
+    Public Function ForMono(pStartInfo As ProcessStartInfo) As ProcessStartInfo
+        pStartInfo.FileName = pStartInfo.FileName.Trim(""""c)
+        If pStartInfo.ArgumentList.Count > 0 Then
+            pStartInfo.Arguments = String.Join(" ", pStartInfo.ArgumentList.Select(Function(a) """" & a.Replace("\", "\\").Replace("""", "\""") & """"))
+            pStartInfo.ArgumentList.Clear()
+        End If
+        Return pStartInfo
+    End Function
+
     ''' <summary>From pMinValue up to, not including, pMaxValue.</summary>
     <Extension>
     Public Function NextInt64(pRandom As Random, pMinValue As Long, pMaxValue As Long) As Long
