@@ -1,0 +1,624 @@
+' Stand-in for the DevExpress controls: forms, labels, buttons, containers and list boxes as their nearest Windows Forms controls.
+Imports System.Drawing
+Imports DevExpress.Utils
+Imports DevExpress.XtraEditors.Controls
+
+Namespace DevExpress.XtraEditors
+
+    Public Enum FormShowMode
+        [Default] = 0
+        AfterInitialization = 1
+    End Enum
+
+    Public Enum LabelAutoSizeMode
+        [Default] = 0
+        None = 1
+        Horizontal = 2
+        Vertical = 3
+    End Enum
+
+    Public Enum LineLocation
+        [Default] = 0
+        Top = 1
+        Bottom = 2
+        Left = 3
+        Right = 4
+        Center = 5
+    End Enum
+
+    Public Enum LineOrientation
+        [Default] = 0
+        Horizontal = 1
+        Vertical = 2
+    End Enum
+
+    Public Enum ImageLocation
+        [Default] = 0
+        TopLeft
+        TopCenter
+        TopRight
+        MiddleLeft
+        MiddleCenter
+        MiddleRight
+        BottomLeft
+        BottomCenter
+        BottomRight
+    End Enum
+
+    Public Enum ImageAlignToText
+        None = 0
+        LeftTop
+        LeftCenter
+        LeftBottom
+        RightTop
+        RightCenter
+        RightBottom
+        TopLeft
+        TopCenter
+        TopRight
+        BottomLeft
+        BottomCenter
+        BottomRight
+    End Enum
+
+    Public Enum SplitFixedPanel
+        None = 0
+        Panel1 = 1
+        Panel2 = 2
+    End Enum
+
+    Public Enum SplitPanelVisibility
+        Both = 0
+        Panel1 = 1
+        Panel2 = 2
+    End Enum
+
+    Public Enum TileItemContentAlignment
+        [Default] = 0
+        TopLeft
+        TopCenter
+        TopRight
+        MiddleLeft
+        MiddleCenter
+        MiddleRight
+        BottomLeft
+        BottomCenter
+        BottomRight
+        Manual
+    End Enum
+
+    Public Enum TileItemImageScaleMode
+        [Default] = 0
+        NoScale
+        Stretch
+        StretchHorizontal
+        StretchVertical
+        ZoomInside
+        ZoomOutside
+        Squeeze
+    End Enum
+
+    Public Enum BaseButtonPaintStyle
+        [Default] = 0
+        Light = 1
+    End Enum
+
+    ''' <summary>Image settings of a button or label: Image is shown; the rest is kept.</summary>
+    <TypeConverter(GetType(ExpandableObjectConverter))>
+    Public Class BaseButtonImageOptions
+        Friend Event Changed As EventHandler
+        Private _image As Image
+
+        Public Property Image As Image
+            Get
+                Return _image
+            End Get
+            Set(value As Image)
+                _image = value : RaiseEvent Changed(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        Public Property SvgImage As DevExpress.Utils.Svg.SvgImage
+        Public Property SvgImageSize As Size
+        Public Property SvgImageColorizationMode As Integer
+        Public Property Location As ImageLocation
+        Public Property ImageToTextAlignment As ImageAlignToText
+        Public Property ImageToTextIndent As Integer
+        Public Property ImageList As Object
+        Public Property ImageIndex As Integer = -1
+        Public Property AllowGlyphSkinning As DefaultBoolean
+        Public Property Alignment As ContentAlignment
+    End Class
+
+    Public Class SimpleButtonImageOptions
+        Inherits BaseButtonImageOptions
+    End Class
+
+    ''' <summary>Form icon settings: Icon (and ShowIcon) go to the form.</summary>
+    <TypeConverter(GetType(ExpandableObjectConverter))>
+    Public Class FormIconOptions
+        Private ReadOnly _form As Form
+        Private _icon As Icon
+
+        Public Sub New(form As Form)
+            _form = form
+        End Sub
+
+        Public Property Icon As Icon
+            Get
+                Return _icon
+            End Get
+            Set(value As Icon)
+                _icon = value
+                If value IsNot Nothing Then _form.Icon = value
+            End Set
+        End Property
+
+        Public Property ShowIcon As Boolean
+            Get
+                Return _form.ShowIcon
+            End Get
+            Set(value As Boolean)
+                _form.ShowIcon = value
+            End Set
+        End Property
+
+        Public Property Image As Image
+        Public Property SvgImage As DevExpress.Utils.Svg.SvgImage
+        Public Property SvgImageSize As Size
+        Public Property HighlightingEnabled As Boolean
+        Public Property ColorizeInactiveIcon As DefaultBoolean
+    End Class
+
+    ''' <summary>A Form with the kept look-and-feel settings.</summary>
+    Public Class XtraForm
+        Inherits Form
+
+        Private _iconOptions As FormIconOptions
+
+        Public ReadOnly Property IconOptions As FormIconOptions
+            Get
+                If _iconOptions Is Nothing Then _iconOptions = New FormIconOptions(Me)
+                Return _iconOptions
+            End Get
+        End Property
+
+        Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
+        Public ReadOnly Property Appearance As New AppearanceObject
+        Public Property FormBorderEffect As Integer
+        Public Property ShowMdiChildCaptionInParentTitle As Boolean
+        Public Property AllowFormGlass As DefaultBoolean
+        Public Property AllowMdiBar As Boolean
+        Public Property ActiveGlowColor As Color
+        Public Property InactiveGlowColor As Color
+        Public Property HtmlText As String
+        Public Property SkinMaskColor As Color
+
+        ''' <summary>Font that the designer may set on Appearance; the form's own Font is what is used.</summary>
+        Protected Overrides Sub OnLoad(e As EventArgs)
+            If Appearance.FontSet AndAlso Appearance.Options.UseFont Then Font = Appearance.Font
+            MyBase.OnLoad(e)
+        End Sub
+    End Class
+
+    ''' <summary>A form drawn with DirectX in the original; here a plain XtraForm.</summary>
+    Public Class DirectXForm
+        Inherits XtraForm
+
+        Public ReadOnly Property DirectXFormContainer As New DirectXFormContainerControl
+    End Class
+
+    Public Class DirectXFormContainerControl
+        Inherits Panel
+    End Class
+
+    Public Class XtraUserControl
+        Inherits UserControl
+
+        Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
+        Public ReadOnly Property Appearance As New AppearanceObject
+
+        Public Sub New()
+            AddHandler Appearance.Changed, Sub() ApplyAppearance(Appearance, Me)
+        End Sub
+    End Class
+
+    ''' <summary>Label; Appearance font/colours/alignment are applied; AutoSizeMode None/Vertical keep the designer size.</summary>
+    Public Class LabelControl
+        Inherits Label
+
+        Private _autoSizeMode As LabelAutoSizeMode = LabelAutoSizeMode.Default
+        Private _toolTip As String = ""
+
+        Public ReadOnly Property Appearance As New AppearanceObject
+        Public ReadOnly Property AppearanceHovered As New AppearanceObject
+        Public ReadOnly Property AppearancePressed As New AppearanceObject
+        Public ReadOnly Property AppearanceDisabled As New AppearanceObject
+        Public ReadOnly Property ImageOptions As New BaseButtonImageOptions
+        Public Property LineVisible As Boolean
+        Public Property LineLocation As LineLocation
+        Public Property LineOrientation As LineOrientation
+        Public Property LineColor As Color
+        Public Property LineStyle As Drawing2D.DashStyle
+        Public Property ShowLineShadow As Boolean
+        Public Property AllowHtmlString As Boolean
+        Public Property TextPattern As String
+        Public Property IndentBetweenImageAndText As Integer
+        Public Property ImageAlignToText As ImageAlignToText
+        Public Property SuperTip As SuperToolTip
+        Public Property ShowToolTips As Boolean = True
+        Public Property UseMnemonic As Boolean = True
+        Public Property ResolveOverlappingOptions As New Object
+        Public Property HtmlImages As Object
+
+        Public Shadows Property BorderStyle As BorderStyles
+            Get
+                Return If(MyBase.BorderStyle = System.Windows.Forms.BorderStyle.None, BorderStyles.NoBorder, BorderStyles.Simple)
+            End Get
+            Set(value As BorderStyles)
+                MyBase.BorderStyle = If(value = BorderStyles.NoBorder OrElse value = BorderStyles.Default, System.Windows.Forms.BorderStyle.None, System.Windows.Forms.BorderStyle.FixedSingle)
+            End Set
+        End Property
+
+        Public Sub New()
+            MyBase.AutoSize = True
+            AddHandler Appearance.Changed, Sub() ApplyLook()
+            AddHandler ImageOptions.Changed, Sub() Image = ImageOptions.Image
+        End Sub
+
+        Private Sub ApplyLook()
+            ApplyAppearance(Appearance, Me)
+            If Appearance.BackColor.IsEmpty Then BackColor = Color.Transparent
+            TextAlign = ToContentAlignment(Appearance.TextOptions.HAlignment, If(Appearance.TextOptions.VAlignment = VertAlignment.Default, VertAlignment.Top, Appearance.TextOptions.VAlignment))
+        End Sub
+
+        Public Shadows Property AutoSizeMode As LabelAutoSizeMode
+            Get
+                Return _autoSizeMode
+            End Get
+            Set(value As LabelAutoSizeMode)
+                _autoSizeMode = value
+                MyBase.AutoSize = (value = LabelAutoSizeMode.Default OrElse value = LabelAutoSizeMode.Horizontal)
+            End Set
+        End Property
+
+        Public Property ToolTip As String
+            Get
+                Return _toolTip
+            End Get
+            Set(value As String)
+                _toolTip = If(value, "")
+                SetToolTip(Me, _toolTip)
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>Label whose text is a link (between &lt;href&gt; tags); a click raises HyperlinkClick.</summary>
+    Public Class HyperlinkLabelControl
+        Inherits LabelControl
+
+        Public Event HyperlinkClick As HyperlinkClickEventHandler
+
+        Public Sub New()
+            ForeColor = Color.Blue
+            Cursor = Cursors.Hand
+        End Sub
+
+        Protected Overrides Sub OnClick(e As EventArgs)
+            MyBase.OnClick(e)
+            Dim t = Text
+            Dim link = t
+            Dim m = System.Text.RegularExpressions.Regex.Match(t, "<href\s*=?\s*([^>]*)>(.*?)</href>", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            If m.Success Then link = If(m.Groups(1).Value.Trim() <> "", m.Groups(1).Value.Trim(), m.Groups(2).Value)
+            RaiseEvent HyperlinkClick(Me, New HyperlinkClickEventArgs With {.Link = link, .Text = t, .MouseArgs = New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)})
+        End Sub
+
+        Protected Overrides Sub OnTextChanged(e As EventArgs)
+            Dim plain = System.Text.RegularExpressions.Regex.Replace(MyBase.Text, "</?href[^>]*>", "", System.Text.RegularExpressions.RegexOptions.IgnoreCase)
+            If plain <> MyBase.Text Then _shown = plain
+            MyBase.OnTextChanged(e)
+            Invalidate()
+        End Sub
+
+        Private _shown As String
+
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            If _shown Is Nothing Then
+                MyBase.OnPaint(e)
+            Else
+                TextRenderer.DrawText(e.Graphics, _shown, Font, ClientRectangle, ForeColor, TextFormatFlags.Left)
+            End If
+        End Sub
+    End Class
+
+    ''' <summary>Push button (Button); ImageOptions.Image is shown; ToolTip is a plain tooltip.</summary>
+    Public Class SimpleButton
+        Inherits Button
+
+        Private _toolTip As String = ""
+
+        Public ReadOnly Property Appearance As New AppearanceObject
+        Public ReadOnly Property AppearanceHovered As New AppearanceObject
+        Public ReadOnly Property AppearancePressed As New AppearanceObject
+        Public ReadOnly Property AppearanceDisabled As New AppearanceObject
+        Public ReadOnly Property ImageOptions As New SimpleButtonImageOptions
+        Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
+        Public Property PaintStyle As BaseButtonPaintStyle
+        Public Property AllowFocus As Boolean = True
+        Public Property ShowFocusRectangle As DefaultBoolean
+        Public Property AllowHtmlDraw As DefaultBoolean
+        Public Property AutoWidthInLayoutControl As Boolean
+        Public Property SuperTip As SuperToolTip
+        Public Property ButtonStyle As BorderStyles
+        Public Property AllowGlyphSkinning As DefaultBoolean
+        Public Property ImageIndex2 As Integer
+
+        Public Sub New()
+            AddHandler Appearance.Changed, Sub() ApplyAppearance(Appearance, Me)
+            AddHandler ImageOptions.Changed, Sub()
+                                                 Image = ImageOptions.Image
+                                                 If Image IsNot Nothing Then TextImageRelation = TextImageRelation.ImageBeforeText
+                                             End Sub
+        End Sub
+
+        Public Property ToolTip As String
+            Get
+                Return _toolTip
+            End Get
+            Set(value As String)
+                _toolTip = If(value, "")
+                SetToolTip(Me, _toolTip)
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>Push button that stays pressed (a CheckBox shown as a button): Checked, CheckedChanged.</summary>
+    Public Class CheckButton
+        Inherits CheckBox
+
+        Public ReadOnly Property Appearance2 As New AppearanceObject
+        Public ReadOnly Property ImageOptions As New SimpleButtonImageOptions
+        Public ReadOnly Property AppearanceHovered As New AppearanceObject
+        Public ReadOnly Property AppearancePressed As New AppearanceObject
+        Public Property ButtonStyle As BorderStyles
+        Public Property GroupIndex As Integer = -1
+        Public Property AllowAllUnchecked As Boolean
+        Public Property PaintStyle As BaseButtonPaintStyle
+        Public Property ToolTip As String = ""
+
+        Public Sub New()
+            MyBase.Appearance = System.Windows.Forms.Appearance.Button
+            TextAlign = ContentAlignment.MiddleCenter
+        End Sub
+
+        Public Shadows ReadOnly Property Appearance As AppearanceObject
+            Get
+                Return Appearance2
+            End Get
+        End Property
+    End Class
+
+    ''' <summary>Group box with a caption (GroupBox).</summary>
+    Public Class GroupControl
+        Inherits GroupBox
+
+        Public ReadOnly Property Appearance As New AppearanceObject
+        Public ReadOnly Property AppearanceCaption As New AppearanceObject
+        Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
+        Public Property ShowCaption As Boolean = True
+        Public Property CaptionLocation As Integer
+        Public Property GroupStyle As Integer
+        Public Property CaptionImageOptions As New BaseButtonImageOptions
+        Public ReadOnly Property CustomHeaderButtons As New List(Of Object)
+        Public Property BorderStyle As BorderStyles
+
+        Public Sub New()
+            AddHandler Appearance.Changed, Sub() ApplyAppearance(Appearance, Me)
+            AddHandler AppearanceCaption.Changed, Sub() If AppearanceCaption.FontSet AndAlso Not Appearance.FontSet Then Font = AppearanceCaption.Font
+        End Sub
+    End Class
+
+    ''' <summary>Panel; BorderStyle takes the original's border kinds.</summary>
+    Public Class PanelControl
+        Inherits Panel
+
+        Public ReadOnly Property Appearance As New AppearanceObject
+        Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
+        Public Property ContentImage As Image
+        Public Property ContentImageAlignment As ContentAlignment
+
+        Public Sub New()
+            AddHandler Appearance.Changed, Sub() ApplyAppearance(Appearance, Me)
+        End Sub
+
+        Public Shadows Property BorderStyle As BorderStyles
+            Get
+                Return If(MyBase.BorderStyle = System.Windows.Forms.BorderStyle.None, BorderStyles.NoBorder, BorderStyles.Default)
+            End Get
+            Set(value As BorderStyles)
+                MyBase.BorderStyle = If(value = BorderStyles.NoBorder, System.Windows.Forms.BorderStyle.None, System.Windows.Forms.BorderStyle.FixedSingle)
+            End Set
+        End Property
+    End Class
+
+    ''' <summary>Panel that scrolls its content (AutoScroll on).</summary>
+    Public Class XtraScrollableControl
+        Inherits Panel
+
+        Public ReadOnly Property Appearance As New AppearanceObject
+        Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
+        Public Property FireScrollEventOnMouseWheel As Boolean
+        Public Property AlwaysScrollActiveControlIntoView As Boolean = True
+
+        Public Sub New()
+            AutoScroll = True
+        End Sub
+    End Class
+
+    ''' <summary>A panel of a SplitContainerControl (Panel1/Panel2).</summary>
+    Public Class SplitGroupPanel
+        Inherits Panel
+        Implements ISupportInitialize
+
+        Public Property ShowCaption As Boolean
+        Public ReadOnly Property Appearance As New AppearanceObject
+        Public ReadOnly Property AppearanceCaption As New AppearanceObject
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
+    End Class
+
+    ''' <summary>Two panels with a movable splitter (SplitContainer). Horizontal = panels side by side;
+    ''' SplitterPosition is the size of the fixed panel (Panel1 unless FixedPanel is Panel2).</summary>
+    Public Class SplitContainerControl
+        Inherits SplitContainer
+        Implements ISupportInitialize
+
+        Private ReadOnly _panel1 As New SplitGroupPanel With {.Dock = DockStyle.Fill, .Name = "Panel1"}
+        Private ReadOnly _panel2 As New SplitGroupPanel With {.Dock = DockStyle.Fill, .Name = "Panel2"}
+        Private _horizontal As Boolean = True
+        Private _fixed As SplitFixedPanel = SplitFixedPanel.Panel1
+        Private _position As Integer = -1
+        Private _panelVisibility As SplitPanelVisibility
+
+        Public Property ShowSplitGlyph As DefaultBoolean
+        Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
+        Public ReadOnly Property Appearance As New AppearanceObject
+        Public Property AlwaysScrollActiveControlIntoView As Boolean
+        Public Property IsSplitterFixed2 As Boolean
+
+        Public Event SplitGroupPanelCollapsed As EventHandler
+
+        Public Sub New()
+            MyBase.Panel1.Controls.Add(_panel1)
+            MyBase.Panel2.Controls.Add(_panel2)
+            Orientation = Orientation.Vertical
+            FixedPanel = FixedPanel.Panel1
+        End Sub
+
+        Public Shadows ReadOnly Property Panel1 As SplitGroupPanel
+            Get
+                Return _panel1
+            End Get
+        End Property
+
+        Public Shadows ReadOnly Property Panel2 As SplitGroupPanel
+            Get
+                Return _panel2
+            End Get
+        End Property
+
+        Public Property Horizontal As Boolean
+            Get
+                Return _horizontal
+            End Get
+            Set(value As Boolean)
+                _horizontal = value
+                Orientation = If(value, Orientation.Vertical, Orientation.Horizontal)
+                ApplyPosition()
+            End Set
+        End Property
+
+        Public Shadows Property FixedPanel As SplitFixedPanel
+            Get
+                Return _fixed
+            End Get
+            Set(value As SplitFixedPanel)
+                _fixed = value
+                MyBase.FixedPanel = If(value = SplitFixedPanel.Panel1, System.Windows.Forms.FixedPanel.Panel1, If(value = SplitFixedPanel.Panel2, System.Windows.Forms.FixedPanel.Panel2, System.Windows.Forms.FixedPanel.None))
+                ApplyPosition()
+            End Set
+        End Property
+
+        Public Property PanelVisibility As SplitPanelVisibility
+            Get
+                Return _panelVisibility
+            End Get
+            Set(value As SplitPanelVisibility)
+                _panelVisibility = value
+                Panel1Collapsed = (value = SplitPanelVisibility.Panel2)
+                Panel2Collapsed = (value = SplitPanelVisibility.Panel1)
+            End Set
+        End Property
+
+        Public Property Collapsed As Boolean
+            Get
+                Return Panel1Collapsed OrElse Panel2Collapsed
+            End Get
+            Set(value As Boolean)
+                If _fixed = SplitFixedPanel.Panel2 Then Panel2Collapsed = value Else Panel1Collapsed = value
+            End Set
+        End Property
+
+        Public Property SplitterPosition As Integer
+            Get
+                Dim total = If(Orientation = Orientation.Vertical, Width, Height)
+                Return If(_fixed = SplitFixedPanel.Panel2, total - SplitterDistance - SplitterWidth, SplitterDistance)
+            End Get
+            Set(value As Integer)
+                _position = value
+                ApplyPosition()
+            End Set
+        End Property
+
+        Private Sub ApplyPosition()
+            If _position < 0 Then Return
+            Dim total = If(Orientation = Orientation.Vertical, Width, Height)
+            Dim d = If(_fixed = SplitFixedPanel.Panel2, total - _position - SplitterWidth, _position)
+            Try
+                If d > Panel1MinSize AndAlso d < total - Panel2MinSize - SplitterWidth Then SplitterDistance = d
+            Catch ex As Exception
+            End Try
+        End Sub
+
+        Protected Overrides Sub OnSizeChanged(e As EventArgs)
+            MyBase.OnSizeChanged(e)
+            If Not IsHandleCreated Then ApplyPosition()
+        End Sub
+
+        Protected Overrides Sub OnHandleCreated(e As EventArgs)
+            MyBase.OnHandleCreated(e)
+            ApplyPosition()
+        End Sub
+
+        Public Shadows Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Shadows Sub EndInit() Implements ISupportInitialize.EndInit
+            ApplyPosition()
+        End Sub
+    End Class
+
+    ''' <summary>Thin line between controls.</summary>
+    Public Class SeparatorControl
+        Inherits Control
+
+        Public Property LineColor As Color = SystemColors.ControlDark
+        Public Property LineOrientation As Orientation = Orientation.Horizontal
+        Public Property LineThickness As Integer = 1
+        Public Property LineStyle As Drawing2D.DashStyle
+        Public Property AutoSizeMode As Boolean
+
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            Using p As New Pen(LineColor, LineThickness)
+                If LineOrientation = Orientation.Horizontal Then
+                    e.Graphics.DrawLine(p, 0, Height \ 2, Width, Height \ 2)
+                Else
+                    e.Graphics.DrawLine(p, Width \ 2, 0, Width \ 2, Height)
+                End If
+            End Using
+        End Sub
+    End Class
+
+    ''' <summary>Box that shows an SVG picture in the original; the picture is kept, the box stays blank.</summary>
+    Public Class SvgImageBox
+        Inherits Control
+        Public Property SvgImage As DevExpress.Utils.Svg.SvgImage
+        Public Property SizeMode As Integer
+    End Class
+
+End Namespace
