@@ -99,7 +99,7 @@ Public Class DolbyDecodeFileProcess
 
             ' The executable path is quoted so that a folder containing spaces still starts the
             ' right program.
-            Dim processInfo = New ProcessStartInfo($"""{(Path.Combine(gDolbyRefPlayerFolder, "gst-launch-1.0.exe"))}""", pArguments)
+            Dim processInfo = New ProcessStartInfo(Path.Combine(gDolbyRefPlayerFolder, "gst-launch-1.0.exe"), pArguments)
             processInfo.CreateNoWindow = True
             processInfo.UseShellExecute = False
             processInfo.RedirectStandardError = True
@@ -152,7 +152,7 @@ Public Class DolbyDecodeFileProcess
     Private Sub RunExe(pFileName As String, pArguments As String)
         Try
 
-            Dim processInfo = New ProcessStartInfo($"""{(Path.Combine(AppContext.BaseDirectory, pFileName))}""", pArguments) ' Launch pFileName
+            Dim processInfo = New ProcessStartInfo(Path.Combine(AppContext.BaseDirectory, pFileName), pArguments) ' Launch pFileName
             processInfo.CreateNoWindow = True
             processInfo.UseShellExecute = False
             processInfo.RedirectStandardError = True
@@ -180,7 +180,7 @@ Public Class DolbyDecodeFileProcess
             ' -ignore_length makes FFmpeg ignore the WAV header's data size. That size is a 32-bit
             ' field and cannot hold files above 4 GiB. "-f null -" discards the audio, so only the
             ' astats report on stderr is used.
-            Dim processInfo = New ProcessStartInfo($"""{(Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe"))}""", $"-hide_banner -ignore_length true -i ""{pDecodedOutputWavFileName}"" -af astats=measure_overall=Peak_level:measure_perchannel=none -f null -")
+            Dim processInfo = New ProcessStartInfo(Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe"), $"-hide_banner -ignore_length true -i ""{pDecodedOutputWavFileName}"" -af astats=measure_overall=Peak_level:measure_perchannel=none -f null -")
             processInfo.CreateNoWindow = True
             processInfo.UseShellExecute = False
             processInfo.RedirectStandardError = True

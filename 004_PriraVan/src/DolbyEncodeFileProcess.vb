@@ -150,7 +150,7 @@ Public Class DolbyEncodeFileProcess
     Private Sub RunDEE(pArguments As String)
         Try
             ' The exe path is quoted so a folder containing spaces is passed as one path.
-            Dim psi As New ProcessStartInfo("""" & System.IO.Path.Combine(_DolbyEncoderFolder, "dee.exe") & """", pArguments) With {
+            Dim psi As New ProcessStartInfo(System.IO.Path.Combine(_DolbyEncoderFolder, "dee.exe"), pArguments) With {
                 .CreateNoWindow = True,
                 .UseShellExecute = False,
                 .RedirectStandardError = True,
@@ -217,7 +217,7 @@ Public Class DolbyEncodeFileProcess
     Private Sub RunFFmpeg(pArguments As String)
 
         Try
-            Dim psi As New ProcessStartInfo("""" & System.IO.Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe") & """", pArguments) With {
+            Dim psi As New ProcessStartInfo(System.IO.Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe"), pArguments) With {
                 .CreateNoWindow = True,
                 .UseShellExecute = False,
                 .WindowStyle = ProcessWindowStyle.Hidden
@@ -236,7 +236,7 @@ Public Class DolbyEncodeFileProcess
     Private Sub RunMP4box(pArguments As String)
 
         Try
-            Dim psi As New ProcessStartInfo("""" & System.IO.Path.Combine(AppContext.BaseDirectory, "MP4Box.exe") & """", pArguments) With {
+            Dim psi As New ProcessStartInfo(System.IO.Path.Combine(AppContext.BaseDirectory, "MP4Box.exe"), pArguments) With {
                 .CreateNoWindow = True,
                 .UseShellExecute = False,
                 .WindowStyle = ProcessWindowStyle.Hidden

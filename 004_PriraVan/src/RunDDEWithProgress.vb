@@ -30,7 +30,7 @@ Public Class RunDDEWithProgress
 
         Try
 
-            Dim psi As System.Diagnostics.ProcessStartInfo = New System.Diagnostics.ProcessStartInfo("""" & Path.Combine(pDolbyEncoderFolder, "dee.exe") & """", pCommandLineArgs)
+            Dim psi As System.Diagnostics.ProcessStartInfo = New System.Diagnostics.ProcessStartInfo(Path.Combine(pDolbyEncoderFolder, "dee.exe"), pCommandLineArgs)
             psi.CreateNoWindow = True
             ' Redirecting standard output and error requires UseShellExecute to be False.
             psi.UseShellExecute = False

@@ -653,7 +653,7 @@ Partial Public Class frmAtmosEncode
             Using lProgress As New Process()
                 lProgress.StartInfo.CreateNoWindow = True
                 lProgress.StartInfo.UseShellExecute = False
-                lProgress.StartInfo.FileName = """" & IO.Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe") & """"
+                lProgress.StartInfo.FileName = IO.Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe")
                 lProgress.StartInfo.Arguments = pArguments
                 lProgress.Start()
                 lProgress.WaitForExit()

@@ -8,7 +8,7 @@ Partial Public Class frmAtmosEncode
 
     Private Sub RunFFmpeg(pArguments As String)
         Try
-            Dim args As ProcessStartInfo = New ProcessStartInfo("""" & Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe") & """", pArguments)
+            Dim args As ProcessStartInfo = New ProcessStartInfo(Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe"), pArguments)
             args.CreateNoWindow = True
             args.UseShellExecute = False
             args.WindowStyle = ProcessWindowStyle.Hidden
@@ -26,7 +26,7 @@ Partial Public Class frmAtmosEncode
 
     Private Sub RunMP4box(pArguments As String)
         Try
-            Dim args As ProcessStartInfo = New ProcessStartInfo("""" & Path.Combine(AppContext.BaseDirectory, "MP4Box.exe") & """", pArguments)
+            Dim args As ProcessStartInfo = New ProcessStartInfo(Path.Combine(AppContext.BaseDirectory, "MP4Box.exe"), pArguments)
             args.CreateNoWindow = True
             args.UseShellExecute = False
             args.WindowStyle = ProcessWindowStyle.Hidden
@@ -207,7 +207,7 @@ Partial Public Class frmAtmosEncode
                     .RedirectStandardOutput = True
                     pProcess.EnableRaisingEvents = True
                     .RedirectStandardError = True
-                    .FileName = """" & Path.Combine(AppContext.BaseDirectory, "mkvmerge.exe") & """"
+                    .FileName = Path.Combine(AppContext.BaseDirectory, "mkvmerge.exe")
                     .Arguments = pArguments
                 End With
                 pProcess.Start()

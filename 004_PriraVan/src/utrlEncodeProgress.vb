@@ -81,7 +81,7 @@ Public Class utrlEncodeProgress
 
         Try
 
-            Dim psi As New ProcessStartInfo(Chr(34) & System.IO.Path.Combine(_DolbyEncoderFolder, "dee.exe") & Chr(34), pArguments)
+            Dim psi As New ProcessStartInfo(System.IO.Path.Combine(_DolbyEncoderFolder, "dee.exe"), pArguments)
             psi.CreateNoWindow = True
             psi.UseShellExecute = False
             psi.RedirectStandardError = True
@@ -198,7 +198,7 @@ Public Class utrlEncodeProgress
         Try
 
             Dim Program As String = System.IO.Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe")
-            Dim Program2 As String = Chr(34) & Program & Chr(34)
+            Dim Program2 As String = Program
 
             Dim psi As New ProcessStartInfo(Program2, pArguments)
 
@@ -227,7 +227,7 @@ Public Class utrlEncodeProgress
         Try
 
             Dim Program As String = System.IO.Path.Combine(AppContext.BaseDirectory, "MP4Box.exe")
-            Dim Program2 As String = Chr(34) & Program & Chr(34)
+            Dim Program2 As String = Program
 
             Dim psi As New ProcessStartInfo(Program2, pArguments)
 
