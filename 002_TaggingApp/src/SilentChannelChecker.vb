@@ -35,7 +35,7 @@ Public Class SilentChannelChecker
                     .StartInfo.RedirectStandardError = True
                     AddHandler .ErrorDataReceived, AddressOf OnErrorReceived
 
-                    .StartInfo.FileName = """" & Path.Combine(AppContext.BaseDirectory, "sox.exe") & """"
+                    .StartInfo.FileName = Path.Combine(AppContext.BaseDirectory, "sox.exe")
                     .StartInfo.ArgumentList.Add("-S")
                     .StartInfo.ArgumentList.Add(pFileName)
                     .StartInfo.ArgumentList.Add("-n")

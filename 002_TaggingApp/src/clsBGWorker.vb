@@ -81,7 +81,7 @@ Public Class clsBGWorker
    _BGWorkerComplete = False
 
    ' The name is resolved against the application folder.
-   RunExe("""" + System.IO.Path.Combine(AppContext.BaseDirectory, pExeName) + """", pCommandLineArgs, True)
+   RunExe(System.IO.Path.Combine(AppContext.BaseDirectory, pExeName), pCommandLineArgs, True)
 
 
    ' This loop keeps the form responsive but doesn't return until RunWorkerCompleted sets the

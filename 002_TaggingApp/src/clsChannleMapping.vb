@@ -267,7 +267,7 @@ Public Class clsChannleMapping
                     .StartInfo.RedirectStandardError = True
 
                     ' Quoted so an install path with spaces still starts.
-                    .StartInfo.FileName = Chr(34) & IO.Path.Combine(AppContext.BaseDirectory, "ffprobe.exe") & Chr(34)
+                    .StartInfo.FileName = IO.Path.Combine(AppContext.BaseDirectory, "ffprobe.exe")
                     ' -v error keeps warnings out, and csv=p=0 prints only the layout value for
                     ' each stream, one per line.
                     .StartInfo.Arguments = "-v error -show_entries stream=channel_layout -of csv=p=0" & " " & Chr(34) & pFileName & Chr(34)

@@ -96,7 +96,7 @@ Public Class clsChapterHelper
         Try
             Dim psi As ProcessStartInfo
             psi = New ProcessStartInfo()
-            psi.FileName = Chr(34) & IO.Path.Combine(AppContext.BaseDirectory, "ffprobe.exe") & Chr(34)
+            psi.FileName = IO.Path.Combine(AppContext.BaseDirectory, "ffprobe.exe")
             psi.Arguments = "-hide_banner -show_chapters -i " & Chr(34) & pFileName & Chr(34)
             psi.CreateNoWindow = True
             psi.WindowStyle = ProcessWindowStyle.Hidden

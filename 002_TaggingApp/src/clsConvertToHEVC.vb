@@ -213,7 +213,7 @@ Public Class clsConvertToHEVC
             Using lProcess As Process = New Process
                 lProcess.StartInfo.UseShellExecute = True
                 lProcess.StartInfo.WorkingDirectory = TempFolder
-                lProcess.StartInfo.FileName = Chr(34) & System.IO.Path.Combine(AppContext.BaseDirectory, pExeName) & Chr(34)
+                lProcess.StartInfo.FileName = System.IO.Path.Combine(AppContext.BaseDirectory, pExeName)
                 lProcess.StartInfo.Arguments = pArguments
                 lProcess.Start()
                 lProcess.WaitForExit()

@@ -114,7 +114,7 @@ Public Class clsDRMeter
 
         Await Task.Run(Sub()
                            RunFFMpegExeBGAndGetOutput(
-                """" & System.IO.Path.Combine(System.AppContext.BaseDirectory, "ffmpeg.4.4.exe") & """", pCon)
+                System.IO.Path.Combine(System.AppContext.BaseDirectory, "ffmpeg.4.4.exe"), pCon)
                        End Sub)
 
         Return True

@@ -4,8 +4,8 @@ Imports DevExpress.XtraEditors
 
 Public Class clsFfplayPlayer
 
-    Private _ProgramToPlay As String = """" & Path.Combine(AppContext.BaseDirectory, "ffplay.exe") & """"
-    Private _FFmpeg As String = """" & Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe") & """"
+    Private _ProgramToPlay As String = Path.Combine(AppContext.BaseDirectory, "ffplay.exe")
+    Private _FFmpeg As String = Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe")
     Private _PlayProcessID As Integer
 
 

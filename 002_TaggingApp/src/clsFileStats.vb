@@ -238,7 +238,7 @@ Public Class clsFileStats
                 process.StartInfo.RedirectStandardError = True
 
                 AddHandler process.ErrorDataReceived, AddressOf OnFFmegErrorReceived
-                process.StartInfo.FileName = Chr(34) + System.IO.Path.Combine(AppContext.BaseDirectory, "ffmpeg.4.4.exe") + Chr(34)
+                process.StartInfo.FileName = System.IO.Path.Combine(AppContext.BaseDirectory, "ffmpeg.4.4.exe")
                 process.StartInfo.Arguments = pCon
                 process.Start()
 

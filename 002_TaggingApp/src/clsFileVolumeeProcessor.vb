@@ -48,7 +48,7 @@ Public Class clsFileVolumeeProcessor
             ' The executable must sit in the application folder, and its path is quoted for
             ' spaces.
             Dim psi As New ProcessStartInfo() With {
-                .FileName = Chr(34) & Path.Combine(AppContext.BaseDirectory, pFileName) & Chr(34),
+                .FileName = Path.Combine(AppContext.BaseDirectory, pFileName),
                 .Arguments = pArguments,
                 .CreateNoWindow = True,
                 .WindowStyle = ProcessWindowStyle.Hidden,
@@ -79,7 +79,7 @@ Public Class clsFileVolumeeProcessor
         Dim lOutput As String = ""
         Try
             Dim psi As New ProcessStartInfo() With {
-                .FileName = Chr(34) & Path.Combine(AppContext.BaseDirectory, pFileName) & Chr(34),
+                .FileName = Path.Combine(AppContext.BaseDirectory, pFileName),
                 .Arguments = pArguments,
                 .CreateNoWindow = True,
                 .WindowStyle = ProcessWindowStyle.Hidden,

@@ -97,7 +97,7 @@ Public Class clsLoudnessNorm
                 vProcess.EnableRaisingEvents = True
                 vProcess.StartInfo.RedirectStandardError = True
                 AddHandler vProcess.ErrorDataReceived, AddressOf OnFFmegErrorReceived
-                vProcess.StartInfo.FileName = """" & Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe") & """"
+                vProcess.StartInfo.FileName = Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe")
                 vProcess.StartInfo.Arguments = vCommand
                 vProcess.Start()
                 vProcess.BeginErrorReadLine() 'the event will be raised for every line that is written to the error stream
@@ -194,7 +194,7 @@ Public Class clsLoudnessNorm
                 InputStream.StartInfo.RedirectStandardOutput = True
                 InputStream.EnableRaisingEvents = True
                 InputStream.StartInfo.RedirectStandardError = True
-                InputStream.StartInfo.FileName = """" & Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe") & """"
+                InputStream.StartInfo.FileName = Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe")
                 InputStream.StartInfo.Arguments = vCommand
                 InputStream.Start()
                 InputStream.BeginErrorReadLine() 'the event will be raised for every line that is written to the error stream
@@ -361,7 +361,7 @@ Public Class clsLoudnessNorm
                 vProcess.StartInfo.RedirectStandardOutput = True
                 vProcess.EnableRaisingEvents = True
                 vProcess.StartInfo.RedirectStandardError = True
-                vProcess.StartInfo.FileName = """" & Path.Combine(AppContext.BaseDirectory, pFileName) & """"
+                vProcess.StartInfo.FileName = Path.Combine(AppContext.BaseDirectory, pFileName)
                 vProcess.StartInfo.Arguments = pArguments
                 vProcess.Start()
                 ' Stdout and stderr are redirected but never read here.

@@ -283,7 +283,7 @@ Public Class clsWavSamples
                 vProcess.EnableRaisingEvents = True
                 vProcess.StartInfo.RedirectStandardError = True
                 ' The path is quoted so spaces in the application folder survive.
-                vProcess.StartInfo.FileName = """" & Path.Combine(AppContext.BaseDirectory, pFileName) & """"
+                vProcess.StartInfo.FileName = Path.Combine(AppContext.BaseDirectory, pFileName)
                 vProcess.StartInfo.Arguments = pArguments
                 vProcess.Start()
                 vProcess.BeginErrorReadLine()

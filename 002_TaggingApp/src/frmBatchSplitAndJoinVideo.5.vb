@@ -364,7 +364,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
                     ArgString = $"--priority higher -o ""{newFile}"" --append-mode {_MergeMode.ToLower()} --no-chapters {strInputFiles} --generate-chapters-name-template ""<FILE_NAME>"" --generate-chapters when-appending  --clusters-in-meta-seek"
                     ' mkvmerge.exe is taken from the application folder and quoted so paths with
                     ' spaces work.
-                    Await objRunMKVMergeWithProgress.RunExeBGAndGetOutputAsync($"""{IO.Path.Combine(System.AppContext.BaseDirectory, "mkvmerge.exe")}""", ArgString)
+                    Await objRunMKVMergeWithProgress.RunExeBGAndGetOutputAsync(IO.Path.Combine(System.AppContext.BaseDirectory, "mkvmerge.exe"), ArgString)
 
                 End If
 

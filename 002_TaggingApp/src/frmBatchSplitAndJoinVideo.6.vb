@@ -188,7 +188,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
         Dim FFMpegApplication As String
         Dim FFMpegArguments As String
 
-        FFMpegApplication = """" & Path.Combine(AppContext.BaseDirectory, "mkvpropedit") & """"
+        FFMpegApplication = Path.Combine(AppContext.BaseDirectory, "mkvpropedit")
         ' An empty --chapters file name makes mkvpropedit remove all chapters.
         FFMpegArguments = """" & pSelectedFile & """ --chapters """"" 'remove any existing chapters
 
@@ -225,7 +225,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
         Dim FFMpegApplication As String
         Dim FFMpegArguments As String
 
-        FFMpegApplication = """" & Path.Combine(AppContext.BaseDirectory, "mkvpropedit.exe") & """"
+        FFMpegApplication = Path.Combine(AppContext.BaseDirectory, "mkvpropedit.exe")
         FFMpegArguments = """" & pSelectedFile & """ --chapters """""
 
         'remove any existing chapters

@@ -1269,7 +1269,7 @@ Public Class frmChannelSplitMerge
 
     Private Async Function RunFFMpegExeAndWait(pCommandLineArgs As String) As Task(Of Boolean)
         ' ffmpeg.exe must sit in the application's base directory.
-        Dim lExePathAndName As String = """" & IO.Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe") & """"
+        Dim lExePathAndName As String = IO.Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe")
 
         ' The task is created cold and must be started before it is awaited. LongRunning gives it
         ' its own thread, so WaitForExit in RunExeBG does not block the UI thread. Files are

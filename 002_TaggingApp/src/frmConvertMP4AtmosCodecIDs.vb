@@ -236,7 +236,7 @@ Public Class frmConvertMP4AtmosCodecIDs
             ' Quoted because the application folder may contain spaces; ffmpeg.exe must sit beside
             ' the application. WaitForExit blocks the calling thread until ffmpeg ends, and the
             ' exit code is not read.
-            ProcessInfo = New ProcessStartInfo("""" & IO.Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe") & """", pArguments)
+            ProcessInfo = New ProcessStartInfo(IO.Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe"), pArguments)
             ProcessInfo.CreateNoWindow = True
             ProcessInfo.UseShellExecute = False
             ProcessInfo.WindowStyle = ProcessWindowStyle.Hidden

@@ -319,7 +319,7 @@ Partial Public Class frmMPEGHDecoder
         Try
             ' ffmpeg.exe must sit in the application folder. The path is quoted so it can contain
             ' spaces. The call blocks until ffmpeg exits, so callers run it on a task.
-            Dim psi As New ProcessStartInfo("""" & System.IO.Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe") & """", pArguments)
+            Dim psi As New ProcessStartInfo(System.IO.Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe"), pArguments)
             psi.CreateNoWindow = True
             psi.UseShellExecute = False
             psi.WindowStyle = ProcessWindowStyle.Hidden

@@ -843,7 +843,7 @@ Public Class frmMergeMKVandAudio
 
     Private Async Function RunMKVMergeExeAndWait(pCommandLineArgs As String) As Task(Of Boolean)
         Dim MyCommand As String
-        MyCommand = """" & Path.Combine(System.AppContext.BaseDirectory, "mkvmerge.exe") & """"
+        MyCommand = Path.Combine(System.AppContext.BaseDirectory, "mkvmerge.exe")
         ' LongRunning gives the blocking WaitForExit in RunExeBG its own thread, so the UI thread
         ' is free while awaiting.
         Dim RunTask As New Task(Sub() RunExeBG(MyCommand, pCommandLineArgs), TaskCreationOptions.PreferFairness Or TaskCreationOptions.LongRunning)
@@ -854,7 +854,7 @@ Public Class frmMergeMKVandAudio
 
     Private Async Function RunMKVpropeditExeAndWait(pCommandLineArgs As String) As Task(Of Boolean)
         Dim MyCommand As String
-        MyCommand = """" & Path.Combine(System.AppContext.BaseDirectory, "mkvpropedit.exe") & """"
+        MyCommand = Path.Combine(System.AppContext.BaseDirectory, "mkvpropedit.exe")
         Dim RunTask As New Task(Sub() RunExeBG(MyCommand, pCommandLineArgs), TaskCreationOptions.PreferFairness Or TaskCreationOptions.LongRunning)
         RunTask.Start()
         Await RunTask
@@ -863,7 +863,7 @@ Public Class frmMergeMKVandAudio
 
     Private Async Function RunFFMpegExeAndWait(pCommandLineArgs As String) As Task(Of Boolean)
         Dim MyCommand As String
-        MyCommand = """" & Path.Combine(System.AppContext.BaseDirectory, "ffmpeg.exe") & """"
+        MyCommand = Path.Combine(System.AppContext.BaseDirectory, "ffmpeg.exe")
         Dim RunTask As New Task(Sub() RunExeBG(MyCommand, pCommandLineArgs), TaskCreationOptions.PreferFairness Or TaskCreationOptions.LongRunning)
         RunTask.Start()
         Await RunTask

@@ -910,7 +910,7 @@ Public Class frmMergeSplitAudio
         Try
 
             ' The path is quoted because the application folder may contain spaces.
-            RunFFMpegExeBGAndGetOutput(Chr(34) & Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe") & Chr(34), lArgs)
+            RunFFMpegExeBGAndGetOutput(Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe"), lArgs)
 
         Catch ex As Exception
             XtraMessageBox.Show("Error in SplitAudioIntoTracks: " & ex.Message)

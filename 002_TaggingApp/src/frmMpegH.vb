@@ -233,7 +233,7 @@ Public Class frmMpegH
                 If _ObjectExtractionMode = False Then
                     AddHandler process.ErrorDataReceived, AddressOf OnErrorReceived
                 End If
-                process.StartInfo.FileName = Chr(34) & System.IO.Path.Combine(AppContext.BaseDirectory, pFileName) & Chr(34)
+                process.StartInfo.FileName = System.IO.Path.Combine(AppContext.BaseDirectory, pFileName)
                 process.StartInfo.Arguments = pArguments
                 process.Start()
                 ' BeginErrorReadLine is valid only after Start; the progress lines arrive on

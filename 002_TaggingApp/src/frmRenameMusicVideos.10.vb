@@ -61,11 +61,11 @@ Partial Public Class frmRenameMusicVideos
                         Application.DoEvents()
                     Else
                         'only remove chapters
-                        Await RunExeBGAndGetOutput(Chr(34) & Path.Combine(AppContext.BaseDirectory, "mkvpropedit.exe") & Chr(34), Chr(34) & file.FullName & Chr(34) & " --chapters """"")
+                        Await RunExeBGAndGetOutput(Path.Combine(AppContext.BaseDirectory, "mkvpropedit.exe"), Chr(34) & file.FullName & Chr(34) & " --chapters """"")
                     End If
                 Else
                     ' An empty --chapters argument makes mkvpropedit remove all chapters.
-                    Await RunExeBGAndGetOutput(Chr(34) & Path.Combine(AppContext.BaseDirectory, "mkvpropedit.exe") & Chr(34), Chr(34) & file.FullName & Chr(34) & " --chapters """"")
+                    Await RunExeBGAndGetOutput(Path.Combine(AppContext.BaseDirectory, "mkvpropedit.exe"), Chr(34) & file.FullName & Chr(34) & " --chapters """"")
                 End If
             End If
             Me.mdtFiles.Rows.Add(file.Name, file.Name, file.Extension, pOutputPath, "", "", "", "", "", "", "", sDuration)
@@ -80,7 +80,7 @@ Partial Public Class frmRenameMusicVideos
     ''' default. Always returns 1.
     ''' </summary>
     Private Async Function ProcessFileForDefaultStreamChange(pFilename As String) As Task(Of Integer)
-        Dim sMKVPropEditCmdLine As String = Chr(34) & Path.Combine(AppContext.BaseDirectory, "mkvpropedit.exe") & Chr(34)
+        Dim sMKVPropEditCmdLine As String = Path.Combine(AppContext.BaseDirectory, "mkvpropedit.exe")
         Dim sMKVPropEditCmdLineArgs1 As String
         'for mkv files, run MKVPropedit to change default stream
         Dim streams As List(Of clsAudioStream) = GetMediaAudioStreamInfo(pFilename)

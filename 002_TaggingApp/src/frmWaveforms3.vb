@@ -360,7 +360,7 @@ Public Class frmWaveforms3
                 oProcess.StartInfo.RedirectStandardError = True
 
                 ' The executables are expected in the application's base folder.
-                oProcess.StartInfo.FileName = """" & Path.Combine(AppContext.BaseDirectory, pFileName) & """"
+                oProcess.StartInfo.FileName = Path.Combine(AppContext.BaseDirectory, pFileName)
                 oProcess.StartInfo.Arguments = pArguments
 
                 oProcess.Start()

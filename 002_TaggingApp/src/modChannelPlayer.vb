@@ -56,7 +56,7 @@ Module modChannelPlayer
     Public Sub PlayFile(pFileName As String)
         Dim lFFplay As String = pFileName
         Dim lFFPlayArgs As String
-        Dim FFPlayPath As String = """" & Path.Combine(AppContext.BaseDirectory, "ffplay.exe") & """"
+        Dim FFPlayPath As String = Path.Combine(AppContext.BaseDirectory, "ffplay.exe")
 
         If pFileName <> "" Then
             If Not File.Exists(pFileName) Then

@@ -412,7 +412,7 @@ Public Class uctrlChannelDelays
                     ' The handler is attached before Start so no early stderr line is lost. The
                     ' "-S" switch makes SoX write its progress lines to stderr.
                     AddHandler oProcess.ErrorDataReceived, AddressOf OnErrorReceived
-                    .FileName = """" & IO.Path.Combine(System.AppContext.BaseDirectory, "sox.exe") & """"
+                    .FileName = IO.Path.Combine(System.AppContext.BaseDirectory, "sox.exe")
                     .Arguments = "-S " & pCommandLineArgs
                     oProcess.Start()
                     ' Stderr is read through events while stdout is drained synchronously. This

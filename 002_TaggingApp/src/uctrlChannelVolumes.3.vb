@@ -434,7 +434,7 @@ Partial Public Class uctrlChannelVolumes
                 AddHandler myProcess.ErrorDataReceived, AddressOf OnFFmegErrorReceived
 
 
-                myProcess.StartInfo.FileName = """" & IO.Path.Combine(AppContext.BaseDirectory, "ffmpeg.4.4.exe") & """"
+                myProcess.StartInfo.FileName = IO.Path.Combine(AppContext.BaseDirectory, "ffmpeg.4.4.exe")
                 myProcess.StartInfo.Arguments = mArguments
 
                 myProcess.Start()

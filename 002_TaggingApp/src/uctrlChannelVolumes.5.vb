@@ -199,7 +199,7 @@ Partial Public Class uctrlChannelVolumes
 				p.StartInfo.RedirectStandardOutput = True
 				p.StartInfo.RedirectStandardError = True
 
-				p.StartInfo.FileName = Chr(34) & Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe") & Chr(34)
+				p.StartInfo.FileName = Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe")
 				p.StartInfo.Arguments = lArguments
 				p.Start()
 				' Both redirected streams are drained asynchronously so FFmpeg cannot stall on a

@@ -100,7 +100,7 @@ Public Class utrlMPEGHDecodeProgress
     Private Sub RunMPEGHDecoder(pArguments As String)
         Try
             ' The executable path is quoted because the application folder may contain spaces.
-            Dim StartInfo As New ProcessStartInfo("""" & Path.Combine(AppContext.BaseDirectory, "mpeghDecoder.exe") & """", pArguments) With {
+            Dim StartInfo As New ProcessStartInfo(Path.Combine(AppContext.BaseDirectory, "mpeghDecoder.exe"), pArguments) With {
                 .CreateNoWindow = True,
                 .UseShellExecute = False,
                 .RedirectStandardError = True,
@@ -205,7 +205,7 @@ Public Class utrlMPEGHDecodeProgress
                 exeProcess2.StartInfo.CreateNoWindow = True
                 exeProcess2.StartInfo.UseShellExecute = False
                 exeProcess2.StartInfo.RedirectStandardOutput = True
-                exeProcess2.StartInfo.FileName = ControlChars.Quote & Path.Combine(AppContext.BaseDirectory, pFileName) & ControlChars.Quote
+                exeProcess2.StartInfo.FileName = Path.Combine(AppContext.BaseDirectory, pFileName)
                 exeProcess2.StartInfo.Arguments = pArguments
                 exeProcess2.Start()
                 exeProcess2.WaitForExit()
@@ -217,7 +217,7 @@ Public Class utrlMPEGHDecodeProgress
     Private Sub RunFFmpeg(ByVal pArguments As String)
         Try
             Dim ffmpegProcessInfo As ProcessStartInfo
-            ffmpegProcessInfo = New ProcessStartInfo("""" & Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe") & """", pArguments)
+            ffmpegProcessInfo = New ProcessStartInfo(Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe"), pArguments)
             ffmpegProcessInfo.CreateNoWindow = True
             ffmpegProcessInfo.UseShellExecute = False
             ffmpegProcessInfo.WindowStyle = ProcessWindowStyle.Hidden
@@ -236,7 +236,7 @@ Public Class utrlMPEGHDecodeProgress
     Private Sub RunMP4box(ByVal pArguments As String)
         Try
             Dim ffmpegProcessInfo As ProcessStartInfo
-            ffmpegProcessInfo = New ProcessStartInfo("""" & Path.Combine(AppContext.BaseDirectory, "MP4Box.exe") & """", pArguments)
+            ffmpegProcessInfo = New ProcessStartInfo(Path.Combine(AppContext.BaseDirectory, "MP4Box.exe"), pArguments)
             ffmpegProcessInfo.CreateNoWindow = True
             ffmpegProcessInfo.UseShellExecute = False
             ffmpegProcessInfo.WindowStyle = ProcessWindowStyle.Hidden
