@@ -113,6 +113,7 @@ Module modGlobals
                     lStream.StreamInfo = String.Join(" ", {lStream.Format, lStream.FormatProfile, lStream.Channels & "Ch",
                         If(lStream.BitDepth = "", ConvertTokHz(lStream.SamplingRate), lStream.BitDepth & "/" & ConvertTokHz(lStream.SamplingRate)),
                         lStream.CompressionMode}.Where(Function(s) s.Trim <> ""))
+                    If MI.Get_(StreamKind.Audio, i, "Default", InfoKind.Text, InfoKind.Name) = "Yes" Then lStream.StreamInfo &= " (Default)"
                     lStreams.Add(lStream)
                 Next
                 Return lStreams
