@@ -143,7 +143,7 @@ Public Class clsWavConverter
                     ' The tool runs in the temp folder, so any relative output path it is given
                     ' lands there.
                     .StartInfo.WorkingDirectory = _TempFolder
-                    .StartInfo.FileName = """" & ModifiedFileName & """"
+                    .StartInfo.FileName = ModifiedFileName
                     .StartInfo.Arguments = pArguments
                     .Start()
                     ' ffmpeg writes its progress to standard error. Reading it asynchronously
@@ -180,7 +180,7 @@ Public Class clsWavConverter
                     .EnableRaisingEvents = True
                     .StartInfo.RedirectStandardError = True
                     .StartInfo.WorkingDirectory = pWorkingFolder
-                    .StartInfo.FileName = """" & ModifiedFileName & """"
+                    .StartInfo.FileName = ModifiedFileName
                     .StartInfo.Arguments = pArguments
                     .Start()
                     .BeginErrorReadLine()

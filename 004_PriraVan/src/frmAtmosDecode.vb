@@ -743,7 +743,7 @@ Public Class frmAtmosDecode
 
                 ' Relative paths in the tool's arguments resolve against the temp folder.
                 exeProcess.StartInfo.WorkingDirectory = _TempFolder
-                exeProcess.StartInfo.FileName = """" & mPath & """"
+                exeProcess.StartInfo.FileName = mPath
                 exeProcess.StartInfo.Arguments = pArguments
                 exeProcess.Start()
 
