@@ -115,7 +115,7 @@ Public Class MatroskaAudioExtraction
 
             Using lProcess As New Process()
 
-                lProcess.StartInfo = lStartInfo
+                lProcess.StartInfo = lStartInfo.ForMono()
                 lProcess.Start()
 
                 ' This blocks until the tool exits, which is why RunExeAndWaitAsync runs it on a

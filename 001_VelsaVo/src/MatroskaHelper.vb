@@ -122,7 +122,7 @@ Public Class MatroskaHelper
             processInfo.WindowStyle = ProcessWindowStyle.Hidden ' Hide the window
             ' Start the process
             Using oProcess As New Process()
-                oProcess.StartInfo = processInfo
+                oProcess.StartInfo = processInfo.ForMono()
                 oProcess.Start()
                 oProcess.WaitForExit()
             End Using

@@ -35,7 +35,7 @@ Public Class RunExeWithTickerProgress
             _RunExeProcessStartInfo.CreateNoWindow = True
             _RunExeProcessStartInfo.WindowStyle = ProcessWindowStyle.Hidden
             Using exep As New System.Diagnostics.Process
-                exep.StartInfo = _RunExeProcessStartInfo
+                exep.StartInfo = _RunExeProcessStartInfo.ForMono()
                 exep.Start()
                 ' Published only after Start succeeds, so a cancel before this point has nothing
                 ' to kill. It is cleared before the Using block disposes the process.
@@ -99,7 +99,7 @@ Public Class RunExeWithTickerProgress
                 _RunExeProcessStartInfo.WorkingDirectory = pWorkingFolder
 
                 Using exep As New System.Diagnostics.Process
-                    exep.StartInfo = _RunExeProcessStartInfo
+                    exep.StartInfo = _RunExeProcessStartInfo.ForMono()
                     exep.Start()
                     _CurrentProcess = exep
                     Await exep.WaitForExitAsync   ' asynchronously wait for process to end
@@ -139,7 +139,7 @@ Public Class RunExeWithTickerProgress
                 _RunMp4boxProcessStartInfo.WindowStyle = ProcessWindowStyle.Hidden
 
                 Using exep As New System.Diagnostics.Process
-                    exep.StartInfo = _RunMp4boxProcessStartInfo
+                    exep.StartInfo = _RunMp4boxProcessStartInfo.ForMono()
                     exep.Start()
                     _CurrentProcess = exep
                     Await exep.WaitForExitAsync   ' asynchronously wait for process to end

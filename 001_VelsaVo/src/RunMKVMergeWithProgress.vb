@@ -40,7 +40,7 @@ Public Class RunMKVMergeWithProgress
                 process.StartInfo.RedirectStandardOutput = True
                 AddHandler process.OutputDataReceived, AddressOf OnDataReceived
 
-                process.StartInfo = oProcessStartInfo
+                process.StartInfo = oProcessStartInfo.ForMono()
                 process.Start()
                 ' This is set only after Start, so a cancel before this point has no process to
                 ' kill.
@@ -118,7 +118,7 @@ Public Class RunMKVMergeWithProgress
                 process.StartInfo.RedirectStandardOutput = True
                 AddHandler process.OutputDataReceived, AddressOf OnDataReceived
 
-                process.StartInfo = oProcessStartInfo
+                process.StartInfo = oProcessStartInfo.ForMono()
                 process.Start()
                 process.BeginOutputReadLine()
 

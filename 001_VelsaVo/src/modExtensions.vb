@@ -6,9 +6,15 @@ Imports System.Threading
 ''' importing VelsaVo can call.
 ''' </summary>
 Public Module modExtensions
+    ''' <summary>Ends when the process has exited and its redirected output is read; a cancelled token ends the wait with OperationCanceledException.</summary>
     <Extension>
     Public Function WaitForExitAsync(pProcess As Process, Optional pCancellationToken As CancellationToken = Nothing) As Task
-        Return Task.Run(Sub() pProcess.WaitForExit(), pCancellationToken)
+        Return Task.Run(Sub()
+                            Do Until pProcess.WaitForExit(100)
+                                pCancellationToken.ThrowIfCancellationRequested()
+                            Loop
+                            pProcess.WaitForExit()
+                        End Sub, pCancellationToken)
     End Function
 
     ''' <summary>
