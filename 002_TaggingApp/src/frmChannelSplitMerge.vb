@@ -504,10 +504,10 @@ Public Class frmChannelSplitMerge
 
         Try
             Using lMediaInfo As New MediaInfo(pFileName)
-                lChannels = lMediaInfo.Get_(StreamKind.Audio, 0, "Channel(s)")
+                lChannels = lMediaInfo.Get_(StreamKind.Audio, 0, "Channel(s)", InfoKind.Text, InfoKind.Name)
                 pChannels = GetInt(lChannels)
 
-                Dim lBits As String = lMediaInfo.Get_(StreamKind.Audio, 0, "BitDepth")
+                Dim lBits As String = lMediaInfo.Get_(StreamKind.Audio, 0, "BitDepth", InfoKind.Text, InfoKind.Name)
                 Dim lSampRate As String = Replace(ConvertTokHz(lMediaInfo.Get_(StreamKind.Audio, 0, "SamplingRate", InfoKind.Text, InfoKind.Name)), " ", "")
                 ' Every "000" in the text becomes "kHz", so "48000" becomes "48kHz".
                 lSampRate = Replace(lSampRate, "000", "kHz")
@@ -740,7 +740,7 @@ Public Class frmChannelSplitMerge
         Dim lLayouts = mChannelMapping.FindChannleMapFromNoOfChannels(pNoOfChannels)
 
         If lLayouts.Count > 0 Then
-            For Each layout In lLayouts
+            For Each layout As String In lLayouts
                 Dim lChLayout = mChannelMapping.FindChannelMapChannelNameFromName(layout)
                 Me.cboMergeChannelLayouts.Properties.Items.Add(layout & "  |  " & lChLayout)
             Next
@@ -915,7 +915,7 @@ Public Class frmChannelSplitMerge
 
             Using lMediaInfo As New MediaInfo(pFileName)
 
-                lChannels = lMediaInfo.Get_(StreamKind.Audio, 0, "Channel(s)")
+                lChannels = lMediaInfo.Get_(StreamKind.Audio, 0, "Channel(s)", InfoKind.Text, InfoKind.Name)
 
                 ' "User Defined" channel text is treated as mono so such files can still be
                 ' merged.

@@ -681,7 +681,7 @@ Public Class frmReSample
         btnConvert.Enabled = True
         btnStop.Enabled = False
         Label1.Text = "Ready"
-        DoCoversionsInParallel = 1
+        Return 1
 
     End Function
     ''' <summary>
@@ -709,8 +709,7 @@ Public Class frmReSample
              TaskCreationOptions.PreferFairness Or TaskCreationOptions.LongRunning)
         t.Start()
         Await t
-        DoReSampleAsync = 1
-        Exit Function
+        Return 1
     End Function
 
     ''' <summary>
