@@ -194,6 +194,13 @@ Namespace DevExpress.XtraEditors
         Public Property HtmlText As String
         Public Property SkinMaskColor As Color
 
+        ''' <summary>When the form is first shown (kept; the stand-in always shows it after Load).</summary>
+        Protected Overridable ReadOnly Property ShowMode As FormShowMode
+            Get
+                Return FormShowMode.Default
+            End Get
+        End Property
+
         ''' <summary>Font that the designer may set on Appearance; the form's own Font is what is used.</summary>
         Protected Overrides Sub OnLoad(e As EventArgs)
             If Appearance.FontSet AndAlso Appearance.Options.UseFont Then Font = Appearance.Font

@@ -50,7 +50,7 @@ Namespace DevExpress.XtraEditors
         Inherits Control
         Implements ISupportInitialize
 
-        Private ReadOnly _properties As RepositoryItem
+        Private _properties As RepositoryItem
         Private _inner As Control
         Private _editValue As Object
         Private _oldEditValue As Object
@@ -67,7 +67,7 @@ Namespace DevExpress.XtraEditors
         Public Sub New()
             _properties = CreateRepositoryItem()
             _properties.OwnerEdit = Me
-            AddHandler _properties.PropertiesChanged, Sub() If _inner IsNot Nothing Then ApplyProperties()
+            AddHandler _properties.PropertiesChanged, AddressOf Properties_Changed
             _inner = CreateInnerControl()
             If _inner IsNot Nothing Then
                 _inner.Dock = DockStyle.Fill
@@ -106,8 +106,21 @@ Namespace DevExpress.XtraEditors
             End Get
         End Property
 
-        ''' <summary>The grid/bar repository item this in-place editor was made from (Nothing for a form editor).</summary>
-        Public Property SourceRepositoryItem As RepositoryItem
+        Private Sub Properties_Changed(sender As Object, e As EventArgs)
+            If _inner IsNot Nothing Then ApplyProperties()
+        End Sub
+
+        ''' <summary>Uses a grid/bar repository item as this editor's Properties (see RepositoryItem.CreateInplaceEditor).</summary>
+        Friend Sub AttachRepositoryItem(item As RepositoryItem)
+            RemoveHandler _properties.PropertiesChanged, AddressOf Properties_Changed
+            _properties = item
+            AddHandler _properties.PropertiesChanged, AddressOf Properties_Changed
+            IsInplace = True
+            ApplyProperties()
+        End Sub
+
+        ''' <summary>True for an editor made by RepositoryItem.CreateInplaceEditor; its EditValue belongs to a cell or bar item.</summary>
+        Public Property IsInplace As Boolean
 
         Private Sub HookInner(c As Control)
             AddHandler c.KeyDown, Sub(s, e)
@@ -176,7 +189,7 @@ Namespace DevExpress.XtraEditors
             End If
             Dim e As New ChangingEventArgs(_editValue, value)
             RaiseEvent EditValueChanging(Me, e)
-            If Not e.Cancel AndAlso Not _properties.RaiseEditValueChanging(_editValue, value) Then e.Cancel = True
+            If Not e.Cancel AndAlso Not _properties.RaiseEditValueChanging(Me, _editValue, value) Then e.Cancel = True
             If e.Cancel Then
                 ShowValueQuietly()
                 Return False
@@ -200,7 +213,7 @@ Namespace DevExpress.XtraEditors
 
         Protected Overridable Sub OnEditValueChanged()
             RaiseEvent EditValueChanged(Me, EventArgs.Empty)
-            _properties.RaiseEditValueChanged()
+            _properties.RaiseEditValueChanged(Me)
             RaiseEvent Modified(Me, EventArgs.Empty)
         End Sub
 

@@ -109,10 +109,11 @@ Namespace DevExpress.XtraEditors.Repository
             Return New TextEdit()
         End Function
 
-        Public Overridable Function CreateEditorWithSettings() As BaseEdit
+        ''' <summary>A new editor control of the matching kind that uses this item as its Properties (shared settings and
+        ''' events, sender = the editor): what a grid cell or a bar edit item shows.</summary>
+        Public Function CreateInplaceEditor() As BaseEdit
             Dim ed = CreateEditor()
-            ed.Properties.Assign(Me)
-            ed.SourceRepositoryItem = Me
+            ed.AttachRepositoryItem(Me)
             Return ed
         End Function
 
@@ -136,14 +137,14 @@ Namespace DevExpress.XtraEditors.Repository
             Return e.DisplayText
         End Function
 
-        Friend Function RaiseEditValueChanging(oldValue As Object, newValue As Object) As Boolean
+        Friend Function RaiseEditValueChanging(sender As Object, oldValue As Object, newValue As Object) As Boolean
             Dim e As New ChangingEventArgs(oldValue, newValue)
-            RaiseEvent EditValueChanging(OwnerEdit, e)
+            RaiseEvent EditValueChanging(sender, e)
             Return Not e.Cancel
         End Function
 
-        Friend Sub RaiseEditValueChanged()
-            RaiseEvent EditValueChanged(OwnerEdit, EventArgs.Empty)
+        Friend Sub RaiseEditValueChanged(sender As Object)
+            RaiseEvent EditValueChanged(sender, EventArgs.Empty)
         End Sub
 
         Friend Sub RaiseClick(sender As Object)

@@ -1,0 +1,602 @@
+' Stand-in for the DevExpress controls: list boxes, message boxes, dialogs, global settings and the Control.BeginInvokeSafe extension.
+Imports System.Collections.ObjectModel
+Imports System.Drawing
+Imports System.Runtime.CompilerServices
+Imports DevExpress.Utils
+Imports DevExpress.XtraEditors.Controls
+Imports DevExpress.XtraEditors.TableLayout
+
+Namespace DevExpress.XtraEditors
+
+    ''' <summary>List box (ListBox). With item templates, each item shows the text of its template fields.</summary>
+    Public Class ListBoxControl
+        Inherits ListBox
+
+        Public ReadOnly Property Appearance As New AppearanceObject
+        Public ReadOnly Property AppearanceSelected As New AppearanceObject
+        Public ReadOnly Property Templates As New ItemTemplateCollection
+        Public Property ItemAutoHeight As Boolean
+        Public Property AllowHtmlDraw As DefaultBoolean
+        Public Property HighlightedItemStyle As Integer
+        Public Property HotTrackItems As Boolean
+        Public Property HotTrackSelectMode As Integer
+        Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
+        Public Property BorderStyle2 As BorderStyles
+        Private _sortOrder As SortOrder = SortOrder.None
+
+        Public Sub New()
+            IntegralHeight = False
+            FormattingEnabled = True
+            AddHandler Appearance.Changed, Sub() ApplyAppearance(Appearance, Me)
+        End Sub
+
+        Public Property SortOrder As SortOrder
+            Get
+                Return _sortOrder
+            End Get
+            Set(value As SortOrder)
+                _sortOrder = value
+                Sorted = (value <> SortOrder.None)
+            End Set
+        End Property
+
+        Protected Overrides Sub OnFormat(e As ListControlConvertEventArgs)
+            MyBase.OnFormat(e)
+            If Templates.Count = 0 OrElse e.ListItem Is Nothing Then Return
+            Dim parts As New List(Of String)
+            For Each el In Templates(0).Elements
+                If Not el.TextVisible OrElse String.IsNullOrEmpty(el.FieldName) Then Continue For
+                Dim v = FieldValue(e.ListItem, el.FieldName)
+                If v IsNot Nothing Then parts.Add(Convert.ToString(v))
+            Next
+            If parts.Count > 0 Then e.Value = String.Join("   ", parts)
+        End Sub
+
+        Private Shared Function FieldValue(item As Object, field As String) As Object
+            Dim row = TryCast(item, DataRowView)
+            If row IsNot Nothing Then Return If(row.Row.Table.Columns.Contains(field), row(field), Nothing)
+            Dim p = TypeDescriptor.GetProperties(item).Find(field, True)
+            Return If(p Is Nothing, Nothing, p.GetValue(item))
+        End Function
+
+        Public Function GetItemValue(index As Integer) As Object
+            If index < 0 OrElse index >= Items.Count Then Return Nothing
+            If String.IsNullOrEmpty(ValueMember) Then Return Items(index)
+            Return FilterItemOnProperty(Items(index), ValueMember)
+        End Function
+
+        Public Function GetDisplayItemValue(index As Integer) As Object
+            If index < 0 OrElse index >= Items.Count Then Return Nothing
+            Return GetItemText(Items(index))
+        End Function
+
+        Public Function GetItem(index As Integer) As Object
+            Return If(index >= 0 AndAlso index < Items.Count, Items(index), Nothing)
+        End Function
+
+        Public ReadOnly Property ItemCount As Integer
+            Get
+                Return Items.Count
+            End Get
+        End Property
+
+        Public Sub UnSelectAll()
+            ClearSelected()
+        End Sub
+    End Class
+
+    ''' <summary>List box with a check box per item.</summary>
+    Public Class CheckedListBoxControl
+        Inherits CheckedListBox
+
+        Public ReadOnly Property Appearance As New AppearanceObject
+        Public Property CheckMode As Integer
+        Public Property CheckStyle As CheckStyles
+
+        Public Sub New()
+            CheckOnClick = True
+            IntegralHeight = False
+        End Sub
+
+        Public Sub CheckAll()
+            For i = 0 To Items.Count - 1
+                SetItemChecked(i, True)
+            Next
+        End Sub
+
+        Public Sub UnCheckAll()
+            For i = 0 To Items.Count - 1
+                SetItemChecked(i, False)
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>Message box (MessageBox.Show).</summary>
+    Public NotInheritable Class XtraMessageBox
+        Private Sub New()
+        End Sub
+
+        Public Shared Property AllowHtmlText As Boolean
+        Public Shared Property SmartTextWrap As Boolean
+
+        Public Shared Function Show(text As String) As DialogResult
+            Return MessageBox.Show(text)
+        End Function
+
+        Public Shared Function Show(owner As IWin32Window, text As String) As DialogResult
+            Return MessageBox.Show(owner, text)
+        End Function
+
+        Public Shared Function Show(text As String, caption As String) As DialogResult
+            Return MessageBox.Show(text, caption)
+        End Function
+
+        Public Shared Function Show(owner As IWin32Window, text As String, caption As String) As DialogResult
+            Return MessageBox.Show(owner, text, caption)
+        End Function
+
+        Public Shared Function Show(text As String, caption As String, buttons As MessageBoxButtons) As DialogResult
+            Return MessageBox.Show(text, caption, buttons)
+        End Function
+
+        Public Shared Function Show(owner As IWin32Window, text As String, caption As String, buttons As MessageBoxButtons) As DialogResult
+            Return MessageBox.Show(owner, text, caption, buttons)
+        End Function
+
+        Public Shared Function Show(text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon) As DialogResult
+            Return MessageBox.Show(text, caption, buttons, icon)
+        End Function
+
+        Public Shared Function Show(owner As IWin32Window, text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon) As DialogResult
+            Return MessageBox.Show(owner, text, caption, buttons, icon)
+        End Function
+
+        Public Shared Function Show(text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon, defaultButton As MessageBoxDefaultButton) As DialogResult
+            Return MessageBox.Show(text, caption, buttons, icon, defaultButton)
+        End Function
+
+        Public Shared Function Show(owner As IWin32Window, text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon, defaultButton As MessageBoxDefaultButton) As DialogResult
+            Return MessageBox.Show(owner, text, caption, buttons, icon, defaultButton)
+        End Function
+
+        Public Shared Function Show(text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon, allowHtml As DefaultBoolean) As DialogResult
+            Return MessageBox.Show(text, caption, buttons, icon)
+        End Function
+
+        ''' <summary>A message form with the given buttons; a Showing handler may change their texts.</summary>
+        Public Shared Function Show(args As XtraMessageBoxArgs) As DialogResult
+            Dim results = If(args.Buttons, {DialogResult.OK})
+            Using f As New Form With {.Text = args.Caption, .FormBorderStyle = FormBorderStyle.FixedDialog, .MaximizeBox = False, .MinimizeBox = False,
+                                      .ShowInTaskbar = False, .StartPosition = If(args.Owner Is Nothing, FormStartPosition.CenterScreen, FormStartPosition.CenterParent),
+                                      .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .Padding = New Padding(12)}
+                Dim panel As New FlowLayoutPanel With {.FlowDirection = FlowDirection.TopDown, .AutoSize = True}
+                panel.Controls.Add(New Label With {.Text = args.Text, .AutoSize = True, .MaximumSize = New Size(600, 0), .Margin = New Padding(0, 0, 0, 12)})
+                Dim bar As New FlowLayoutPanel With {.AutoSize = True, .FlowDirection = FlowDirection.LeftToRight}
+                Dim e As New XtraMessageShowingArgs With {.Form = f, .MessageBoxArgs = args}
+                For i = 0 To results.Length - 1
+                    Dim b As New Button With {.Text = results(i).ToString(), .DialogResult = results(i), .AutoSize = True}
+                    bar.Controls.Add(b)
+                    e.Buttons(results(i)) = b
+                    If i = args.DefaultButtonIndex Then f.AcceptButton = b
+                Next
+                panel.Controls.Add(bar)
+                f.Controls.Add(panel)
+                args.RaiseShowing(e)
+                Return If(args.Owner Is Nothing, f.ShowDialog(), f.ShowDialog(args.Owner))
+            End Using
+        End Function
+    End Class
+
+    Public Class XtraMessageBoxArgs
+        Public Property Owner As IWin32Window
+        Public Property Text As String = ""
+        Public Property Caption As String = ""
+        Public Property Buttons As DialogResult()
+        Public Property Icon As Icon
+        Public Property DefaultButtonIndex As Integer
+        Public Property AutoCloseOptions As New Object
+        Public Property AllowHtmlText As DefaultBoolean
+        Public Property DoNotShowAgainCheckBoxVisible As Boolean
+
+        Public Event Showing As XtraMessageShowingEventHandler
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(owner As IWin32Window, text As String, caption As String, buttons As DialogResult(), icon As Icon, defaultButtonIndex As Integer)
+            Me.Owner = owner : Me.Text = text : Me.Caption = caption : Me.Buttons = buttons : Me.Icon = icon : Me.DefaultButtonIndex = defaultButtonIndex
+        End Sub
+
+        Public Sub New(text As String, caption As String, buttons As DialogResult())
+            Me.Text = text : Me.Caption = caption : Me.Buttons = buttons
+        End Sub
+
+        Friend Sub RaiseShowing(e As XtraMessageShowingArgs)
+            RaiseEvent Showing(Me, e)
+        End Sub
+    End Class
+
+    ''' <summary>Shows a control (a user control) in a dialog with the given buttons.</summary>
+    Public NotInheritable Class XtraDialog
+        Private Sub New()
+        End Sub
+
+        Public Shared Function Show(content As Control, caption As String) As DialogResult
+            Return Show(Nothing, content, caption, MessageBoxButtons.OK)
+        End Function
+
+        Public Shared Function Show(content As Control, caption As String, buttons As MessageBoxButtons) As DialogResult
+            Return Show(Nothing, content, caption, buttons)
+        End Function
+
+        Public Shared Function Show(owner As IWin32Window, content As Control, caption As String) As DialogResult
+            Return Show(owner, content, caption, MessageBoxButtons.OK)
+        End Function
+
+        Public Shared Function Show(owner As IWin32Window, content As Control, caption As String, buttons As MessageBoxButtons) As DialogResult
+            Return Show(owner, content, caption, buttons, MessageBoxIcon.None)
+        End Function
+
+        Public Shared Function Show(owner As IWin32Window, content As Control, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon) As DialogResult
+            Dim results As DialogResult()
+            Select Case buttons
+                Case MessageBoxButtons.OKCancel : results = {DialogResult.OK, DialogResult.Cancel}
+                Case MessageBoxButtons.YesNo : results = {DialogResult.Yes, DialogResult.No}
+                Case MessageBoxButtons.YesNoCancel : results = {DialogResult.Yes, DialogResult.No, DialogResult.Cancel}
+                Case MessageBoxButtons.RetryCancel : results = {DialogResult.Retry, DialogResult.Cancel}
+                Case MessageBoxButtons.AbortRetryIgnore : results = {DialogResult.Abort, DialogResult.Retry, DialogResult.Ignore}
+                Case Else : results = {DialogResult.OK}
+            End Select
+            Using f As New XtraForm With {.Text = caption, .FormBorderStyle = FormBorderStyle.FixedDialog, .MaximizeBox = False, .MinimizeBox = False,
+                                          .ShowInTaskbar = False, .StartPosition = If(owner Is Nothing, FormStartPosition.CenterScreen, FormStartPosition.CenterParent)}
+                Dim bar As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .Height = 36, .Padding = New Padding(4)}
+                For i = results.Length - 1 To 0 Step -1
+                    Dim b As New Button With {.Text = results(i).ToString(), .DialogResult = results(i)}
+                    bar.Controls.Add(b)
+                    If i = 0 Then f.AcceptButton = b
+                    If results(i) = DialogResult.Cancel OrElse results(i) = DialogResult.No Then f.CancelButton = b
+                Next
+                Dim size = content.Size
+                content.Dock = DockStyle.Fill
+                f.ClientSize = New Size(Math.Max(size.Width, 200), size.Height + bar.Height)
+                f.Controls.Add(content)
+                f.Controls.Add(bar)
+                Dim r = If(owner Is Nothing, f.ShowDialog(), f.ShowDialog(owner))
+                f.Controls.Remove(content)
+                Return r
+            End Using
+        End Function
+    End Class
+
+    ''' <summary>Open-file dialog (OpenFileDialog) as a component.</summary>
+    Public Class XtraOpenFileDialog
+        Inherits Component
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(container As IContainer)
+            If container IsNot Nothing Then container.Add(Me)
+        End Sub
+
+        Public Property FileName As String = ""
+        Public Property FileNames As String() = {}
+        Public Property Filter As String = ""
+        Public Property FilterIndex As Integer = 1
+        Public Property InitialDirectory As String = ""
+        Public Property Multiselect As Boolean
+        Public Property Title As String = ""
+        Public Property CheckFileExists As Boolean = True
+        Public Property CheckPathExists As Boolean = True
+        Public Property RestoreDirectory As Boolean
+        Public Property DefaultExt As String = ""
+        Public Property AddExtension As Boolean = True
+        Public Property StartPosition As FormStartPosition
+        Public Property KeepPosition As Boolean
+        Public Property ShowDragDropConfirmation As Boolean
+        Public Property AutoUpdateFilterDescription As Boolean
+        Public Property DereferenceLinks As Boolean = True
+        Public Property ValidateNames As Boolean = True
+
+        Public Function ShowDialog() As DialogResult
+            Return ShowDialog(Nothing)
+        End Function
+
+        Public Function ShowDialog(owner As IWin32Window) As DialogResult
+            Using d As New OpenFileDialog With {.FileName = FileName, .Filter = Filter, .FilterIndex = FilterIndex, .InitialDirectory = InitialDirectory,
+                                                .Multiselect = Multiselect, .Title = Title, .CheckFileExists = CheckFileExists, .CheckPathExists = CheckPathExists,
+                                                .RestoreDirectory = RestoreDirectory, .DefaultExt = DefaultExt, .AddExtension = AddExtension}
+                Dim r = If(owner Is Nothing, d.ShowDialog(), d.ShowDialog(owner))
+                If r = DialogResult.OK Then
+                    FileName = d.FileName : FileNames = d.FileNames : FilterIndex = d.FilterIndex
+                End If
+                Return r
+            End Using
+        End Function
+
+        Public Sub Reset()
+            FileName = "" : FileNames = {} : Filter = "" : InitialDirectory = "" : Title = "" : Multiselect = False
+        End Sub
+    End Class
+
+    ''' <summary>Save-file dialog (SaveFileDialog) as a component.</summary>
+    Public Class XtraSaveFileDialog
+        Inherits Component
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(container As IContainer)
+            If container IsNot Nothing Then container.Add(Me)
+        End Sub
+
+        Public Property FileName As String = ""
+        Public Property Filter As String = ""
+        Public Property FilterIndex As Integer = 1
+        Public Property InitialDirectory As String = ""
+        Public Property Title As String = ""
+        Public Property DefaultExt As String = ""
+        Public Property AddExtension As Boolean = True
+        Public Property OverwritePrompt As Boolean = True
+        Public Property CheckPathExists As Boolean = True
+        Public Property RestoreDirectory As Boolean
+        Public Property StartPosition As FormStartPosition
+        Public Property KeepPosition As Boolean
+
+        Public ReadOnly Property FileNames As String()
+            Get
+                Return {FileName}
+            End Get
+        End Property
+
+        Public Function ShowDialog() As DialogResult
+            Return ShowDialog(Nothing)
+        End Function
+
+        Public Function ShowDialog(owner As IWin32Window) As DialogResult
+            Using d As New SaveFileDialog With {.FileName = FileName, .Filter = Filter, .FilterIndex = FilterIndex, .InitialDirectory = InitialDirectory,
+                                                .Title = Title, .DefaultExt = DefaultExt, .AddExtension = AddExtension, .OverwritePrompt = OverwritePrompt,
+                                                .CheckPathExists = CheckPathExists, .RestoreDirectory = RestoreDirectory}
+                Dim r = If(owner Is Nothing, d.ShowDialog(), d.ShowDialog(owner))
+                If r = DialogResult.OK Then FileName = d.FileName : FilterIndex = d.FilterIndex
+                Return r
+            End Using
+        End Function
+
+        Public Sub Reset()
+            FileName = "" : Filter = "" : InitialDirectory = "" : Title = ""
+        End Sub
+    End Class
+
+    ''' <summary>Folder dialog (FolderBrowserDialog) as a component; SelectedPaths holds the one chosen folder.</summary>
+    Public Class XtraFolderBrowserDialog
+        Inherits Component
+
+        Public Sub New()
+        End Sub
+
+        Public Sub New(container As IContainer)
+            If container IsNot Nothing Then container.Add(Me)
+        End Sub
+
+        Public Property SelectedPath As String = ""
+        Public Property SelectedPaths As String() = {}
+        Public Property Multiselect As Boolean
+        Public Property RootFolder As Environment.SpecialFolder = Environment.SpecialFolder.Desktop
+        Public Property ShowNewFolderButton As Boolean = True
+        Public Property Title As String = ""
+        Public Property Description As String = ""
+        Public Property DialogStyle As DevExpress.Utils.CommonDialogs.FolderBrowserDialogStyle
+        Public Property StartPosition As FormStartPosition
+        Public Property KeepPosition As Boolean
+        Public Property UseParentFormIcon As Boolean
+
+        Public Function ShowDialog() As DialogResult
+            Return ShowDialog(Nothing)
+        End Function
+
+        Public Function ShowDialog(owner As IWin32Window) As DialogResult
+            Using d As New FolderBrowserDialog With {.SelectedPath = SelectedPath, .RootFolder = RootFolder, .ShowNewFolderButton = ShowNewFolderButton,
+                                                     .Description = If(Title <> "", Title, Description)}
+                Dim r = If(owner Is Nothing, d.ShowDialog(), d.ShowDialog(owner))
+                If r = DialogResult.OK Then
+                    SelectedPath = d.SelectedPath
+                    SelectedPaths = {d.SelectedPath}
+                End If
+                Return r
+            End Using
+        End Function
+
+        Public Sub Reset()
+            SelectedPath = "" : SelectedPaths = {} : Title = "" : Description = "" : Multiselect = False
+        End Sub
+    End Class
+
+    ''' <summary>Program-wide display settings; kept, with DefaultFont applied to forms that have no font of their own.</summary>
+    Public NotInheritable Class WindowsFormsSettings
+        Private Sub New()
+        End Sub
+
+        Public Shared Property DefaultFont As Font
+        Public Shared Property DefaultMenuFont As Font
+        Public Shared Property AllowAutoScale As DefaultBoolean
+        Public Shared Property AllowDpiScale As Boolean = True
+        Public Shared Property AllowRoundedWindowCorners As DefaultBoolean
+        Public Shared Property CompactUIMode As DefaultBoolean
+        Public Shared Property TrackWindowsAccentColor As DefaultBoolean
+        Public Shared Property UseDXDialogs As DefaultBoolean
+        Public Shared Property AnimationMode As Integer
+        Public Shared Property ScrollUIMode As Integer
+        Public Shared Property AllowHoverAnimation As DefaultBoolean
+        Public Shared Property PopupMenuStyle As Integer
+        Public Shared Property FormThickBorder As Boolean
+
+        Public Shared Sub EnableFormSkins()
+        End Sub
+
+        Public Shared Sub EnableMdiFormSkins()
+        End Sub
+
+        Public Shared Sub ForceDirectXPaint()
+        End Sub
+
+        Public Shared Sub ForceGDIPlusPaint()
+        End Sub
+
+        Public Shared Sub SetPerMonitorDpiAware()
+        End Sub
+
+        Public Shared Sub SetDPIAware()
+        End Sub
+
+        Public Shared Sub LoadApplicationSettings()
+        End Sub
+    End Class
+
+    Public Class StyleController
+        Inherits Component
+        Public ReadOnly Property Appearance As New AppearanceObject
+        Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
+        Public Sub New()
+        End Sub
+        Public Sub New(container As IContainer)
+            If container IsNot Nothing Then container.Add(Me)
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace DevExpress.XtraEditors.TableLayout
+
+    Public Enum TableDefinitionLengthType
+        [Default] = 0
+        Pixel = 1
+        Star = 2
+    End Enum
+
+    Public Class TableDefinitionLength
+        Public Property Value As Double
+        Public Property Type As TableDefinitionLengthType
+    End Class
+
+    Public Class TableColumnDefinition
+        Public ReadOnly Property Length As New TableDefinitionLength
+        Public Property PaddingLeft As Integer
+        Public Property PaddingRight As Integer
+    End Class
+
+    Public Class TableRowDefinition
+        Public ReadOnly Property Length As New TableDefinitionLength
+        Public Property AutoHeight As Boolean
+        Public Property PaddingTop As Integer
+        Public Property PaddingBottom As Integer
+    End Class
+
+    Public Class TemplatedItemImageOptions
+        Public Property ImageAlignment As DevExpress.XtraEditors.TileItemContentAlignment
+        Public Property ImageScaleMode As DevExpress.XtraEditors.TileItemImageScaleMode
+        Public Property Image As Image
+        Public Property SvgImage As DevExpress.Utils.Svg.SvgImage
+        Public Property ImageSize As Size
+    End Class
+
+    ''' <summary>One field shown by an item template (FieldName, Text, ColumnIndex …); kept.</summary>
+    Public Class TemplatedItemElement
+        Public Property FieldName As String = ""
+        Public Property Text As String = ""
+        Public Property ColumnIndex As Integer
+        Public Property RowIndex As Integer
+        Public Property ColumnSpan As Integer = 1
+        Public Property RowSpan As Integer = 1
+        Public Property TextVisible As Boolean = True
+        Public Property Visible As Boolean = True
+        Public Property MaxLineCount As Integer
+        Public Property AnchorElementIndex As Integer = -1
+        Public Property AnchorAlignment As Integer
+        Public Property Width As Integer
+        Public Property Height As Integer
+        Public Property StretchHorizontal As Boolean
+        Public Property StretchVertical As Boolean
+        Public Property TextLocation As Point
+        Public Property ImageToTextAlignment As Integer
+        Public Property TextAlignment As DevExpress.XtraEditors.TileItemContentAlignment
+        Public ReadOnly Property Appearance As New StateAppearances
+        Public ReadOnly Property ImageOptions As New TemplatedItemImageOptions
+    End Class
+
+    Public Class TemplatedItemElementCollection
+        Inherits Collection(Of TemplatedItemElement)
+
+        Default Public Overloads ReadOnly Property Item(fieldName As String) As TemplatedItemElement
+            Get
+                Return Me.FirstOrDefault(Function(e) e.FieldName = fieldName OrElse e.Text = fieldName)
+            End Get
+        End Property
+
+        Public Sub AddRange(items As TemplatedItemElement())
+            For Each i In items
+                Add(i)
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>Item template of a list box: columns, rows and elements (kept; the list box shows the element fields as text).</summary>
+    Public Class ItemTemplateBase
+        Public Property Name As String = ""
+        Public ReadOnly Property Columns As New Collection(Of TableColumnDefinition)
+        Public ReadOnly Property Rows As New Collection(Of TableRowDefinition)
+        Public ReadOnly Property Elements As New TemplatedItemElementCollection
+        Public ReadOnly Property Spans As New Collection(Of Object)
+    End Class
+
+    Public Class ItemTemplateCollection
+        Inherits Collection(Of ItemTemplateBase)
+
+        Default Public Overloads ReadOnly Property Item(name As String) As ItemTemplateBase
+            Get
+                Return Me.FirstOrDefault(Function(t) t.Name = name)
+            End Get
+        End Property
+
+        Public Sub AddRange(items As ItemTemplateBase())
+            For Each i In items
+                Add(i)
+            Next
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace DevExpress.Utils.CommonDialogs
+
+    Public Enum FolderBrowserDialogStyle
+        [Default] = 0
+        Compact = 1
+        Wide = 2
+        XP = 3
+        WinXP = 4
+    End Enum
+
+End Namespace
+
+Namespace DevExpress.Utils.Extensions
+
+    Public Module ControlExtensions
+        ''' <summary>BeginInvoke when the control's window exists; otherwise nothing happens.</summary>
+        <Extension>
+        Public Sub BeginInvokeSafe(control As Control, method As [Delegate])
+            If control IsNot Nothing AndAlso control.IsHandleCreated AndAlso Not control.IsDisposed Then control.BeginInvoke(method)
+        End Sub
+
+        <Extension>
+        Public Sub BeginInvokeSafe(control As Control, method As Action)
+            BeginInvokeSafe(control, DirectCast(method, [Delegate]))
+        End Sub
+
+        <Extension>
+        Public Sub InvokeSafe(control As Control, method As [Delegate])
+            If control IsNot Nothing AndAlso control.IsHandleCreated AndAlso Not control.IsDisposed Then control.Invoke(method)
+        End Sub
+    End Module
+
+End Namespace
