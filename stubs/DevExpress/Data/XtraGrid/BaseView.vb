@@ -1,0 +1,1580 @@
+' Stand-in for the DevExpress WinForms controls (not served by any registry): the grid's views. A ColumnView
+' shows its GridControl's data source in the control's DataGridView: one grid row per visible data row, a row
+' handle being the row's position on screen. Only the members 002_TaggingApp and 004_PriraVan use.
+Imports System.Globalization
+Imports System.Xml.Linq
+Imports DevExpress.Data
+Imports DevExpress.Utils
+Imports DevExpress.XtraEditors.Repository
+Imports DevExpress.XtraGrid.Columns
+Imports DevExpress.XtraPrinting
+
+Namespace DevExpress.XtraGrid.Views.Base
+
+    ''' <summary>A view shown by a GridControl: update locking, print/export and the input events.</summary>
+    Public MustInherit Class BaseView
+        Inherits Component
+        Implements ISupportInitialize
+
+        Private _gridControl As GridControl
+        Protected UpdateLock As Integer
+        Protected Initializing As Boolean
+
+        Public Property Name As String = ""
+        Public Property Tag As Object
+        Public Property DetailHeight As Integer = 350
+        Public Property ParentView As BaseView
+        Public Property SourceRowHandle As Integer = GridControl.InvalidRowHandle
+        Public ReadOnly Property IsDetailView As Boolean
+            Get
+                Return ParentView IsNot Nothing
+            End Get
+        End Property
+
+        Public Property GridControl As GridControl
+            Get
+                Return _gridControl
+            End Get
+            Set(value As GridControl)
+                If _gridControl Is value Then Return
+                Dim old = _gridControl
+                _gridControl = value
+                If old IsNot Nothing Then old.DetachView(Me)
+                If value IsNot Nothing Then value.AttachView(Me)
+            End Set
+        End Property
+
+        Public ReadOnly Property IsFocusedView As Boolean
+            Get
+                Return _gridControl IsNot Nothing AndAlso _gridControl.FocusedView Is Me
+            End Get
+        End Property
+
+        Public Event Click As EventHandler
+        Public Event DoubleClick As EventHandler
+        Public Event MouseDown As MouseEventHandler
+        Public Event MouseUp As MouseEventHandler
+        Public Event MouseMove As MouseEventHandler
+        Public Event MouseWheel As MouseEventHandler
+        Public Event MouseEnter As EventHandler
+        Public Event MouseLeave As EventHandler
+        Public Event KeyDown As KeyEventHandler
+        Public Event KeyUp As KeyEventHandler
+        Public Event KeyPress As KeyPressEventHandler
+        Public Event GotFocus As EventHandler
+        Public Event LostFocus As EventHandler
+        Public Event DataSourceChanged As EventHandler
+        Public Event PrintInitialize As PrintInitializeEventHandler
+
+        Friend Sub RaiseClick(e As EventArgs)
+            RaiseEvent Click(Me, e)
+        End Sub
+        Friend Sub RaiseDoubleClick(e As EventArgs)
+            RaiseEvent DoubleClick(Me, e)
+        End Sub
+        Friend Sub RaiseMouseDown(e As MouseEventArgs)
+            RaiseEvent MouseDown(Me, e)
+        End Sub
+        Friend Sub RaiseMouseUp(e As MouseEventArgs)
+            RaiseEvent MouseUp(Me, e)
+        End Sub
+        Friend Sub RaiseMouseMove(e As MouseEventArgs)
+            RaiseEvent MouseMove(Me, e)
+        End Sub
+        Friend Sub RaiseMouseWheel(e As MouseEventArgs)
+            RaiseEvent MouseWheel(Me, e)
+        End Sub
+        Friend Sub RaiseMouseEnter(e As EventArgs)
+            RaiseEvent MouseEnter(Me, e)
+        End Sub
+        Friend Sub RaiseMouseLeave(e As EventArgs)
+            RaiseEvent MouseLeave(Me, e)
+        End Sub
+        Friend Sub RaiseKeyDown(e As KeyEventArgs)
+            RaiseEvent KeyDown(Me, e)
+        End Sub
+        Friend Sub RaiseKeyUp(e As KeyEventArgs)
+            RaiseEvent KeyUp(Me, e)
+        End Sub
+        Friend Sub RaiseKeyPress(e As KeyPressEventArgs)
+            RaiseEvent KeyPress(Me, e)
+        End Sub
+        Friend Sub RaiseGotFocus(e As EventArgs)
+            RaiseEvent GotFocus(Me, e)
+        End Sub
+        Friend Sub RaiseLostFocus(e As EventArgs)
+            RaiseEvent LostFocus(Me, e)
+        End Sub
+        Protected Sub RaiseDataSourceChanged()
+            RaiseEvent DataSourceChanged(Me, EventArgs.Empty)
+        End Sub
+
+        Public Overridable Sub BeginInit() Implements ISupportInitialize.BeginInit
+            Initializing = True
+        End Sub
+
+        Public Overridable Sub EndInit() Implements ISupportInitialize.EndInit
+            Initializing = False
+            LayoutChanged()
+        End Sub
+
+        Public Overridable Sub BeginUpdate()
+            UpdateLock += 1
+        End Sub
+
+        Public Overridable Sub EndUpdate()
+            If UpdateLock > 0 Then UpdateLock -= 1
+            If UpdateLock = 0 Then RefreshData()
+        End Sub
+
+        Public Sub CancelUpdate()
+            If UpdateLock > 0 Then UpdateLock -= 1
+        End Sub
+
+        Public Sub BeginDataUpdate()
+            BeginUpdate()
+        End Sub
+
+        Public Sub EndDataUpdate()
+            EndUpdate()
+        End Sub
+
+        Public Function IsLockUpdate() As Boolean
+            Return UpdateLock > 0
+        End Function
+
+        Public Overridable Sub RefreshData()
+        End Sub
+
+        Public Overridable Sub LayoutChanged()
+        End Sub
+
+        Public Overridable Sub Invalidate()
+            _gridControl?.Invalidate(True)
+        End Sub
+
+        Public Sub Focus()
+            _gridControl?.Focus()
+        End Sub
+
+        ''' <summary>The text table printed and exported: a header line of captions, then one line per row.</summary>
+        Friend Overridable Function GetExportTable() As List(Of String())
+            Return New List(Of String())
+        End Function
+
+        Public Sub ExportToCsv(filePath As String)
+            PlainExport.WriteCsv(filePath, GetExportTable())
+        End Sub
+        Public Sub ExportToCsv(filePath As String, options As Object)
+            ExportToCsv(filePath)
+        End Sub
+        Public Sub ExportToText(filePath As String)
+            PlainExport.WriteText(filePath, GetExportTable())
+        End Sub
+        Public Sub ExportToXlsx(filePath As String)
+            PlainExport.WriteXlsx(filePath, GetExportTable())
+        End Sub
+        Public Sub ExportToXlsx(filePath As String, options As Object)
+            ExportToXlsx(filePath)
+        End Sub
+        Public Sub ExportToXls(filePath As String)
+            PlainExport.WriteXlsx(filePath, GetExportTable())
+        End Sub
+        Public Sub ExportToHtml(filePath As String)
+            PlainExport.WriteHtml(filePath, Name, GetExportTable())
+        End Sub
+        Public Sub ExportToPdf(filePath As String)
+            PlainExport.WritePdf(filePath, PlainExport.ToLines(GetExportTable()))
+        End Sub
+        Public Sub ExportToPdf(filePath As String, options As Object)
+            ExportToPdf(filePath)
+        End Sub
+
+        Private Function CreatePrintTool() As DevExpress.XtraPrinting.PrintTool
+            Dim ps As New DevExpress.XtraPrinting.PrintingSystemBase
+            RaiseEvent PrintInitialize(Me, New PrintInitializeEventArgs(ps))
+            Return New DevExpress.XtraPrinting.PrintTool(ps, Name, PlainExport.ToLines(GetExportTable()))
+        End Function
+
+        Public Sub Print()
+            CreatePrintTool().Print()
+        End Sub
+        Public Sub PrintDialog()
+            CreatePrintTool().PrintDialog()
+        End Sub
+        Public Sub ShowPrintPreview()
+            CreatePrintTool().ShowPreview()
+        End Sub
+        Public Sub ShowRibbonPrintPreview()
+            CreatePrintTool().ShowPreview()
+        End Sub
+        Public ReadOnly Property IsPrintingAvailable As Boolean
+            Get
+                Return True
+            End Get
+        End Property
+
+        ''' <summary>Keeps the column layout as a small XML file (field, caption, visible index, width, sort).</summary>
+        Public Overridable Sub SaveLayoutToXml(xmlFile As String)
+        End Sub
+        Public Overridable Sub RestoreLayoutFromXml(xmlFile As String)
+        End Sub
+    End Class
+
+    Public Class PrintInitializeEventArgs
+        Inherits EventArgs
+        Public Sub New(printingSystem As Object)
+            Me.PrintingSystem = printingSystem
+        End Sub
+        Public ReadOnly Property PrintingSystem As Object
+    End Class
+    Public Delegate Sub PrintInitializeEventHandler(sender As Object, e As PrintInitializeEventArgs)
+
+    Public Class CellValueChangedEventArgs
+        Inherits EventArgs
+        Public Sub New(rowHandle As Integer, column As GridColumn, value As Object)
+            Me.RowHandle = rowHandle
+            Me.Column = column
+            Me.Value = value
+        End Sub
+        Public ReadOnly Property RowHandle As Integer
+        Public ReadOnly Property Column As GridColumn
+        Public ReadOnly Property Value As Object
+    End Class
+    Public Delegate Sub CellValueChangedEventHandler(sender As Object, e As CellValueChangedEventArgs)
+
+    Public Class CustomColumnDisplayTextEventArgs
+        Inherits EventArgs
+        Public Sub New(column As GridColumn, value As Object, displayText As String, listSourceRowIndex As Integer)
+            Me.Column = column
+            Me.Value = value
+            Me.DisplayText = displayText
+            Me.ListSourceRowIndex = listSourceRowIndex
+        End Sub
+        Public ReadOnly Property Column As GridColumn
+        Public ReadOnly Property Value As Object
+        Public Property DisplayText As String
+        Public ReadOnly Property ListSourceRowIndex As Integer
+        Public ReadOnly Property GroupRowHandle As Integer
+        Public ReadOnly Property IsForGroupRow As Boolean
+    End Class
+    Public Delegate Sub CustomColumnDisplayTextEventHandler(sender As Object, e As CustomColumnDisplayTextEventArgs)
+
+    Public Class CustomColumnSortEventArgs
+        Inherits EventArgs
+        Public Sub New(column As GridColumn, value1 As Object, value2 As Object, listSourceRowIndex1 As Integer, listSourceRowIndex2 As Integer, sortOrder As ColumnSortOrder)
+            Me.Column = column
+            Me.Value1 = value1
+            Me.Value2 = value2
+            Me.ListSourceRowIndex1 = listSourceRowIndex1
+            Me.ListSourceRowIndex2 = listSourceRowIndex2
+            Me.SortOrder = sortOrder
+        End Sub
+        Public ReadOnly Property Column As GridColumn
+        Public ReadOnly Property Value1 As Object
+        Public ReadOnly Property Value2 As Object
+        Public ReadOnly Property ListSourceRowIndex1 As Integer
+        Public ReadOnly Property ListSourceRowIndex2 As Integer
+        Public ReadOnly Property SortOrder As ColumnSortOrder
+        Public Property Result As Integer
+        Public Property Handled As Boolean
+    End Class
+    Public Delegate Sub CustomColumnSortEventHandler(sender As Object, e As CustomColumnSortEventArgs)
+
+    Public Class CustomColumnDataEventArgs
+        Inherits EventArgs
+        Public Sub New(column As GridColumn, listSourceRowIndex As Integer, row As Object, value As Object, isGetData As Boolean)
+            Me.Column = column
+            Me.ListSourceRowIndex = listSourceRowIndex
+            Me.Row = row
+            Me.Value = value
+            Me.IsGetData = isGetData
+        End Sub
+        Public ReadOnly Property Column As GridColumn
+        Public ReadOnly Property ListSourceRowIndex As Integer
+        Public ReadOnly Property Row As Object
+        Public Property Value As Object
+        Public ReadOnly Property IsGetData As Boolean
+        Public ReadOnly Property IsSetData As Boolean
+            Get
+                Return Not IsGetData
+            End Get
+        End Property
+    End Class
+    Public Delegate Sub CustomColumnDataEventHandler(sender As Object, e As CustomColumnDataEventArgs)
+
+    Public Class FocusedRowChangedEventArgs
+        Inherits EventArgs
+        Public Sub New(prevFocusedRowHandle As Integer, focusedRowHandle As Integer)
+            Me.PrevFocusedRowHandle = prevFocusedRowHandle
+            Me.FocusedRowHandle = focusedRowHandle
+        End Sub
+        Public ReadOnly Property PrevFocusedRowHandle As Integer
+        Public ReadOnly Property FocusedRowHandle As Integer
+    End Class
+    Public Delegate Sub FocusedRowChangedEventHandler(sender As Object, e As FocusedRowChangedEventArgs)
+
+    Public Class FocusedColumnChangedEventArgs
+        Inherits EventArgs
+        Public Sub New(prevFocusedColumn As GridColumn, focusedColumn As GridColumn)
+            Me.PrevFocusedColumn = prevFocusedColumn
+            Me.FocusedColumn = focusedColumn
+        End Sub
+        Public ReadOnly Property PrevFocusedColumn As GridColumn
+        Public ReadOnly Property FocusedColumn As GridColumn
+    End Class
+    Public Delegate Sub FocusedColumnChangedEventHandler(sender As Object, e As FocusedColumnChangedEventArgs)
+
+    Public Class RowCellCustomDrawEventArgs
+        Inherits EventArgs
+        Private ReadOnly _defaultDraw As Action
+        Private _cache As DevExpress.Utils.Drawing.GraphicsCache
+
+        Friend Sub New(graphics As Graphics, bounds As Rectangle, appearance As AppearanceObject, rowHandle As Integer,
+                       column As GridColumn, cellValue As Object, displayText As String, defaultDraw As Action)
+            Me.Graphics = graphics
+            Me.Bounds = bounds
+            Me.Appearance = appearance
+            Me.RowHandle = rowHandle
+            Me.Column = column
+            Me.CellValue = cellValue
+            Me.DisplayText = displayText
+            _defaultDraw = defaultDraw
+        End Sub
+        Public ReadOnly Property Graphics As Graphics
+        Public ReadOnly Property Cache As DevExpress.Utils.Drawing.GraphicsCache
+            Get
+                If _cache Is Nothing Then _cache = New DevExpress.Utils.Drawing.GraphicsCache(Graphics)
+                Return _cache
+            End Get
+        End Property
+        Public ReadOnly Property Bounds As Rectangle
+        Public ReadOnly Property Appearance As AppearanceObject
+        Public ReadOnly Property RowHandle As Integer
+        Public ReadOnly Property Column As GridColumn
+        Public ReadOnly Property CellValue As Object
+        Public Property DisplayText As String
+        Public Property Handled As Boolean
+        Friend Property DefaultDrawn As Boolean
+
+        ''' <summary>Paints the cell the usual way now (so the handler can draw over it).</summary>
+        Public Sub DefaultDraw()
+            If DefaultDrawn Then Return
+            DefaultDrawn = True
+            _defaultDraw?.Invoke()
+        End Sub
+    End Class
+    Public Delegate Sub RowCellCustomDrawEventHandler(sender As Object, e As RowCellCustomDrawEventArgs)
+
+    Public Class ColumnViewOptionsBehavior
+        Public Property Editable As Boolean = True
+        Public Property [ReadOnly] As Boolean
+        Public Property AllowAddRows As DefaultBoolean = DefaultBoolean.Default
+        Public Property AllowDeleteRows As DefaultBoolean = DefaultBoolean.Default
+        Public Property AutoPopulateColumns As Boolean = True
+        Public Property EditorShowMode As EditorShowMode = EditorShowMode.Default
+        Public Property FocusLeaveOnTab As Boolean
+        Public Property ImmediateUpdateRowPosition As Boolean = True
+        Public Property KeepFocusedRowOnUpdate As Boolean = True
+        Public Property AllowIncrementalSearch As Boolean
+        Public Property AutoSelectAllInEditor As Boolean = True
+        Public Property AllowPartialGroups As DefaultBoolean = DefaultBoolean.Default
+        Public Property AutoExpandAllGroups As Boolean
+        Public Property AllowFixedGroups As DefaultBoolean = DefaultBoolean.Default
+        Public Property EditingMode As DevExpress.XtraGrid.Views.Grid.GridEditingMode = DevExpress.XtraGrid.Views.Grid.GridEditingMode.Default
+        Public Property AlignGroupSummaryInGroupRow As DefaultBoolean = DefaultBoolean.Default
+        Public Property AllowPixelScrolling As DefaultBoolean = DefaultBoolean.Default
+        Public Property SmartVertScrollBar As Boolean = True
+        Public Property CopyToClipboardWithColumnHeaders As Boolean = True
+    End Class
+
+    Public Class ColumnViewOptionsSelection
+        Public Property MultiSelect As Boolean
+        Public Property MultiSelectMode As DevExpress.XtraGrid.Views.Grid.GridMultiSelectMode = DevExpress.XtraGrid.Views.Grid.GridMultiSelectMode.RowSelect
+        Public Property EnableAppearanceFocusedCell As Boolean = True
+        Public Property EnableAppearanceFocusedRow As Boolean = True
+        Public Property EnableAppearanceHideSelection As Boolean = True
+        Public Property InvertSelection As Boolean
+        Public Property UseIndicatorForSelection As Boolean = True
+        Public Property ShowCheckBoxSelectorInColumnHeader As DefaultBoolean = DefaultBoolean.Default
+        Public Property ShowCheckBoxSelectorInGroupRow As DefaultBoolean = DefaultBoolean.Default
+        Public Property CheckBoxSelectorColumnWidth As Integer
+        Public Property ResetSelectionClickOutsideCheckboxSelector As Boolean
+    End Class
+
+    Public Class ColumnViewOptionsFilter
+        Public Property AllowFilterEditor As Boolean = True
+        Public Property AllowColumnMRUFilterList As Boolean = True
+        Public Property AllowMRUFilterList As Boolean = True
+        Public Property ShowAllTableValuesInFilterPopup As Boolean
+        Public Property ColumnFilterPopupMode As ColumnFilterPopupMode = ColumnFilterPopupMode.Default
+        Public Property DefaultFilterEditorView As Integer
+        Public Property FilterEditorUseMenuForOperandsAndOperators As Boolean = True
+        Public Property InHeaderSearchMode As Integer
+    End Class
+
+    Public Class ColumnViewOptionsFind
+        Public Property AlwaysVisible As Boolean
+        Public Property AllowFindPanel As Boolean = True
+        Public Property FindNullPrompt As String = ""
+        Public Property ShowCloseButton As Boolean = True
+        Public Property ShowFindButton As Boolean = True
+        Public Property ShowClearButton As Boolean = True
+        Public Property FindDelay As Integer = 1000
+        Public Property HighlightFindResults As Boolean = True
+        Public Property FindFilterColumns As String = "*"
+        Public Property SearchInPreview As Boolean
+    End Class
+
+    Public Class ColumnViewOptionsView
+        Public Property ShowFilterPanelMode As Integer
+        Public Property ShowViewCaption As Boolean
+    End Class
+
+    Public Class ColumnViewOptionsPrint
+        Public Property PrintDetails As Boolean
+        Public Property PrintVertLines As Boolean = True
+        Public Property PrintHorzLines As Boolean = True
+        Public Property PrintHeader As Boolean = True
+        Public Property PrintGroupFooter As Boolean = True
+        Public Property PrintFooter As Boolean = True
+        Public Property PrintFilterInfo As Boolean
+        Public Property PrintSelectedRowsOnly As Boolean
+        Public Property AutoWidth As Boolean = True
+        Public Property ExpandAllDetails As Boolean
+        Public Property EnableAppearanceEvenRow As Boolean
+        Public Property EnableAppearanceOddRow As Boolean
+        Public Property UsePrintStyles As Boolean = True
+    End Class
+
+    ''' <summary>
+    ''' A view of rows and columns. It reads the rows from its GridControl's data source (DataTable, DataView,
+    ''' BindingSource, any IList), keeps a row handle for each one (its position after sorting) and shows them in
+    ''' the control's DataGridView when it is the main view.
+    ''' </summary>
+    Public MustInherit Class ColumnView
+        Inherits BaseView
+
+        Private _list As IList
+        Private _props As PropertyDescriptorCollection
+        Private _bindingList As IBindingList
+        Friend Order As New List(Of Integer)
+        Private _pendingRefresh As Boolean
+        Private _filling As Boolean
+        Private _lastFocusedHandle As Integer = GridControl.InvalidRowHandle
+        Private _lastFocusedColumn As GridColumn
+        Private _selectionLock As Integer
+        Private _selectionChangedWhileLocked As Boolean
+        Private _columnsDirty As Boolean = True
+
+        Public Sub New()
+            Columns = New GridColumnCollection(Me)
+            SortInfo = New GridColumnSortInfoCollection(Me)
+        End Sub
+
+        Public ReadOnly Property Columns As GridColumnCollection
+        Public ReadOnly Property SortInfo As GridColumnSortInfoCollection
+        Public ReadOnly Property OptionsBehavior As New ColumnViewOptionsBehavior
+        Public ReadOnly Property OptionsSelection As New ColumnViewOptionsSelection
+        Public ReadOnly Property OptionsFilter As New ColumnViewOptionsFilter
+        Public ReadOnly Property OptionsFind As New ColumnViewOptionsFind
+        Public ReadOnly Property OptionsPrint As New ColumnViewOptionsPrint
+        Public Property ActiveFilterString As String = ""
+        Public Property ActiveFilterEnabled As Boolean = True
+        Public Property FindFilterText As String = ""
+        Public Property ViewCaption As String = ""
+
+        ''' <summary>The filter shown in the filter panel (the active filter string).</summary>
+        Public ReadOnly Property FilterPanelText As String
+            Get
+                Return If(ActiveFilterString, "")
+            End Get
+        End Property
+
+        Public Sub ClearColumnsFilter()
+            ActiveFilterString = ""
+        End Sub
+
+        Public Sub ApplyFindFilter(text As String)
+            FindFilterText = If(text, "")
+        End Sub
+
+        Public Event CellValueChanged As CellValueChangedEventHandler
+        Public Event CellValueChanging As CellValueChangedEventHandler
+        Public Event CustomColumnDisplayText As CustomColumnDisplayTextEventHandler
+        Public Event CustomColumnSort As CustomColumnSortEventHandler
+        Public Event CustomUnboundColumnData As CustomColumnDataEventHandler
+        Public Event FocusedRowChanged As FocusedRowChangedEventHandler
+        Public Event FocusedColumnChanged As FocusedColumnChangedEventHandler
+        Public Event SelectionChanged As SelectionChangedEventHandler
+        Public Event ShowingEditor As CancelEventHandler
+        Public Event ShownEditor As EventHandler
+        Public Event HiddenEditor As EventHandler
+        Public Event ColumnFilterChanged As EventHandler
+        Public Event EndSorting As EventHandler
+        Public Event InitNewRow As DevExpress.XtraGrid.Views.Grid.InitNewRowEventHandler
+        Public Event CustomDrawCell As RowCellCustomDrawEventHandler
+        Public Event RowLoaded As RowEventHandler
+
+        ' ---- the grid this view shows itself in ----
+
+        Friend ReadOnly Property Grid As DataGridView
+            Get
+                If GridControl Is Nothing OrElse GridControl.MainView IsNot Me Then Return Nothing
+                Return GridControl.Grid
+            End Get
+        End Property
+
+        ' ---- data ----
+
+        ''' <summary>Reads the list and its fields from the control's data source again.</summary>
+        Friend Sub BindData()
+            If _bindingList IsNot Nothing Then RemoveHandler _bindingList.ListChanged, AddressOf OnListChanged
+            _list = Nothing : _props = Nothing : _bindingList = Nothing
+            Dim ds = GridControl?.DataSource
+            If ds IsNot Nothing Then
+                _list = ResolveList(ds, If(GridControl.DataMember, ""))
+                _props = ItemProperties(_list)
+                _bindingList = TryCast(_list, IBindingList)
+                If _bindingList IsNot Nothing Then AddHandler _bindingList.ListChanged, AddressOf OnListChanged
+                If Columns.Count = 0 AndAlso OptionsBehavior.AutoPopulateColumns Then PopulateColumns()
+            End If
+            RaiseDataSourceChanged()
+            _columnsDirty = True
+            RefreshData()
+        End Sub
+
+        ''' <summary>The list a data source stands for (a DataTable's default view, a DataSet table, the source itself).</summary>
+        Private Shared Function ResolveList(ds As Object, member As String) As IList
+            Dim dataSet = TryCast(ds, DataSet)
+            If dataSet IsNot Nothing Then
+                Dim t = If(member <> "" AndAlso dataSet.Tables.Contains(member), dataSet.Tables(member), If(dataSet.Tables.Count > 0, dataSet.Tables(0), Nothing))
+                Return t?.DefaultView
+            End If
+            Dim src = TryCast(ds, IListSource)
+            If src IsNot Nothing Then ds = src.GetList()
+            If TypeOf ds Is IList Then Return CType(ds, IList)
+            If TypeOf ds Is IEnumerable Then Return CType(ds, IEnumerable).Cast(Of Object).ToList()
+            Return New List(Of Object) From {ds}
+        End Function
+
+        ''' <summary>The fields of the list's items: its typed-list properties, else those of its item type or first item.</summary>
+        Private Shared Function ItemProperties(list As IList) As PropertyDescriptorCollection
+            Dim typed = TryCast(list, ITypedList)
+            If typed IsNot Nothing Then Return typed.GetItemProperties(Nothing)
+            Dim itemType = list.GetType().GetInterfaces().Where(Function(i) i.IsGenericType AndAlso i.GetGenericTypeDefinition() Is GetType(IList(Of ))).Select(Function(i) i.GetGenericArguments()(0)).FirstOrDefault()
+            If (itemType Is Nothing OrElse itemType Is GetType(Object)) AndAlso list.Count > 0 AndAlso list(0) IsNot Nothing Then Return TypeDescriptor.GetProperties(list(0))
+            Return If(itemType Is Nothing, New PropertyDescriptorCollection(Nothing), TypeDescriptor.GetProperties(itemType))
+        End Function
+
+        Friend Function FindProperty(fieldName As String) As PropertyDescriptor
+            If _props Is Nothing OrElse String.IsNullOrEmpty(fieldName) Then Return Nothing
+            Return _props.Find(fieldName, True)
+        End Function
+
+        Public ReadOnly Property DataSource As Object
+            Get
+                Return _list
+            End Get
+        End Property
+
+        Private Sub OnListChanged(sender As Object, e As ListChangedEventArgs)
+            If _filling Then Return
+            Select Case e.ListChangedType
+                Case ListChangedType.ItemChanged
+                    Dim h = Order.IndexOf(e.NewIndex)
+                    If h >= 0 AndAlso UpdateLock = 0 AndAlso Not NeedsResort() Then RefreshRow(h) Else RefreshData()
+                Case ListChangedType.ItemAdded
+                    If UpdateLock = 0 AndAlso SortInfo.Count = 0 AndAlso e.NewIndex = _list.Count - 1 AndAlso Order.Count = _list.Count - 1 AndAlso Grid IsNot Nothing Then
+                        Order.Add(e.NewIndex)
+                        AppendGridRow(Order.Count - 1)
+                    Else
+                        RefreshData()
+                    End If
+                Case ListChangedType.PropertyDescriptorAdded, ListChangedType.PropertyDescriptorChanged, ListChangedType.PropertyDescriptorDeleted
+                    _props = ItemProperties(_list)
+                    _columnsDirty = True
+                    RefreshData()
+                Case Else
+                    RefreshData()
+            End Select
+        End Sub
+
+        Private Function NeedsResort() As Boolean
+            Return SortInfo.Count > 0
+        End Function
+
+        ''' <summary>Creates a visible column for each field of the data source.</summary>
+        Public Sub PopulateColumns()
+            If _props Is Nothing Then Return
+            BeginUpdate()
+            Columns.Clear()
+            For Each pd As PropertyDescriptor In _props
+                If GetType(IList).IsAssignableFrom(pd.PropertyType) AndAlso pd.PropertyType IsNot GetType(Byte()) Then Continue For
+                Dim c As New GridColumn With {.FieldName = pd.Name, .Name = "col" & pd.Name}
+                Columns.Add(c)
+                c.Visible = True
+            Next
+            EndUpdate()
+        End Sub
+
+        Public Sub PopulateColumns(dataSource As Object)
+            If GridControl IsNot Nothing AndAlso GridControl.DataSource Is Nothing Then GridControl.DataSource = dataSource
+            PopulateColumns()
+        End Sub
+
+        Private Function ItemAt(listIndex As Integer) As Object
+            If _list Is Nothing OrElse listIndex < 0 OrElse listIndex >= _list.Count Then Return Nothing
+            Return _list(listIndex)
+        End Function
+
+        Private Function ListIndexOf(rowHandle As Integer) As Integer
+            If rowHandle < 0 OrElse rowHandle >= Order.Count Then Return -1
+            Return Order(rowHandle)
+        End Function
+
+        Private Function GetListValue(listIndex As Integer, column As GridColumn) As Object
+            Dim item = ItemAt(listIndex)
+            If item Is Nothing OrElse column Is Nothing Then Return Nothing
+            If column.IsUnbound Then
+                Dim e As New CustomColumnDataEventArgs(column, listIndex, item, Nothing, True)
+                RaiseEvent CustomUnboundColumnData(Me, e)
+                Return e.Value
+            End If
+            Dim pd = FindProperty(column.FieldName)
+            If pd Is Nothing Then Return Nothing
+            Try
+                Return pd.GetValue(item)
+            Catch ex As Exception
+                Return Nothing
+            End Try
+        End Function
+
+        Private Sub SetListValue(listIndex As Integer, column As GridColumn, value As Object)
+            Dim item = ItemAt(listIndex)
+            If item Is Nothing OrElse column Is Nothing Then Return
+            If column.IsUnbound Then
+                RaiseEvent CustomUnboundColumnData(Me, New CustomColumnDataEventArgs(column, listIndex, item, value, False))
+                Return
+            End If
+            Dim drv = TryCast(item, DataRowView)
+            If drv IsNot Nothing Then
+                Dim dc = drv.Row.Table.Columns(column.FieldName)
+                If dc Is Nothing Then Return
+                drv.Row(dc) = If(IsNothingOrEmpty(value, dc.DataType), DBNull.Value, ConvertTo(value, dc.DataType))
+                Return
+            End If
+            Dim pd = FindProperty(column.FieldName)
+            If pd Is Nothing OrElse pd.IsReadOnly Then Return
+            pd.SetValue(item, ConvertTo(value, pd.PropertyType))
+            If _bindingList Is Nothing Then RefreshRowByListIndex(listIndex)
+        End Sub
+
+        Private Shared Function IsNothingOrEmpty(value As Object, type As Type) As Boolean
+            If value Is Nothing OrElse value Is DBNull.Value Then Return True
+            Return type IsNot GetType(String) AndAlso TypeOf value Is String AndAlso CStr(value) = ""
+        End Function
+
+        Private Shared Function ConvertTo(value As Object, type As Type) As Object
+            If value Is Nothing OrElse value Is DBNull.Value Then Return If(type.IsValueType AndAlso Nullable.GetUnderlyingType(type) Is Nothing, Activator.CreateInstance(type), Nothing)
+            Dim target = If(Nullable.GetUnderlyingType(type), type)
+            If target.IsInstanceOfType(value) OrElse target Is GetType(Object) Then Return value
+            Try
+                If target Is GetType(TimeSpan) Then Return TimeSpan.Parse(value.ToString(), CultureInfo.CurrentCulture)
+                If target.IsEnum Then Return [Enum].Parse(target, value.ToString())
+                Return Convert.ChangeType(value, target, CultureInfo.CurrentCulture)
+            Catch ex As Exception
+                Dim tc = TypeDescriptor.GetConverter(target)
+                If tc IsNot Nothing AndAlso tc.CanConvertFrom(value.GetType()) Then Return tc.ConvertFrom(value)
+                Throw
+            End Try
+        End Function
+
+        ' ---- row handles ----
+
+        Public ReadOnly Property RowCount As Integer
+            Get
+                Return Order.Count
+            End Get
+        End Property
+
+        Public ReadOnly Property DataRowCount As Integer
+            Get
+                Return Order.Count
+            End Get
+        End Property
+
+        Public Function IsValidRowHandle(rowHandle As Integer) As Boolean
+            Return rowHandle >= 0 AndAlso rowHandle < Order.Count
+        End Function
+
+        Public Function IsDataRow(rowHandle As Integer) As Boolean
+            Return IsValidRowHandle(rowHandle)
+        End Function
+
+        Public Function IsNewItemRow(rowHandle As Integer) As Boolean
+            Return rowHandle = GridControl.NewItemRowHandle
+        End Function
+
+        Public Function GetDataSourceRowIndex(rowHandle As Integer) As Integer
+            Return ListIndexOf(rowHandle)
+        End Function
+
+        Public Function GetRowHandle(dataSourceRowIndex As Integer) As Integer
+            Dim h = Order.IndexOf(dataSourceRowIndex)
+            Return If(h < 0, GridControl.InvalidRowHandle, h)
+        End Function
+
+        Public Function GetVisibleIndex(rowHandle As Integer) As Integer
+            Return If(IsValidRowHandle(rowHandle), rowHandle, -1)
+        End Function
+
+        Public Function GetVisibleRowHandle(rowVisibleIndex As Integer) As Integer
+            Return If(IsValidRowHandle(rowVisibleIndex), rowVisibleIndex, GridControl.InvalidRowHandle)
+        End Function
+
+        ''' <summary>The row object (a DataRowView for a DataTable source).</summary>
+        Public Function GetRow(rowHandle As Integer) As Object
+            Return ItemAt(ListIndexOf(rowHandle))
+        End Function
+
+        Public Function GetDataRow(rowHandle As Integer) As DataRow
+            Return TryCast(GetRow(rowHandle), DataRowView)?.Row
+        End Function
+
+        Public Function GetFocusedRow() As Object
+            Return GetRow(FocusedRowHandle)
+        End Function
+
+        Public Function GetFocusedDataRow() As DataRow
+            Return GetDataRow(FocusedRowHandle)
+        End Function
+
+        Public Function GetListSourceRowCellValue(listSourceRowIndex As Integer, fieldName As String) As Object
+            Return GetListValue(listSourceRowIndex, ColumnFor(fieldName))
+        End Function
+
+        Private Function ColumnFor(fieldName As String) As GridColumn
+            Dim c = Columns.ColumnByFieldName(fieldName)
+            If c Is Nothing Then c = New GridColumn With {.FieldName = fieldName}
+            Return c
+        End Function
+
+        Public Function GetRowCellValue(rowHandle As Integer, fieldName As String) As Object
+            Return GetListValue(ListIndexOf(rowHandle), ColumnFor(fieldName))
+        End Function
+
+        Public Function GetRowCellValue(rowHandle As Integer, column As GridColumn) As Object
+            Return GetListValue(ListIndexOf(rowHandle), column)
+        End Function
+
+        Public Function GetFocusedRowCellValue(fieldName As String) As Object
+            Return GetRowCellValue(FocusedRowHandle, fieldName)
+        End Function
+
+        Public Function GetFocusedRowCellValue(column As GridColumn) As Object
+            Return GetRowCellValue(FocusedRowHandle, column)
+        End Function
+
+        Public Function GetRowCellDisplayText(rowHandle As Integer, fieldName As String) As String
+            Return GetRowCellDisplayText(rowHandle, ColumnFor(fieldName))
+        End Function
+
+        Public Function GetRowCellDisplayText(rowHandle As Integer, column As GridColumn) As String
+            Return GetDisplayText(ListIndexOf(rowHandle), column, GetRowCellValue(rowHandle, column))
+        End Function
+
+        Public Function GetFocusedRowCellDisplayText(fieldName As String) As String
+            Return GetRowCellDisplayText(FocusedRowHandle, fieldName)
+        End Function
+
+        Public Sub SetRowCellValue(rowHandle As Integer, fieldName As String, value As Object)
+            SetRowCellValue(rowHandle, ColumnFor(fieldName), value)
+        End Sub
+
+        Public Sub SetRowCellValue(rowHandle As Integer, column As GridColumn, value As Object)
+            Dim listIndex = ListIndexOf(rowHandle)
+            If listIndex < 0 Then Return
+            SetListValue(listIndex, column, value)
+            RaiseEvent CellValueChanged(Me, New CellValueChangedEventArgs(rowHandle, column, value))
+        End Sub
+
+        Public Sub SetFocusedRowCellValue(fieldName As String, value As Object)
+            SetRowCellValue(FocusedRowHandle, fieldName, value)
+        End Sub
+
+        Public Sub SetFocusedRowCellValue(column As GridColumn, value As Object)
+            SetRowCellValue(FocusedRowHandle, column, value)
+        End Sub
+
+        ''' <summary>The text a cell shows: its value through the column's display format, then CustomColumnDisplayText.</summary>
+        Friend Function GetDisplayText(listIndex As Integer, column As GridColumn, value As Object) As String
+            Dim text As String
+            If value Is Nothing OrElse value Is DBNull.Value Then
+                text = ""
+            ElseIf TypeOf value Is Byte() OrElse TypeOf value Is Image Then
+                text = ""
+            Else
+                text = FormatValue(value, column?.DisplayFormat?.FormatString)
+            End If
+            Dim e As New CustomColumnDisplayTextEventArgs(column, value, text, listIndex)
+            RaiseEvent CustomColumnDisplayText(Me, e)
+            Return If(e.DisplayText, "")
+        End Function
+
+        Private Shared Function FormatValue(value As Object, format As String) As String
+            If String.IsNullOrEmpty(format) OrElse Not TypeOf value Is IFormattable Then Return Convert.ToString(value, CultureInfo.CurrentCulture)
+            Try
+                If format.Contains("{0") Then Return String.Format(CultureInfo.CurrentCulture, format, value)
+                If TypeOf value Is TimeSpan Then
+                    format = format.Replace("[d:]", "").Replace("n", "f").Replace(":", "\:").Replace(".", "\.")
+                End If
+                Return CType(value, IFormattable).ToString(format, CultureInfo.CurrentCulture)
+            Catch ex As FormatException
+                Return Convert.ToString(value, CultureInfo.CurrentCulture)
+            End Try
+        End Function
+
+        ' ---- focus and selection ----
+
+        Public Property FocusedRowHandle As Integer
+            Get
+                Dim g = Grid
+                If g Is Nothing OrElse g.CurrentCell Is Nothing Then
+                    Return If(g Is Nothing AndAlso IsValidRowHandle(_lastFocusedHandle), _lastFocusedHandle, GridControl.InvalidRowHandle)
+                End If
+                Return g.CurrentCell.RowIndex
+            End Get
+            Set(value As Integer)
+                Dim g = Grid
+                If g Is Nothing Then
+                    _lastFocusedHandle = value
+                    Return
+                End If
+                If Not IsValidRowHandle(value) Then
+                    Try
+                        g.CurrentCell = Nothing
+                    Catch ex As Exception
+                    End Try
+                    Return
+                End If
+                Dim colIndex = If(g.CurrentCell IsNot Nothing, g.CurrentCell.ColumnIndex, FirstVisibleGridColumn(g))
+                If colIndex < 0 Then Return
+                Try
+                    g.CurrentCell = g.Rows(value).Cells(colIndex)
+                    If Not OptionsSelection.MultiSelect OrElse _selectionLock = 0 Then
+                        If _selectionLock = 0 Then g.ClearSelection()
+                        g.Rows(value).Selected = True
+                    End If
+                Catch ex As InvalidOperationException
+                End Try
+            End Set
+        End Property
+
+        Private Shared Function FirstVisibleGridColumn(g As DataGridView) As Integer
+            Dim c = g.Columns.Cast(Of DataGridViewColumn).Where(Function(x) x.Visible).OrderBy(Function(x) x.DisplayIndex).FirstOrDefault()
+            Return If(c Is Nothing, -1, c.Index)
+        End Function
+
+        Public Property FocusedColumn As GridColumn
+            Get
+                Dim g = Grid
+                If g Is Nothing OrElse g.CurrentCell Is Nothing Then Return _lastFocusedColumn
+                Return TryCast(g.Columns(g.CurrentCell.ColumnIndex).Tag, GridColumn)
+            End Get
+            Set(value As GridColumn)
+                Dim g = Grid
+                _lastFocusedColumn = value
+                If g Is Nothing OrElse value Is Nothing Then Return
+                Dim dc = g.Columns.Cast(Of DataGridViewColumn).FirstOrDefault(Function(c) c.Tag Is value)
+                If dc Is Nothing Then Return
+                Dim r = If(g.CurrentCell IsNot Nothing, g.CurrentCell.RowIndex, If(g.Rows.Count > 0, 0, -1))
+                If r < 0 Then Return
+                Try
+                    g.CurrentCell = g.Rows(r).Cells(dc.Index)
+                Catch ex As InvalidOperationException
+                End Try
+            End Set
+        End Property
+
+        Public ReadOnly Property FocusedValue As Object
+            Get
+                Return GetRowCellValue(FocusedRowHandle, FocusedColumn)
+            End Get
+        End Property
+
+        Public ReadOnly Property SelectedRowsCount As Integer
+            Get
+                Return GetSelectedRows().Length
+            End Get
+        End Property
+
+        Public Function GetSelectedRows() As Integer()
+            Dim g = Grid
+            If g Is Nothing Then Return If(IsValidRowHandle(_lastFocusedHandle), {_lastFocusedHandle}, New Integer() {})
+            Dim rows = g.SelectedRows.Cast(Of DataGridViewRow).Select(Function(r) r.Index).Where(Function(i) i >= 0).OrderBy(Function(i) i).ToArray()
+            If rows.Length = 0 AndAlso Not OptionsSelection.MultiSelect AndAlso g.CurrentCell IsNot Nothing Then Return {g.CurrentCell.RowIndex}
+            Return rows
+        End Function
+
+        Public Function IsRowSelected(rowHandle As Integer) As Boolean
+            Return GetSelectedRows().Contains(rowHandle)
+        End Function
+
+        Public Sub SelectRow(rowHandle As Integer)
+            Dim g = Grid
+            If g IsNot Nothing AndAlso IsValidRowHandle(rowHandle) Then g.Rows(rowHandle).Selected = True
+        End Sub
+
+        Public Sub UnselectRow(rowHandle As Integer)
+            Dim g = Grid
+            If g IsNot Nothing AndAlso IsValidRowHandle(rowHandle) Then g.Rows(rowHandle).Selected = False
+        End Sub
+
+        Public Sub SelectRange(startRowHandle As Integer, endRowHandle As Integer)
+            BeginSelection()
+            For h = Math.Min(startRowHandle, endRowHandle) To Math.Max(startRowHandle, endRowHandle)
+                SelectRow(h)
+            Next
+            EndSelection()
+        End Sub
+
+        Public Sub ClearSelection()
+            Grid?.ClearSelection()
+        End Sub
+
+        Public Overridable Sub SelectAll()
+            Dim g = Grid
+            If g IsNot Nothing AndAlso OptionsSelection.MultiSelect Then g.SelectAll()
+        End Sub
+
+        Public Sub BeginSelection()
+            _selectionLock += 1
+        End Sub
+
+        Public Sub EndSelection()
+            If _selectionLock > 0 Then _selectionLock -= 1
+            If _selectionLock = 0 AndAlso _selectionChangedWhileLocked Then
+                _selectionChangedWhileLocked = False
+                OnSelectionChanged()
+            End If
+        End Sub
+
+        Public Sub MoveFirst()
+            If RowCount > 0 Then FocusedRowHandle = 0
+        End Sub
+        Public Sub MoveLast()
+            If RowCount > 0 Then FocusedRowHandle = RowCount - 1
+        End Sub
+        Public Sub MoveNext()
+            If FocusedRowHandle + 1 < RowCount Then FocusedRowHandle += 1
+        End Sub
+        Public Sub MovePrev()
+            If FocusedRowHandle > 0 Then FocusedRowHandle -= 1
+        End Sub
+        Public Sub MoveBy(delta As Integer)
+            If RowCount > 0 Then FocusedRowHandle = Math.Max(0, Math.Min(RowCount - 1, FocusedRowHandle + delta))
+        End Sub
+
+        Public Property TopRowIndex As Integer
+            Get
+                Dim g = Grid
+                Return If(g Is Nothing OrElse g.FirstDisplayedScrollingRowIndex < 0, 0, g.FirstDisplayedScrollingRowIndex)
+            End Get
+            Set(value As Integer)
+                Dim g = Grid
+                If g IsNot Nothing AndAlso IsValidRowHandle(value) Then
+                    Try
+                        g.FirstDisplayedScrollingRowIndex = value
+                    Catch ex As Exception
+                    End Try
+                End If
+            End Set
+        End Property
+
+        Public Sub MakeRowVisible(rowHandle As Integer)
+            Dim g = Grid
+            If g Is Nothing OrElse Not IsValidRowHandle(rowHandle) OrElse g.Rows(rowHandle).Displayed Then Return
+            TopRowIndex = rowHandle
+        End Sub
+
+        ' ---- rows: add, delete, refresh ----
+
+        Public Sub AddNewRow()
+            If _bindingList Is Nothing OrElse Not _bindingList.AllowNew Then Return
+            CloseEditor()
+            Dim item = _bindingList.AddNew()
+            Dim drv = TryCast(item, DataRowView)
+            If drv IsNot Nothing Then drv.EndEdit()
+            TryCast(item, IEditableObject)?.EndEdit()
+            RefreshData()
+            Dim listIndex = _list.IndexOf(item)
+            If drv IsNot Nothing Then listIndex = IndexOfDataRow(drv.Row)
+            Dim h = Order.IndexOf(listIndex)
+            If h >= 0 Then
+                FocusedRowHandle = h
+                RaiseEvent InitNewRow(Me, New DevExpress.XtraGrid.Views.Grid.InitNewRowEventArgs(h))
+            End If
+        End Sub
+
+        Private Function IndexOfDataRow(row As DataRow) As Integer
+            For i = 0 To _list.Count - 1
+                Dim drv = TryCast(_list(i), DataRowView)
+                If drv IsNot Nothing AndAlso drv.Row Is row Then Return i
+            Next
+            Return -1
+        End Function
+
+        Public Sub DeleteRow(rowHandle As Integer)
+            DeleteItems({GetRow(rowHandle)})
+        End Sub
+
+        Public Sub DeleteSelectedRows()
+            DeleteItems(GetSelectedRows().Select(Function(h) GetRow(h)).ToArray())
+        End Sub
+
+        Private Sub DeleteItems(items As Object())
+            BeginUpdate()
+            Try
+                For Each item In items
+                    If item Is Nothing Then Continue For
+                    Dim drv = TryCast(item, DataRowView)
+                    If drv IsNot Nothing Then
+                        drv.Row.Delete()
+                    ElseIf _list IsNot Nothing AndAlso Not _list.IsFixedSize AndAlso Not _list.IsReadOnly Then
+                        _list.Remove(item)
+                    End If
+                Next
+            Finally
+                EndUpdate()
+            End Try
+        End Sub
+
+        ''' <summary>Reads, sorts and shows all rows again, keeping the focused and selected rows where they still are.</summary>
+        Public Overrides Sub RefreshData()
+            If UpdateLock > 0 OrElse Initializing Then
+                _pendingRefresh = True
+                Return
+            End If
+            _pendingRefresh = False
+            BuildOrder()
+            Dim g = Grid
+            If g Is Nothing Then Return
+            Try
+                FillGrid(g)
+            Catch ex As InvalidOperationException
+                ' The DataGridView refuses row changes inside some of its own events: show them right after.
+                GridControl.BeginInvoke(New MethodInvoker(AddressOf RefreshData))
+            End Try
+        End Sub
+
+        Public Sub RefreshRow(rowHandle As Integer)
+            Dim g = Grid
+            If g Is Nothing OrElse Not IsValidRowHandle(rowHandle) OrElse rowHandle >= g.Rows.Count Then Return
+            FillRow(g, rowHandle)
+        End Sub
+
+        Private Sub RefreshRowByListIndex(listIndex As Integer)
+            Dim h = Order.IndexOf(listIndex)
+            If h >= 0 Then RefreshRow(h)
+        End Sub
+
+        Public Sub RefreshRowCell(rowHandle As Integer, column As GridColumn)
+            RefreshRow(rowHandle)
+        End Sub
+
+        Public Sub InvalidateRow(rowHandle As Integer)
+            Dim g = Grid
+            If g IsNot Nothing AndAlso IsValidRowHandle(rowHandle) Then g.InvalidateRow(rowHandle)
+        End Sub
+
+        Public Sub InvalidateRows()
+            Grid?.Invalidate()
+        End Sub
+
+        Public Overrides Sub LayoutChanged()
+            _columnsDirty = True
+            RefreshData()
+        End Sub
+
+        Public Overrides Sub EndUpdate()
+            If UpdateLock > 0 Then UpdateLock -= 1
+            If UpdateLock = 0 AndAlso Not Initializing Then RefreshData()
+        End Sub
+
+        Public Overrides Sub EndInit()
+            Initializing = False
+            If GridControl IsNot Nothing AndAlso GridControl.MainView Is Me Then LayoutChanged()
+        End Sub
+
+        Friend Sub ColumnsChanged()
+            _columnsDirty = True
+            If UpdateLock = 0 AndAlso Not Initializing Then RefreshData()
+        End Sub
+
+        Friend Sub ColumnChanged(column As GridColumn, layout As Boolean)
+            If layout Then
+                ColumnsChanged()
+                Return
+            End If
+            Dim g = Grid
+            If g Is Nothing OrElse _columnsDirty Then Return
+            For Each dc As DataGridViewColumn In g.Columns
+                If dc.Tag Is column Then ApplyColumn(dc, column)
+            Next
+        End Sub
+
+        Friend Sub SetColumnSortOrder(column As GridColumn, order As ColumnSortOrder)
+            SortInfo.SetSilently(column, order, True)
+            column.SortIndex = SortInfo.Count - 1
+            SortChanged()
+        End Sub
+
+        Friend Sub SortChanged()
+            If UpdateLock = 0 AndAlso Not Initializing Then RefreshData() Else _pendingRefresh = True
+            RaiseEvent EndSorting(Me, EventArgs.Empty)
+        End Sub
+
+        Public Sub ClearSorting()
+            SortInfo.Clear()
+        End Sub
+
+        Public ReadOnly Property VisibleColumns As List(Of GridColumn)
+            Get
+                Return Columns.Cast(Of GridColumn).Where(Function(c) c.Visible).OrderBy(Function(c) c.VisibleIndex).ToList()
+            End Get
+        End Property
+
+        ' ---- sorting ----
+
+        Private Sub BuildOrder()
+            Dim n = If(_list Is Nothing, 0, _list.Count)
+            Dim all = Enumerable.Range(0, n)
+            Dim sorts = SortInfo.Cast(Of GridColumnSortInfo).Where(Function(s) s.Column IsNot Nothing AndAlso s.SortOrder <> ColumnSortOrder.None).ToList()
+            If sorts.Count = 0 Then
+                Order = all.ToList()
+                Return
+            End If
+            Dim cache As New Dictionary(Of GridColumn, Object())
+            For Each s In sorts
+                Dim values(n - 1) As Object
+                For i = 0 To n - 1
+                    Dim v = GetListValue(i, s.Column)
+                    values(i) = If(s.Column.SortMode = ColumnSortMode.DisplayText, GetDisplayText(i, s.Column, v), v)
+                Next
+                cache(s.Column) = values
+            Next
+            Order = all.OrderBy(Function(i) i, Comparer(Of Integer).Create(
+                Function(a, b)
+                    For Each s In sorts
+                        Dim r = CompareRows(s, cache(s.Column), a, b)
+                        If r <> 0 Then Return r
+                    Next
+                    Return 0
+                End Function)).ToList()
+        End Sub
+
+        Private Function CompareRows(s As GridColumnSortInfo, values As Object(), a As Integer, b As Integer) As Integer
+            Dim r As Integer
+            Dim handled = False
+            If s.Column.SortMode = ColumnSortMode.Custom Then
+                Dim e As New CustomColumnSortEventArgs(s.Column, values(a), values(b), a, b, s.SortOrder)
+                RaiseEvent CustomColumnSort(Me, e)
+                handled = e.Handled
+                r = e.Result
+            End If
+            If Not handled Then r = CompareValues(values(a), values(b))
+            Return If(s.SortOrder = ColumnSortOrder.Descending, -r, r)
+        End Function
+
+        Private Shared Function CompareValues(x As Object, y As Object) As Integer
+            Dim xNull = x Is Nothing OrElse x Is DBNull.Value
+            Dim yNull = y Is Nothing OrElse y Is DBNull.Value
+            If xNull OrElse yNull Then Return If(xNull, 0, 1) - If(yNull, 0, 1)
+            If x.GetType() Is y.GetType() AndAlso TypeOf x Is IComparable Then Return CType(x, IComparable).CompareTo(y)
+            If IsNumeric(x) AndAlso IsNumeric(y) AndAlso Not TypeOf x Is String AndAlso Not TypeOf y Is String Then Return Convert.ToDouble(x).CompareTo(Convert.ToDouble(y))
+            Return String.Compare(Convert.ToString(x), Convert.ToString(y), StringComparison.CurrentCultureIgnoreCase)
+        End Function
+
+        ' ---- the DataGridView ----
+
+        ''' <summary>Called by the GridControl when this view becomes its main view.</summary>
+        Friend Overridable Sub Attach(g As DataGridView)
+            _columnsDirty = True
+        End Sub
+
+        Private Sub BuildGridColumns(g As DataGridView)
+            g.Columns.Clear()
+            For Each c In VisibleColumns
+                Dim dc As DataGridViewColumn
+                Dim t = c.ColumnType
+                Dim t0 = If(Nullable.GetUnderlyingType(t), t)
+                If TypeOf c.ColumnEdit Is RepositoryItemCheckEdit OrElse (c.ColumnEdit Is Nothing AndAlso t0 Is GetType(Boolean)) Then
+                    dc = New DataGridViewCheckBoxColumn With {.ThreeState = False}
+                ElseIf GetType(Image).IsAssignableFrom(t0) Then
+                    dc = New DataGridViewImageColumn With {.ImageLayout = DataGridViewImageCellLayout.Zoom}
+                Else
+                    dc = New DataGridViewTextBoxColumn
+                End If
+                dc.Tag = c
+                dc.Name = c.FieldName
+                dc.SortMode = DataGridViewColumnSortMode.Programmatic
+                If t0 IsNot GetType(Object) AndAlso Not TypeOf dc Is DataGridViewImageColumn Then dc.ValueType = t0
+                ApplyColumn(dc, c)
+                g.Columns.Add(dc)
+            Next
+            _columnsDirty = False
+        End Sub
+
+        Friend Overridable Sub ApplyColumn(dc As DataGridViewColumn, c As GridColumn)
+            dc.HeaderText = c.GetCaption()
+            dc.Width = Math.Max(c.Width, 5)
+            dc.FillWeight = Math.Max(c.Width, 1)
+            If c.MinWidth > 0 AndAlso c.MinWidth < 65536 Then dc.MinimumWidth = Math.Max(2, c.MinWidth)
+            dc.Resizable = If(c.OptionsColumn.AllowSize AndAlso Not c.OptionsColumn.FixedWidth, DataGridViewTriState.True, DataGridViewTriState.False)
+            dc.ReadOnly = IsColumnReadOnly(c)
+            dc.ToolTipText = c.ToolTip
+            Select Case c.AppearanceCell.TextOptions.HAlignment
+                Case HorzAlignment.Center : dc.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+                Case HorzAlignment.Far : dc.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+                Case HorzAlignment.Near : dc.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
+            End Select
+            Select Case c.AppearanceHeader.TextOptions.HAlignment
+                Case HorzAlignment.Center : dc.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                Case HorzAlignment.Far : dc.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleRight
+                Case HorzAlignment.Near : dc.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleLeft
+            End Select
+            Dim s = c.SortOrder
+            dc.HeaderCell.SortGlyphDirection = If(s = ColumnSortOrder.Ascending, SortOrder.Ascending, If(s = ColumnSortOrder.Descending, SortOrder.Descending, SortOrder.None))
+        End Sub
+
+        Friend Function IsColumnReadOnly(c As GridColumn) As Boolean
+            Return OptionsBehavior.ReadOnly OrElse Not OptionsBehavior.Editable OrElse c.OptionsColumn.ReadOnly OrElse Not c.OptionsColumn.AllowEdit
+        End Function
+
+        Protected Overridable Sub ApplyViewOptions(g As DataGridView)
+            g.MultiSelect = OptionsSelection.MultiSelect
+        End Sub
+
+        Private Sub FillGrid(g As DataGridView)
+            Dim prevHandle = FocusedRowHandle
+            Dim prevItem = GetRowBefore(prevHandle)
+            Dim prevSelected = New HashSet(Of Object)(GetSelectedRows().Select(Function(h) ItemKey(GetRowBefore(h))).Where(Function(o) o IsNot Nothing))
+            _filling = True
+            Try
+                If g.IsCurrentCellInEditMode Then g.EndEdit()
+                ApplyViewOptions(g)
+                g.Rows.Clear()
+                If _columnsDirty Then BuildGridColumns(g)
+                For Each dc As DataGridViewColumn In g.Columns
+                    ApplyColumn(dc, CType(dc.Tag, GridColumn))
+                Next
+                If g.Columns.Count > 0 Then
+                    For h = 0 To Order.Count - 1
+                        g.Rows.Add(RowValues(g, h))
+                        RaiseEvent RowLoaded(Me, New RowEventArgs(h))
+                    Next
+                End If
+                _shownItems = Order.Select(Function(i) ItemKey(ItemAt(i))).ToList()
+                ' Keep focus on the same data row (or the same position) and the selection on the same rows.
+                g.ClearSelection()
+                Dim newHandle = -1
+                If prevItem IsNot Nothing Then newHandle = _shownItems.IndexOf(prevItem)
+                If newHandle < 0 AndAlso prevHandle >= 0 Then newHandle = Math.Min(prevHandle, Order.Count - 1)
+                If newHandle < 0 AndAlso IsValidRowHandle(_lastFocusedHandle) Then newHandle = _lastFocusedHandle
+                If newHandle < 0 AndAlso Order.Count > 0 Then newHandle = 0
+                Dim col = FirstVisibleGridColumn(g)
+                If newHandle >= 0 AndAlso col >= 0 Then
+                    g.CurrentCell = g.Rows(newHandle).Cells(col)
+                Else
+                    g.CurrentCell = Nothing
+                End If
+                g.ClearSelection()
+                For h = 0 To _shownItems.Count - 1
+                    If prevSelected.Contains(_shownItems(h)) Then g.Rows(h).Selected = True
+                Next
+                If newHandle >= 0 AndAlso g.SelectedRows.Count = 0 Then g.Rows(newHandle).Selected = True
+            Finally
+                _filling = False
+            End Try
+            CheckFocusChanged()
+        End Sub
+
+        Private _shownItems As New List(Of Object)
+
+        ''' <summary>The item that was shown at this handle before the rows changed.</summary>
+        Private Function GetRowBefore(h As Integer) As Object
+            If h < 0 OrElse h >= _shownItems.Count Then Return Nothing
+            Return _shownItems(h)
+        End Function
+
+        Private Shared Function ItemKey(item As Object) As Object
+            Dim drv = TryCast(item, DataRowView)
+            Return If(drv IsNot Nothing, drv.Row, item)
+        End Function
+
+        Private Function RowValues(g As DataGridView, h As Integer) As Object()
+            Dim listIndex = Order(h)
+            Dim values(g.Columns.Count - 1) As Object
+            For i = 0 To g.Columns.Count - 1
+                Dim v = GetListValue(listIndex, CType(g.Columns(i).Tag, GridColumn))
+                If TypeOf g.Columns(i) Is DataGridViewCheckBoxColumn Then
+                    v = If(v Is Nothing OrElse v Is DBNull.Value, False, CBool(v))
+                ElseIf TypeOf g.Columns(i) Is DataGridViewImageColumn AndAlso Not TypeOf v Is Image Then
+                    v = Nothing
+                End If
+                values(i) = v
+            Next
+            Return values
+        End Function
+
+        Private Sub FillRow(g As DataGridView, h As Integer)
+            Dim values = RowValues(g, h)
+            Dim wasFilling = _filling
+            _filling = True
+            Try
+                For i = 0 To values.Length - 1
+                    Dim cell = g.Rows(h).Cells(i)
+                    If cell.IsInEditMode Then Continue For
+                    If Not Equals(cell.Value, values(i)) Then cell.Value = values(i)
+                Next
+            Finally
+                _filling = wasFilling
+            End Try
+            g.InvalidateRow(h)
+        End Sub
+
+        Private Sub AppendGridRow(h As Integer)
+            Dim g = Grid
+            If g Is Nothing OrElse _columnsDirty Then
+                RefreshData()
+                Return
+            End If
+            _filling = True
+            Try
+                g.Rows.Add(RowValues(g, h))
+                _shownItems.Add(ItemKey(ItemAt(Order(h))))
+                RaiseEvent RowLoaded(Me, New RowEventArgs(h))
+            Catch ex As InvalidOperationException
+                GridControl.BeginInvoke(New MethodInvoker(AddressOf RefreshData))
+            Finally
+                _filling = False
+            End Try
+            If g.CurrentCell Is Nothing AndAlso g.Columns.Count > 0 Then
+                _filling = True
+                Try
+                    g.CurrentCell = g.Rows(0).Cells(FirstVisibleGridColumn(g))
+                Catch ex As InvalidOperationException
+                Finally
+                    _filling = False
+                End Try
+                CheckFocusChanged()
+            End If
+        End Sub
+
+        ' ---- DataGridView events, handed on as the view's events ----
+
+        Friend Sub OnGridCurrentCellChanged()
+            If _filling Then Return
+            CheckFocusChanged()
+        End Sub
+
+        Private Sub CheckFocusChanged()
+            Dim g = Grid
+            If g Is Nothing Then Return
+            Dim h = If(g.CurrentCell Is Nothing, GridControl.InvalidRowHandle, g.CurrentCell.RowIndex)
+            Dim col = If(g.CurrentCell Is Nothing, Nothing, TryCast(g.Columns(g.CurrentCell.ColumnIndex).Tag, GridColumn))
+            If h <> _lastFocusedHandle Then
+                Dim prev = _lastFocusedHandle
+                _lastFocusedHandle = h
+                RaiseEvent FocusedRowChanged(Me, New FocusedRowChangedEventArgs(prev, h))
+            End If
+            If col IsNot Nothing AndAlso col IsNot _lastFocusedColumn Then
+                Dim prevCol = _lastFocusedColumn
+                _lastFocusedColumn = col
+                RaiseEvent FocusedColumnChanged(Me, New FocusedColumnChangedEventArgs(prevCol, col))
+            End If
+        End Sub
+
+        Friend Sub OnGridSelectionChanged()
+            If _filling Then Return
+            If _selectionLock > 0 Then
+                _selectionChangedWhileLocked = True
+                Return
+            End If
+            OnSelectionChanged()
+        End Sub
+
+        Private Sub OnSelectionChanged()
+            RaiseEvent SelectionChanged(Me, New SelectionChangedEventArgs(CollectionChangeAction.Refresh, GridControl.InvalidRowHandle))
+        End Sub
+
+        Friend Sub OnGridCellFormatting(g As DataGridView, e As DataGridViewCellFormattingEventArgs)
+            If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse e.RowIndex >= Order.Count Then Return
+            Dim col = TryCast(g.Columns(e.ColumnIndex).Tag, GridColumn)
+            If col Is Nothing Then Return
+            If TypeOf g.Columns(e.ColumnIndex) Is DataGridViewTextBoxColumn Then
+                e.Value = GetDisplayText(Order(e.RowIndex), col, e.Value)
+                e.FormattingApplied = True
+            End If
+            StyleCell(e.RowIndex, col, g.Rows(e.RowIndex).Cells(e.ColumnIndex).Value, e.CellStyle)
+        End Sub
+
+        Protected Overridable Sub StyleCell(rowHandle As Integer, column As GridColumn, value As Object, style As DataGridViewCellStyle)
+        End Sub
+
+        Friend Sub OnGridCellPainting(g As DataGridView, e As DataGridViewCellPaintingEventArgs)
+            If CustomDrawCellEvent Is Nothing OrElse e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse e.RowIndex >= Order.Count Then Return
+            Dim col = TryCast(g.Columns(e.ColumnIndex).Tag, GridColumn)
+            If col Is Nothing Then Return
+            Dim value = g.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
+            Dim args As New RowCellCustomDrawEventArgs(e.Graphics, e.CellBounds, New AppearanceObject, e.RowIndex, col, value,
+                                                       Convert.ToString(e.FormattedValue), Sub() e.Paint(e.ClipBounds, DataGridViewPaintParts.All))
+            RaiseEvent CustomDrawCell(Me, args)
+            If args.Handled OrElse args.DefaultDrawn Then e.Handled = True
+        End Sub
+
+        Friend Sub OnGridCellValueChanged(g As DataGridView, e As DataGridViewCellEventArgs)
+            If _filling OrElse e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse e.RowIndex >= Order.Count Then Return
+            Dim col = TryCast(g.Columns(e.ColumnIndex).Tag, GridColumn)
+            If col Is Nothing Then Return
+            Dim value = g.Rows(e.RowIndex).Cells(e.ColumnIndex).Value
+            RaiseEvent CellValueChanging(Me, New CellValueChangedEventArgs(e.RowIndex, col, value))
+            Try
+                _filling = True
+                SetListValue(Order(e.RowIndex), col, value)
+            Catch ex As Exception
+                _filling = False
+                MessageBox.Show(ex.Message, "Invalid value", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                FillRow(g, e.RowIndex)
+                Return
+            Finally
+                _filling = False
+            End Try
+            RaiseEvent CellValueChanged(Me, New CellValueChangedEventArgs(e.RowIndex, col, value))
+            If e.RowIndex < g.Rows.Count Then FillRow(g, e.RowIndex)
+        End Sub
+
+        Friend Sub OnGridCellBeginEdit(e As DataGridViewCellCancelEventArgs)
+            Dim ce As New CancelEventArgs
+            RaiseEvent ShowingEditor(Me, ce)
+            e.Cancel = ce.Cancel
+        End Sub
+
+        Friend Sub OnGridEditorShown()
+            RaiseEvent ShownEditor(Me, EventArgs.Empty)
+        End Sub
+
+        Friend Sub OnGridCellEndEdit()
+            RaiseEvent HiddenEditor(Me, EventArgs.Empty)
+        End Sub
+
+        Friend Sub OnGridColumnHeaderClick(g As DataGridView, e As DataGridViewCellMouseEventArgs)
+            If e.Button <> MouseButtons.Left OrElse e.ColumnIndex < 0 OrElse Not AllowSortByUser() Then Return
+            Dim col = TryCast(g.Columns(e.ColumnIndex).Tag, GridColumn)
+            If col Is Nothing OrElse col.OptionsColumn.AllowSort = DefaultBoolean.False Then Return
+            Dim newOrder = If(col.SortOrder = ColumnSortOrder.Ascending, ColumnSortOrder.Descending, ColumnSortOrder.Ascending)
+            SortInfo.SetSilently(col, newOrder, (Control.ModifierKeys And Keys.Shift) = Keys.Shift)
+            SortChanged()
+        End Sub
+
+        Protected Overridable Function AllowSortByUser() As Boolean
+            Return True
+        End Function
+
+        ' ---- editor ----
+
+        Public ReadOnly Property ActiveEditor As Control
+            Get
+                Return Grid?.EditingControl
+            End Get
+        End Property
+
+        Public ReadOnly Property IsEditing As Boolean
+            Get
+                Dim g = Grid
+                Return g IsNot Nothing AndAlso g.IsCurrentCellInEditMode
+            End Get
+        End Property
+
+        Public Sub ShowEditor()
+            Dim g = Grid
+            If g IsNot Nothing AndAlso g.CurrentCell IsNot Nothing AndAlso Not g.CurrentCell.ReadOnly Then g.BeginEdit(True)
+        End Sub
+
+        Public Sub HideEditor()
+            Dim g = Grid
+            If g IsNot Nothing AndAlso g.IsCurrentCellInEditMode Then g.CancelEdit() : g.EndEdit()
+        End Sub
+
+        Public Function PostEditor() As Boolean
+            Dim g = Grid
+            If g IsNot Nothing AndAlso g.IsCurrentCellDirty Then Return g.CommitEdit(DataGridViewDataErrorContexts.Commit)
+            Return True
+        End Function
+
+        Public Sub CloseEditor()
+            Dim g = Grid
+            If g IsNot Nothing AndAlso g.IsCurrentCellInEditMode Then g.EndEdit()
+        End Sub
+
+        Public Function UpdateCurrentRow() As Boolean
+            CloseEditor()
+            Return True
+        End Function
+
+        Public Function ValidateEditor() As Boolean
+            Return PostEditor()
+        End Function
+
+        ' ---- export ----
+
+        Friend Overrides Function GetExportTable() As List(Of String())
+            Dim cols = VisibleColumns
+            Dim table As New List(Of String()) From {cols.Select(Function(c) c.GetCaption()).ToArray()}
+            For h = 0 To Order.Count - 1
+                Dim listIndex = Order(h)
+                table.Add(cols.Select(Function(c) GetDisplayText(listIndex, c, GetListValue(listIndex, c))).ToArray())
+            Next
+            Return table
+        End Function
+
+        Public Overrides Sub SaveLayoutToXml(xmlFile As String)
+            Dim doc = New XElement("GridLayout",
+                Columns.Cast(Of GridColumn).Select(Function(c) New XElement("Column",
+                    New XAttribute("FieldName", c.FieldName), New XAttribute("VisibleIndex", c.VisibleIndex),
+                    New XAttribute("Width", c.Width), New XAttribute("SortOrder", CInt(c.SortOrder)))))
+            doc.Save(xmlFile)
+        End Sub
+
+        Public Overrides Sub RestoreLayoutFromXml(xmlFile As String)
+            If Not File.Exists(xmlFile) Then Return
+            BeginUpdate()
+            Try
+                For Each x In XElement.Load(xmlFile).Elements("Column")
+                    Dim c = Columns.ColumnByFieldName(CStr(x.Attribute("FieldName")))
+                    If c Is Nothing Then Continue For
+                    c.VisibleIndex = CInt(x.Attribute("VisibleIndex"))
+                    c.Width = CInt(x.Attribute("Width"))
+                Next
+            Finally
+                EndUpdate()
+            End Try
+        End Sub
+
+        ''' <summary>Sets the width of a column to fit its caption and the text of its cells.</summary>
+        Friend Sub BestFitColumn(c As GridColumn)
+            c.Width = CalcColumnBestWidth(c)
+        End Sub
+
+        Public Function CalcColumnBestWidth(c As GridColumn) As Integer
+            Dim font = If(GridControl?.Font, Control.DefaultFont)
+            Dim w = TextRenderer.MeasureText(c.GetCaption(), font).Width + 24
+            For h = 0 To Math.Min(Order.Count, 1000) - 1
+                Dim text = GetDisplayText(Order(h), c, GetListValue(Order(h), c))
+                w = Math.Max(w, TextRenderer.MeasureText(text, font).Width + 12)
+            Next
+            Return w
+        End Function
+    End Class
+End Namespace

@@ -1,0 +1,556 @@
+' Stand-in for the DevExpress WinForms controls (not served by any registry): the grid control, a UserControl
+' hosting a DataGridView in which its main view shows the data source. Only the members 002_TaggingApp and
+' 004_PriraVan use.
+Imports DevExpress.XtraEditors.Repository
+Imports DevExpress.XtraGrid.Views.Base
+Imports DevExpress.XtraGrid.Views.Grid
+
+Namespace DevExpress.XtraGrid
+
+    Public Class ViewFocusEventArgs
+        Inherits EventArgs
+        Public Sub New(previousView As BaseView, view As BaseView)
+            Me.PreviousView = previousView
+            Me.View = view
+        End Sub
+        Public ReadOnly Property PreviousView As BaseView
+        Public ReadOnly Property View As BaseView
+    End Class
+    Public Delegate Sub ViewFocusEventHandler(sender As Object, e As ViewFocusEventArgs)
+
+    Public Class ViewOperationEventArgs
+        Inherits EventArgs
+        Public Sub New(view As BaseView)
+            Me.View = view
+        End Sub
+        Public ReadOnly Property View As BaseView
+    End Class
+    Public Delegate Sub ViewOperationEventHandler(sender As Object, e As ViewOperationEventArgs)
+
+    ''' <summary>A level of the master/detail tree: a relation name and the view that shows it (kept only).</summary>
+    Public Class GridLevelNode
+        Public Property RelationName As String = ""
+        Public Property LevelTemplate As BaseView
+        Public ReadOnly Property Nodes As New GridLevelNodeCollection
+    End Class
+
+    Public Class GridLevelNodeCollection
+        Inherits List(Of GridLevelNode)
+    End Class
+
+    Public Class ViewRepositoryCollection
+        Inherits List(Of BaseView)
+    End Class
+
+    ''' <summary>The navigator under the grid (kept only; its buttons are settings).</summary>
+    Public Class GridEmbeddedNavigator
+        Public ReadOnly Property Buttons As New DevExpress.XtraEditors.ControlNavigatorButtons
+        Public Property Margin As Padding
+        Public Property TextStringFormat As String = ""
+        Public Property Visible As Boolean = True
+    End Class
+
+    ''' <summary>
+    ''' Shows its data source (DataTable, DataView, BindingSource, DataSet + DataMember, any IList) through its
+    ''' main view in a DataGridView and hands the DataGridView's mouse, key and drag events on as its own and as
+    ''' the view's events.
+    ''' </summary>
+    Public Class GridControl
+        Inherits UserControl
+        Implements ISupportInitialize
+
+        Public Const InvalidRowHandle As Integer = -2147483648
+        Public Const NewItemRowHandle As Integer = -2147483647
+        Public Const AutoFilterRowHandle As Integer = -2147483646
+
+        Friend ReadOnly Grid As New GridDataGridView(Me)
+        Private _dataSource As Object
+        Private _dataMember As String = ""
+        Private _mainView As BaseView
+        Private _initializing As Boolean
+
+        Public ReadOnly Property ViewCollection As New ViewRepositoryCollection
+        Public ReadOnly Property LevelTree As New GridLevelNode
+        Public ReadOnly Property RepositoryItems As New List(Of RepositoryItem)
+        Public ReadOnly Property EmbeddedNavigator As New GridEmbeddedNavigator
+        Public Property UseEmbeddedNavigator As Boolean
+
+        ''' <summary>The screen's dots per inch (96 at 100 %).</summary>
+        Public ReadOnly Property DeviceDpi As Integer
+            Get
+                Using g = CreateGraphics()
+                    Return CInt(g.DpiX)
+                End Using
+            End Get
+        End Property
+        Public Property UseDirectXPaint As DevExpress.Utils.DefaultBoolean
+        Public Property ShowOnlyPredefinedDetails As Boolean
+
+        Public Event FocusedViewChanged As ViewFocusEventHandler
+        Public Event ViewRegistered As ViewOperationEventHandler
+        Public Event ViewRemoved As ViewOperationEventHandler
+        Public Event DataSourceChanged As EventHandler
+        Public Event EditorKeyPress As KeyPressEventHandler
+        Public Event EditorKeyDown As KeyEventHandler
+        Public Event ProcessGridKey As KeyEventHandler
+
+        Public Sub New()
+            Grid.Dock = DockStyle.Fill
+            Grid.AllowUserToAddRows = False
+            Grid.AllowUserToDeleteRows = False
+            Grid.SelectionMode = DataGridViewSelectionMode.FullRowSelect
+            Grid.EditMode = DataGridViewEditMode.EditOnKeystrokeOrF2
+            Grid.RowHeadersWidth = 24
+            Grid.BackgroundColor = SystemColors.Window
+            Grid.BorderStyle = BorderStyle.None
+            Grid.StandardTab = True
+            Controls.Add(Grid)
+            Size = New Size(400, 200)
+            BorderStyle = BorderStyle.FixedSingle
+        End Sub
+
+        Public Property DataSource As Object
+            Get
+                Return _dataSource
+            End Get
+            Set(value As Object)
+                If _dataSource Is value Then Return
+                _dataSource = value
+                Rebind()
+                RaiseEvent DataSourceChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        Public Property DataMember As String
+            Get
+                Return _dataMember
+            End Get
+            Set(value As String)
+                _dataMember = If(value, "")
+                Rebind()
+            End Set
+        End Property
+
+        Public Property MainView As BaseView
+            Get
+                Return _mainView
+            End Get
+            Set(value As BaseView)
+                If _mainView Is value Then Return
+                Dim old = _mainView
+                _mainView = value
+                If value IsNot Nothing Then
+                    If Not ViewCollection.Contains(value) Then ViewCollection.Add(value)
+                    If value.GridControl IsNot Me Then value.GridControl = Me
+                    TryCast(value, ColumnView)?.Attach(Grid)
+                End If
+                Rebind()
+                RaiseEvent FocusedViewChanged(Me, New ViewFocusEventArgs(old, value))
+            End Set
+        End Property
+
+        Public Property FocusedView As BaseView
+            Get
+                Return _mainView
+            End Get
+            Set(value As BaseView)
+            End Set
+        End Property
+
+        Public ReadOnly Property DefaultView As BaseView
+            Get
+                Return _mainView
+            End Get
+        End Property
+
+        Public ReadOnly Property Views As ViewRepositoryCollection
+            Get
+                Return ViewCollection
+            End Get
+        End Property
+
+        Friend Sub AttachView(view As BaseView)
+            If Not ViewCollection.Contains(view) Then ViewCollection.Add(view)
+            If _mainView Is Nothing Then MainView = view
+        End Sub
+
+        Friend Sub DetachView(view As BaseView)
+            ViewCollection.Remove(view)
+            If _mainView Is view Then MainView = Nothing
+        End Sub
+
+        Private Sub Rebind()
+            If _initializing Then Return
+            TryCast(_mainView, ColumnView)?.BindData()
+        End Sub
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+            _initializing = True
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+            _initializing = False
+            Rebind()
+        End Sub
+
+        ''' <summary>Binds the main view now (it is otherwise bound when the data source or view is set).</summary>
+        Public Sub ForceInitialize()
+            If _initializing Then Return
+            Dim v = TryCast(_mainView, ColumnView)
+            If v IsNot Nothing AndAlso v.DataSource Is Nothing Then v.BindData()
+        End Sub
+
+        ''' <summary>Reads the data source again (needed for lists that do not report their changes).</summary>
+        Public Sub RefreshDataSource()
+            Rebind()
+        End Sub
+
+        Public Sub ShowPrintPreview()
+            _mainView?.ShowPrintPreview()
+        End Sub
+
+        Public Sub ShowRibbonPrintPreview()
+            _mainView?.ShowPrintPreview()
+        End Sub
+
+        Public Sub Print()
+            _mainView?.Print()
+        End Sub
+
+        Public Sub ExportToXlsx(filePath As String)
+            _mainView?.ExportToXlsx(filePath)
+        End Sub
+
+        Public Sub ExportToCsv(filePath As String)
+            _mainView?.ExportToCsv(filePath)
+        End Sub
+
+        Public Sub ExportToPdf(filePath As String)
+            _mainView?.ExportToPdf(filePath)
+        End Sub
+
+        Public Sub ExportToHtml(filePath As String)
+            _mainView?.ExportToHtml(filePath)
+        End Sub
+
+        Public Overrides Property AllowDrop As Boolean
+            Get
+                Return MyBase.AllowDrop
+            End Get
+            Set(value As Boolean)
+                MyBase.AllowDrop = value
+                Grid.AllowDrop = value
+            End Set
+        End Property
+
+        Protected Overrides Sub OnContextMenuStripChanged(e As EventArgs)
+            MyBase.OnContextMenuStripChanged(e)
+            Grid.ContextMenuStrip = ContextMenuStrip
+        End Sub
+
+        Protected Overrides Sub OnFontChanged(e As EventArgs)
+            MyBase.OnFontChanged(e)
+            Grid.Font = Font
+        End Sub
+
+        ' ---- the DataGridView's events, handed on ----
+
+        Private ReadOnly Property View As ColumnView
+            Get
+                Return TryCast(_mainView, ColumnView)
+            End Get
+        End Property
+
+        Private Function ToOwn(e As MouseEventArgs) As MouseEventArgs
+            Dim p = PointToClient(Grid.PointToScreen(e.Location))
+            Return New MouseEventArgs(e.Button, e.Clicks, p.X, p.Y, e.Delta)
+        End Function
+
+        Friend Sub GridMouseDown(e As MouseEventArgs)
+            Dim own = ToOwn(e)
+            View?.RaiseMouseDown(own)
+            OnMouseDown(own)
+        End Sub
+
+        Friend Sub GridMouseUp(e As MouseEventArgs)
+            Dim own = ToOwn(e)
+            View?.RaiseMouseUp(own)
+            OnMouseUp(own)
+        End Sub
+
+        Friend Sub GridMouseMove(e As MouseEventArgs)
+            Dim own = ToOwn(e)
+            View?.RaiseMouseMove(own)
+            OnMouseMove(own)
+        End Sub
+
+        Friend Sub GridMouseWheel(e As MouseEventArgs)
+            View?.RaiseMouseWheel(ToOwn(e))
+        End Sub
+
+        Friend Sub GridClick(e As EventArgs)
+            View?.RaiseClick(e)
+            OnClick(e)
+        End Sub
+
+        Friend Sub GridDoubleClick(e As MouseEventArgs)
+            Dim own = ToOwn(e)
+            View?.RaiseDoubleClick(own)
+            OnDoubleClick(own)
+        End Sub
+
+        Friend Function GridKeyDown(e As KeyEventArgs) As Boolean
+            RaiseEvent ProcessGridKey(Me, e)
+            If e.Handled Then Return True
+            View?.RaiseKeyDown(e)
+            If Not e.Handled Then OnKeyDown(e)
+            Return e.Handled
+        End Function
+
+        Friend Sub GridKeyUp(e As KeyEventArgs)
+            View?.RaiseKeyUp(e)
+            If Not e.Handled Then OnKeyUp(e)
+        End Sub
+
+        Friend Sub GridKeyPress(e As KeyPressEventArgs)
+            View?.RaiseKeyPress(e)
+            If Not e.Handled Then OnKeyPress(e)
+        End Sub
+
+        Friend Sub EditorKeyPressed(e As KeyPressEventArgs)
+            RaiseEvent EditorKeyPress(Me, e)
+            If Not e.Handled Then View?.RaiseKeyPress(e)
+        End Sub
+
+        Friend Sub EditorKeyDowned(e As KeyEventArgs)
+            RaiseEvent EditorKeyDown(Me, e)
+        End Sub
+
+        Friend Sub GridDragEnter(e As DragEventArgs)
+            OnDragEnter(e)
+        End Sub
+
+        Friend Sub GridDragOver(e As DragEventArgs)
+            OnDragOver(e)
+        End Sub
+
+        Friend Sub GridDragDrop(e As DragEventArgs)
+            OnDragDrop(e)
+        End Sub
+
+        Friend Sub GridDragLeave(e As EventArgs)
+            OnDragLeave(e)
+        End Sub
+
+        Friend Sub GridGotFocus(e As EventArgs)
+            View?.RaiseGotFocus(e)
+        End Sub
+
+        Friend Sub GridLostFocus(e As EventArgs)
+            View?.RaiseLostFocus(e)
+        End Sub
+    End Class
+
+    ''' <summary>The DataGridView inside a GridControl; it reports its events to the control and its main view.</summary>
+    Friend Class GridDataGridView
+        Inherits DataGridView
+
+        Private ReadOnly _owner As GridControl
+        Private _editor As Control
+
+        Public Sub New(owner As GridControl)
+            _owner = owner
+            DoubleBuffered = True
+        End Sub
+
+        Private ReadOnly Property View As ColumnView
+            Get
+                Return TryCast(_owner.MainView, ColumnView)
+            End Get
+        End Property
+
+        Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+            MyBase.OnMouseDown(e)
+            _owner.GridMouseDown(e)
+        End Sub
+
+        Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
+            MyBase.OnMouseUp(e)
+            _owner.GridMouseUp(e)
+        End Sub
+
+        Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
+            MyBase.OnMouseMove(e)
+            _owner.GridMouseMove(e)
+        End Sub
+
+        Protected Overrides Sub OnMouseWheel(e As MouseEventArgs)
+            MyBase.OnMouseWheel(e)
+            _owner.GridMouseWheel(e)
+        End Sub
+
+        Protected Overrides Sub OnClick(e As EventArgs)
+            MyBase.OnClick(e)
+            _owner.GridClick(e)
+        End Sub
+
+        Protected Overrides Sub OnMouseDoubleClick(e As MouseEventArgs)
+            MyBase.OnMouseDoubleClick(e)
+            _owner.GridDoubleClick(e)
+        End Sub
+
+        Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
+            If _owner.GridKeyDown(e) Then Return
+            MyBase.OnKeyDown(e)
+        End Sub
+
+        Protected Overrides Sub OnKeyUp(e As KeyEventArgs)
+            _owner.GridKeyUp(e)
+            MyBase.OnKeyUp(e)
+        End Sub
+
+        Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
+            _owner.GridKeyPress(e)
+            If Not e.Handled Then MyBase.OnKeyPress(e)
+        End Sub
+
+        Protected Overrides Function ProcessDataGridViewKey(e As KeyEventArgs) As Boolean
+            ' Ctrl+A selects all rows as in the grid being stood in for.
+            If e.KeyData = (Keys.Control Or Keys.A) AndAlso Not IsCurrentCellInEditMode Then
+                View?.SelectAll()
+                Return True
+            End If
+            Return MyBase.ProcessDataGridViewKey(e)
+        End Function
+
+        Protected Overrides Sub OnDragEnter(e As DragEventArgs)
+            MyBase.OnDragEnter(e)
+            _owner.GridDragEnter(e)
+        End Sub
+
+        Protected Overrides Sub OnDragOver(e As DragEventArgs)
+            MyBase.OnDragOver(e)
+            _owner.GridDragOver(e)
+        End Sub
+
+        Protected Overrides Sub OnDragDrop(e As DragEventArgs)
+            MyBase.OnDragDrop(e)
+            _owner.GridDragDrop(e)
+        End Sub
+
+        Protected Overrides Sub OnDragLeave(e As EventArgs)
+            MyBase.OnDragLeave(e)
+            _owner.GridDragLeave(e)
+        End Sub
+
+        Protected Overrides Sub OnGotFocus(e As EventArgs)
+            MyBase.OnGotFocus(e)
+            _owner.GridGotFocus(e)
+        End Sub
+
+        Protected Overrides Sub OnLostFocus(e As EventArgs)
+            MyBase.OnLostFocus(e)
+            _owner.GridLostFocus(e)
+        End Sub
+
+        Protected Overrides Sub OnCurrentCellChanged(e As EventArgs)
+            MyBase.OnCurrentCellChanged(e)
+            View?.OnGridCurrentCellChanged()
+        End Sub
+
+        Protected Overrides Sub OnSelectionChanged(e As EventArgs)
+            MyBase.OnSelectionChanged(e)
+            View?.OnGridSelectionChanged()
+        End Sub
+
+        Protected Overrides Sub OnCellFormatting(e As DataGridViewCellFormattingEventArgs)
+            View?.OnGridCellFormatting(Me, e)
+            MyBase.OnCellFormatting(e)
+        End Sub
+
+        Protected Overrides Sub OnCellPainting(e As DataGridViewCellPaintingEventArgs)
+            View?.OnGridCellPainting(Me, e)
+            If Not e.Handled Then MyBase.OnCellPainting(e)
+        End Sub
+
+        Protected Overrides Sub OnCellValueChanged(e As DataGridViewCellEventArgs)
+            MyBase.OnCellValueChanged(e)
+            View?.OnGridCellValueChanged(Me, e)
+        End Sub
+
+        Protected Overrides Sub OnCurrentCellDirtyStateChanged(e As EventArgs)
+            MyBase.OnCurrentCellDirtyStateChanged(e)
+            ' A check box takes its new value at once.
+            If IsCurrentCellDirty AndAlso TypeOf CurrentCell Is DataGridViewCheckBoxCell Then CommitEdit(DataGridViewDataErrorContexts.Commit)
+        End Sub
+
+        Protected Overrides Sub OnCellBeginEdit(e As DataGridViewCellCancelEventArgs)
+            View?.OnGridCellBeginEdit(e)
+            If Not e.Cancel Then MyBase.OnCellBeginEdit(e)
+        End Sub
+
+        Protected Overrides Sub OnEditingControlShowing(e As DataGridViewEditingControlShowingEventArgs)
+            MyBase.OnEditingControlShowing(e)
+            If _editor IsNot Nothing Then
+                RemoveHandler _editor.KeyPress, AddressOf EditorKeyPress
+                RemoveHandler _editor.KeyDown, AddressOf EditorKeyDown
+            End If
+            _editor = e.Control
+            AddHandler _editor.KeyPress, AddressOf EditorKeyPress
+            AddHandler _editor.KeyDown, AddressOf EditorKeyDown
+            View?.OnGridEditorShown()
+        End Sub
+
+        Private Sub EditorKeyPress(sender As Object, e As KeyPressEventArgs)
+            _owner.EditorKeyPressed(e)
+        End Sub
+
+        Private Sub EditorKeyDown(sender As Object, e As KeyEventArgs)
+            _owner.EditorKeyDowned(e)
+        End Sub
+
+        Protected Overrides Sub OnCellEndEdit(e As DataGridViewCellEventArgs)
+            MyBase.OnCellEndEdit(e)
+            View?.OnGridCellEndEdit()
+        End Sub
+
+        Protected Overrides Sub OnCellDoubleClick(e As DataGridViewCellEventArgs)
+            MyBase.OnCellDoubleClick(e)
+            If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 AndAlso Not IsCurrentCellInEditMode AndAlso CurrentCell IsNot Nothing AndAlso Not CurrentCell.ReadOnly Then BeginEdit(True)
+        End Sub
+
+        Protected Overrides Sub OnCellMouseClick(e As DataGridViewCellMouseEventArgs)
+            MyBase.OnCellMouseClick(e)
+            TryCast(View, GridView)?.OnGridCellMouseClick(Me, e, 1)
+        End Sub
+
+        Protected Overrides Sub OnCellMouseDoubleClick(e As DataGridViewCellMouseEventArgs)
+            MyBase.OnCellMouseDoubleClick(e)
+            TryCast(View, GridView)?.OnGridCellMouseClick(Me, e, 2)
+        End Sub
+
+        Protected Overrides Sub OnColumnHeaderMouseClick(e As DataGridViewCellMouseEventArgs)
+            MyBase.OnColumnHeaderMouseClick(e)
+            View?.OnGridColumnHeaderClick(Me, e)
+        End Sub
+
+        Protected Overrides Sub OnColumnWidthChanged(e As DataGridViewColumnEventArgs)
+            MyBase.OnColumnWidthChanged(e)
+            ' Keep a width the user drags in the column (not the widths the fill mode computes).
+            If AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None Then
+                Dim c = TryCast(e.Column.Tag, DevExpress.XtraGrid.Columns.GridColumn)
+                If c IsNot Nothing AndAlso c.Width <> e.Column.Width Then c.SetWidthSilently(e.Column.Width)
+            End If
+        End Sub
+
+        Protected Overrides Sub OnDataError(displayErrorDialogIfNoHandler As Boolean, e As DataGridViewDataErrorEventArgs)
+            ' A value that cannot be read as the column's type: say so and keep the old value.
+            e.ThrowException = False
+            If e.Context.HasFlag(DataGridViewDataErrorContexts.Commit) OrElse e.Context.HasFlag(DataGridViewDataErrorContexts.Parsing) Then
+                MessageBox.Show(e.Exception.Message, "Invalid value", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                e.Cancel = False
+                CancelEdit()
+            End If
+        End Sub
+    End Class
+End Namespace
