@@ -105,16 +105,15 @@ Partial Public Class frmChannelVolume
 
 												 Dim success = Await vChan.GetAudioFileStats()
 
-												 vChan.BeginInvokeSafe(
-																		 Async Sub()
-
-																		 End Sub
-																	 )
-
+												 ' The gain runs on the UI thread, as the file's own Apply button does; the task waits for it.
+												 Dim lApply As Task(Of Boolean) = Nothing
+												 vChan.Invoke(Sub() lApply = vChan.ApplyGainToFile(_BackUpParentFolder))
+												 Await lApply
 
 												 ' Invoke on UI thread to safely update the progress bar.
 												 ProgressBarControl1.BeginInvokeSafe(
 										   Sub()
+											   ProgressBarControl1.Increment(1)
 										   End Sub)
 											 Finally
 												 ' The slot is released in Finally so that a failing
@@ -357,15 +356,10 @@ Partial Public Class frmChannelVolume
 
 														 Dim success = Await vChan.GetAudioFileStats()
 
-														 vChan.BeginInvokeSafe(
-															 Async Sub()
-															 End Sub
-														 )
-
-
 														 ' Invoke on UI thread to safely update the progress bar.
 														 ProgressBarControl1.BeginInvokeSafe(
 												   Sub()
+													   ProgressBarControl1.Increment(1)
 												   End Sub)
 													 Finally
 														 throttler.Release() ' Release the semaphore slot.

@@ -85,6 +85,7 @@ Partial Public Class uctrlChannelVolumes
             Invalidate()
 
             Dim lTask As New System.Threading.Tasks.Task(Sub()
+                                                             RunFFmpegAndGetOutput(_FileName)
                                                          End Sub, Threading.Tasks.TaskCreationOptions.LongRunning Or Threading.Tasks.TaskCreationOptions.PreferFairness)
 
             lTask.Start()
@@ -235,6 +236,7 @@ Partial Public Class uctrlChannelVolumes
             Invalidate()
 
             Dim lTask As New Threading.Tasks.Task(Sub()
+                                                      RunFFmpegAndGetOutput(_FileName)
                                                   End Sub, Threading.Tasks.TaskCreationOptions.LongRunning Or Threading.Tasks.TaskCreationOptions.PreferFairness)
 
             lTask.Start()
@@ -288,6 +290,7 @@ Partial Public Class uctrlChannelVolumes
         Try
 
             Dim lTask As New Threading.Tasks.Task(Sub()
+                                                      RunFFmpegAndSaveLimiterCompressor(_FileName, pLimit, pTarget)
                                                   End Sub, Threading.Tasks.TaskCreationOptions.LongRunning Or Threading.Tasks.TaskCreationOptions.PreferFairness)
 
             lTask.Start()
