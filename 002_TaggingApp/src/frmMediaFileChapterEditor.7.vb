@@ -57,7 +57,7 @@ Partial Public Class frmMediaFileChapterEditor
                         Await Task.Delay(10)
                     Else
 
-                        Dim pFile = New FileInfo(mWorkingFile)
+                        Dim pFile = New IO.FileInfo(mWorkingFile)
 
                         ' mkvpropedit edits only Matroska files, so MP4/M4A files take a separate
                         ' path.

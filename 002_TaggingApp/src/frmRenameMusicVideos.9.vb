@@ -3,6 +3,7 @@ Imports System.Data.OleDb
 Imports System.IO
 Imports DevExpress.Utils
 Imports DevExpress.Utils.Extensions
+Imports DevExpress.XtraEditors
 Imports DevExpress.XtraEditors.Controls
 Imports DevExpress.XtraTreeList.Nodes
 Imports HqUtils
