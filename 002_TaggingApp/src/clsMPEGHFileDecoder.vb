@@ -31,7 +31,7 @@ Public Class clsMPEGHFileDecoder
                 cProcess.StartInfo.RedirectStandardError = True
                 AddHandler cProcess.ErrorDataReceived, AddressOf OnErrorReceived
                 cProcess.StartInfo.WorkingDirectory = _TempFolder
-                cProcess.StartInfo.FileName = """" + pFilenameWithPath + """"
+                cProcess.StartInfo.FileName = pFilenameWithPath
                 cProcess.StartInfo.Arguments = pArguments
                 cProcess.Start()
                 ' The astats report is written to standard error, so only that stream is read line

@@ -287,7 +287,7 @@ Partial Public Class frmMPEGHDecoder
         Dim nPath As String
         Dim nObjects As Integer
 
-        nPath = pRow("Folder") & "\" & pRow("FileName")
+        nPath = IO.Path.Combine(pRow("Folder"), pRow("FileName"))
         GetMediaChannels(nPath)
         nObjects = GetMediaObjects(nPath)
 
