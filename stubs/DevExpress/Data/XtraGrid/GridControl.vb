@@ -372,6 +372,7 @@ Namespace DevExpress.XtraGrid
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             MyBase.OnMouseDown(e)
             _owner.GridMouseDown(e)
+            TryCast(View, GridView)?.OnGridMouseDown(Me, e)
         End Sub
 
         Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
@@ -380,6 +381,8 @@ Namespace DevExpress.XtraGrid
         End Sub
 
         Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
+            ' A row drag for the view's drag-and-drop behaviour replaces the grid's own range selection.
+            TryCast(View, GridView)?.OnGridMouseMove(Me, e)
             MyBase.OnMouseMove(e)
             _owner.GridMouseMove(e)
         End Sub
@@ -430,11 +433,13 @@ Namespace DevExpress.XtraGrid
 
         Protected Overrides Sub OnDragOver(e As DragEventArgs)
             MyBase.OnDragOver(e)
+            If TryCast(View, GridView)?.OnGridDragOver(Me, e) Then Return
             _owner.GridDragOver(e)
         End Sub
 
         Protected Overrides Sub OnDragDrop(e As DragEventArgs)
             MyBase.OnDragDrop(e)
+            If TryCast(View, GridView)?.OnGridDragDrop(Me, e) Then Return
             _owner.GridDragDrop(e)
         End Sub
 

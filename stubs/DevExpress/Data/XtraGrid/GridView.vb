@@ -199,6 +199,27 @@ Namespace DevExpress.XtraGrid.Views.Grid
         Public Property IsRadioMode As Boolean
         Public Property ShowCustomFilters As Boolean = True
         Public Property ShowDatesFilters As Boolean = True
+        Friend ReadOnly HiddenFilters As New List(Of DevExpress.Utils.Filtering.Internal.CustomUIFilterType)
+
+        ''' <summary>Leaves an operator out of the column's filter list (kept; no filter popup is shown).</summary>
+        Public Sub HideFilter(filterType As DevExpress.Utils.Filtering.Internal.CustomUIFilterType)
+            HiddenFilters.Add(filterType)
+        End Sub
+    End Class
+
+    ''' <summary>The grid's reading of a drag over it: where the rows would go (before or after the row under the mouse).</summary>
+    Public Class DragOverGridEventArgs
+        Inherits EventArgs
+        Public Property InsertType As DevExpress.Utils.DragDrop.InsertType
+        Public Property InsertIndicatorLocation As Object
+        Public Property Action As DevExpress.Utils.DragDrop.DragDropActions
+        Public Property Cursor As Cursor = Cursors.Default
+        Public Property Handled As Boolean
+
+        Public Shared Function GetDragOverGridEventArgs(e As DevExpress.Utils.DragDrop.DragOverEventArgs) As DragOverGridEventArgs
+            Return New DragOverGridEventArgs With {.InsertType = e.InsertType, .InsertIndicatorLocation = e.InsertIndicatorLocation, .Action = e.Action,
+                                                   .Cursor = If(e.Action = DevExpress.Utils.DragDrop.DragDropActions.None, Cursors.No, Cursors.Default)}
+        End Function
     End Class
     Public Delegate Sub FilterPopupExcelEventHandler(sender As Object, e As FilterPopupExcelEventArgs)
 
@@ -374,6 +395,66 @@ Namespace DevExpress.XtraGrid.Views.Grid
 
         Public Function GetViewInfo() As GridViewInfo
             Return New GridViewInfo(Grid)
+        End Function
+
+        ' ---- rows dragged within the grid, for a DragDropBehavior attached to this view ----
+
+        Private Const DragFormat = "DevExpressStub.GridRows"
+        Private _dragStart As Point?
+
+        Private Function DragBehavior() As DevExpress.Utils.DragDrop.DragDropBehavior
+            Return DevExpress.Utils.Behaviors.BehaviorManager.GetBehaviors(Me).OfType(Of DevExpress.Utils.DragDrop.DragDropBehavior)().FirstOrDefault()
+        End Function
+
+        Friend Sub OnGridMouseDown(g As DataGridView, e As MouseEventArgs)
+            _dragStart = Nothing
+            Dim b = DragBehavior()
+            If b Is Nothing OrElse Not b.Properties.AllowDrag OrElse e.Button <> MouseButtons.Left OrElse Control.ModifierKeys <> Keys.None Then Return
+            Dim ht = g.HitTest(e.X, e.Y)
+            If ht.RowIndex < 0 OrElse g.IsCurrentCellInEditMode Then Return
+            g.AllowDrop = True
+            _dragStart = e.Location
+        End Sub
+
+        Friend Sub OnGridMouseMove(g As DataGridView, e As MouseEventArgs)
+            If _dragStart Is Nothing OrElse e.Button <> MouseButtons.Left Then Return
+            Dim size = SystemInformation.DragSize
+            If Math.Abs(e.X - _dragStart.Value.X) < size.Width AndAlso Math.Abs(e.Y - _dragStart.Value.Y) < size.Height Then Return
+            _dragStart = Nothing
+            Dim data As New DataObject
+            data.SetData(DragFormat, GetSelectedRows())
+            g.DoDragDrop(data, DragDropEffects.Move)
+        End Sub
+
+        ''' <summary>Where dropped rows go: before the row under the point when in its upper half, else after it.</summary>
+        Private Function DropArgs(Of T As {DevExpress.Utils.DragDrop.DragDropEventArgs, New})(g As DataGridView, e As DragEventArgs) As T
+            Dim p = g.PointToClient(New Point(e.X, e.Y))
+            Dim ht = g.HitTest(p.X, p.Y)
+            Dim args As New T With {.Source = Me, .Target = Me, .Data = e.Data.GetData(DragFormat), .Location = p, .Action = DevExpress.Utils.DragDrop.DragDropActions.Move}
+            If ht.RowIndex < 0 Then
+                args.InsertType = If(RowCount > 0 AndAlso p.Y > g.ColumnHeadersHeight, DevExpress.Utils.DragDrop.InsertType.After, DevExpress.Utils.DragDrop.InsertType.None)
+            Else
+                Dim r = g.GetRowDisplayRectangle(ht.RowIndex, False)
+                args.InsertType = If(p.Y < r.Top + r.Height \ 2, DevExpress.Utils.DragDrop.InsertType.Before, DevExpress.Utils.DragDrop.InsertType.After)
+            End If
+            Return args
+        End Function
+
+        Friend Function OnGridDragOver(g As DataGridView, e As DragEventArgs) As Boolean
+            Dim b = DragBehavior()
+            If b Is Nothing OrElse Not e.Data.GetDataPresent(DragFormat) Then Return False
+            Dim args = DropArgs(Of DevExpress.Utils.DragDrop.DragOverEventArgs)(g, e)
+            If Not b.Properties.AllowDrop Then args.Action = DevExpress.Utils.DragDrop.DragDropActions.None
+            b.RaiseDragOver(args)
+            e.Effect = If(args.Action = DevExpress.Utils.DragDrop.DragDropActions.None OrElse args.InsertType = DevExpress.Utils.DragDrop.InsertType.None, DragDropEffects.None, DragDropEffects.Move)
+            Return True
+        End Function
+
+        Friend Function OnGridDragDrop(g As DataGridView, e As DragEventArgs) As Boolean
+            Dim b = DragBehavior()
+            If b Is Nothing OrElse Not e.Data.GetDataPresent(DragFormat) Then Return False
+            b.RaiseDragDrop(DropArgs(Of DevExpress.Utils.DragDrop.DragDropEventArgs)(g, e))
+            Return True
         End Function
 
         Friend Sub OnGridCellMouseClick(g As DataGridView, e As DataGridViewCellMouseEventArgs, clicks As Integer)
