@@ -662,6 +662,7 @@ Namespace DevExpress.XtraBars
         Public Property CaptionAlignment As HorzAlignment
         Public Property CaptionToEditorIndent As Integer
         Public Property AutoFillWidth As Boolean
+        Public Property UseEditorPadding As Boolean = True
 
         Public Event EditValueChanged As EventHandler
         Public Event ShownEditor As ItemClickEventHandler
@@ -776,6 +777,7 @@ Namespace DevExpress.XtraBars
         Public Property Offset As Integer
         Public Property Manager As BarManager
         Public Property StandaloneBarDockControl As Control
+        Public Property AutoUpdateMergedBars As DefaultBoolean
         Public ReadOnly Property OptionsBar As New BarOptions
         Public ReadOnly Property BarAppearance As New StateAppearances
         Public ReadOnly Property Appearance As New AppearanceObject

@@ -467,6 +467,20 @@ Namespace DevExpress.XtraEditors
         Inherits Panel
         Implements ISupportInitialize
 
+        Private _minSize As Integer = 25
+
+        ''' <summary>Smallest size of this panel (applied to the split container's panel).</summary>
+        Public Property MinSize As Integer
+            Get
+                Return _minSize
+            End Get
+            Set(value As Integer)
+                _minSize = value
+                Dim owner = TryCast(Parent?.Parent, SplitContainerControl)
+                owner?.ApplyMinSizes()
+            End Set
+        End Property
+
         Public Property ShowCaption As Boolean
         Public ReadOnly Property Appearance As New AppearanceObject
         Public ReadOnly Property AppearanceCaption As New AppearanceObject
@@ -571,6 +585,17 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
+        Friend Sub ApplyMinSizes()
+            Try
+                Dim total = If(Orientation = Orientation.Vertical, Width, Height)
+                If _panel1.MinSize + _panel2.MinSize + SplitterWidth <= total Then
+                    Panel1MinSize = _panel1.MinSize
+                    Panel2MinSize = _panel2.MinSize
+                End If
+            Catch ex As Exception
+            End Try
+        End Sub
+
         Private Sub ApplyPosition()
             If _position < 0 Then Return
             Dim total = If(Orientation = Orientation.Vertical, Width, Height)
@@ -588,6 +613,7 @@ Namespace DevExpress.XtraEditors
 
         Protected Overrides Sub OnHandleCreated(e As EventArgs)
             MyBase.OnHandleCreated(e)
+            ApplyMinSizes()
             ApplyPosition()
         End Sub
 
@@ -595,6 +621,7 @@ Namespace DevExpress.XtraEditors
         End Sub
 
         Public Shadows Sub EndInit() Implements ISupportInitialize.EndInit
+            ApplyMinSizes()
             ApplyPosition()
         End Sub
     End Class

@@ -370,6 +370,15 @@ Namespace DevExpress.XtraEditors
         Public Sub CancelUpdateEditValue()
         End Sub
 
+        ''' <summary>BeginInvoke when the window exists (also reachable without importing DevExpress.Utils.Extensions).</summary>
+        Public Sub BeginInvokeSafe(method As Action)
+            DevExpress.Utils.Extensions.BeginInvokeSafe(Me, method)
+        End Sub
+
+        Public Sub BeginInvokeSafe(method As [Delegate])
+            DevExpress.Utils.Extensions.BeginInvokeSafe(Me, method)
+        End Sub
+
         Friend Sub RaiseCustomDisplayText(e As CustomDisplayTextEventArgs)
             RaiseEvent CustomDisplayText(Me, e)
         End Sub
@@ -552,6 +561,18 @@ Namespace DevExpress.XtraEditors
             tb.AcceptsTab = Properties.AcceptsTab
             tb.AcceptsReturn = Properties.AcceptsReturn
         End Sub
+
+        ''' <summary>Layout information (nothing to compute in the stand-in).</summary>
+        Public Function GetViewInfo() As Object
+            Return Nothing
+        End Function
+
+        ''' <summary>Height that shows all text lines at the current width.</summary>
+        Public Function CalcAutoHeight() As Integer
+            Dim tb = DirectCast(InnerControl, TextBox)
+            Dim sz = TextRenderer.MeasureText(If(tb.Text = "", " ", tb.Text), tb.Font, New Size(Math.Max(1, tb.ClientSize.Width - 4), Integer.MaxValue), TextFormatFlags.WordBreak Or TextFormatFlags.TextBoxControl)
+            Return sz.Height + (Height - tb.ClientSize.Height) + 6
+        End Function
 
         Public Property Lines As String()
             Get
@@ -1478,6 +1499,16 @@ Namespace DevExpress.XtraEditors
         Public Sub Increment(value As Integer)
             Position += value
         End Sub
+
+        ''' <summary>Same as Position.</summary>
+        Public Property Value As Integer
+            Get
+                Return Position
+            End Get
+            Set(value As Integer)
+                Position = value
+            End Set
+        End Property
 
         Public Sub PerformStep()
             Position += Properties.Step

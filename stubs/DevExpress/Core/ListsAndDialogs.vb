@@ -272,6 +272,9 @@ Namespace DevExpress.XtraEditors
     Public Class XtraOpenFileDialog
         Inherits Component
 
+        ''' <summary>Where the dialog opens when StartPosition is Manual (kept).</summary>
+        Public Property Location As Point
+
         Public Sub New()
         End Sub
 
@@ -323,6 +326,9 @@ Namespace DevExpress.XtraEditors
     Public Class XtraSaveFileDialog
         Inherits Component
 
+        ''' <summary>Where the dialog opens when StartPosition is Manual (kept).</summary>
+        Public Property Location As Point
+
         Public Sub New()
         End Sub
 
@@ -371,6 +377,9 @@ Namespace DevExpress.XtraEditors
     ''' <summary>Folder dialog (FolderBrowserDialog) as a component; SelectedPaths holds the one chosen folder.</summary>
     Public Class XtraFolderBrowserDialog
         Inherits Component
+
+        ''' <summary>Where the dialog opens when StartPosition is Manual (kept).</summary>
+        Public Property Location As Point
 
         Public Sub New()
         End Sub
@@ -575,6 +584,7 @@ Namespace DevExpress.Utils.CommonDialogs
         Wide = 2
         XP = 3
         WinXP = 4
+        ClassicDialog = 5
     End Enum
 
 End Namespace

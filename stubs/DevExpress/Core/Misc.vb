@@ -62,6 +62,7 @@ Namespace DevExpress.Data.Mask
     Public Enum TimeSpanMaskInputMode
         TimeSpanEditor = 0
         Numeric = 1
+        TimeSpan = 2
     End Enum
 
     Public Class MaskManager

@@ -132,12 +132,20 @@ Namespace DevExpress.XtraBars.Navigation
         Inherits NavigationPageBase
     End Class
 
-    Public Class SelectedPageChangedEventArgs
+    Public Class NavigationPageEventArgs
         Inherits EventArgs
-        Public ReadOnly Property OldPage As NavigationPageBase
         Public ReadOnly Property Page As NavigationPageBase
+        Public Sub New(page As NavigationPageBase)
+            Me.Page = page
+        End Sub
+    End Class
+
+    Public Class SelectedPageChangedEventArgs
+        Inherits NavigationPageEventArgs
+        Public ReadOnly Property OldPage As NavigationPageBase
         Public Sub New(oldPage As NavigationPageBase, page As NavigationPageBase)
-            Me.OldPage = oldPage : Me.Page = page
+            MyBase.New(page)
+            Me.OldPage = oldPage
         End Sub
     End Class
 
@@ -497,6 +505,7 @@ Namespace DevExpress.XtraBars.Ribbon
         Public Property ColumnCount As Integer
         Public Property StretchItems As Boolean
         Public Property AllowHoverImages As Boolean
+        Public Property ItemAutoSizeMode As DevExpress.XtraBars.Ribbon.Gallery.GalleryItemAutoSizeMode
         Public Property ShowScrollBar As Integer
         Public ReadOnly Property Appearance As New StateAppearances
 
@@ -661,5 +670,16 @@ Namespace DevExpress.XtraBars.Ribbon
         Inherits StatusStrip
         Public Property Ribbon As RibbonControl
     End Class
+
+End Namespace
+
+Namespace DevExpress.XtraBars.Ribbon.Gallery
+
+    Public Enum GalleryItemAutoSizeMode
+        [Default] = 0
+        None = 1
+        ImageSize = 2
+        Vertical = 3
+    End Enum
 
 End Namespace

@@ -514,6 +514,13 @@ Namespace DevExpress.XtraEditors.Repository
         Public Property MaxSeconds As Integer
         Public Property TimeEditStyle As TimeEditStyle
         Public Property DisplayFormatString As String = ""
+        Public Property ShowDropDown As ShowDropDown
+
+        ''' <summary>A copy with the same settings (a new item for another column).</summary>
+        Public Function Clone() As RepositoryItemTimeSpanEdit
+            Dim c = DirectCast(MemberwiseClone(), RepositoryItemTimeSpanEdit)
+            Return c
+        End Function
 
         Public Shadows Property MinValue As TimeSpan?
         Public Shadows Property MaxValue As TimeSpan?
