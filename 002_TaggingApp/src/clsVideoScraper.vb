@@ -29,7 +29,7 @@ Public Class clsVideoScraper
 
         FetchConfig(_client)
 
-        _BaseURL = "https://image.tmdb.org/t/p/original"
+        _BaseURL = TaggingApp.IsolatedStorage.ConfigurationManager.GetConfigurationManager(Windows.Forms.Application.ProductName).Read("WebServiceURL", "http://127.0.0.1:8765/").TrimEnd("/"c) & "/t/p/original"
 
     End Sub
 

@@ -187,14 +187,14 @@ Partial Public Class frmMusicVideoScraper2
                 For Each pimg As ImageData In person.Images.Profiles
                     ' Profile paths are appended to the original-size base URL. For example,
                     ' "/x.jpg" becomes ".../t/p/original/x.jpg".
-                    mArtist.Thumbs.Add("https://image.tmdb.org/t/p/original" & pimg.FilePath)
+                    mArtist.Thumbs.Add(_BaseURL & pimg.FilePath)
                 Next
                 'Handle thumbs
                 Try
                     ' The cast profile path is used only when the person has no profile images. If
                     ' person is Nothing, the artist gets no thumbs at all.
                     If mArtist.Thumbs.Count = 0 And GetString(cast.ProfilePath).Trim <> "" Then
-                        mArtist.Thumbs.Add("https://image.tmdb.org/t/p/original" & cast.ProfilePath)
+                        mArtist.Thumbs.Add(_BaseURL & cast.ProfilePath)
                     End If
                 Catch ex As Exception
 
