@@ -1,0 +1,158 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class xtraReportMusic
+    Inherits DevExpress.XtraReports.UI.XtraReport
+
+    'XtraReport overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Report Designer
+    Private components As System.ComponentModel.IContainer
+
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
+        Me.TopMargin = New DevExpress.XtraReports.UI.TopMarginBand()
+        Me.BottomMargin = New DevExpress.XtraReports.UI.BottomMarginBand()
+        Me.Detail = New DevExpress.XtraReports.UI.DetailBand()
+        Me.XrLabelTitle = New DevExpress.XtraReports.UI.XRLabel()
+        Me.XrLabelGenre = New DevExpress.XtraReports.UI.XRLabel()
+        Me.XrLabelAudio = New DevExpress.XtraReports.UI.XRLabel()
+        Me.XrLabelDR = New DevExpress.XtraReports.UI.XRLabel()
+        Me.XrLabelFolder = New DevExpress.XtraReports.UI.XRLabel()
+        Me.XrLabelTracks = New DevExpress.XtraReports.UI.XRLabel()
+        Me.XrLabelMedia = New DevExpress.XtraReports.UI.XRLabel()
+        Me.XrLabelMediaSize = New DevExpress.XtraReports.UI.XRLabel()
+        CType(Me, System.ComponentModel.ISupportInitialize).BeginInit()
+        '
+        'TopMargin
+        '
+        Me.TopMargin.HeightF = 22.91667!
+        Me.TopMargin.Name = "TopMargin"
+        '
+        'BottomMargin
+        '
+        Me.BottomMargin.HeightF = 26.58351!
+        Me.BottomMargin.Name = "BottomMargin"
+        '
+        'Detail
+        '
+        Me.Detail.Controls.AddRange(New DevExpress.XtraReports.UI.XRControl() {Me.XrLabelTitle, Me.XrLabelGenre, Me.XrLabelAudio, Me.XrLabelDR, Me.XrLabelFolder, Me.XrLabelTracks, Me.XrLabelMedia, Me.XrLabelMediaSize})
+        Me.Detail.HeightF = 160.0!
+        Me.Detail.Name = "Detail"
+        '
+        'XrLabelTitle
+        '
+        Me.XrLabelTitle.BackColor = System.Drawing.Color.Gainsboro
+        Me.XrLabelTitle.Font = New DevExpress.Drawing.DXFont("Consolas", 12.0!, DevExpress.Drawing.DXFontStyle.Bold)
+        Me.XrLabelTitle.LocationFloat = New DevExpress.Utils.PointFloat(0.0!, 0.0!)
+        Me.XrLabelTitle.Multiline = True
+        Me.XrLabelTitle.Name = "XrLabelTitle"
+        Me.XrLabelTitle.Padding = New DevExpress.XtraPrinting.PaddingInfo(2, 2, 0, 0, 100.0!)
+        Me.XrLabelTitle.SizeF = New System.Drawing.SizeF(673.0!, 20.0!)
+        Me.XrLabelTitle.StylePriority.UseFont = False
+        '
+        'XrLabelGenre
+        '
+        Me.XrLabelGenre.ExpressionBindings.AddRange(New DevExpress.XtraReports.UI.ExpressionBinding() {New DevExpress.XtraReports.UI.ExpressionBinding("BeforePrint", "Text", "[Genre]")})
+        Me.XrLabelGenre.Font = New DevExpress.Drawing.DXFont("Consolas", 9.0!)
+        Me.XrLabelGenre.LocationFloat = New DevExpress.Utils.PointFloat(10.0!, 26.0!)
+        Me.XrLabelGenre.Multiline = True
+        Me.XrLabelGenre.Name = "XrLabelGenre"
+        Me.XrLabelGenre.Padding = New DevExpress.XtraPrinting.PaddingInfo(2, 2, 0, 0, 100.0!)
+        Me.XrLabelGenre.SizeF = New System.Drawing.SizeF(300.0!, 23.0!)
+        Me.XrLabelGenre.StylePriority.UseFont = False
+        '
+        'XrLabelAudio
+        '
+        Me.XrLabelAudio.ExpressionBindings.AddRange(New DevExpress.XtraReports.UI.ExpressionBinding() {New DevExpress.XtraReports.UI.ExpressionBinding("BeforePrint", "Text", "[Audio]")})
+        Me.XrLabelAudio.Font = New DevExpress.Drawing.DXFont("Consolas", 9.0!)
+        Me.XrLabelAudio.LocationFloat = New DevExpress.Utils.PointFloat(320.0!, 26.0!)
+        Me.XrLabelAudio.Multiline = True
+        Me.XrLabelAudio.Name = "XrLabelAudio"
+        Me.XrLabelAudio.Padding = New DevExpress.XtraPrinting.PaddingInfo(2, 2, 0, 0, 100.0!)
+        Me.XrLabelAudio.SizeF = New System.Drawing.SizeF(280.0!, 23.0!)
+        Me.XrLabelAudio.StylePriority.UseFont = False
+        '
+        'XrLabelDR
+        '
+        Me.XrLabelDR.ExpressionBindings.AddRange(New DevExpress.XtraReports.UI.ExpressionBinding() {New DevExpress.XtraReports.UI.ExpressionBinding("BeforePrint", "Text", "[DR]")})
+        Me.XrLabelDR.Font = New DevExpress.Drawing.DXFont("Consolas", 9.0!)
+        Me.XrLabelDR.LocationFloat = New DevExpress.Utils.PointFloat(608.0!, 26.0!)
+        Me.XrLabelDR.Multiline = True
+        Me.XrLabelDR.Name = "XrLabelDR"
+        Me.XrLabelDR.Padding = New DevExpress.XtraPrinting.PaddingInfo(2, 2, 0, 0, 100.0!)
+        Me.XrLabelDR.SizeF = New System.Drawing.SizeF(64.0!, 23.0!)
+        Me.XrLabelDR.StylePriority.UseFont = False
+        '
+        'XrLabelFolder
+        '
+        Me.XrLabelFolder.ExpressionBindings.AddRange(New DevExpress.XtraReports.UI.ExpressionBinding() {New DevExpress.XtraReports.UI.ExpressionBinding("BeforePrint", "Text", "[Folder]")})
+        Me.XrLabelFolder.Font = New DevExpress.Drawing.DXFont("Consolas", 9.0!)
+        Me.XrLabelFolder.LocationFloat = New DevExpress.Utils.PointFloat(10.0!, 52.0!)
+        Me.XrLabelFolder.Multiline = True
+        Me.XrLabelFolder.Name = "XrLabelFolder"
+        Me.XrLabelFolder.Padding = New DevExpress.XtraPrinting.PaddingInfo(2, 2, 0, 0, 100.0!)
+        Me.XrLabelFolder.SizeF = New System.Drawing.SizeF(663.0!, 23.0!)
+        Me.XrLabelFolder.StylePriority.UseFont = False
+        '
+        'XrLabelTracks
+        '
+        Me.XrLabelTracks.ExpressionBindings.AddRange(New DevExpress.XtraReports.UI.ExpressionBinding() {New DevExpress.XtraReports.UI.ExpressionBinding("BeforePrint", "Text", "[TracksAsText]")})
+        Me.XrLabelTracks.Font = New DevExpress.Drawing.DXFont("Consolas", 9.0!)
+        Me.XrLabelTracks.LocationFloat = New DevExpress.Utils.PointFloat(10.0!, 78.0!)
+        Me.XrLabelTracks.Multiline = True
+        Me.XrLabelTracks.Name = "XrLabelTracks"
+        Me.XrLabelTracks.Padding = New DevExpress.XtraPrinting.PaddingInfo(2, 2, 0, 0, 100.0!)
+        Me.XrLabelTracks.SizeF = New System.Drawing.SizeF(663.0!, 60.0!)
+        Me.XrLabelTracks.StylePriority.UseFont = False
+        '
+        'XrLabelMedia
+        '
+        Me.XrLabelMedia.ExpressionBindings.AddRange(New DevExpress.XtraReports.UI.ExpressionBinding() {New DevExpress.XtraReports.UI.ExpressionBinding("BeforePrint", "Text", "[Media]")})
+        Me.XrLabelMedia.Font = New DevExpress.Drawing.DXFont("Consolas", 9.0!)
+        Me.XrLabelMedia.LocationFloat = New DevExpress.Utils.PointFloat(6.0!, 140.0!)
+        Me.XrLabelMedia.Multiline = True
+        Me.XrLabelMedia.Name = "XrLabelMedia"
+        Me.XrLabelMedia.Padding = New DevExpress.XtraPrinting.PaddingInfo(2, 2, 0, 0, 100.0!)
+        Me.XrLabelMedia.SizeF = New System.Drawing.SizeF(64.0!, 23.0!)
+        Me.XrLabelMedia.StylePriority.UseFont = False
+        '
+        'XrLabelMediaSize
+        '
+        Me.XrLabelMediaSize.ExpressionBindings.AddRange(New DevExpress.XtraReports.UI.ExpressionBinding() {New DevExpress.XtraReports.UI.ExpressionBinding("BeforePrint", "Text", "[MediaSize]")})
+        Me.XrLabelMediaSize.Font = New DevExpress.Drawing.DXFont("Consolas", 9.0!)
+        Me.XrLabelMediaSize.LocationFloat = New DevExpress.Utils.PointFloat(76.0!, 140.0!)
+        Me.XrLabelMediaSize.Multiline = True
+        Me.XrLabelMediaSize.Name = "XrLabelMediaSize"
+        Me.XrLabelMediaSize.Padding = New DevExpress.XtraPrinting.PaddingInfo(2, 2, 0, 0, 100.0!)
+        Me.XrLabelMediaSize.SizeF = New System.Drawing.SizeF(64.0!, 23.0!)
+        Me.XrLabelMediaSize.StylePriority.UseFont = False
+        '
+        'xtraReportMusic
+        '
+        Me.Bands.AddRange(New DevExpress.XtraReports.UI.Band() {Me.TopMargin, Me.BottomMargin, Me.Detail})
+        Me.DataMember = "Albums"
+        Me.Font = New DevExpress.Drawing.DXFont("Arial", 9.75!)
+        Me.Margins = New DevExpress.Drawing.DXMargins(20.0!, 23.0!, 22.91667!, 26.58351!)
+        CType(Me, System.ComponentModel.ISupportInitialize).EndInit()
+
+    End Sub
+
+    Private WithEvents TopMargin As DevExpress.XtraReports.UI.TopMarginBand
+    Private WithEvents BottomMargin As DevExpress.XtraReports.UI.BottomMarginBand
+    Private WithEvents Detail As DevExpress.XtraReports.UI.DetailBand
+    Private WithEvents XrLabelTitle As DevExpress.XtraReports.UI.XRLabel
+    Private WithEvents XrLabelGenre As DevExpress.XtraReports.UI.XRLabel
+    Private WithEvents XrLabelAudio As DevExpress.XtraReports.UI.XRLabel
+    Private WithEvents XrLabelDR As DevExpress.XtraReports.UI.XRLabel
+    Private WithEvents XrLabelFolder As DevExpress.XtraReports.UI.XRLabel
+    Private WithEvents XrLabelTracks As DevExpress.XtraReports.UI.XRLabel
+    Private WithEvents XrLabelMedia As DevExpress.XtraReports.UI.XRLabel
+    Private WithEvents XrLabelMediaSize As DevExpress.XtraReports.UI.XRLabel
+End Class
