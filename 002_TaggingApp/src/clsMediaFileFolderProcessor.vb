@@ -1182,6 +1182,12 @@ Public Class clsMediaFileFolderProcessor
     ''' Poster and Fanart hold either a full path or a bare file name, depending on which
     ''' GetArtDimensions branch filled them. The sizes are "WxH" or empty.
     ''' </summary>
+    Private Function GetCombinedBitDepthAndSampleRate(pBitDepth As String, pSampleRate As String) As String
+        'Bitdepth is nothing for lossy. In this case we only return sample rate
+        If pBitDepth.Trim = "" Then Return ConvertTokHz(pSampleRate)
+        Return String.Format("{0}/{1}", pBitDepth, ConvertTokHz(pSampleRate))
+    End Function
+
     Private Structure ImageileInfo
         Public Poster As String
         Public PosterSize As String

@@ -139,7 +139,7 @@ Partial Public Class frmFileManager
         End If
 
         ' Partition the list
-        _listOfMusicFoldersToProcess = _ListOfDirectoriesToProcess.FindAll(Function(item) item.MediaTypeFolders)
+        _listOfMusicFoldersToProcess = _ListOfDirectoriesToProcess.FindAll(Function(item) item.SoureFolder.Equals(pSource, StringComparison.Ordinal))
 
         Try
             For Each clsfolder As clsFolderToProcess In _listOfMusicFoldersToProcess

@@ -172,7 +172,7 @@ Partial Public Class frmFileManager
                 End If
 
 
-                Await Me.RunExeBGAndGetOutput("""C:\Windows\System32\robocopy.exe""", pCommandLineArgs)
+                Await Me.RunExeBGAndGetOutput(Path.Combine(AppContext.BaseDirectory, "robocopy.exe"), pCommandLineArgs)
             End If
         Catch ex As Exception
             DevExpress.XtraEditors.XtraMessageBox.Show("Error C:\Windows\System32\robocopy.exe - " & ex.Message)

@@ -37,7 +37,7 @@ Public Class CSVWriter
 
             ' Always nine fields; omitted optional ones give empty fields, so six values a..f
             ' produce "a,b,c,d,e,f,,,".
-            csvline = String.Format("{0},{1},{2},{3},{4},{5},{6},{7},{8}", CheckIfComma(p1), CheckIfComma(p2), CheckIfComma(p3), CheckIfComma(p4), CheckIfComma(p5), CheckIfComma(p6), CheckIfComma(p7), CheckIfComma(p8), CheckIfComma(p9))
+            csvline = String.Format("{0},{1},{2},{3},{4},{5},{6},{7},{8}", frmFileManager.CheckIfComma(p1), frmFileManager.CheckIfComma(p2), frmFileManager.CheckIfComma(p3), frmFileManager.CheckIfComma(p4), frmFileManager.CheckIfComma(p5), frmFileManager.CheckIfComma(p6), frmFileManager.CheckIfComma(p7), frmFileManager.CheckIfComma(p8), frmFileManager.CheckIfComma(p9))
             objWriter.Write(csvline)
             objWriter.Write(Environment.NewLine)
 

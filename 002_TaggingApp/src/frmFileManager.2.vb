@@ -9,6 +9,7 @@ Imports DevExpress.XtraEditors
 
 Imports System.Security.Cryptography
 Imports MMHDatabase
+Imports Microsoft.EntityFrameworkCore
 
 
 

@@ -156,7 +156,7 @@ Partial Public Class frmFileManager
     ''' "Unplugged" becomes "Live, ""Unplugged""". A value with quotes or line breaks but no comma
     ''' is written unchanged. Any exception gives an empty field.
     ''' </summary>
-    Friend Function CheckIfComma(pInfo As Object) As String
+    Friend Shared Function CheckIfComma(pInfo As Object) As String
         Try
             Dim vInfo = GetString(pInfo)
             If vInfo.Length = 0 Then Return ""

@@ -193,7 +193,7 @@ Partial Public Class frmRenameMusicVideos
 
     Private Sub btnRemove_Click(sender As Object, e As EventArgs) Handles btnRemove.Click
         Dim lNewSelectedRowIndex As Integer
-        lNewSelectedRowIndex = oGridHelper.RemoveSelectedRows()
+        oGridHelper.RemoveSelectedRows()
         ' The Matroska list and tag editor are cleared only once the last row is gone.
         If GridView1.DataRowCount = 0 Then
             UcntrlTagEditor1.ClearData()

@@ -166,11 +166,18 @@ Module modNewerApis
 
     ''' <summary>.NET 6's Enumerable.ExceptBy: the items of pFirst whose key is not in pSecond.</summary>
     <Runtime.CompilerServices.Extension>
-    Public Iterator Function ExceptBy(Of TSource, TKey)(pFirst As IEnumerable(Of TSource), pSecond As IEnumerable(Of TKey), pKeySelector As Func(Of TSource, TKey)) As IEnumerable(Of TSource)
-        Dim lKeys As New HashSet(Of TKey)(pSecond)
+    Public Iterator Function ExceptBy(Of TSource, TKey)(pFirst As IEnumerable(Of TSource), pSecond As IEnumerable(Of TKey), pKeySelector As Func(Of TSource, TKey), Optional pComparer As IEqualityComparer(Of TKey) = Nothing) As IEnumerable(Of TSource)
+        Dim lKeys As New HashSet(Of TKey)(pSecond, pComparer)
         For Each lItem In pFirst
             If lKeys.Add(pKeySelector(lItem)) Then Yield lItem
         Next
     End Function
+
+    ''' <summary>.NET Core 3's FileInfo.MoveTo(destination, overwrite).</summary>
+    <Runtime.CompilerServices.Extension>
+    Public Sub MoveTo(pFile As IO.FileInfo, pDestFileName As String, pOverwrite As Boolean)
+        If pOverwrite AndAlso IO.File.Exists(pDestFileName) Then IO.File.Delete(pDestFileName)
+        pFile.MoveTo(pDestFileName)
+    End Sub
 
 End Module

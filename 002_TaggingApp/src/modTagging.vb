@@ -318,7 +318,7 @@ Module modTagging
                         lIntVal = GetInt(pTags.DiscCount)
                         .DiscCount = If(lIntVal > 0, CType(lIntVal, UInt32), Nothing)
                         If lExtension <> ".wav" And lExtension <> ".w64" Then
-                            .DiscSubtitle = pTags.DiscSubTitle
+                            .SetDiscSubtitle(pTags.DiscSubTitle)
                         End If
                         .RemixedBy = pTags.Remixed
                         .MusicBrainzArtistId = pTags.MUSICBRAINZ_ARTISTID
@@ -587,7 +587,7 @@ Module modTagging
                         .DiscCount = If(lInt > 0, CType(lInt, UInt32), Nothing)
                         ' lExtension is the source file's extension.
                         If lExtension <> ".wav" And lExtension <> ".w64" Then
-                            .DiscSubtitle = GetString(lSourceTags.DiscSubtitle)
+                            .SetDiscSubtitle(GetString(lSourceTags.DiscSubtitle))
                         End If
                     End With
                 Catch ex As Exception
