@@ -153,10 +153,10 @@ Namespace DevExpress.XtraCharts
             If TypeOf v Is TimeSpan Then Return CType(v, TimeSpan).TotalSeconds
             If TypeOf v Is Date Then Return CDate(v).ToOADate()
             If TypeOf v Is String Then
-                Dim ts As TimeSpan
-                If TimeSpan.TryParse(CStr(v), Globalization.CultureInfo.InvariantCulture, ts) Then Return ts.TotalSeconds
                 Dim d As Double
                 If Double.TryParse(CStr(v), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, d) Then Return d
+                Dim ts As TimeSpan
+                If TimeSpan.TryParse(CStr(v), Globalization.CultureInfo.InvariantCulture, ts) Then Return ts.TotalSeconds
                 Return 0
             End If
             Try

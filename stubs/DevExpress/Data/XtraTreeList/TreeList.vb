@@ -143,10 +143,6 @@ Namespace DevExpress.XtraTreeList
             Return node
         End Function
 
-        Public Function AppendNode(nodeData As Object, parentNodeId As Integer) As TreeListNode
-            Return AppendNode(nodeData, CType(Nothing, TreeListNode))
-        End Function
-
         Public Property FocusedNode As TreeListNode
             Get
                 Return TryCast(SelectedNode, TreeListNode)
