@@ -171,7 +171,7 @@ Public Class clsChannleMapping
         Else
             ' Removes the line break and commas the probe output carries, leaving a key such as
             ' 5.1(side).
-            _ChannelMapName = _ChannelMapName.Replace(vbCrLf, "").Replace(vbCrLf, "").Replace(",", "")
+            _ChannelMapName = _ChannelMapName.Replace(vbCrLf, "").Replace(vbLf, "").Replace(",", "")
         End If
 
         ' A name that is not a key yields the zero-channel default, so the loops below then run no
@@ -244,7 +244,7 @@ Public Class clsChannleMapping
 
         RunExeAndGetOutput(pFile)
         Application.DoEvents()
-        Return _ChannelMapName.Replace(vbCrLf, "").Replace(vbCrLf, "").Replace(",", "")
+        Return _ChannelMapName.Replace(vbCrLf, "").Replace(vbLf, "").Replace(",", "")
 
     End Function
 
