@@ -1145,6 +1145,16 @@ Namespace DevExpress.XtraGrid.Views.Base
             End Get
         End Property
 
+        ''' <summary>Shows a column at a place among the visible columns (hides it for a negative place) and renumbers them.</summary>
+        Friend Sub PlaceColumn(column As GridColumn, index As Integer)
+            Dim shown = VisibleColumns.Where(Function(c) c IsNot column).ToList()
+            If index >= 0 Then shown.Insert(Math.Min(index, shown.Count), column) Else column.SetPlace(False, -1)
+            For i = 0 To shown.Count - 1
+                shown(i).SetPlace(True, i)
+            Next
+            ColumnsChanged()
+        End Sub
+
         ' ---- sorting ----
 
         Private Sub BuildOrder()

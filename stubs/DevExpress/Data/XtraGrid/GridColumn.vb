@@ -96,23 +96,38 @@ Namespace DevExpress.XtraGrid.Columns
             End Get
             Set(value As Boolean)
                 If _visible = value Then Return
-                _visible = value
-                If View IsNot Nothing Then
-                    If value AndAlso _visibleIndex < 0 Then _visibleIndex = View.VisibleColumns.Count
+                If View Is Nothing Then
+                    _visible = value
                     If Not value Then _visibleIndex = -1
+                    Return
                 End If
-                Changed(True)
+                View.PlaceColumn(Me, If(value, Integer.MaxValue, -1))
             End Set
         End Property
+        ''' <summary>The column's place among the visible columns (-1 when hidden); setting it moves the others along.</summary>
         Public Property VisibleIndex As Integer
             Get
                 Return If(_visible, _visibleIndex, -1)
             End Get
             Set(value As Integer)
-                _visibleIndex = value
-                _visible = value >= 0
-                Changed(True)
+                If View Is Nothing Then
+                    _visibleIndex = value
+                    _visible = value >= 0
+                    Return
+                End If
+                View.PlaceColumn(Me, value)
             End Set
+        End Property
+
+        Friend Sub SetPlace(visible As Boolean, index As Integer)
+            _visible = visible
+            _visibleIndex = If(visible, index, -1)
+        End Sub
+
+        Friend ReadOnly Property RequestedIndex As Integer
+            Get
+                Return If(_visibleIndex < 0, Integer.MaxValue, _visibleIndex)
+            End Get
         End Property
         Public Property Width As Integer
             Get
@@ -306,7 +321,7 @@ Namespace DevExpress.XtraGrid.Columns
             Dim c = CType(value, GridColumn)
             c.View = _view
             If _view Is Nothing Then Return
-            If c.Visible AndAlso c.VisibleIndex < 0 Then c.VisibleIndex = _view.VisibleColumns.Count
+            If c.Visible Then _view.PlaceColumn(c, c.RequestedIndex)
             If c.InitialSortOrder <> ColumnSortOrder.None Then _view.SetColumnSortOrder(c, c.InitialSortOrder)
             _view.ColumnsChanged()
         End Sub

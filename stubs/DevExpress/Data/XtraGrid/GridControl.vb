@@ -40,6 +40,12 @@ Namespace DevExpress.XtraGrid
 
     Public Class ViewRepositoryCollection
         Inherits List(Of BaseView)
+
+        Public Shadows Sub AddRange(views As IEnumerable(Of BaseView))
+            For Each v In views
+                If Not Contains(v) Then Add(v)
+            Next
+        End Sub
     End Class
 
     ''' <summary>The navigator under the grid (kept only; its buttons are settings).</summary>
