@@ -390,7 +390,7 @@ Partial Public Class frmMPEGHDecoder
             Using media As MediaInfo = New MediaInfo(pMusicFile)
                 nMediaInfoData = media.Inform()
             End Using
-            nLines = nMediaInfoData.Split(vbCrLf)
+            nLines = nMediaInfoData.Split(vbLf)
             For Each nLine As String In nLines
                 If nLine.Contains("Number of objects") Then
                     ' Val reads the leading number after the colon, so "Number of objects : 12"
