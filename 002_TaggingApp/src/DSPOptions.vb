@@ -5,9 +5,12 @@
 ''' </summary>
 Public Class DSPOptions
     Private ReadOnly _BackUpParentFolder As String
+    Private ReadOnly _ChannelsToInvert As String
 
-    Public Sub New(pBackUpParentFolder As String)
+    ''' <param name="pChannelsToInvert">Channels for InvertChannelPhase, one digit each from 1 ("13").</param>
+    Public Sub New(pBackUpParentFolder As String, Optional pChannelsToInvert As String = "1")
         _BackUpParentFolder = pBackUpParentFolder
+        _ChannelsToInvert = If(pChannelsToInvert = "", "1", pChannelsToInvert)
     End Sub
 
     ''' <summary>
@@ -53,10 +56,10 @@ Public Class DSPOptions
         Return New clsConversion().RemixTo5pt1From7pt1(pFileName, _BackUpParentFolder)
     End Function
 
-    ''' <summary>Inverts the polarity of the first channel (front left).</summary>
+    ''' <summary>Inverts the polarity of the channels chosen on the screen.</summary>
     Public Function InvertChannelPhase(pFileName As String) As Boolean
         Dim lOutput As String = ""
-        Return New clsConversion().InvertChannelPhase(pFileName, _BackUpParentFolder, lOutput, "1")
+        Return New clsConversion().InvertChannelPhase(pFileName, _BackUpParentFolder, lOutput, _ChannelsToInvert)
     End Function
 
     Public Function ConvertDTSFLACtoPCMFLAC(pFileName As String) As Boolean

@@ -4,11 +4,12 @@ Partial Public Class frmRemixAudio
     Inherits DevExpress.XtraEditors.XtraForm
 
     ''' <summary>
-    ''' The per-file remix operations, placing output as the output option chosen for this run.
+    ''' The per-file remix operations, placing output as the output option chosen for this run and
+    ''' inverting the channels ticked for phase inversion.
     ''' </summary>
     Private ReadOnly Property _DSPOptions As DSPOptions
         Get
-            Return New DSPOptions(_BackUpParentFolder)
+            Return New DSPOptions(_BackUpParentFolder, _ChannelsSelectedToInvert)
         End Get
     End Property
 
