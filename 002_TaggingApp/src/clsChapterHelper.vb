@@ -99,6 +99,7 @@ Public Class clsChapterHelper
             psi.FileName = IO.Path.Combine(AppContext.BaseDirectory, "ffprobe.exe")
             psi.Arguments = "-hide_banner -show_chapters -i " & Chr(34) & pFileName & Chr(34)
             psi.CreateNoWindow = True
+            psi.UseShellExecute = False
             psi.WindowStyle = ProcessWindowStyle.Hidden
             psi.RedirectStandardOutput = True
             psi.RedirectStandardError = True

@@ -892,7 +892,7 @@ Public Class clsMusicVideoNFOs
                     If l.ToLower.Contains("<track>") Or l.Contains("<title>") Or l.Contains("musicvideo>") Then
 
                     Else
-                        pWriter.Write(GetEscapedXMLstring(l))
+                        pWriter.Write(l)
                         pWriter.Write(Environment.NewLine)
                     End If
                 End If
