@@ -52,6 +52,8 @@ Public Class frmChannelDelay
         _LastFolderSelected = Path.GetDirectoryName(pFileName)
         ConfigManager.Write("ChannelDelayFolder", _LastFolderSelected)
         UctrlChannelDelays1.FileName = pFileName
+        ' The control narrows to the file's channel count; the window follows it.
+        Me.ClientSize = New Size(Math.Max(UctrlChannelDelays1.Right, lblInfo.Right) + 12, Me.ClientSize.Height)
     End Sub
 
     Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click
