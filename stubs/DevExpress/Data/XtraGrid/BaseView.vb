@@ -860,13 +860,15 @@ Namespace DevExpress.XtraGrid.Views.Base
                 End If
                 Dim colIndex = If(g.CurrentCell IsNot Nothing, g.CurrentCell.ColumnIndex, FirstVisibleGridColumn(g))
                 If colIndex < 0 Then Return
+                Dim locked = _selectionLock > 0
+                BeginSelection()
                 Try
                     g.CurrentCell = g.Rows(value).Cells(colIndex)
-                    If Not OptionsSelection.MultiSelect OrElse _selectionLock = 0 Then
-                        If _selectionLock = 0 Then g.ClearSelection()
-                        g.Rows(value).Selected = True
-                    End If
+                    If Not locked Then g.ClearSelection()
+                    g.Rows(value).Selected = True
                 Catch ex As InvalidOperationException
+                Finally
+                    EndSelection()
                 End Try
             End Set
         End Property
@@ -940,12 +942,17 @@ Namespace DevExpress.XtraGrid.Views.Base
         End Sub
 
         Public Sub ClearSelection()
+            BeginSelection()
             Grid?.ClearSelection()
+            EndSelection()
         End Sub
 
         Public Overridable Sub SelectAll()
             Dim g = Grid
-            If g IsNot Nothing AndAlso OptionsSelection.MultiSelect Then g.SelectAll()
+            If g Is Nothing OrElse Not OptionsSelection.MultiSelect Then Return
+            BeginSelection()
+            g.SelectAll()
+            EndSelection()
         End Sub
 
         Public Sub BeginSelection()
@@ -1384,6 +1391,29 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         ' ---- DataGridView events, handed on as the view's events ----
 
+        ''' <summary>Stops reporting focus/selection changes and returns the focused and selected rows, for RestoreFocusAndSelection.</summary>
+        Friend Function KeepFocusAndSelection() As Integer()
+            Dim kept = {_lastFocusedHandle}.Concat(GetSelectedRows()).ToArray()
+            _filling = True
+            Return kept
+        End Function
+
+        Friend Sub RestoreFocusAndSelection(kept As Integer())
+            Dim g = Grid
+            Try
+                If g Is Nothing Then Return
+                Dim col = FirstVisibleGridColumn(g)
+                If IsValidRowHandle(kept(0)) AndAlso col >= 0 AndAlso kept(0) < g.Rows.Count Then g.CurrentCell = g.Rows(kept(0)).Cells(col)
+                g.ClearSelection()
+                For Each h In kept.Skip(1)
+                    If h >= 0 AndAlso h < g.Rows.Count Then g.Rows(h).Selected = True
+                Next
+            Catch ex As InvalidOperationException
+            Finally
+                _filling = False
+            End Try
+        End Sub
+
         Friend Sub OnGridCurrentCellChanged()
             If _filling Then Return
             CheckFocusChanged()
@@ -1415,7 +1445,13 @@ Namespace DevExpress.XtraGrid.Views.Base
             OnSelectionChanged()
         End Sub
 
+        Private _lastSelection As String = ""
+
+        ''' <summary>Raises SelectionChanged once for each change of the selected rows (the grid reports a click in several steps).</summary>
         Private Sub OnSelectionChanged()
+            Dim now = String.Join(",", GetSelectedRows())
+            If now = _lastSelection Then Return
+            _lastSelection = now
             RaiseEvent SelectionChanged(Me, New SelectionChangedEventArgs(CollectionChangeAction.Refresh, GridControl.InvalidRowHandle))
         End Sub
 

@@ -464,6 +464,21 @@ Namespace DevExpress.XtraGrid
             _owner.GridLostFocus(e)
         End Sub
 
+        ' Mono's grid drops its current cell and selection when its handle is made: keep the view's instead.
+        Protected Overrides Sub OnHandleCreated(e As EventArgs)
+            Dim v = View
+            Dim kept = v?.KeepFocusAndSelection()
+            MyBase.OnHandleCreated(e)
+            If kept IsNot Nothing Then v.RestoreFocusAndSelection(kept)
+        End Sub
+
+        Protected Overrides Sub OnBindingContextChanged(e As EventArgs)
+            Dim v = View
+            Dim kept = v?.KeepFocusAndSelection()
+            MyBase.OnBindingContextChanged(e)
+            If kept IsNot Nothing Then v.RestoreFocusAndSelection(kept)
+        End Sub
+
         Protected Overrides Sub OnCurrentCellChanged(e As EventArgs)
             MyBase.OnCurrentCellChanged(e)
             View?.OnGridCurrentCellChanged()
