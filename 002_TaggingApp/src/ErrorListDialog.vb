@@ -16,7 +16,7 @@ Public Class ErrorListDialog
 
         Dim i = 1
         ' An empty list leaves the memo blank.
-        For Each str In pErrorList
+        For Each str As String In pErrorList
             ' Lines are numbered from 1, as "1: msg", and the last line also ends with CRLF.
             memo.Text += i.ToString + ": " + str + vbCrLf
             i += 1

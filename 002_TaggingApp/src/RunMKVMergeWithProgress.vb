@@ -78,7 +78,7 @@ Public Class RunMKVMergeWithProgress
                     TaskCreationOptions.LongRunning Or TaskCreationOptions.PreferFairness)
         myTask.Start()
         Await myTask
-        RunExeBGAndGetOutputAsync = True
+        Return True
 
     End Function
 

@@ -13,7 +13,7 @@ Imports System.Xaml.Permissions
 Imports DevExpress.DataAccess.Native.RichText
 Imports DevExpress.XtraEditors
 Imports VelsaVo
-Imports TagLib.Riff
+Imports Riff = TagLib.Riff
 Imports TaggingApp.clsMusicFile
 Imports TaggingApp.frmConvertMKVtoFLAC.ChapterInfo
 

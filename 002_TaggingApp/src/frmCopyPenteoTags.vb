@@ -350,7 +350,7 @@ Public Class frmCopyPenteoTags
         ProcessFolderFiles(pDirectory)
         Try
 
-            For Each dir In pDirectory.GetDirectories.OrderBy(Function(x) x.Name)
+            For Each dir As DirectoryInfo In pDirectory.GetDirectories.OrderBy(Function(x) x.Name)
                 ' Hidden, system and recycle-bin folders are skipped. Subfolders are visited in
                 ' name order, each after its parent. An error while listing subfolders, such as
                 ' access denied, silently ends that level.

@@ -1,4 +1,5 @@
 Imports System.IO
+Imports VelsaVo
 Imports DevExpress.Utils.CommonDialogs
 Imports DevExpress.XtraEditors
 Imports DevExpress.XtraEditors.Repository

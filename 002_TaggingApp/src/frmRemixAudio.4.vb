@@ -326,7 +326,7 @@ Partial Public Class frmRemixAudio
                                            End If
                                        End With
                                        If _UsesEAC3 = True Then
-                                           retConvFile = Await DoSpecialRemixResampleReencode(fullPath, SampleRate, TargetResampleRate, Channels)
+                                           retConvFile = Await DoSpecialRemixResampleReencode(fullPath, SampleRate, TargetResampleRate, Channels, -1)
                                        Else
                                            'Use user selected Lossy OGG Compression
                                            retConvFile = Await DoSpecialRemixResampleReencode(fullPath, SampleRate, TargetResampleRate, Channels, Compression)

@@ -65,7 +65,7 @@ Partial Public Class frmRemixAudio
                     Return
                 End If
 
-                Dim lNoOfSourceChannelsToSearchFor = GetNumberOfSourceChannelsToFind()
+                GetNumberOfSourceChannelsToFind()
 
                 Dim lFileInfo As FileInfo
                 For Each lFile In lList

@@ -272,7 +272,7 @@ Public Class frmSelectAudioStream
         Dim targetIndex As Integer = targetView.GetDataSourceRowIndex(targetHandle)
         Dim draggedRows As New List(Of DataRow)()
 
-        For Each handle In selection
+        For Each handle As Integer In selection
             Dim rowIndex As Integer = sourceView.GetDataSourceRowIndex(handle)
             Dim searchRows = table.Rows(rowIndex)
             draggedRows.Add(searchRows)

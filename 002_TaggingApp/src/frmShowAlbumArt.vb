@@ -640,7 +640,7 @@ Public Class frmShowAlbumArt
         MarqueeProgressBarControl1.Visible = True
         Try
             If pFanartTvAlbum IsNot Nothing Then
-                For Each album In pFanartTvAlbum.List.Albums
+                For Each album As KeyValuePair(Of String, FanartTv.Music.Albums) In pFanartTvAlbum.List.Albums
                     If album.Value.Albumcover IsNot Nothing Then
                         For Each Art As FanartTv.Types.ArtistImage In album.Value.Albumcover
                             If mStopProcessing = True Then
