@@ -46,10 +46,14 @@ Public Class uctrlChannelWaveForms
                            Await lDRMeter.GetDRFromFile(pFileName, True)
                        End Function))
         Track(Task.Run(Sub()
+                           ' The view is found by name, so this control still builds and measures DR in
+                           ' a build that leaves the view out (see the README).
+                           Dim lViewType As Type = GetType(uctrlChannelWaveForms).Assembly.GetType("TaggingApp.frmWaveforms3")
+                           If lViewType Is Nothing Then Exit Sub
                            Dim lSamples As New clsWavSamples(pFileName)
                            If Not lSamples.GetSamplesFromFile() OrElse lSamples.ChannelsSampleLists Is Nothing Then Exit Sub
                            pOwner.BeginInvoke(Sub()
-                                                  Dim lView As New frmWaveforms3(pFileName, lSamples.ChannelsSampleLists.Count)
+                                                  Dim lView As Object = Activator.CreateInstance(lViewType, pFileName, lSamples.ChannelsSampleLists.Count)
                                                   lView.ChannelsSampleLists = lSamples.ChannelsSampleLists
                                                   lView.LastTs = lSamples.LastTs
                                                   lView.Show(pOwner.FindForm)
