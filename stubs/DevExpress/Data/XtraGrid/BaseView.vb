@@ -1249,7 +1249,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             dc.FillWeight = Math.Max(c.Width, 1)
             If c.MinWidth > 0 AndAlso c.MinWidth < 65536 Then dc.MinimumWidth = Math.Max(2, c.MinWidth)
             dc.Resizable = If(c.OptionsColumn.AllowSize AndAlso Not c.OptionsColumn.FixedWidth, DataGridViewTriState.True, DataGridViewTriState.False)
-            dc.ReadOnly = IsColumnReadOnly(c)
+            dc.ReadOnly = True
             dc.ToolTipText = c.ToolTip
             Select Case c.AppearanceCell.TextOptions.HAlignment
                 Case HorzAlignment.Center : dc.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
@@ -1271,15 +1271,16 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         Protected Overridable Sub ApplyViewOptions(g As DataGridView)
             g.MultiSelect = OptionsSelection.MultiSelect
+            g.EditMode = DataGridViewEditMode.EditProgrammatically
         End Sub
 
         Private Sub FillGrid(g As DataGridView)
             Dim prevHandle = FocusedRowHandle
             Dim prevItem = GetRowBefore(prevHandle)
             Dim prevSelected = New HashSet(Of Object)(GetSelectedRows().Select(Function(h) ItemKey(GetRowBefore(h))).Where(Function(o) o IsNot Nothing))
+            If _editor IsNot Nothing AndAlso Not _posting Then CloseEditor()
             _filling = True
             Try
-                If g.IsCurrentCellInEditMode Then g.EndEdit()
                 ApplyViewOptions(g)
                 g.Rows.Clear()
                 If _columnsDirty Then BuildGridColumns(g)
@@ -1501,20 +1502,6 @@ Namespace DevExpress.XtraGrid.Views.Base
             If e.RowIndex < g.Rows.Count Then FillRow(g, e.RowIndex)
         End Sub
 
-        Friend Sub OnGridCellBeginEdit(e As DataGridViewCellCancelEventArgs)
-            Dim ce As New CancelEventArgs
-            RaiseEvent ShowingEditor(Me, ce)
-            e.Cancel = ce.Cancel
-        End Sub
-
-        Friend Sub OnGridEditorShown()
-            RaiseEvent ShownEditor(Me, EventArgs.Empty)
-        End Sub
-
-        Friend Sub OnGridCellEndEdit()
-            RaiseEvent HiddenEditor(Me, EventArgs.Empty)
-        End Sub
-
         Friend Sub OnGridColumnHeaderClick(g As DataGridView, e As DataGridViewCellMouseEventArgs)
             If e.Button <> MouseButtons.Left OrElse e.ColumnIndex < 0 OrElse Not AllowSortByUser() Then Return
             Dim col = TryCast(g.Columns(e.ColumnIndex).Tag, GridColumn)
@@ -1528,40 +1515,153 @@ Namespace DevExpress.XtraGrid.Views.Base
             Return True
         End Function
 
-        ' ---- editor ----
+        ' ---- editor: a repository item's editor placed over the cell ----
 
-        Public ReadOnly Property ActiveEditor As Control
+        Private _editor As DevExpress.XtraEditors.BaseEdit
+        Private _editRow As Integer
+        Private _editColumn As GridColumn
+        Private _editOriginal As Object
+        Private _defaultTextItem As RepositoryItem
+        Private _posting As Boolean
+
+        ''' <summary>The editor open in a cell (Nothing when none is open).</summary>
+        Public ReadOnly Property ActiveEditor As DevExpress.XtraEditors.BaseEdit
             Get
-                Return Grid?.EditingControl
+                Return _editor
             End Get
         End Property
 
         Public ReadOnly Property IsEditing As Boolean
             Get
-                Dim g = Grid
-                Return g IsNot Nothing AndAlso g.IsCurrentCellInEditMode
+                Return _editor IsNot Nothing
             End Get
         End Property
 
+        Public ReadOnly Property EditingValue As Object
+            Get
+                Return _editor?.EditValue
+            End Get
+        End Property
+
+        Friend Function IsCheckColumn(c As GridColumn) As Boolean
+            Dim t = If(Nullable.GetUnderlyingType(c.ColumnType), c.ColumnType)
+            Return TypeOf c.ColumnEdit Is RepositoryItemCheckEdit OrElse (c.ColumnEdit Is Nothing AndAlso t Is GetType(Boolean))
+        End Function
+
+        ''' <summary>Opens the focused cell's editor (its column's repository item, else a text editor).</summary>
         Public Sub ShowEditor()
-            Dim g = Grid
-            If g IsNot Nothing AndAlso g.CurrentCell IsNot Nothing AndAlso Not g.CurrentCell.ReadOnly Then g.BeginEdit(True)
+            ShowEditorCore(Nothing)
         End Sub
 
-        Public Sub HideEditor()
+        Friend Sub ShowEditorCore(typed As String)
             Dim g = Grid
-            If g IsNot Nothing AndAlso g.IsCurrentCellInEditMode Then g.CancelEdit() : g.EndEdit()
+            If g Is Nothing OrElse g.CurrentCell Is Nothing OrElse _editor IsNot Nothing Then Return
+            Dim h = g.CurrentCell.RowIndex
+            Dim c = TryCast(g.Columns(g.CurrentCell.ColumnIndex).Tag, GridColumn)
+            If c Is Nothing OrElse Not IsValidRowHandle(h) OrElse IsColumnReadOnly(c) OrElse IsCheckColumn(c) Then Return
+            Dim ce As New CancelEventArgs
+            RaiseEvent ShowingEditor(Me, ce)
+            If ce.Cancel Then Return
+            If c.ColumnEdit Is Nothing AndAlso _defaultTextItem Is Nothing Then _defaultTextItem = New RepositoryItemTextEdit
+            Dim ed = If(c.ColumnEdit, _defaultTextItem).CreateInplaceEditor()
+            _editRow = h
+            _editColumn = c
+            _editOriginal = GetListValue(Order(h), c)
+            ed.EditValue = If(_editOriginal Is DBNull.Value, Nothing, _editOriginal)
+            ed.IsModified = False
+            ed.Bounds = g.GetCellDisplayRectangle(g.CurrentCell.ColumnIndex, h, False)
+            ed.Font = g.DefaultCellStyle.Font
+            _editor = ed
+            g.Controls.Add(ed)
+            ed.BringToFront()
+            AddHandler ed.KeyDown, AddressOf Editor_KeyDown
+            AddHandler ed.KeyPress, AddressOf Editor_KeyPress
+            Dim inner = If(ed.Controls.Count > 0, ed.Controls(0), CType(ed, Control))
+            AddHandler inner.LostFocus, AddressOf Editor_LostFocus
+            inner.Focus()
+            Dim tb = TryCast(inner, TextBoxBase)
+            If typed IsNot Nothing AndAlso tb IsNot Nothing Then
+                tb.Text = typed
+                tb.SelectionStart = tb.TextLength
+            ElseIf tb IsNot Nothing Then
+                tb.SelectAll()
+            End If
+            RaiseEvent ShownEditor(Me, EventArgs.Empty)
         End Sub
 
+        Private Sub Editor_KeyDown(sender As Object, e As KeyEventArgs)
+            GridControl?.EditorKeyDowned(e)
+            If e.Handled Then Return
+            Select Case e.KeyCode
+                Case Keys.Enter, Keys.Tab
+                    e.Handled = True
+                    CloseEditor()
+                    Grid?.Focus()
+                Case Keys.Escape
+                    e.Handled = True
+                    HideEditor()
+                    Grid?.Focus()
+            End Select
+        End Sub
+
+        Private Sub Editor_KeyPress(sender As Object, e As KeyPressEventArgs)
+            GridControl?.EditorKeyPressed(e)
+            If e.KeyChar = ChrW(13) OrElse e.KeyChar = ChrW(27) OrElse e.KeyChar = ChrW(9) Then e.Handled = True
+        End Sub
+
+        Private Sub Editor_LostFocus(sender As Object, e As EventArgs)
+            ' A drop-down of the editor takes the focus for a moment: close only when the focus has gone elsewhere.
+            Dim ed = _editor
+            If ed Is Nothing OrElse GridControl Is Nothing Then Return
+            GridControl.BeginInvoke(New MethodInvoker(Sub()
+                                                          If _editor Is ed AndAlso Not ed.ContainsFocus AndAlso Form.ActiveForm Is ed.FindForm() Then CloseEditor()
+                                                      End Sub))
+        End Sub
+
+        ''' <summary>Writes the editor's value to the cell, keeping the editor open.</summary>
         Public Function PostEditor() As Boolean
-            Dim g = Grid
-            If g IsNot Nothing AndAlso g.IsCurrentCellDirty Then Return g.CommitEdit(DataGridViewDataErrorContexts.Commit)
+            If _editor Is Nothing OrElse _posting Then Return True
+            Dim value = _editor.EditValue
+            If Equals(value, _editOriginal) OrElse (value Is Nothing AndAlso _editOriginal Is DBNull.Value) Then Return True
+            If Not IsValidRowHandle(_editRow) Then Return False
+            Dim listIndex = Order(_editRow)
+            _posting = True
+            Try
+                RaiseEvent CellValueChanging(Me, New CellValueChangedEventArgs(_editRow, _editColumn, value))
+                Try
+                    SetListValue(listIndex, _editColumn, value)
+                Catch ex As Exception
+                    MessageBox.Show(ex.Message, "Invalid value", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Return False
+                End Try
+                _editOriginal = value
+                ' The row may have moved when the rows are sorted by the edited column.
+                Dim h = Order.IndexOf(listIndex)
+                RaiseEvent CellValueChanged(Me, New CellValueChangedEventArgs(h, _editColumn, value))
+                RefreshRow(h)
+            Finally
+                _posting = False
+            End Try
             Return True
         End Function
 
+        ''' <summary>Writes the editor's value to the cell and closes the editor.</summary>
         Public Sub CloseEditor()
-            Dim g = Grid
-            If g IsNot Nothing AndAlso g.IsCurrentCellInEditMode Then g.EndEdit()
+            If _editor Is Nothing Then Return
+            PostEditor()
+            HideEditor()
+        End Sub
+
+        ''' <summary>Closes the editor without writing its value.</summary>
+        Public Sub HideEditor()
+            Dim ed = _editor
+            If ed Is Nothing Then Return
+            _editor = Nothing
+            RemoveHandler ed.KeyDown, AddressOf Editor_KeyDown
+            RemoveHandler ed.KeyPress, AddressOf Editor_KeyPress
+            ed.Parent?.Controls.Remove(ed)
+            ed.Dispose()
+            RaiseEvent HiddenEditor(Me, EventArgs.Empty)
         End Sub
 
         Public Function UpdateCurrentRow() As Boolean
@@ -1572,6 +1672,20 @@ Namespace DevExpress.XtraGrid.Views.Base
         Public Function ValidateEditor() As Boolean
             Return PostEditor()
         End Function
+
+        ''' <summary>A click on a check box cell flips its value.</summary>
+        Friend Sub ToggleCheck(rowHandle As Integer, column As GridColumn)
+            If Not IsValidRowHandle(rowHandle) OrElse column Is Nothing OrElse IsColumnReadOnly(column) Then Return
+            Dim ce As New CancelEventArgs
+            RaiseEvent ShowingEditor(Me, ce)
+            If ce.Cancel Then Return
+            Dim v = GetListValue(Order(rowHandle), column)
+            Dim newValue = Not (v IsNot Nothing AndAlso v IsNot DBNull.Value AndAlso CBool(v))
+            RaiseEvent CellValueChanging(Me, New CellValueChangedEventArgs(rowHandle, column, newValue))
+            SetListValue(Order(rowHandle), column, newValue)
+            RaiseEvent CellValueChanged(Me, New CellValueChangedEventArgs(rowHandle, column, newValue))
+            RefreshRow(rowHandle)
+        End Sub
 
         ' ---- export ----
 

@@ -362,7 +362,7 @@ Namespace DevExpress.XtraGrid
         Inherits DataGridView
 
         Private ReadOnly _owner As GridControl
-        Private _editor As Control
+        Private _mouseDownOnCurrent As Boolean
 
         Public Sub New(owner As GridControl)
             _owner = owner
@@ -376,6 +376,10 @@ Namespace DevExpress.XtraGrid
         End Property
 
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
+            ' A click on the cell that already has the focus opens its editor (see OnCellMouseClick).
+            Dim ht = HitTest(e.X, e.Y)
+            _mouseDownOnCurrent = e.Button = MouseButtons.Left AndAlso CurrentCell IsNot Nothing AndAlso ht.RowIndex = CurrentCell.RowIndex AndAlso ht.ColumnIndex = CurrentCell.ColumnIndex
+            View?.CloseEditor()
             MyBase.OnMouseDown(e)
             _owner.GridMouseDown(e)
             TryCast(View, GridView)?.OnGridMouseDown(Me, e)
@@ -410,17 +414,33 @@ Namespace DevExpress.XtraGrid
 
         Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
             If _owner.GridKeyDown(e) Then Return
+            If e.KeyData = Keys.F2 Then
+                View?.ShowEditor()
+                e.Handled = True
+                Return
+            End If
             MyBase.OnKeyDown(e)
+        End Sub
+
+        Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
+            _owner.GridKeyPress(e)
+            If e.Handled Then Return
+            MyBase.OnKeyPress(e)
+            ' Typing in a cell opens its editor with the typed character; a space flips a check box.
+            Dim v = View
+            If v Is Nothing OrElse CurrentCell Is Nothing OrElse (Control.ModifierKeys And (Keys.Control Or Keys.Alt)) <> Keys.None Then Return
+            Dim col = TryCast(Columns(CurrentCell.ColumnIndex).Tag, DevExpress.XtraGrid.Columns.GridColumn)
+            If col Is Nothing Then Return
+            If v.IsCheckColumn(col) Then
+                If e.KeyChar = " "c Then v.ToggleCheck(CurrentCell.RowIndex, col)
+            ElseIf Not Char.IsControl(e.KeyChar) Then
+                v.ShowEditorCore(e.KeyChar.ToString())
+            End If
         End Sub
 
         Protected Overrides Sub OnKeyUp(e As KeyEventArgs)
             _owner.GridKeyUp(e)
             MyBase.OnKeyUp(e)
-        End Sub
-
-        Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
-            _owner.GridKeyPress(e)
-            If Not e.Handled Then MyBase.OnKeyPress(e)
         End Sub
 
         Protected Overrides Function ProcessDataGridViewKey(e As KeyEventArgs) As Boolean
@@ -504,55 +524,27 @@ Namespace DevExpress.XtraGrid
             View?.OnGridCellValueChanged(Me, e)
         End Sub
 
-        Protected Overrides Sub OnCurrentCellDirtyStateChanged(e As EventArgs)
-            MyBase.OnCurrentCellDirtyStateChanged(e)
-            ' A check box takes its new value at once.
-            If IsCurrentCellDirty AndAlso TypeOf CurrentCell Is DataGridViewCheckBoxCell Then CommitEdit(DataGridViewDataErrorContexts.Commit)
-        End Sub
-
-        Protected Overrides Sub OnCellBeginEdit(e As DataGridViewCellCancelEventArgs)
-            View?.OnGridCellBeginEdit(e)
-            If Not e.Cancel Then MyBase.OnCellBeginEdit(e)
-        End Sub
-
-        Protected Overrides Sub OnEditingControlShowing(e As DataGridViewEditingControlShowingEventArgs)
-            MyBase.OnEditingControlShowing(e)
-            If _editor IsNot Nothing Then
-                RemoveHandler _editor.KeyPress, AddressOf EditorKeyPress
-                RemoveHandler _editor.KeyDown, AddressOf EditorKeyDown
-            End If
-            _editor = e.Control
-            AddHandler _editor.KeyPress, AddressOf EditorKeyPress
-            AddHandler _editor.KeyDown, AddressOf EditorKeyDown
-            View?.OnGridEditorShown()
-        End Sub
-
-        Private Sub EditorKeyPress(sender As Object, e As KeyPressEventArgs)
-            _owner.EditorKeyPressed(e)
-        End Sub
-
-        Private Sub EditorKeyDown(sender As Object, e As KeyEventArgs)
-            _owner.EditorKeyDowned(e)
-        End Sub
-
-        Protected Overrides Sub OnCellEndEdit(e As DataGridViewCellEventArgs)
-            MyBase.OnCellEndEdit(e)
-            View?.OnGridCellEndEdit()
-        End Sub
-
-        Protected Overrides Sub OnCellDoubleClick(e As DataGridViewCellEventArgs)
-            MyBase.OnCellDoubleClick(e)
-            If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 AndAlso Not IsCurrentCellInEditMode AndAlso CurrentCell IsNot Nothing AndAlso Not CurrentCell.ReadOnly Then BeginEdit(True)
-        End Sub
-
         Protected Overrides Sub OnCellMouseClick(e As DataGridViewCellMouseEventArgs)
             MyBase.OnCellMouseClick(e)
             TryCast(View, GridView)?.OnGridCellMouseClick(Me, e, 1)
+            If View Is Nothing OrElse e.Button <> MouseButtons.Left OrElse e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
+            Dim col = TryCast(Columns(e.ColumnIndex).Tag, DevExpress.XtraGrid.Columns.GridColumn)
+            If col IsNot Nothing AndAlso View.IsCheckColumn(col) Then
+                View.ToggleCheck(e.RowIndex, col)
+            ElseIf _mouseDownOnCurrent AndAlso Control.ModifierKeys = Keys.None Then
+                View.ShowEditor()
+            End If
         End Sub
 
         Protected Overrides Sub OnCellMouseDoubleClick(e As DataGridViewCellMouseEventArgs)
             MyBase.OnCellMouseDoubleClick(e)
             TryCast(View, GridView)?.OnGridCellMouseClick(Me, e, 2)
+            If e.Button = MouseButtons.Left AndAlso e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then View?.ShowEditor()
+        End Sub
+
+        Protected Overrides Sub OnScroll(e As ScrollEventArgs)
+            View?.CloseEditor()
+            MyBase.OnScroll(e)
         End Sub
 
         Protected Overrides Sub OnColumnHeaderMouseClick(e As DataGridViewCellMouseEventArgs)
@@ -561,6 +553,7 @@ Namespace DevExpress.XtraGrid
         End Sub
 
         Protected Overrides Sub OnColumnWidthChanged(e As DataGridViewColumnEventArgs)
+            View?.CloseEditor()
             MyBase.OnColumnWidthChanged(e)
             ' Keep a width the user drags in the column (not the widths the fill mode computes).
             If AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None Then

@@ -338,7 +338,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
                 g.ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.DisableResizing
                 g.ColumnHeadersHeight = ColumnPanelRowHeight
             End If
-            g.ReadOnly = OptionsBehavior.ReadOnly OrElse Not OptionsBehavior.Editable
+            g.ReadOnly = True
             If Appearance.Row.FontSet Then g.DefaultCellStyle.Font = Appearance.Row.Font
             If Appearance.Row.BackColor <> Color.Empty Then g.DefaultCellStyle.BackColor = Appearance.Row.BackColor
             If Appearance.Row.ForeColor <> Color.Empty Then g.DefaultCellStyle.ForeColor = Appearance.Row.ForeColor
