@@ -585,7 +585,7 @@ Public Class clsJRiverXMLfiles
         Dim pFullName As String
 
 
-        pFullName = Path.Combine(pDirectory, "Concert.nfo")
+        pFullName = Path.Combine(pDirectory, "concert.nfo")
         Try
             'Update existing NFO file
             If File.Exists(pFullName) Then

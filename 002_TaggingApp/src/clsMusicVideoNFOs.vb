@@ -763,10 +763,9 @@ Public Class clsMusicVideoNFOs
     End Sub
 
     Public Function CreateConcertNfoFileNew(pDirectory As String, pNFOTags As List(Of clsNFOtag)) As Boolean
-        ' Written as "Concert.nfo", while the checks elsewhere use "concert.nfo". These name
-        ' the same file only on a case-insensitive file system such as the default Windows
-        ' one.
-        Dim nfoPath = Path.Combine(pDirectory, "Concert.nfo")
+        ' Written as "concert.nfo", the name the checks elsewhere use (file names are
+        ' case-sensitive on Linux).
+        Dim nfoPath = Path.Combine(pDirectory, "concert.nfo")
         Try
             If File.Exists(nfoPath) Then
                 File.Delete(nfoPath)
@@ -810,7 +809,7 @@ Public Class clsMusicVideoNFOs
     ''' the fixed extra genres and empty placeholders.
     ''' </summary>
     Public Sub CreateConcertNfoFile(pDirectory As String, pTitle As String, pArtist As String, pAlbum As String, ptmdbid As String, pYear As String, pGenre As String)
-        Dim nfoPath = Path.Combine(pDirectory, "Concert.nfo")
+        Dim nfoPath = Path.Combine(pDirectory, "concert.nfo")
         Try
             If File.Exists(nfoPath) Then
                 UpdateConcertNfoFile(nfoPath, pTitle, pArtist, pAlbum, ptmdbid, pYear, pGenre)
@@ -884,8 +883,8 @@ Public Class clsMusicVideoNFOs
     ''' </summary>
     Private Sub CopyTagsFromConcertNFOfile(pWriter As StreamWriter, pDirectory As String)
 
-        If File.Exists(Path.Combine(pDirectory, "Concert.nfo")) Then
-            Dim NFO = File.ReadAllLines(Path.Combine(pDirectory, "Concert.nfo"), Encoding.UTF8)
+        If File.Exists(Path.Combine(pDirectory, "concert.nfo")) Then
+            Dim NFO = File.ReadAllLines(Path.Combine(pDirectory, "concert.nfo"), Encoding.UTF8)
             Dim count As Integer = 1
             For Each l In NFO
                 If count > 2 Then

@@ -20,7 +20,7 @@ Partial Public Class frmMusicVideoScraper2
 
             ' Concert.nfo in the folder takes precedence over an info file found next to a media
             ' file.
-            Dim noffile As String = Path.Combine(mCurrentFolderToProcess.FullName, "Concert.nfo")
+            Dim noffile As String = Path.Combine(mCurrentFolderToProcess.FullName, "concert.nfo")
 
             If File.Exists(noffile) = True Then
                 LoadNFOTags(noffile)
