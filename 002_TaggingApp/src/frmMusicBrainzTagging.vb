@@ -167,7 +167,7 @@ Public Class frmMusicBrainzTagging
         ' Group order matters: btnClear and GetReleaseCoverArt address covers as Groups(0) and
         ' disc art as Groups(1). The double-click handler matches on the caption "Covers" instead.
         Me.GalleryControl1.Gallery.ItemImageLayout = DevExpress.Utils.Drawing.ImageLayoutMode.ZoomInside
-        Me.GalleryControl1.Gallery.ImageSize = New Drawing.Size(180, 180)
+        Me.GalleryControl1.Gallery.ImageSize = New System.Drawing.Size(180, 180)
         Me.GalleryControl1.Gallery.ShowItemText = True
         Dim AlbumCoverGalleryGroup As New GalleryItemGroup
         AlbumCoverGalleryGroup.Caption = "Covers"
