@@ -15,6 +15,7 @@ Class clsMMH9ConfigUpdate
 
 
         Dim dir As DirectoryInfo = New DirectoryInfo(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "IsolatedStorage"))
+        If Not dir.Exists Then Return False
         Dim files As IEnumerable(Of FileInfo) = dir.EnumerateFiles("Music Media Helper.config", SearchOption.AllDirectories)
         Dim orderedFiles As IOrderedEnumerable(Of FileInfo) = files.OrderByDescending(Function(fi) fi.LastWriteTime)
         Dim cnt As Integer = 1

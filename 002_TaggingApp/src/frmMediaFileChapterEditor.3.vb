@@ -41,7 +41,7 @@ Partial Public Class frmMediaFileChapterEditor
             .MaxDays = 0
             .MaxHours = 30
             ' Together with allowNegativeValues, this keeps start times from going below zero.
-            .MinValue = TimeSpan.Parse("00:00:00.000000000")
+            .MinValue = TimeSpan.Parse("00:00:00.0000000")
             .Name = "StartTimeRepositoryEdit"
             .ShowDropDown = DevExpress.XtraEditors.Controls.ShowDropDown.Never
             .TimeEditStyle = DevExpress.XtraEditors.Repository.TimeEditStyle.SpinButtons
