@@ -199,13 +199,9 @@ Partial Public Module modUtils
         Return Math.Floor(pTime.TotalHours).ToString.PadLeft(2, "0"c) & pTime.ToString("\:mm\:ss\.ffffff")
     End Function
 
-    ''' <summary>Play time text ("mm:ss" or "hh:mm:ss", optional ".fff") in whole seconds, as #EXTINF wants.</summary>
+    ''' <summary>A play time in milliseconds (MediaInfo's Duration, or a CUE track's end minus start) in whole seconds, as #EXTINF wants.</summary>
     Public Function ConvertPlayTimeInMilliSeconds(ByVal pPlayTime As String) As String
-        Dim lSeconds As Double = 0
-        For Each lPart As String In GetString(pPlayTime).Trim.Split(":"c)
-            lSeconds = lSeconds * 60 + GetDouble(lPart)
-        Next
-        Return CLng(Math.Round(lSeconds)).ToString
+        Return CLng(Math.Round(GetDouble(pPlayTime) / 1000)).ToString
     End Function
 
     ''' <summary>"D:\Music\a.flac" gives "\Music\a.flac".</summary>

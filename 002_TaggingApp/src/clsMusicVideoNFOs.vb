@@ -748,7 +748,7 @@ Public Class clsMusicVideoNFOs
                 If File.Exists(Path.Combine(pDirectory, NFOFileName)) Then
                     sw.WriteLine("<?xml version=""1.0"" encoding=""UTF-8"" standalone=""yes""?>")
                     sw.WriteLine("<musicvideo>")
-                    WriteSimpleTagTagWithData(sw, "track", pTrack)
+                    If pTrack <> "NoTrackNumber" Then WriteSimpleTagTagWithData(sw, "track", pTrack)
                     WriteSimpleTagTagWithData(sw, "title", GetEscapedXMLstring(songTitle))
                     CopyTagsFromConcertNFOfile(sw, pDirectory)
                     AddCodecTags(sw, pVideoFile)

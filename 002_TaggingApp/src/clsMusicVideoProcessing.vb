@@ -242,7 +242,7 @@ Public Class clsMusicVideoProcessing
           sw.WriteLine("#EXTM3U")
           For Each Item In pFolderMusicFileInfo
             sw.Write("#EXTINF:")
-            If inputValue = "0" Or inputValue = "" Then
+            If Val(Item.PlayTimeSecs) <= 0 Then
               inputValue = "-1"
             Else
               inputValue = ConvertPlayTimeInMilliSeconds(Item.PlayTimeSecs)
@@ -382,7 +382,7 @@ Public Class clsMusicVideoProcessing
           sw.WriteLine("#EXTCPlayListM3U::M3U")
           For Each Item In pTrackList
             sw.Write("#EXTINF:")
-            If inputValue = "0" Or inputValue = "" Then
+            If Val(Item.PlayTimeSecs) <= 0 Then
               inputValue = "-1"
             Else
               inputValue = ConvertPlayTimeInMilliSeconds(Item.PlayTimeSecs)
