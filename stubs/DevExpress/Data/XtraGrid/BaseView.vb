@@ -518,10 +518,16 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         ' ---- the grid this view shows itself in ----
 
+        Private _pendingAppend As Boolean
+        Private _flushQueued As Boolean
+
+        ''' <summary>The grid this view is shown in (Nothing unless it is its control's main view), with all rows in it.</summary>
         Friend ReadOnly Property Grid As DataGridView
             Get
                 If GridControl Is Nothing OrElse GridControl.MainView IsNot Me Then Return Nothing
-                Return GridControl.Grid
+                Dim g = GridControl.Grid
+                If _pendingAppend AndAlso Not _filling Then FlushAppended(g)
+                Return g
             End Get
         End Property
 
@@ -1277,6 +1283,7 @@ Namespace DevExpress.XtraGrid.Views.Base
         Private Sub FillGrid(g As DataGridView)
             Dim prevHandle = FocusedRowHandle
             Dim prevItem = GetRowBefore(prevHandle)
+            Dim prevColumn = If(g.CurrentCell Is Nothing, Nothing, TryCast(g.Columns(g.CurrentCell.ColumnIndex).Tag, GridColumn))
             Dim prevSelected = New HashSet(Of Object)(GetSelectedRows().Select(Function(h) ItemKey(GetRowBefore(h))).Where(Function(o) o IsNot Nothing))
             If _editor IsNot Nothing AndAlso Not _posting Then CloseEditor()
             _filling = True
@@ -1287,9 +1294,10 @@ Namespace DevExpress.XtraGrid.Views.Base
                 For Each dc As DataGridViewColumn In g.Columns
                     ApplyColumn(dc, CType(dc.Tag, GridColumn))
                 Next
-                If g.Columns.Count > 0 Then
+                _pendingAppend = False
+                If g.Columns.Count > 0 AndAlso Order.Count > 0 Then
+                    g.Rows.AddRange(Enumerable.Range(0, Order.Count).Select(Function(h) NewGridRow(g, h)).ToArray())
                     For h = 0 To Order.Count - 1
-                        g.Rows.Add(RowValues(g, h))
                         RaiseEvent RowLoaded(Me, New RowEventArgs(h))
                     Next
                 End If
@@ -1302,6 +1310,8 @@ Namespace DevExpress.XtraGrid.Views.Base
                 If newHandle < 0 AndAlso IsValidRowHandle(_lastFocusedHandle) Then newHandle = _lastFocusedHandle
                 If newHandle < 0 AndAlso Order.Count > 0 Then newHandle = 0
                 Dim col = FirstVisibleGridColumn(g)
+                Dim keep = g.Columns.Cast(Of DataGridViewColumn).FirstOrDefault(Function(dc) prevColumn IsNot Nothing AndAlso dc.Tag Is prevColumn)
+                If keep IsNot Nothing Then col = keep.Index
                 If newHandle >= 0 AndAlso col >= 0 Then
                     g.CurrentCell = g.Rows(newHandle).Cells(col)
                 Else
@@ -1362,32 +1372,47 @@ Namespace DevExpress.XtraGrid.Views.Base
             g.InvalidateRow(h)
         End Sub
 
+        ''' <summary>Shows rows added to the end of the list; they are put in the grid together when the grid is next used.</summary>
         Private Sub AppendGridRow(h As Integer)
-            Dim g = Grid
-            If g Is Nothing OrElse _columnsDirty Then
+            If GridControl Is Nothing OrElse GridControl.MainView IsNot Me OrElse _columnsDirty Then
                 RefreshData()
                 Return
             End If
+            _pendingAppend = True
+            If Not _flushQueued AndAlso GridControl.IsHandleCreated Then
+                _flushQueued = True
+                GridControl.BeginInvoke(New MethodInvoker(Sub()
+                                                              _flushQueued = False
+                                                              Dim g = Grid
+                                                          End Sub))
+            End If
+        End Sub
+
+        Private Function NewGridRow(g As DataGridView, h As Integer) As DataGridViewRow
+            Dim r As New DataGridViewRow
+            r.CreateCells(g, RowValues(g, h))
+            r.Height = g.RowTemplate.Height
+            Return r
+        End Function
+
+        Private Sub FlushAppended(g As DataGridView)
+            _pendingAppend = False
+            Dim first = g.Rows.Count
+            If first >= Order.Count OrElse g.Columns.Count = 0 Then Return
             _filling = True
             Try
-                g.Rows.Add(RowValues(g, h))
-                _shownItems.Add(ItemKey(ItemAt(Order(h))))
-                RaiseEvent RowLoaded(Me, New RowEventArgs(h))
+                g.Rows.AddRange(Enumerable.Range(first, Order.Count - first).Select(Function(h) NewGridRow(g, h)).ToArray())
+                For h = first To Order.Count - 1
+                    _shownItems.Add(ItemKey(ItemAt(Order(h))))
+                    RaiseEvent RowLoaded(Me, New RowEventArgs(h))
+                Next
+                If g.CurrentCell Is Nothing Then g.CurrentCell = g.Rows(0).Cells(FirstVisibleGridColumn(g))
             Catch ex As InvalidOperationException
                 GridControl.BeginInvoke(New MethodInvoker(AddressOf RefreshData))
             Finally
                 _filling = False
             End Try
-            If g.CurrentCell Is Nothing AndAlso g.Columns.Count > 0 Then
-                _filling = True
-                Try
-                    g.CurrentCell = g.Rows(0).Cells(FirstVisibleGridColumn(g))
-                Catch ex As InvalidOperationException
-                Finally
-                    _filling = False
-                End Try
-                CheckFocusChanged()
-            End If
+            CheckFocusChanged()
         End Sub
 
         ' ---- DataGridView events, handed on as the view's events ----
@@ -1647,7 +1672,7 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         ''' <summary>Writes the editor's value to the cell and closes the editor.</summary>
         Public Sub CloseEditor()
-            If _editor Is Nothing Then Return
+            If _editor Is Nothing OrElse _posting Then Return
             PostEditor()
             HideEditor()
         End Sub
@@ -1655,7 +1680,7 @@ Namespace DevExpress.XtraGrid.Views.Base
         ''' <summary>Closes the editor without writing its value.</summary>
         Public Sub HideEditor()
             Dim ed = _editor
-            If ed Is Nothing Then Return
+            If ed Is Nothing OrElse _posting Then Return
             _editor = Nothing
             RemoveHandler ed.KeyDown, AddressOf Editor_KeyDown
             RemoveHandler ed.KeyPress, AddressOf Editor_KeyPress

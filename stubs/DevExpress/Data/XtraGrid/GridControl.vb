@@ -443,6 +443,24 @@ Namespace DevExpress.XtraGrid
             MyBase.OnKeyUp(e)
         End Sub
 
+        ' Enter, Tab and Escape in a cell's editor close it (they reach the grid before the editor sees them).
+        Protected Overrides Function ProcessDialogKey(keyData As Keys) As Boolean
+            Dim v = View
+            If v IsNot Nothing AndAlso v.IsEditing Then
+                Select Case keyData And Keys.KeyCode
+                    Case Keys.Enter, Keys.Tab
+                        v.CloseEditor()
+                        Focus()
+                        Return True
+                    Case Keys.Escape
+                        v.HideEditor()
+                        Focus()
+                        Return True
+                End Select
+            End If
+            Return MyBase.ProcessDialogKey(keyData)
+        End Function
+
         Protected Overrides Function ProcessDataGridViewKey(e As KeyEventArgs) As Boolean
             ' Ctrl+A selects all rows as in the grid being stood in for.
             If e.KeyData = (Keys.Control Or Keys.A) AndAlso Not IsCurrentCellInEditMode Then
