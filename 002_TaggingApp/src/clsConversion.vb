@@ -5,10 +5,11 @@ Imports DevExpress.XtraEditors
 
 ''' <summary>
 ''' The ffmpeg remixes, resampling and joins behind the audio screens. Every per-file method takes
-''' the backup parent folder the screens pass: "" replaces the source file, "#REMIXED#" writes the
-''' result into a Remixed folder beside the source, and any other folder receives the result under
-''' a sub-folder named after the source's folder. Channel numbers follow ffmpeg's order for the
-''' layout (5.1 is FL FR FC LFE BL BR, 7.1 adds SL SR).
+''' the backup parent folder the screens pass: "" replaces the source file (a result in another
+''' format is put beside it), "#REMIXED#" writes the result into a Remixed folder beside the
+''' source, and any other folder receives the result under a sub-folder named after the source's
+''' folder. Channel numbers follow ffmpeg's order for the layout (5.1 is FL FR FC LFE BL BR, 7.1
+''' adds SL SR).
 ''' </summary>
 Public Class clsConversion
 
@@ -349,8 +350,10 @@ Public Class clsConversion
         End If
 
         Try
-            ' Without a backup folder the result replaces the source.
-            If GetString(pBackUpParentFolder) = "" Then File.Delete(pFileName)
+            ' Without a backup folder the result replaces the source. A result in another format
+            ' (E-AC-3, a FLAC from DSD, a WAV for more than eight channels) is put beside the source,
+            ' which is kept.
+            If GetString(pBackUpParentFolder) = "" AndAlso String.Equals(lFinalFile, pFileName, StringComparison.OrdinalIgnoreCase) Then File.Delete(pFileName)
             If File.Exists(lFinalFile) Then File.Delete(lFinalFile)
             File.Move(lTempFile, lFinalFile)
         Catch ex As Exception
