@@ -589,7 +589,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             Select Case e.ListChangedType
                 Case ListChangedType.ItemChanged
                     Dim h = Order.IndexOf(e.NewIndex)
-                    If h >= 0 AndAlso UpdateLock = 0 AndAlso Not NeedsResort() Then RefreshRow(h) Else RefreshData()
+                    If h >= 0 AndAlso UpdateLock = 0 AndAlso Not NeedsResort(h) Then RefreshRow(h) Else RefreshData()
                 Case ListChangedType.ItemAdded
                     If UpdateLock = 0 AndAlso SortInfo.Count = 0 AndAlso e.NewIndex = _list.Count - 1 AndAlso Order.Count = _list.Count - 1 AndAlso Grid IsNot Nothing Then
                         Order.Add(e.NewIndex)
@@ -606,8 +606,27 @@ Namespace DevExpress.XtraGrid.Views.Base
             End Select
         End Sub
 
-        Private Function NeedsResort() As Boolean
-            Return SortInfo.Count > 0
+        ''' <summary>True when a changed row no longer sits between its neighbours in the sort order.</summary>
+        Private Function NeedsResort(h As Integer) As Boolean
+            If SortInfo.Count = 0 Then Return False
+            Return (h > 0 AndAlso CompareListRows(Order(h - 1), Order(h)) > 0) OrElse (h < Order.Count - 1 AndAlso CompareListRows(Order(h), Order(h + 1)) > 0)
+        End Function
+
+        Private Function CompareListRows(a As Integer, b As Integer) As Integer
+            For Each s As GridColumnSortInfo In SortInfo
+                If s.Column Is Nothing OrElse s.SortOrder = ColumnSortOrder.None Then Continue For
+                Dim va = GetListValue(a, s.Column), vb = GetListValue(b, s.Column)
+                If s.Column.SortMode = ColumnSortMode.DisplayText Then
+                    va = GetDisplayText(a, s.Column, va)
+                    vb = GetDisplayText(b, s.Column, vb)
+                End If
+                Dim values(Math.Max(a, b)) As Object
+                values(a) = va
+                values(b) = vb
+                Dim r = CompareRows(s, values, a, b)
+                If r <> 0 Then Return r
+            Next
+            Return 0
         End Function
 
         ''' <summary>Creates a visible column for each field of the data source.</summary>
