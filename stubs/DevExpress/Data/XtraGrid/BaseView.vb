@@ -414,7 +414,19 @@ Namespace DevExpress.XtraGrid.Views.Base
     End Class
 
     Public Class ColumnViewOptionsFind
+        Private _alwaysVisible As Boolean
+        Friend Event Changed As EventHandler
+
+        ''' <summary>Shows the find panel (a search box over the grid) all the time.</summary>
         Public Property AlwaysVisible As Boolean
+            Get
+                Return _alwaysVisible
+            End Get
+            Set(value As Boolean)
+                _alwaysVisible = value
+                RaiseEvent Changed(Me, EventArgs.Empty)
+            End Set
+        End Property
         Public Property AllowFindPanel As Boolean = True
         Public Property FindNullPrompt As String = ""
         Public Property ShowCloseButton As Boolean = True
@@ -470,6 +482,7 @@ Namespace DevExpress.XtraGrid.Views.Base
         Public Sub New()
             Columns = New GridColumnCollection(Me)
             SortInfo = New GridColumnSortInfoCollection(Me)
+            AddHandler OptionsFind.Changed, Sub() GridControl?.ShowFindPanel(Me, OptionsFind.AlwaysVisible AndAlso OptionsFind.AllowFindPanel)
         End Sub
 
         Public ReadOnly Property Columns As GridColumnCollection
@@ -495,9 +508,20 @@ Namespace DevExpress.XtraGrid.Views.Base
             ActiveFilterString = ""
         End Sub
 
+        ''' <summary>Shows only the rows with a cell whose text contains the given text (case-insensitive).</summary>
         Public Sub ApplyFindFilter(text As String)
+            If FindFilterText = If(text, "") Then Return
             FindFilterText = If(text, "")
+            RefreshData()
         End Sub
+
+        Private Function MatchesFind(listIndex As Integer) As Boolean
+            For Each c In VisibleColumns
+                Dim text = GetDisplayText(listIndex, c, GetListValue(listIndex, c))
+                If text.IndexOf(FindFilterText, StringComparison.CurrentCultureIgnoreCase) >= 0 Then Return True
+            Next
+            Return False
+        End Function
 
         Public Event CellValueChanged As CellValueChangedEventHandler
         Public Event CellValueChanging As CellValueChangedEventHandler
@@ -1192,6 +1216,7 @@ Namespace DevExpress.XtraGrid.Views.Base
         Private Sub BuildOrder()
             Dim n = If(_list Is Nothing, 0, _list.Count)
             Dim all = Enumerable.Range(0, n)
+            If FindFilterText <> "" Then all = all.Where(AddressOf MatchesFind).ToList()
             Dim sorts = SortInfo.Cast(Of GridColumnSortInfo).Where(Function(s) s.Column IsNot Nothing AndAlso s.SortOrder <> ColumnSortOrder.None).ToList()
             If sorts.Count = 0 Then
                 Order = all.ToList()

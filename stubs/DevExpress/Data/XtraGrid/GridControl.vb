@@ -149,6 +149,8 @@ Namespace DevExpress.XtraGrid
                     If Not ViewCollection.Contains(value) Then ViewCollection.Add(value)
                     If value.GridControl IsNot Me Then value.GridControl = Me
                     TryCast(value, ColumnView)?.Attach(Grid)
+                    Dim cv = TryCast(value, ColumnView)
+                    If cv IsNot Nothing AndAlso (cv.OptionsFind.AlwaysVisible OrElse _findPanel IsNot Nothing) Then ShowFindPanel(cv, cv.OptionsFind.AlwaysVisible)
                 End If
                 Rebind()
                 RaiseEvent FocusedViewChanged(Me, New ViewFocusEventArgs(old, value))
@@ -209,6 +211,27 @@ Namespace DevExpress.XtraGrid
         ''' <summary>Reads the data source again (needed for lists that do not report their changes).</summary>
         Public Sub RefreshDataSource()
             Rebind()
+        End Sub
+
+        ' ---- find panel: a search box over the grid that filters the main view's rows ----
+
+        Private _findPanel As Panel
+        Private _findBox As TextBox
+
+        Friend Sub ShowFindPanel(view As ColumnView, visible As Boolean)
+            If view IsNot _mainView Then Return
+            If _findPanel Is Nothing Then
+                If Not visible Then Return
+                _findPanel = New Panel With {.Dock = DockStyle.Top, .Height = 28}
+                _findBox = New TextBox With {.Left = 4, .Top = 3, .Width = 260}
+                Dim clear As New Button With {.Text = "Clear", .Left = 270, .Top = 2, .Height = 23, .Width = 60}
+                AddHandler _findBox.TextChanged, Sub() TryCast(_mainView, ColumnView)?.ApplyFindFilter(_findBox.Text)
+                AddHandler clear.Click, Sub() _findBox.Text = ""
+                _findPanel.Controls.AddRange({_findBox, clear})
+                Controls.Add(_findPanel)
+            End If
+            _findPanel.Visible = visible
+            If Not visible Then _findBox.Text = ""
         End Sub
 
         Public Sub ShowPrintPreview()
