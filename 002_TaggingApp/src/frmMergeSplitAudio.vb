@@ -1175,7 +1175,7 @@ Public Class frmMergeSplitAudio
                 ' After the cut and the removal of "silence_duration: ", the text must read "<end>
                 ' | <duration>". LoadFileAndFindSilence splits this on "|" and converts both parts
                 ' with CSng.
-                Dim lsilence = lOutput.Substring(48).Replace("silence_duration: ", "")
+                Dim lsilence = lOutput.Substring(lOutput.IndexOf("silence_end: ") + 13).Replace("silence_duration: ", "")
                 RaiseEvent SilenceFound(lsilence)
             End If
         Catch ex As Exception
