@@ -55,7 +55,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
 
     Private Async Function RunExeAndWaitSplit(pSelectedFile As String, pOutputPath As String) As Task(Of Boolean)
 
-        Dim lExePath As String = """" & Me._PathToMkvMergeExe & """"
+        Dim lExePath As String = Me._PathToMkvMergeExe
         ' mkvmerge numbers each split part after this base name, so the "Output*.mkv" search in
         ' MoveAllOutputFiles must stay in step with it.
         Dim lArguments As String = "--priority highest -o """ & Path.Combine(pOutputPath, "Output.mkv") & """ --split chapters:all """ & pSelectedFile & """ --no-chapters"
