@@ -1153,7 +1153,7 @@ Public Class frmCopyPenteoTags
                         If File.Exists(Path.Combine(myFile.Directory.FullName, mNewName)) Then
                             File.Delete(Path.Combine(myFile.Directory.FullName, mNewName))
                         End If
-                        File.Move(myFile.FullName, IO.Path.Combine(myFile.Directory.FullName, mNewName))
+                        myFile.MoveTo(IO.Path.Combine(myFile.Directory.FullName, mNewName))
                     End If
                 Catch ex As Exception
                     XtraMessageBox.Show("Error Renaming file: " & myFile.FullName & " to: " & vbNewLine & Path.Combine(myFile.Directory.FullName, mNewName) & vbNewLine & ex.Message.ToString)
@@ -1328,7 +1328,7 @@ Public Class frmCopyPenteoTags
                         If File.Exists(Path.Combine(myFile.Directory.FullName, mNewName)) Then
                             File.Delete(Path.Combine(myFile.Directory.FullName, mNewName))
                         End If
-                        File.Move(myFile.FullName, IO.Path.Combine(myFile.Directory.FullName, mNewName))
+                        myFile.MoveTo(IO.Path.Combine(myFile.Directory.FullName, mNewName))
                     End If
                 Catch ex As Exception
                     XtraMessageBox.Show("Error Renaming file: " & myFile.FullName & " to: " & vbNewLine & Path.Combine(myFile.Directory.FullName, mNewName) & vbNewLine & ex.Message.ToString)

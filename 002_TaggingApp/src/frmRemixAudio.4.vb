@@ -325,12 +325,7 @@ Partial Public Class frmRemixAudio
                                                TargetResampleRate = strResampleRate
                                            End If
                                        End With
-                                       If _UsesEAC3 = True Then
-                                           retConvFile = Await DoSpecialRemixResampleReencode(fullPath, SampleRate, TargetResampleRate, Channels, -1)
-                                       Else
-                                           'Use user selected Lossy OGG Compression
-                                           retConvFile = Await DoSpecialRemixResampleReencode(fullPath, SampleRate, TargetResampleRate, Channels, Compression)
-                                       End If
+                                       retConvFile = Await DoRemixAsync(counter, dr)
                                    Finally
                                        semaphore.Release()
                                    End Try

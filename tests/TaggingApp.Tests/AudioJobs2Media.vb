@@ -1,0 +1,126 @@
+Imports System.Reflection
+
+''' <summary>
+''' Set-up shared by the tests of the audio jobs T12–T27 (Penteo files, folder renaming, batch audio
+''' tools, remix, MKV audio extraction): a work folder, settings kept there, media made with ffmpeg
+''' and mkvmerge, probes, reflection access to the screens' private steps, and message boxes that
+''' are answered (and remembered) as they open.
+''' </summary>
+Friend Module AudioJobs2Media
+
+    Friend ReadOnly Work As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "audiojobs2-tests-" & Guid.NewGuid().ToString("N"))).FullName
+
+    ''' <summary>Texts of the message boxes shown so far (caption and text).</summary>
+    Friend ReadOnly Messages As New List(Of String)
+    ''' <summary>The answer given to the next message boxes.</summary>
+    Friend Answer As DialogResult = DialogResult.Yes
+
+    Private WithEvents mBoxCloser As New Timer With {.Interval = 100}
+
+    Sub New()
+        gAppDataPath = Path.Combine(Work, "settings")
+        Environment.SetEnvironmentVariable("PATH", AppContext.BaseDirectory & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
+        Environment.CurrentDirectory = AppContext.BaseDirectory
+        mBoxCloser.Start()
+    End Sub
+
+    Private Sub mBoxCloser_Tick(sender As Object, e As EventArgs) Handles mBoxCloser.Tick
+        For Each lForm In Application.OpenForms.Cast(Of Form).ToList
+            If lForm.GetType.Name = "MessageBoxForm" Then
+                Dim lText = lForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(lForm)
+                Messages.Add(lForm.Text & ": " & CStr(lText))
+                lForm.DialogResult = Answer
+            End If
+        Next
+    End Sub
+
+    Friend Function NewFolder(pName As String) As String
+        Return Directory.CreateDirectory(Path.Combine(Work, pName & "-" & Guid.NewGuid().ToString("N").Substring(0, 6), pName)).FullName
+    End Function
+
+    Friend Function Run(pExe As String, pArguments As String) As String
+        Using lProcess As Process = Process.Start(New ProcessStartInfo(pExe, pArguments) With {
+            .UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+            Dim lError = lProcess.StandardError.ReadToEndAsync()
+            Dim lOutput As String = lProcess.StandardOutput.ReadToEnd()
+            lProcess.WaitForExit()
+            Return lOutput & lError.Result
+        End Using
+    End Function
+
+    ''' <summary>
+    ''' A sine (each channel at its own level, so silent and moved channels can be told apart) of
+    ''' pSeconds in the ffmpeg layout given (stereo, quad, 5.0, 5.1, 7.1, or "6c"), 48 kHz.
+    ''' pSilent lists channels (from 0) that are all zero.
+    ''' </summary>
+    Friend Function MakeAudio(pFile As String, pLayout As String, pChannels As Integer, Optional pSeconds As Integer = 3, Optional pTags As String = "", Optional pSilent As Integer() = Nothing) As String
+        Dim lPan = pLayout & String.Concat(Enumerable.Range(0, pChannels).Select(Function(c) $"|c{c}={If(pSilent IsNot Nothing AndAlso pSilent.Contains(c), 0, 0.9 / (c + 1)).ToString(Globalization.CultureInfo.InvariantCulture)}*c0"))
+        Run("ffmpeg", $"-v error -y -f lavfi -i sine=frequency=440:duration={pSeconds}:sample_rate=48000 -af ""pan={lPan}"" {pTags} ""{pFile}""")
+        Assert.True(File.Exists(pFile), "ffmpeg did not write " & pFile)
+        Return pFile
+    End Function
+
+    ''' <summary>"channels layout rate duration" of the first audio stream, e.g. "6 5.1 48000 3".</summary>
+    Friend Function Probe(pFile As String) As String
+        Dim lOut = Run("ffprobe", $"-v error -select_streams a:0 -show_entries stream=channels,channel_layout,sample_rate:format=duration -of default=nw=1:nk=1 ""{pFile}""").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        Return String.Join(" ", lOut.Take(3)) & " " & Math.Round(Double.Parse(lOut(3), Globalization.CultureInfo.InvariantCulture)).ToString
+    End Function
+
+    ''' <summary>Peak level in dB of each channel, by ffmpeg astats ("-inf" for silence).</summary>
+    Friend Function ChannelPeaks(pFile As String) As List(Of String)
+        Dim lOut = Run("ffmpeg", $"-hide_banner -i ""{pFile}"" -af astats=measure_overall=none:measure_perchannel=Peak_level -f null -")
+        Return lOut.Split({vbLf}, StringSplitOptions.None).Where(Function(l) l.Contains("Peak level dB:")).Select(Function(l) l.Substring(l.IndexOf(":") + 1).Trim).ToList
+    End Function
+
+    ''' <summary>The value of a Vorbis comment of a FLAC (metaflac), "" when absent.</summary>
+    Friend Function FlacTag(pFile As String, pName As String) As String
+        Dim lLine = Run("metaflac", $"--show-tag={pName} ""{pFile}""").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).FirstOrDefault
+        Return If(lLine Is Nothing, "", lLine.Substring(lLine.IndexOf("=") + 1))
+    End Function
+
+    Friend Function CallPrivate(pTarget As Object, pName As String, ParamArray pArguments As Object()) As Object
+        Return pTarget.GetType().GetMethods(BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Instance).First(Function(m) m.Name = pName AndAlso m.GetParameters.Length = pArguments.Length).Invoke(pTarget, pArguments)
+    End Function
+
+    Friend Function GetPrivate(pTarget As Object, pName As String) As Object
+        Return pTarget.GetType().GetField(pName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(pTarget)
+    End Function
+
+    ''' <summary>A control the designer declared Private.</summary>
+    Friend Function Ctl(pForm As Object, pName As String) As Object
+        Return pForm.GetType().GetProperty(pName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(pForm)
+    End Function
+
+    Friend Sub SetPrivate(pTarget As Object, pName As String, pValue As Object)
+        pTarget.GetType().GetField(pName, BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(pTarget, pValue)
+    End Sub
+
+    ''' <summary>Lets the forms handle their messages until pDone holds (or the time is up).</summary>
+    Friend Sub PumpUntil(pDone As Func(Of Boolean), Optional pSeconds As Integer = 120)
+        Dim lUntil = DateTime.Now.AddSeconds(pSeconds)
+        While Not pDone() AndAlso DateTime.Now < lUntil
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+        Assert.True(pDone(), "timed out; messages: " & String.Join(" / ", Messages))
+    End Sub
+
+    ''' <summary>Clicks a button's handler as the screen would and waits for a message box containing pDoneText.</summary>
+    Friend Sub ClickAndWait(pForm As Form, pHandler As String, pDoneText As String, Optional pSeconds As Integer = 120)
+        Dim lCount = Messages.Count
+        CallPrivate(pForm, pHandler, Nothing, EventArgs.Empty)
+        PumpUntil(Function() Messages.Skip(lCount).Any(Function(m) m.Contains(pDoneText)), pSeconds)
+    End Sub
+
+    Friend Function ShowForm(Of T As {Form})(pForm As T) As T
+        pForm.Show()
+        Application.DoEvents()
+        Return pForm
+    End Function
+
+End Module
+
+''' <summary>The tests share the settings file and the Windows Forms thread: one at a time.</summary>
+<CollectionDefinition("AudioJobs2", DisableParallelization:=True)>
+Public Class AudioJobs2Collection
+End Class
