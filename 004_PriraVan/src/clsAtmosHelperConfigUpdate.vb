@@ -19,10 +19,10 @@ Friend Class clsAtmosHelperConfigUpdate
         UpgradeIsolatedStorageConfig = False
 
         Dim di As New IO.DirectoryInfo(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.LocalApplicationData), "IsolatedStorage"))
-        ' This query is deferred, so the search and sort run at the For Each inside the Try.
-        Dim fi As IEnumerable(Of FileInfo) = From file As FileInfo In di.EnumerateFiles("PriraVan1.config", SearchOption.AllDirectories) Order By file.LastWriteTime Descending        'config files, most recent first
-
         Try
+            ' EnumerateFiles already throws for a missing folder, so the query is made inside the Try.
+            Dim fi As IEnumerable(Of FileInfo) = From file As FileInfo In di.EnumerateFiles("PriraVan1.config", SearchOption.AllDirectories) Order By file.LastWriteTime Descending        'config files, most recent first
+
             Dim aux As Integer = 1
             For Each file In fi
                 ' Only the entry at position 2 is copied, and any older ones are ignored. With a

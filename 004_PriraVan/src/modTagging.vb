@@ -46,7 +46,7 @@ Module modTagging
 
                     .RemixedBy = lSourceTag.RemixedBy
                     Try
-                        .DiscSubtitle = GetString(lSourceTag.DiscSubtitle)
+                        .SetDiscSubtitle(GetString(lSourceTag.DiscSubtitle))
                     Catch ex As Exception
 
                     End Try

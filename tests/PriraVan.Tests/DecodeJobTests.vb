@@ -1,0 +1,53 @@
+''' <summary>
+''' P7: an Atmos stream decoded through the Dolby Reference Player (its gst-launch-1.0.exe stand-in
+''' in the output folder, gDolbyRefPlayerFolder) the way frmAtmosDecode runs it: clsAtmosFileDecoder,
+''' then clsWavConverter for the final 24-bit WAV; and the error path of a bad input file.
+''' </summary>
+<Collection("Forms")>
+Public Class DecodeJobTests
+
+    <Fact>
+    Public Sub P7_DecodesAnEac3StreamInAnMkvToA24BitWav()
+        Dim lFolder = NewFolder("p7")
+        Dim lStream = MakeAudio(Path.Combine(lFolder, "film.eac3"), 6, "eac3 -b:a 640k")
+        Dim lMkv = Path.Combine(lFolder, "film.mkv")
+        Run("ffmpeg", $"-v error -y -f lavfi -i testsrc=duration=6:size=160x120:rate=25 -i ""{lStream}"" -map 0 -map 1 -c:v libx264 -c:a copy ""{lMkv}""")
+        File.Delete(lStream)
+        ' The window lists the stream (audio stream 0, one video track before it) …
+        Dim lAudio = Assert.Single(GetMediaAudioStreamInfo(lMkv))
+        Assert.Contains("E-AC-3", lAudio.StreamInfo)
+        Assert.Equal(1, lAudio.VideoCount)
+
+        ' … and hands mkvextract the track number: stream number plus video tracks; config 7 = 5.1.
+        Dim lDecoder As New clsAtmosFileDecoder
+        Assert.True(Pump(lDecoder.DecodeFileAsync(lMkv, 0, "EAC3", lAudio.StreamNo + lAudio.VideoCount, lAudio.DialNorm, 7, 16)))
+        Dim lPeak = Pump(lDecoder.GetMaxPeakVolumeAsync(lMkv))
+        Assert.InRange(lPeak, -30D, 0D)
+
+        Dim lConverter As New clsWavConverter With {.FixedChannelGain = 0}
+        Dim lOutput = Pump(lConverter.CreateFinalOutputForDecodedWavs(lMkv, 0, lFolder, True, "5.1"))
+        Assert.Equal("film.wav", Path.GetFileName(lOutput))
+        Assert.Equal("pcm_s24le s32 6", Probe(Path.Combine(lFolder, "film.wav")))
+    End Sub
+
+    <Fact>
+    Public Sub ABadInputFileIsReportedAndNotDecoded()
+        Dim lFolder = NewFolder("bad")
+        Dim lBroken = Path.Combine(lFolder, "broken.eac3")
+        File.WriteAllText(lBroken, "this is not an E-AC-3 stream")
+        Dim lDecoder As New clsAtmosFileDecoder
+        Dim lErrors As New Concurrent.ConcurrentQueue(Of String)
+        AddHandler lDecoder.DecodeError, Sub(e) lErrors.Enqueue(e)
+
+        Pump(lDecoder.DecodeFileAsync(lBroken, 0, "EAC3", 0, "", 7, 16))
+        Assert.Contains("Atmos Decoder failed for: " & lBroken, lErrors)
+        Assert.Equal(-100D, Pump(lDecoder.GetMaxPeakVolumeAsync(lBroken)))
+
+        ' A type the decoder does not take is refused.
+        Assert.False(Pump(lDecoder.DecodeFileAsync(Path.Combine(lFolder, "music.flac"), 0, "EAC3", 0, "", 7, 16)))
+        Assert.Contains(lErrors, Function(e) e.StartsWith("File conversion Not supported"))
+        ' The window does not list a file without an Atmos or E-AC-3 stream.
+        Assert.Empty(GetMediaAudioStreamInfo(MakeAudio(Path.Combine(lFolder, "plain.wav"), 6)).Where(Function(s) s.StreamInfo.Contains("Atmos") Or s.StreamInfo.Contains("E-AC-3")))
+    End Sub
+
+End Class

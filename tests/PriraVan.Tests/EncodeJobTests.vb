@@ -1,0 +1,129 @@
+''' <summary>
+''' P3: a master file set encoded through dee.exe (the stand-in in the output folder), called the
+''' way DolbyEncodeBatchController hands a file to DolbyEncodeFileProcess (the window's own way in
+''' stays behind the licence check); DEE progress parsing and output naming. P10: the process
+''' queue window.
+''' </summary>
+<Collection("Forms")>
+Public Class EncodeJobTests
+
+    ''' <summary>Errors the encode jobs report, shown when a test fails.</summary>
+    Private Shared ReadOnly Errors As New Concurrent.ConcurrentQueue(Of String)
+
+    ''' <summary>A 12-channel master file set (as P2 writes it) for "Live Song.wav" in a new folder.</summary>
+    Private Shared Function MakeMasterSet(pEncodeName As String, ByRef pFolder As String) As String
+        pFolder = NewFolder("p3")
+        Dim lPrefix = "Live_Song_" & pEncodeName
+        MakeAudio(Path.Combine(pFolder, "Live Song.wav"), 12)
+        MakeAudio(Path.Combine(pFolder, lPrefix & ".atmos.audio"), 12, "pcm_s24le", "-f caf")
+        File.WriteAllLines(Path.Combine(pFolder, lPrefix & ".atmos"), {"master:", "    audio: " & lPrefix & ".atmos.audio", "sampleRate: 48000"})
+        Return lPrefix
+    End Function
+
+    Private Shared Function MakeJob(pFolder As String, pPrefix As String, pFormat As String, pOutputFile As String, pEncodeName As String) As FileEncodeSettings
+        Return New FileEncodeSettings With {
+            .FileName = Path.Combine(pFolder, "Live Song.wav"),
+            .EncodeFormat = pFormat,
+            .EncodeOutputFolder = pFolder,
+            .OutputFileNameNoExtension = pPrefix,
+            .OutputFileNameEncodeInfo = pEncodeName,
+            .DDEProperties = New clsDEEPproperties With {
+                .INPUTFILENAME = pPrefix & ".atmos", .INPUTPATH = """" & pFolder & """",
+                .OUTPUTFILENAME = pOutputFile, .OUTPUTPATH = """" & pFolder & """", .TEMPPATH = """" & Path.GetTempPath() & """",
+                .ENCODEFORMAT = "encode_to_dthd", .FRAMERATE = "25", .ENDTIME = "00:06.000", .DATARATE = "768", .OpimisedDATARATE = "false",
+                .DIALNORM = "-31", .DRCPROFILE = "film_standard", .PREPEND = "0", .Channels = 12}}
+    End Function
+
+    Private Shared Function MakeProcess(pJob As FileEncodeSettings, pProgress As Concurrent.ConcurrentQueue(Of Integer)) As DolbyEncodeFileProcess
+        Dim lControl As New utrlProcessProgress
+        Dim lHandle = lControl.Handle
+        AddHandler lControl.ProgressChanged, Sub(v) pProgress.Enqueue(v)
+        Dim lProcess As New DolbyEncodeFileProcess With {.ProcessProgressControl = lControl}
+        AddHandler lProcess.ProcessError, Sub(e) Errors.Enqueue(e)
+        lProcess.SetFileEncodeSettings(pJob)
+        lProcess.SetBatchEncoderSettingsings(New BatcheEncodeSettings With {
+            .DolbyEncoderFolder = AppContext.BaseDirectory, .OutputMKV = True, .OutputMP4 = True, .OutputM4A = True})
+        Return lProcess
+    End Function
+
+    <Fact>
+    Public Sub P3_EncodesAMasterToTrueHDAndWrapsItInMkvMp4AndM4a()
+        Dim lFolder As String = Nothing
+        Dim lPrefix = MakeMasterSet("TrueHD_7.1.4", lFolder)
+        Dim lProgress As New Concurrent.ConcurrentQueue(Of Integer)
+        Dim lProcess = MakeProcess(MakeJob(lFolder, lPrefix, "Dolby TrueHD", lPrefix & ".mlp", "TrueHD_7.1.4"), lProgress)
+
+        Assert.True(Pump(lProcess.StartProcess()), String.Join(vbLf, Errors))
+
+        Assert.StartsWith("truehd", Probe(Path.Combine(lFolder, lPrefix & ".mlp")))
+        ' Output naming: the source name with " (encode info)" and the container's extension.
+        For Each lExtension In {".mkv", ".mp4", ".m4a"}
+            Assert.StartsWith("truehd", Probe(Path.Combine(lFolder, "Live Song (TrueHD 7.1.4)" & lExtension)))
+        Next
+        ' The master set is removed once encoded.
+        Assert.False(File.Exists(Path.Combine(lFolder, lPrefix & ".atmos.audio")))
+        Assert.Equal(100, lProgress.Last)
+    End Sub
+
+    <Fact>
+    Public Sub DeeProgressLinesMoveTheJobsProgress()
+        Dim lProgress As New Concurrent.ConcurrentQueue(Of Integer)
+        Dim lProcess = MakeProcess(MakeJob(Work, "x", "Dolby TrueHD", "x.mlp", "x"), lProgress)
+        For Each lLine In {"Encoding x.atmos.audio", "Overall progress: 42.5%", "Overall progress: 7.0%", "Overall progress: n/a%"}
+            Dim lArgs = Activator.CreateInstance(GetType(DataReceivedEventArgs), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {lLine}, Nothing)
+            CallPrivate(lProcess, "OnDataReceived", Nothing, lArgs)
+        Next
+        ' The job hands each value to its progress control on the window thread.
+        Pump(Task.Delay(300).ContinueWith(Function(t) True))
+        Assert.Equal({42, 7}, lProgress.ToArray)
+    End Sub
+
+    <Fact>
+    Public Sub DolbyDigitalPlusOnlineEndsAsAnEac3StreamNamedAfterTheSource()
+        Dim lFolder As String = Nothing
+        Dim lPrefix = MakeMasterSet("DDP_768_7.1.4", lFolder)
+        Dim lProcess = MakeProcess(MakeJob(lFolder, lPrefix, "Dolby Digital Plus (Online)", lPrefix & ".mp4", "DDP_768_7.1.4"), New Concurrent.ConcurrentQueue(Of Integer))
+
+        Assert.True(Pump(lProcess.StartProcess()), String.Join(vbLf, Errors))
+
+        Assert.StartsWith("eac3", Probe(Path.Combine(lFolder, "Live Song (DDP 768 7.1.4).eac3")))
+        Assert.False(File.Exists(Path.Combine(lFolder, lPrefix & ".mp4")))
+    End Sub
+
+    <Fact>
+    Public Sub AnUnknownFormatIsNotEncoded()
+        Dim lFolder As String = Nothing
+        Dim lPrefix = MakeMasterSet("X", lFolder)
+        Dim lErrors As New Concurrent.ConcurrentQueue(Of String)
+        Dim lProcess As New DolbyEncodeFileProcess
+        AddHandler lProcess.ProcessError, Sub(e) lErrors.Enqueue(e)
+        lProcess.SetFileEncodeSettings(MakeJob(lFolder, lPrefix, "Dolby Digital", lPrefix & ".ac3", "X"))
+
+        Assert.False(Pump(lProcess.StartProcess()))
+        Assert.Contains("Encoding Format not supported: Dolby Digital", lErrors)
+    End Sub
+
+    <Fact>
+    Public Sub P10_TheQueueWindowShowsEachJobsProgressToTheEnd()
+        Dim lFolder As String = Nothing
+        Dim lPrefix = MakeMasterSet("TrueHD_7.1.4", lFolder)
+        Dim lController As New DolbyEncodeBatchController With {.NoOfEncodesToRun = 1}
+        Dim lDone As New TaskCompletionSource(Of Boolean)
+        AddHandler lController.BatchCompleted, Sub(c) lDone.TrySetResult(c)
+
+        lController.AddFileEncodeSettings(MakeJob(lFolder, lPrefix, "Dolby TrueHD", lPrefix & ".mlp", "TrueHD_7.1.4"))
+        lController.AddBatchEncodeSettings(New BatcheEncodeSettings With {.DolbyEncoderFolder = AppContext.BaseDirectory})
+
+        Assert.False(Pump(lDone.Task))
+        Dim lQueue = System.Windows.Forms.Application.OpenForms.OfType(Of frmProcessQueue).Single
+        Try
+            Assert.Equal("Atmos Encoding Queue", lQueue.Text)
+            Dim lJobs = DirectCast(GetPrivate(lQueue, "_QueueProgressControls"), utrlProcessProgress())
+            Assert.Equal(100, Assert.Single(lJobs).Progress)
+            Assert.True(File.Exists(Path.Combine(lFolder, lPrefix & ".mlp")))
+        Finally
+            lQueue.Dispose()
+        End Try
+    End Sub
+
+End Class

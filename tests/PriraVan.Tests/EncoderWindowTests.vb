@@ -1,0 +1,114 @@
+''' <summary>
+''' Jobs of the encoder window (frmAtmosEncode): P1 encode list, P2 Atmos master file sets, P5
+''' channel layouts, P6 wrapping .mlp files, P9 decoded files handed to the encoder; and the rules
+''' they rest on (channel-layout choice, the DEE licence refusal).
+''' </summary>
+<Collection("Forms")>
+Public Class EncoderWindowTests
+
+    <Fact>
+    Public Sub P1_BuildsTheEncodeListFromAFolderLeavingOutStereoFiles()
+        Dim lFolder = NewFolder("p1")
+        MakeAudio(Path.Combine(lFolder, "concert 712.wav"), 10)
+        MakeAudio(Path.Combine(lFolder, "stereo.wav"), 2)
+        File.WriteAllText(Path.Combine(lFolder, "notes.txt"), "not audio")
+        Using lForm = ShowEncoderWindow()
+            CallPrivate(lForm, "ImportFolderFiles", New DirectoryInfo(lFolder), False)
+
+            Dim lRow = Assert.Single(GridRows(lForm))
+            Assert.Equal("concert 712.wav", lRow("FileName"))
+            Assert.Equal("10", lRow("Channels"))
+            Assert.Equal("48000", lRow("Rate"))
+            Assert.Equal("24", lRow("BitDepth"))
+            Assert.Equal("00:06.000", lRow("Duration"))
+            Assert.True(lForm.btnCreate.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub P2_CreatesAnAtmosMasterFileSetFromAWavAndAChannelLayout()
+        Dim lFolder = NewFolder("p2")
+        MakeAudio(Path.Combine(lFolder, "Song. One.wav"), 12)
+        Using lForm = ShowEncoderWindow()
+            lForm.cboChannelLayouts.Text = "7.1.4"
+            lForm.cboFormat.Text = "Dolby TrueHD"
+            lForm.cboFrameRate.Text = "25"
+            lForm.cboOutputFolder.Text = "Under Source in Sub-Folder"
+            lForm.chkUseDolbyDEE.Checked = False
+
+            Assert.True(Pump(DirectCast(CallPrivate(lForm, "DoFileProcessAsync", "Song. One.wav", lFolder, 48000, 24, 12, "00:06.000", False), Task(Of Boolean))))
+
+            ' Output naming: ". " and spaces become "_", then the encode name (format and layout).
+            Dim lPrefix = Path.Combine(lFolder, "AtmosEncoded", "Song_One_TrueHD_7.1.4")
+            Assert.Equal("pcm_s24le s32 12", Probe(lPrefix & ".atmos.audio"))
+            Assert.True(File.Exists(lPrefix & ".atmos.metadata"))
+            Assert.True(File.Exists(lPrefix & ".atmos.dbmd"))
+            Dim lMaster = File.ReadAllLines(lPrefix & ".atmos")
+            Assert.Contains("    audio: Song_One_TrueHD_7.1.4.atmos.audio", lMaster)
+            Assert.Contains("    metadata: Song_One_TrueHD_7.1.4.atmos.metadata", lMaster)
+            Assert.Contains("    fps: 25", lMaster)
+            Assert.Contains("sampleRate: 48000", lMaster)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub P5_ChannelLayoutsComeFromTheZipBesideTheProgram()
+        Using lForm = ShowEncoderWindow()
+            Dim lLayouts = lForm.cboChannelLayouts.Properties.Items.Cast(Of Object).Select(Function(i) i.ToString).ToList
+            Assert.Contains("7.1.4", lLayouts)
+            Assert.Contains("9.1.6", lLayouts)
+            Dim lFolder = CStr(GetPrivate(lForm, "_ChannelLayoutDefsFolder"))
+            Assert.True(File.Exists(Path.Combine(lFolder, "Version2.txt")))
+            Assert.True(File.Exists(Path.Combine(lFolder, "7.1.4", "output.atmos")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ChannelLayoutMustMatchEveryFilesChannelCount()
+        Dim lFolder = NewFolder("layout")
+        MakeAudio(Path.Combine(lFolder, "twelve.wav"), 12)
+        Using lForm = ShowEncoderWindow()
+            CallPrivate(lForm, "ImportFolderFiles", New DirectoryInfo(lFolder), False)
+            For Each lLayoutCase In {("7.1.4", True), ("5.1.4", False), ("9.1.6", False), ("", False)}
+                lForm.cboChannelLayouts.Text = lLayoutCase.Item1
+                Assert.Equal(lLayoutCase.Item2, CBool(CallPrivate(lForm, "IsCheckValidChannelCountOk")))
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeeFolderWithoutALicenceFileIsRefused()
+        ' The stand-in dee.exe sits in the test output folder, with no licence file beside it.
+        Assert.True(File.Exists(Path.Combine(AppContext.BaseDirectory, "dee.exe")))
+        Using lForm = ShowEncoderWindow()
+            Assert.False(CBool(CallPrivate(lForm, "IsThereALicenseFileInDeeFolder", AppContext.BaseDirectory)))
+            Assert.False(CBool(CallPrivate(lForm, "IsThereALicenseFileInDeeFolder", Path.Combine(Work, "no-such-folder"))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub P6_WrapsAnMlpStreamIntoMkvMp4AndM4a()
+        Dim lFolder = NewFolder("p6")
+        MakeAudio(Path.Combine(lFolder, "live_set.mlp"), 6, "truehd -strict -2", "-f truehd")
+        Using lForm = ShowEncoderWindow()
+            lForm.chkOutputMKV.Checked = True
+            lForm.chkOutputMP4.Checked = True
+            lForm.chkOutputM4A.Checked = True
+            Assert.True(CBool(CallPrivate(lForm, "ConvertFileProcess", "live_set.mlp", lFolder, False)))
+        End Using
+        For Each lExtension In {".mkv", ".mp4", ".m4a"}
+            Assert.StartsWith("truehd s32 6", Probe(Path.Combine(lFolder, "EncodedFiles", "live set" & lExtension)))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub P9_AFileFromTheDecoderIsAddedToTheEncodeList()
+        Dim lFolder = NewFolder("p9")
+        Dim lDecoded = MakeAudio(Path.Combine(lFolder, "decoded.wav"), 12)
+        Using lForm = ShowEncoderWindow()
+            CallPrivate(lForm, "frmDecoder_AddFileToEncoder", New FileInfo(lDecoded))
+            Assert.Equal("decoded.wav", Assert.Single(GridRows(lForm))("FileName"))
+        End Using
+    End Sub
+
+End Class
