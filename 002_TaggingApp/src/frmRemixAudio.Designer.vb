@@ -69,9 +69,9 @@ Partial Class frmRemixAudio
     Friend WithEvents chk5pt1SidesToBLBR As DevExpress.XtraEditors.CheckEdit
     Friend WithEvents chkQuadSidesToBLBR As DevExpress.XtraEditors.CheckEdit
 
-    Private mSupportedTaggingFileMediaTypes As String
-    Private mSupportedTaggingFileMediaTypesALL As String
-    Private mSupportedTaggingFileMediaTypesNODSF As String
+    Private mSupportedTaggingFileMediaTypes As String = "*.flac *.dsf *.mp3 *.aac *.ape *.wav *.wavpack *.mp4 *.m4a *.wma"
+    Private mSupportedTaggingFileMediaTypesALL As String = "*.flac *.dsf *.mp3 *.aac *.ape *.wav *.wavpack *.mp4 *.m4a *.wma"
+    Private mSupportedTaggingFileMediaTypesNODSF As String = "*.flac *.mp3 *.aac *.ape *.wav *.wavpack *.mp4 *.m4a *.wma"
     Private mStopProcessing As Boolean
     Public Event UpdateGridWithNewRecord As UpdateGridWithNewRecordEventHandler
     Public Event UpdateLabel1 As UpdateLabel1EventHandler

@@ -60,7 +60,7 @@ Friend Module AudioJobs2Media
         Return pFile
     End Function
 
-    ''' <summary>"channels layout rate duration" of the first audio stream, e.g. "6 5.1 48000 3".</summary>
+    ''' <summary>"rate channels layout duration" of the first audio stream, e.g. "48000 6 5.1 3".</summary>
     Friend Function Probe(pFile As String) As String
         Dim lOut = Run("ffprobe", $"-v error -select_streams a:0 -show_entries stream=channels,channel_layout,sample_rate:format=duration -of default=nw=1:nk=1 ""{pFile}""").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
         Return String.Join(" ", lOut.Take(3)) & " " & Math.Round(Double.Parse(lOut(3), Globalization.CultureInfo.InvariantCulture)).ToString
