@@ -517,11 +517,12 @@ Namespace DevExpress.XtraDiagram
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             MyBase.OnMouseDown(e)
             Focus()
-            _selected = ConnectorAt(e.Location)
-            If _selected Is Nothing AndAlso e.Button = MouseButtons.Left AndAlso OptionsBehavior.ActiveTool Is OptionsBehavior.ConnectorTool Then
+            ' With the connector tool a press on an item that takes a begin point starts a connector; elsewhere it selects a connector.
+            If e.Button = MouseButtons.Left AndAlso OptionsBehavior.ActiveTool Is OptionsBehavior.ConnectorTool Then
                 _dragFrom = FindAttachable(e.Location, True)
                 _dragPoint = e.Location
             End If
+            _selected = If(_dragFrom Is Nothing, ConnectorAt(e.Location), Nothing)
             Invalidate()
         End Sub
 
