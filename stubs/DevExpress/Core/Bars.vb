@@ -1060,7 +1060,13 @@ Namespace DevExpress.XtraBars
     ''' <summary>Pop-up menu of links; shown as a ContextMenuStrip.</summary>
     Public Class PopupMenu
         Inherits Component
-        Implements IBarLinksHolder
+        Implements IBarLinksHolder, ISupportInitialize
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
 
         Private ReadOnly _links As New BarItemLinkCollection
         Private ReadOnly _info As LinksInfo

@@ -408,6 +408,13 @@ Namespace DevExpress.XtraEditors
     ''' <summary>Group box with a caption (GroupBox).</summary>
     Public Class GroupControl
         Inherits GroupBox
+        Implements ISupportInitialize
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
 
         Public ReadOnly Property Appearance As New AppearanceObject
         Public ReadOnly Property AppearanceCaption As New AppearanceObject
@@ -428,6 +435,13 @@ Namespace DevExpress.XtraEditors
     ''' <summary>Panel; BorderStyle takes the original's border kinds.</summary>
     Public Class PanelControl
         Inherits Panel
+        Implements ISupportInitialize
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
 
         Public ReadOnly Property Appearance As New AppearanceObject
         Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
@@ -651,6 +665,13 @@ Namespace DevExpress.XtraEditors
     ''' <summary>Box that shows an SVG picture in the original; the picture is kept, the box stays blank.</summary>
     Public Class SvgImageBox
         Inherits Control
+        Implements ISupportInitialize
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
         Public Property SvgImage As DevExpress.Utils.Svg.SvgImage
         Public Property SizeMode As Integer
     End Class

@@ -1387,7 +1387,7 @@ Namespace DevExpress.XtraEditors
         End Sub
 
         Private Sub LayoutButtons()
-            If _buttons.Count = 0 Then Return
+            If _buttons Is Nothing OrElse _buttons.Count = 0 Then Return
             Dim cols = If(Properties.Columns > 0, Properties.Columns, _buttons.Count)
             Dim rows = CInt(Math.Ceiling(_buttons.Count / cols))
             Dim w = Math.Max(1, InnerControl.ClientSize.Width \ cols)

@@ -11,6 +11,13 @@ Namespace DevExpress.XtraEditors
     ''' <summary>List box (ListBox). With item templates, each item shows the text of its template fields.</summary>
     Public Class ListBoxControl
         Inherits ListBox
+        Implements ISupportInitialize
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
 
         Public ReadOnly Property Appearance As New AppearanceObject
         Public ReadOnly Property AppearanceSelected As New AppearanceObject

@@ -387,7 +387,7 @@ Namespace DevExpress.XtraBars.Alerter
         Public Property AllowHtmlText As Boolean
         Public Property FormLocation As Integer
         Public Property FormShowingEffect As Integer
-        Public Property HtmlTemplate As New Object
+        Public ReadOnly Property HtmlTemplate As New DevExpress.Utils.Html.HtmlTemplate
         Public ReadOnly Property AppearanceCaption As New AppearanceObject
         Public ReadOnly Property AppearanceText As New AppearanceObject
 
@@ -832,6 +832,16 @@ Namespace DevExpress.XtraSplashScreen
 
         Public Sub SetWaitFormDescription(description As String)
         End Sub
+    End Class
+
+End Namespace
+
+Namespace DevExpress.Utils.Html
+
+    ''' <summary>HTML/CSS template text of an alert window (kept; the stand-in shows plain text).</summary>
+    Public Class HtmlTemplate
+        Public Property Template As String = ""
+        Public Property Styles As String = ""
     End Class
 
 End Namespace
