@@ -316,13 +316,14 @@ Public Class frmShowAlbumArt
         cboAlbumArtist.Properties.Items.Add(ArtistRec)
     End Sub
     ''' <summary>
-    ''' Releases go into _ReleaseList, not into lbxReleases.Items directly.
+    ''' Releases go into _ReleaseList and into the release list the search fills.
     ''' </summary>
     Private Sub MusicBrainzLookup_ReleaseFound(pArtist As String, pReleaseName As String, pDate As String, pFormat As String, pID As String, pReleaseGroupID As String, pArtistID As String) Handles MusicBrainzLookup.ReleaseFound
         lbxReleases.Enabled = True
         _ArtistID = pArtistID
         Dim rel As New clsListBoxRelease With {.ReleaseName = pReleaseName, .ReleaseDate = pDate, .Type = pFormat, .ReleaseID = pID, .ReleaseGroupID = pReleaseGroupID}
         _ReleaseList.Add(rel)
+        lbxReleases.Items.Add(rel)
     End Sub
 
 
@@ -650,7 +651,7 @@ Public Class frmShowAlbumArt
                             Try
                                 If pImage IsNot Nothing Then
                                     Dim pSize As String = "Web (" & pImage.Height.ToString & "x" & pImage.Width.ToString & ")"
-                                    Dim pItem As New GalleryItem(pImage, pSize, "Fanart.Tv")
+                                    Dim pItem As New GalleryItem(New Bitmap(pImage), pSize, "Fanart.Tv")
                                     pItem.Tag = "Download"
                                     GalleryControl1.Gallery.Groups(0).Items.Add(pItem)
                                 End If
@@ -671,7 +672,7 @@ Public Class frmShowAlbumArt
                             Try
                                 If pImage IsNot Nothing Then
                                     Dim pSize As String = "Web (" & pImage.Height.ToString & "x" & pImage.Width.ToString & ")"
-                                    Dim pItem As New GalleryItem(pImage, pSize, "Fanart.Tv")
+                                    Dim pItem As New GalleryItem(New Bitmap(pImage), pSize, "Fanart.Tv")
                                     pItem.Tag = "Download"
                                     GalleryControl1.Gallery.Groups(1).Items.Add(pItem)
                                 End If

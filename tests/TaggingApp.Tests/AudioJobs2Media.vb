@@ -34,6 +34,29 @@ Friend Module AudioJobs2Media
         Next
     End Sub
 
+    Private mService As Process
+
+    ''' <summary>
+    ''' Starts the local web stand-in (MusicBrainz, fanart.tv, images) from the repository's
+    ''' stubs/StubService build on a port of its own, and points the clients at it.
+    ''' </summary>
+    Friend Sub StartStubService()
+        If mService IsNot Nothing Then Exit Sub
+        Dim lFolder = New DirectoryInfo(AppContext.BaseDirectory)
+        Dim lExe As String = ""
+        While lFolder IsNot Nothing AndAlso lExe = ""
+            Dim lCandidate = Path.Combine(lFolder.FullName, "stubs", "StubService", "bin", "Debug", "net48", "StubService.exe")
+            If File.Exists(lCandidate) Then lExe = lCandidate
+            lFolder = lFolder.Parent
+        End While
+        If lExe = "" Then lExe = "/work/main/stubs/StubService/bin/Debug/net48/StubService.exe"
+        Dim lPort = 18000 + Process.GetCurrentProcess.Id Mod 1000
+        Environment.SetEnvironmentVariable("MMH_STUB_SERVICE_URL", $"http://127.0.0.1:{lPort}/")
+        mService = Process.Start(New ProcessStartInfo("mono", $"""{lExe}"" --port {lPort}") With {.UseShellExecute = False})
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If Not mService.HasExited Then mService.Kill()
+        Threading.Thread.Sleep(3000)
+    End Sub
+
     Friend Function NewFolder(pName As String) As String
         Return Directory.CreateDirectory(Path.Combine(Work, pName & "-" & Guid.NewGuid().ToString("N").Substring(0, 6), pName)).FullName
     End Function
