@@ -143,6 +143,8 @@ Partial Public Class frmMediaFileChapterEditor
             lSaveAsMKV = .SaveAsMKV
             'Preserve filename amendment eg (2.0 Stereo)
             lFileName = .OutputFileName
+            ' The new file goes beside the source under the name from the dialog.
+            lOutputFileName = Path.Combine(lSourceFolder, lFileName & If(lSaveAsMKV, ".mkv", ".mka"))
 
             ' For .mka or video-less input only the chapter option is saved to config; the .mkv
             ' branch saves only the video option and keeps the chapter option in memory.
