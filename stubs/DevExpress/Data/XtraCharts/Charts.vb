@@ -58,6 +58,13 @@ Namespace DevExpress.XtraCharts
 
     ''' <summary>Any part of a chart; TypeNameSerializable names its kind.</summary>
     Public Class ChartElement
+        ''' <summary>Raised when a shown setting of any chart element changes, so the charts draw again.</summary>
+        Friend Shared Event ElementChanged As EventHandler
+
+        Protected Sub NotifyChanged()
+            RaiseEvent ElementChanged(Me, EventArgs.Empty)
+        End Sub
+
         Public Overridable ReadOnly Property TypeNameSerializable As String
             Get
                 Return [GetType]().Name
@@ -399,8 +406,17 @@ Namespace DevExpress.XtraCharts
             Me.Name = name
             Me.AxisValue = axisValue
         End Sub
+        Private _axisValue As Object
         Public Property Name As String = ""
         Public Property AxisValue As Object
+            Get
+                Return _axisValue
+            End Get
+            Set(value As Object)
+                _axisValue = value
+                NotifyChanged()
+            End Set
+        End Property
         Public Property Color As Color = Color.Tomato
         Public Property Visible As Boolean = True
     End Class
@@ -469,11 +485,38 @@ Namespace DevExpress.XtraCharts
         Inherits ChartElement
         Public Property Name As String = ""
         Public Property PaneID As Integer
+        Private _borderVisible As Boolean = True
+        Private _borderColor As Color = Color.Empty
+        Private _visibility As ChartElementVisibility = ChartElementVisibility.Visible
         Public ReadOnly Property Title As New PaneTitle
-        Public Property BorderVisible As Boolean = True
-        Public Property BorderColor As Color = Color.Empty
+        Public Property BorderVisible As Boolean
+            Get
+                Return _borderVisible
+            End Get
+            Set(value As Boolean)
+                _borderVisible = value
+                NotifyChanged()
+            End Set
+        End Property
+        Public Property BorderColor As Color
+            Get
+                Return _borderColor
+            End Get
+            Set(value As Color)
+                _borderColor = value
+                NotifyChanged()
+            End Set
+        End Property
         Public Property BackColor As Color = Color.Empty
-        Public Property Visibility As ChartElementVisibility = ChartElementVisibility.Visible
+        Public Property Visibility As ChartElementVisibility
+            Get
+                Return _visibility
+            End Get
+            Set(value As ChartElementVisibility)
+                _visibility = value
+                NotifyChanged()
+            End Set
+        End Property
         Public Property Visible As Boolean
             Get
                 Return Visibility = ChartElementVisibility.Visible
@@ -618,6 +661,16 @@ Namespace DevExpress.XtraCharts
             DoubleBuffered = True
             BackColor = Color.White
             SetStyle(ControlStyles.ResizeRedraw Or ControlStyles.AllPaintingInWmPaint Or ControlStyles.UserPaint, True)
+            AddHandler ChartElement.ElementChanged, AddressOf OnElementChanged
+        End Sub
+
+        Private Sub OnElementChanged(sender As Object, e As EventArgs)
+            If IsHandleCreated AndAlso Not IsDisposed Then DataChanged()
+        End Sub
+
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            RemoveHandler ChartElement.ElementChanged, AddressOf OnElementChanged
+            MyBase.Dispose(disposing)
         End Sub
 
         Public ReadOnly Property Series As SeriesCollection
@@ -674,8 +727,17 @@ Namespace DevExpress.XtraCharts
             Invalidate()
         End Sub
 
+        Private _redrawQueued As Boolean
+
+        ''' <summary>Draws again soon (once for many changes; callable from any thread).</summary>
         Friend Sub DataChanged()
-            If IsHandleCreated Then BeginInvoke(New MethodInvoker(AddressOf Invalidate)) Else Invalidate()
+            If Not IsHandleCreated Then Return
+            If _redrawQueued Then Return
+            _redrawQueued = True
+            BeginInvoke(New MethodInvoker(Sub()
+                                              _redrawQueued = False
+                                              Invalidate()
+                                          End Sub))
         End Sub
 
         Private Function PaneOf(s As Series, d As XYDiagram2D) As XYDiagramPaneBase
