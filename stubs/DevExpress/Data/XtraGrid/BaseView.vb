@@ -610,6 +610,11 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         Private Sub OnListChanged(sender As Object, e As ListChangedEventArgs)
             If _filling Then Return
+            ' A list changed by another thread is shown again on the grid's own thread.
+            If GridControl IsNot Nothing AndAlso GridControl.IsHandleCreated AndAlso GridControl.InvokeRequired Then
+                GridControl.BeginInvoke(New MethodInvoker(AddressOf RefreshData))
+                Return
+            End If
             Select Case e.ListChangedType
                 Case ListChangedType.ItemChanged
                     Dim h = Order.IndexOf(e.NewIndex)
@@ -1217,7 +1222,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             Dim n = If(_list Is Nothing, 0, _list.Count)
             Dim all = Enumerable.Range(0, n)
             If FindFilterText <> "" Then all = all.Where(AddressOf MatchesFind).ToList()
-            Dim sorts = SortInfo.Cast(Of GridColumnSortInfo).Where(Function(s) s.Column IsNot Nothing AndAlso s.SortOrder <> ColumnSortOrder.None).ToList()
+            Dim sorts = SortInfo.Cast(Of GridColumnSortInfo).Where(Function(s) s.Column IsNot Nothing AndAlso s.SortOrder <> ColumnSortOrder.None AndAlso Columns.Contains(s.Column)).ToList()
             If sorts.Count = 0 Then
                 Order = all.ToList()
                 Return
