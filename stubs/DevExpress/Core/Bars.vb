@@ -811,7 +811,10 @@ Namespace DevExpress.XtraBars
             End Get
             Set(value As Boolean)
                 _visible = value
-                If Strip IsNot Nothing Then Strip.Visible = value
+                If Strip IsNot Nothing Then
+                    Strip.Visible = value
+                    TryCast(Strip.Parent, BarDockControl)?.FitToStrips()
+                End If
             End Set
         End Property
 
@@ -977,6 +980,7 @@ Namespace DevExpress.XtraBars
             End If
             strip.Visible = bar.Visible
             strip.Text = bar.Text
+            strip.Tag = bar
             FillItems(strip.Items, bar.ItemLinks, isMenu)
             bar.Strip = strip
             host.Controls.Add(strip)
@@ -1037,7 +1041,7 @@ Namespace DevExpress.XtraBars
         End Property
 
         Friend Sub FitToStrips()
-            Dim strips = Controls.OfType(Of ToolStrip)().Where(Function(s) s.Visible).ToList()
+            Dim strips = Controls.OfType(Of ToolStrip)().Where(Function(s) TypeOf s.Tag IsNot Bar OrElse DirectCast(s.Tag, Bar).Visible).ToList()
             If Dock = DockStyle.Top OrElse Dock = DockStyle.Bottom Then
                 Height = strips.Sum(Function(s) s.PreferredSize.Height)
             Else

@@ -263,6 +263,8 @@ Namespace DevExpress.XtraEditors
         Protected Overrides Sub OnCreateControl()
             MyBase.OnCreateControl()
             If _inner IsNot Nothing Then ApplyProperties()
+            ' Mono sizes a multi-line text box to one line when its window is made inside a plain Control; lay out again.
+            PerformLayout()
         End Sub
 
         Public Shadows Function Focus() As Boolean
@@ -424,13 +426,17 @@ Namespace DevExpress.XtraEditors
             MyBase.ApplyProperties()
             Dim tb = TryCast(InnerControl, TextBox)
             If tb Is Nothing Then Return
-            tb.ReadOnly = Properties.ReadOnly
-            tb.MaxLength = If(Properties.MaxLength > 0, Properties.MaxLength, 32767)
-            tb.CharacterCasing = Properties.CharacterCasing
-            tb.UseSystemPasswordChar = Properties.UseSystemPasswordChar
-            If Properties.PasswordChar <> ChrW(0) Then tb.PasswordChar = Properties.PasswordChar
-            tb.TextAlign = ToHorizontal(Properties.Appearance.TextOptions.HAlignment)
-            tb.BorderStyle = If(Properties.BorderStyle = BorderStyles.NoBorder, System.Windows.Forms.BorderStyle.None, System.Windows.Forms.BorderStyle.FixedSingle)
+            ' Only changed settings are set: Mono re-lays out a text box on some of these setters.
+            If tb.ReadOnly <> Properties.ReadOnly Then tb.ReadOnly = Properties.ReadOnly
+            Dim maxLength = If(Properties.MaxLength > 0, Properties.MaxLength, 32767)
+            If tb.MaxLength <> maxLength Then tb.MaxLength = maxLength
+            If tb.CharacterCasing <> Properties.CharacterCasing Then tb.CharacterCasing = Properties.CharacterCasing
+            If tb.UseSystemPasswordChar <> Properties.UseSystemPasswordChar Then tb.UseSystemPasswordChar = Properties.UseSystemPasswordChar
+            If Properties.PasswordChar <> ChrW(0) AndAlso tb.PasswordChar <> Properties.PasswordChar Then tb.PasswordChar = Properties.PasswordChar
+            Dim align = ToHorizontal(Properties.Appearance.TextOptions.HAlignment)
+            If tb.TextAlign <> align Then tb.TextAlign = align
+            Dim border = If(Properties.BorderStyle = BorderStyles.NoBorder, System.Windows.Forms.BorderStyle.None, System.Windows.Forms.BorderStyle.FixedSingle)
+            If tb.BorderStyle <> border Then tb.BorderStyle = border
         End Sub
 
         Protected ReadOnly Property TextBox As TextBoxBase
@@ -537,7 +543,7 @@ Namespace DevExpress.XtraEditors
 
         Protected Overrides Function CreateInnerControl() As Control
             Dim tb = DirectCast(MyBase.CreateInnerControl(), TextBox)
-            tb.Multiline = True : tb.AcceptsReturn = True : tb.ScrollBars = ScrollBars.Vertical : tb.WordWrap = True
+            tb.Multiline = True : tb.AutoSize = False : tb.AcceptsReturn = True : tb.ScrollBars = ScrollBars.Vertical : tb.WordWrap = True
             Return tb
         End Function
 
@@ -556,10 +562,10 @@ Namespace DevExpress.XtraEditors
         Protected Overrides Sub ApplyProperties()
             MyBase.ApplyProperties()
             Dim tb = DirectCast(InnerControl, TextBox)
-            tb.WordWrap = Properties.WordWrap
-            tb.ScrollBars = Properties.ScrollBars
-            tb.AcceptsTab = Properties.AcceptsTab
-            tb.AcceptsReturn = Properties.AcceptsReturn
+            If tb.WordWrap <> Properties.WordWrap Then tb.WordWrap = Properties.WordWrap
+            If tb.ScrollBars <> Properties.ScrollBars Then tb.ScrollBars = Properties.ScrollBars
+            If tb.AcceptsTab <> Properties.AcceptsTab Then tb.AcceptsTab = Properties.AcceptsTab
+            If tb.AcceptsReturn <> Properties.AcceptsReturn Then tb.AcceptsReturn = Properties.AcceptsReturn
         End Sub
 
         ''' <summary>Layout information (nothing to compute in the stand-in).</summary>
