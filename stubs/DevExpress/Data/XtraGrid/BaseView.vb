@@ -620,7 +620,7 @@ Namespace DevExpress.XtraGrid.Views.Base
                     Dim h = Order.IndexOf(e.NewIndex)
                     If h >= 0 AndAlso UpdateLock = 0 AndAlso Not NeedsResort(h) Then RefreshRow(h) Else RefreshData()
                 Case ListChangedType.ItemAdded
-                    If UpdateLock = 0 AndAlso SortInfo.Count = 0 AndAlso e.NewIndex = _list.Count - 1 AndAlso Order.Count = _list.Count - 1 AndAlso Grid IsNot Nothing Then
+                    If UpdateLock = 0 AndAlso SortInfo.Count = 0 AndAlso GroupStarts.Count = 0 AndAlso e.NewIndex = _list.Count - 1 AndAlso Order.Count = _list.Count - 1 AndAlso Grid IsNot Nothing Then
                         Order.Add(e.NewIndex)
                         AppendGridRow(Order.Count - 1)
                     Else
@@ -637,6 +637,7 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         ''' <summary>True when a changed row no longer sits between its neighbours in the sort order.</summary>
         Private Function NeedsResort(h As Integer) As Boolean
+            If GroupedColumns().Count > 0 Then Return True
             If SortInfo.Count = 0 Then Return False
             Return (h > 0 AndAlso CompareListRows(Order(h - 1), Order(h)) > 0) OrElse (h < Order.Count - 1 AndAlso CompareListRows(Order(h), Order(h + 1)) > 0)
         End Function
@@ -1222,9 +1223,13 @@ Namespace DevExpress.XtraGrid.Views.Base
             Dim n = If(_list Is Nothing, 0, _list.Count)
             Dim all = Enumerable.Range(0, n)
             If FindFilterText <> "" Then all = all.Where(AddressOf MatchesFind).ToList()
-            Dim sorts = SortInfo.Cast(Of GridColumnSortInfo).Where(Function(s) s.Column IsNot Nothing AndAlso s.SortOrder <> ColumnSortOrder.None AndAlso Columns.Contains(s.Column)).ToList()
+            ' Grouped columns sort first (so each group's rows are together), then the sort columns.
+            Dim grouped = GroupedColumns()
+            Dim sorts = grouped.Select(Function(c) New GridColumnSortInfo(c, If(c.SortOrder = ColumnSortOrder.None, ColumnSortOrder.Ascending, c.SortOrder))).ToList()
+            sorts.AddRange(SortInfo.Cast(Of GridColumnSortInfo).Where(Function(s) s.Column IsNot Nothing AndAlso s.SortOrder <> ColumnSortOrder.None AndAlso Columns.Contains(s.Column) AndAlso Not grouped.Contains(s.Column)))
             If sorts.Count = 0 Then
                 Order = all.ToList()
+                BuildGroups(grouped)
                 Return
             End If
             Dim cache As New Dictionary(Of GridColumn, Object())
@@ -1244,7 +1249,47 @@ Namespace DevExpress.XtraGrid.Views.Base
                     Next
                     Return 0
                 End Function)).ToList()
+            BuildGroups(grouped)
         End Sub
+
+        ' ---- groups: rows with the same value in the (first) grouped column; group row handles are -1, -2, … ----
+
+        Friend GroupStarts As New List(Of Integer)
+        Friend GroupKeys As New List(Of Object)
+
+        Friend Function GroupedColumns() As List(Of GridColumn)
+            Return Columns.Cast(Of GridColumn).Where(Function(c) c.GroupIndex >= 0).OrderBy(Function(c) c.GroupIndex).ToList()
+        End Function
+
+        Private Sub BuildGroups(grouped As List(Of GridColumn))
+            GroupStarts.Clear()
+            GroupKeys.Clear()
+            If grouped.Count = 0 Then Return
+            Dim last As Object = Nothing
+            For h = 0 To Order.Count - 1
+                Dim key = GetListValue(Order(h), grouped(0))
+                If h = 0 OrElse Not Equals(key, last) Then
+                    GroupStarts.Add(h)
+                    GroupKeys.Add(key)
+                    last = key
+                End If
+            Next
+        End Sub
+
+        Friend Function GroupIndexOf(groupRowHandle As Integer) As Integer
+            Dim k = -groupRowHandle - 1
+            Return If(groupRowHandle < 0 AndAlso k < GroupStarts.Count, k, -1)
+        End Function
+
+        Friend Function GroupSize(k As Integer) As Integer
+            Return If(k + 1 < GroupStarts.Count, GroupStarts(k + 1), Order.Count) - GroupStarts(k)
+        End Function
+
+        Friend Function GroupOfRow(rowHandle As Integer) As Integer
+            If Not IsValidRowHandle(rowHandle) OrElse GroupStarts.Count = 0 Then Return -1
+            Dim k = GroupStarts.BinarySearch(rowHandle)
+            Return If(k >= 0, k, (Not k) - 1)
+        End Function
 
         Private Function CompareRows(s As GridColumnSortInfo, values As Object(), a As Integer, b As Integer) As Integer
             Dim r As Integer

@@ -155,7 +155,18 @@ Namespace DevExpress.XtraGrid.Columns
         End Property
         Public Property SortIndex As Integer = -1
         Public Property SortMode As ColumnSortMode = ColumnSortMode.Default
-        Public Property GroupIndex As Integer = -1
+        Private _groupIndex As Integer = -1
+        ''' <summary>The column's place among the grouped columns (-1: not grouped); rows are kept together by its value.</summary>
+        Public Property GroupIndex As Integer
+            Get
+                Return _groupIndex
+            End Get
+            Set(value As Integer)
+                If _groupIndex = value Then Return
+                _groupIndex = value
+                View?.SortChanged()
+            End Set
+        End Property
         Public Property UnboundDataType As Type
         Public Property UnboundExpression As String = ""
         Public Property ToolTip As String = ""

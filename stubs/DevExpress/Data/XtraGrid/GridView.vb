@@ -258,7 +258,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
 
         Public ReadOnly Property GroupCount As Integer
             Get
-                Return 0
+                Return GroupedColumns().Count
             End Get
         End Property
 
@@ -279,19 +279,32 @@ Namespace DevExpress.XtraGrid.Views.Grid
         Public Sub CollapseAllGroups()
         End Sub
         Public Function IsGroupRow(rowHandle As Integer) As Boolean
-            Return rowHandle < 0 AndAlso rowHandle <> GridControl.InvalidRowHandle AndAlso rowHandle > GridControl.AutoFilterRowHandle
+            Return GroupIndexOf(rowHandle) >= 0
         End Function
+        ''' <summary>The number of data rows in a group (rows are shown in their groups' order, without group rows).</summary>
         Public Function GetChildRowCount(rowHandle As Integer) As Integer
-            Return 0
+            Dim k = GroupIndexOf(rowHandle)
+            Return If(k < 0, 0, GroupSize(k))
         End Function
         Public Function GetChildRowHandle(rowHandle As Integer, childIndex As Integer) As Integer
-            Return GridControl.InvalidRowHandle
+            Dim k = GroupIndexOf(rowHandle)
+            If k < 0 OrElse childIndex < 0 OrElse childIndex >= GroupSize(k) Then Return GridControl.InvalidRowHandle
+            Return GroupStarts(k) + childIndex
         End Function
         Public Function GetParentRowHandle(rowHandle As Integer) As Integer
-            Return GridControl.InvalidRowHandle
+            Dim k = GroupOfRow(rowHandle)
+            Return If(k < 0, GridControl.InvalidRowHandle, -(k + 1))
+        End Function
+        Public Function GetGroupRowValue(rowHandle As Integer) As Object
+            Dim k = GroupIndexOf(rowHandle)
+            Return If(k < 0, Nothing, GroupKeys(k))
+        End Function
+        Public Function GetGroupRowValue(rowHandle As Integer, column As GridColumn) As Object
+            Return GetGroupRowValue(rowHandle)
         End Function
         Public Function GetRowLevel(rowHandle As Integer) As Integer
-            Return 0
+            If GroupStarts.Count = 0 Then Return 0
+            Return If(IsGroupRow(rowHandle), 0, 1)
         End Function
         Public Function GetRowExpanded(rowHandle As Integer) As Boolean
             Return False
