@@ -212,7 +212,12 @@ Namespace DevExpress.XtraEditors
     Public Class DirectXForm
         Inherits XtraForm
 
-        Public ReadOnly Property DirectXFormContainer As New DirectXFormContainerControl
+        ''' <summary>The controls of the form (where the designer puts its container).</summary>
+        Public ReadOnly Property ChildControls As Control.ControlCollection
+            Get
+                Return Controls
+            End Get
+        End Property
     End Class
 
     Public Class DirectXFormContainerControl
