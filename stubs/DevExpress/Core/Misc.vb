@@ -183,7 +183,12 @@ Namespace DevExpress.Utils.Layout
             End Get
             Set(value As StackPanelLayoutDirection)
                 _direction = value
-                FlowDirection = CType(CInt(value), FlowDirection)
+                Select Case value
+                    Case StackPanelLayoutDirection.TopDown : FlowDirection = FlowDirection.TopDown
+                    Case StackPanelLayoutDirection.BottomUp : FlowDirection = FlowDirection.BottomUp
+                    Case StackPanelLayoutDirection.RightToLeft : FlowDirection = FlowDirection.RightToLeft
+                    Case Else : FlowDirection = FlowDirection.LeftToRight
+                End Select
             End Set
         End Property
 
