@@ -90,26 +90,31 @@ Namespace IsolatedStorage
             _Changed.Clear()
         End Sub
 
-        ''' <summary>Restores the form's position (and, unless locationOnly, its size and maximized state) saved by WriteFormSettings.</summary>
+        ''' <summary>
+        ''' Restores the form's position (and, unless locationOnly, its client size and maximized state)
+        ''' saved by WriteFormSettings. The client size is kept, as the designer sets it, so the
+        ''' anchored controls keep their places whatever the window frame adds.
+        ''' </summary>
         Public Sub ReadFormSettings(form As System.Windows.Forms.Form, Optional locationOnly As Boolean = False)
             Dim prefix As String = form.Name & "."
             Dim bounds As New System.Drawing.Rectangle(ReadInteger(prefix & "Left", form.Left), ReadInteger(prefix & "Top", form.Top),
-                                                        ReadInteger(prefix & "Width", form.Width), ReadInteger(prefix & "Height", form.Height))
+                                                        ReadInteger(prefix & "ClientWidth", form.ClientSize.Width), ReadInteger(prefix & "ClientHeight", form.ClientSize.Height))
             If Read(prefix & "Left", "") = "" OrElse Not System.Windows.Forms.Screen.AllScreens.Any(Function(s) s.WorkingArea.IntersectsWith(bounds)) Then Return
             form.StartPosition = System.Windows.Forms.FormStartPosition.Manual
             form.Location = bounds.Location
             If locationOnly Then Return
-            form.Size = bounds.Size
+            form.ClientSize = bounds.Size
             If ReadBoolean(prefix & "Maximized", False) Then form.WindowState = System.Windows.Forms.FormWindowState.Maximized
         End Sub
 
         Public Sub WriteFormSettings(form As System.Windows.Forms.Form)
             Dim prefix As String = form.Name & "."
-            Dim bounds As System.Drawing.Rectangle = If(form.WindowState = System.Windows.Forms.FormWindowState.Normal, form.Bounds, form.RestoreBounds)
-            Write(prefix & "Left", bounds.Left)
-            Write(prefix & "Top", bounds.Top)
-            Write(prefix & "Width", bounds.Width)
-            Write(prefix & "Height", bounds.Height)
+            If form.WindowState = System.Windows.Forms.FormWindowState.Normal Then
+                Write(prefix & "Left", form.Left)
+                Write(prefix & "Top", form.Top)
+                Write(prefix & "ClientWidth", form.ClientSize.Width)
+                Write(prefix & "ClientHeight", form.ClientSize.Height)
+            End If
             Write(prefix & "Maximized", form.WindowState = System.Windows.Forms.FormWindowState.Maximized)
             Persist()
         End Sub

@@ -1,3 +1,4 @@
+Imports System.Threading
 ''' <summary>
 ''' P3: a master file set encoded through dee.exe (the stand-in in the output folder), called the
 ''' way DolbyEncodeBatchController hands a file to DolbyEncodeFileProcess (the window's own way in
@@ -11,18 +12,18 @@ Public Class EncodeJobTests
     Private Shared ReadOnly Errors As New Concurrent.ConcurrentQueue(Of String)
 
     ''' <summary>A 12-channel master file set (as P2 writes it) for "Live Song.wav" in a new folder.</summary>
-    Private Shared Function MakeMasterSet(pEncodeName As String, ByRef pFolder As String) As String
+    Private Shared Function MakeMasterSet(pEncodeName As String, ByRef pFolder As String, Optional pSong As String = "Live Song") As String
         pFolder = NewFolder("p3")
-        Dim lPrefix = "Live_Song_" & pEncodeName
-        MakeAudio(Path.Combine(pFolder, "Live Song.wav"), 12)
+        Dim lPrefix = pSong.Replace(" ", "_") & "_" & pEncodeName
+        MakeAudio(Path.Combine(pFolder, pSong & ".wav"), 12)
         MakeAudio(Path.Combine(pFolder, lPrefix & ".atmos.audio"), 12, "pcm_s24le", "-f caf")
         File.WriteAllLines(Path.Combine(pFolder, lPrefix & ".atmos"), {"master:", "    audio: " & lPrefix & ".atmos.audio", "sampleRate: 48000"})
         Return lPrefix
     End Function
 
-    Private Shared Function MakeJob(pFolder As String, pPrefix As String, pFormat As String, pOutputFile As String, pEncodeName As String) As FileEncodeSettings
+    Private Shared Function MakeJob(pFolder As String, pPrefix As String, pFormat As String, pOutputFile As String, pEncodeName As String, Optional pSong As String = "Live Song") As FileEncodeSettings
         Return New FileEncodeSettings With {
-            .FileName = Path.Combine(pFolder, "Live Song.wav"),
+            .FileName = Path.Combine(pFolder, pSong & ".wav"),
             .EncodeFormat = pFormat,
             .EncodeOutputFolder = pFolder,
             .OutputFileNameNoExtension = pPrefix,
@@ -104,23 +105,29 @@ Public Class EncodeJobTests
     End Sub
 
     <Fact>
-    Public Sub P10_TheQueueWindowShowsEachJobsProgressToTheEnd()
-        Dim lFolder As String = Nothing
-        Dim lPrefix = MakeMasterSet("TrueHD_7.1.4", lFolder)
+    Public Sub P10_TheQueueWindowShowsEachJobsProgressAndStopsTheJobsNotStarted()
         Dim lController As New DolbyEncodeBatchController With {.NoOfEncodesToRun = 1}
-        Dim lDone As New TaskCompletionSource(Of Boolean)
-        AddHandler lController.BatchCompleted, Sub(c) lDone.TrySetResult(c)
-
-        lController.AddFileEncodeSettings(MakeJob(lFolder, lPrefix, "Dolby TrueHD", lPrefix & ".mlp", "TrueHD_7.1.4"))
+        Dim lOutputs As New List(Of String)
+        For Each lSong In {"Song A", "Song B", "Song C"}
+            Dim lFolder As String = Nothing
+            Dim lPrefix = MakeMasterSet("TrueHD_7.1.4", lFolder, lSong)
+            lController.AddFileEncodeSettings(MakeJob(lFolder, lPrefix, "Dolby TrueHD", lPrefix & ".mlp", "TrueHD_7.1.4", lSong))
+            lOutputs.Add(Path.Combine(lFolder, lPrefix & ".mlp"))
+        Next
         lController.AddBatchEncodeSettings(New BatcheEncodeSettings With {.DolbyEncoderFolder = AppContext.BaseDirectory})
 
-        Assert.False(Pump(lDone.Task))
-        Dim lQueue = System.Windows.Forms.Application.OpenForms.OfType(Of frmProcessQueue).Single
+        Dim lQueue = DirectCast(GetPrivate(lController, "_EncoderJobQueueUI"), frmProcessQueue)
         Try
             Assert.Equal("Atmos Encoding Queue", lQueue.Text)
             Dim lJobs = DirectCast(GetPrivate(lQueue, "_QueueProgressControls"), utrlProcessProgress())
-            Assert.Equal(100, Assert.Single(lJobs).Progress)
-            Assert.True(File.Exists(Path.Combine(lFolder, lPrefix & ".mlp")))
+            Assert.Equal(3, lJobs.Length)
+            ' Stop once the queue runs (its stop button is enabled): the jobs not yet started are dropped.
+            Pump(Task.Run(Function() SpinWait.SpinUntil(Function() lQueue.btnStopProcessing.Enabled, 60000)))
+            lQueue.btnStopProcessing.PerformClick()
+            Pump(Task.Delay(8000).ContinueWith(Function(t) True))
+            Assert.Equal(100, lJobs(0).Progress)
+            Assert.True(File.Exists(lOutputs(0)))
+            Assert.False(File.Exists(lOutputs(2)))
         Finally
             lQueue.Dispose()
         End Try
