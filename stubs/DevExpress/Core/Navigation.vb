@@ -321,17 +321,43 @@ Namespace DevExpress.XtraBars.Navigation
         End Sub
 
         Public Sub EndInit() Implements ISupportInitialize.EndInit
+            _collapsedWidth = Width
+            Arrange()
+        End Sub
+
+        Private _collapsedWidth As Integer
+        Private _open As Boolean
+
+        ''' <summary>Hamburger view: the bar keeps its designer width and a top button opens it (over the form) to MaximumSize.</summary>
+        Private Sub ToggleOpen()
+            _open = Not _open
+            Width = If(_open, If(MaximumSize.Width > 0, MaximumSize.Width, 250), _collapsedWidth)
+            If _open Then BringToFront()
             Arrange()
         End Sub
 
         ''' <summary>Lays out the headers and expanded contents from the top.</summary>
         Public Sub Arrange()
-            For Each l In Controls.OfType(Of Label)().Where(Function(x) TypeOf x.Tag Is AccordionControlElement).ToList()
+            For Each l In Controls.OfType(Of Label)().Where(Function(x) TypeOf x.Tag Is AccordionControlElement OrElse Object.Equals(x.Tag, "menu")).ToList()
                 Controls.Remove(l)
                 l.Dispose()
             Next
-            If OptionsMinimizing.State = AccordionControlState.Normal AndAlso MaximumSize.Width > Width Then Width = MaximumSize.Width
             Dim y = 0
+            If ViewType = AccordionControlViewType.HamburgerMenu Then
+                Dim menu As New Label With {.Text = "≡", .Tag = "menu", .Location = New Point(0, 0), .Size = New Size(40, 28), .TextAlign = ContentAlignment.MiddleCenter,
+                                            .Font = New Font(Font.FontFamily, 14), .Cursor = Cursors.Hand}
+                AddHandler menu.Click, Sub() ToggleOpen()
+                Controls.Add(menu)
+                y = menu.Height
+                If Not _open Then
+                    For Each el In Elements
+                        If el.ContentContainer IsNot Nothing Then el.ContentContainer.Visible = False
+                    Next
+                    Return
+                End If
+            ElseIf OptionsMinimizing.State = AccordionControlState.Normal AndAlso MaximumSize.Width > Width Then
+                Width = MaximumSize.Width
+            End If
             For Each el In Elements
                 ArrangeElement(el, y)
             Next
