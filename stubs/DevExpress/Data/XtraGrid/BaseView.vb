@@ -479,7 +479,31 @@ Namespace DevExpress.XtraGrid.Views.Base
         Private _selectionChangedWhileLocked As Boolean
         Private _columnsDirty As Boolean = True
 
+        ''' <summary>The check box column shown first in CheckBoxRowSelect mode; its boxes show and change the row selection.</summary>
+        Friend ReadOnly SelectorColumn As New GridColumn With {.FieldName = "DX$CheckboxSelectorColumn", .Caption = " ", .UnboundDataType = GetType(Boolean), .Width = 30}
+
+        ''' <summary>Sets the selector column's boxes to the rows' selection.</summary>
+        Friend Sub SyncSelector(g As DataGridView)
+            If g.Columns.Count = 0 OrElse g.Columns(0).Tag IsNot SelectorColumn Then Return
+            Dim wasFilling = _filling
+            _filling = True
+            Try
+                For Each r As DataGridViewRow In g.Rows
+                    Dim cell = r.Cells(0)
+                    If Not Equals(cell.Value, r.Selected) Then cell.Value = r.Selected
+                Next
+            Finally
+                _filling = wasFilling
+            End Try
+        End Sub
+
+        Friend Function ShowsSelector() As Boolean
+            Return OptionsSelection.MultiSelect AndAlso OptionsSelection.MultiSelectMode = DevExpress.XtraGrid.Views.Grid.GridMultiSelectMode.CheckBoxRowSelect
+        End Function
+
         Public Sub New()
+            SelectorColumn.OptionsColumn.ReadOnly = True
+            SelectorColumn.OptionsColumn.AllowSort = DefaultBoolean.False
             Columns = New GridColumnCollection(Me)
             SortInfo = New GridColumnSortInfoCollection(Me)
             AddHandler OptionsFind.Changed, Sub() GridControl?.ShowFindPanel(Me, OptionsFind.AlwaysVisible AndAlso OptionsFind.AllowFindPanel)
@@ -928,8 +952,8 @@ Namespace DevExpress.XtraGrid.Views.Base
             End Set
         End Property
 
-        Private Shared Function FirstVisibleGridColumn(g As DataGridView) As Integer
-            Dim c = g.Columns.Cast(Of DataGridViewColumn).Where(Function(x) x.Visible).OrderBy(Function(x) x.DisplayIndex).FirstOrDefault()
+        Private Function FirstVisibleGridColumn(g As DataGridView) As Integer
+            Dim c = g.Columns.Cast(Of DataGridViewColumn).Where(Function(x) x.Visible AndAlso x.Tag IsNot SelectorColumn).OrderBy(Function(x) x.DisplayIndex).FirstOrDefault()
             Return If(c Is Nothing, -1, c.Index)
         End Function
 
@@ -1322,7 +1346,9 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         Private Sub BuildGridColumns(g As DataGridView)
             g.Columns.Clear()
-            For Each c In VisibleColumns
+            Dim shown = VisibleColumns
+            If ShowsSelector() Then shown.Insert(0, SelectorColumn)
+            For Each c In shown
                 Dim dc As DataGridViewColumn
                 Dim t = c.ColumnType
                 Dim t0 = If(Nullable.GetUnderlyingType(t), t)
@@ -1384,7 +1410,8 @@ Namespace DevExpress.XtraGrid.Views.Base
             Try
                 ApplyViewOptions(g)
                 g.Rows.Clear()
-                If _columnsDirty Then BuildGridColumns(g)
+                Dim hasSelector = g.Columns.Count > 0 AndAlso g.Columns(0).Tag Is SelectorColumn
+                If _columnsDirty OrElse hasSelector <> ShowsSelector() Then BuildGridColumns(g)
                 For Each dc As DataGridViewColumn In g.Columns
                     ApplyColumn(dc, CType(dc.Tag, GridColumn))
                 Next
@@ -1419,6 +1446,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             Finally
                 _filling = False
             End Try
+            SyncSelector(g)
             CheckFocusChanged()
         End Sub
 
@@ -1439,7 +1467,8 @@ Namespace DevExpress.XtraGrid.Views.Base
             Dim listIndex = Order(h)
             Dim values(g.Columns.Count - 1) As Object
             For i = 0 To g.Columns.Count - 1
-                Dim v = GetListValue(listIndex, CType(g.Columns(i).Tag, GridColumn))
+                Dim c = CType(g.Columns(i).Tag, GridColumn)
+                Dim v = If(c Is SelectorColumn, False, GetListValue(listIndex, c))
                 If TypeOf g.Columns(i) Is DataGridViewCheckBoxColumn Then
                     v = If(v Is Nothing OrElse v Is DBNull.Value, False, CBool(v))
                 ElseIf TypeOf g.Columns(i) Is DataGridViewImageColumn AndAlso Not TypeOf v Is Image Then
@@ -1579,6 +1608,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse e.RowIndex >= Order.Count Then Return
             Dim col = TryCast(g.Columns(e.ColumnIndex).Tag, GridColumn)
             If col Is Nothing Then Return
+            If col Is SelectorColumn Then Return
             If TypeOf g.Columns(e.ColumnIndex) Is DataGridViewTextBoxColumn Then
                 e.Value = GetDisplayText(Order(e.RowIndex), col, e.Value)
                 e.FormattingApplied = True

@@ -401,6 +401,18 @@ Namespace DevExpress.XtraGrid
         Protected Overrides Sub OnMouseDown(e As MouseEventArgs)
             ' A click on the cell that already has the focus opens its editor (see OnCellMouseClick).
             Dim ht = HitTest(e.X, e.Y)
+            ' In the check box selector column a click adds or removes its row from the selection (the header: all rows).
+            Dim v = View
+            If v IsNot Nothing AndAlso e.Button = MouseButtons.Left AndAlso ht.ColumnIndex >= 0 AndAlso Columns(ht.ColumnIndex).Tag Is v.SelectorColumn Then
+                v.CloseEditor()
+                If ht.RowIndex >= 0 Then
+                    Rows(ht.RowIndex).Selected = Not Rows(ht.RowIndex).Selected
+                ElseIf ht.Type = DataGridViewHitTestType.ColumnHeader Then
+                    If SelectedRows.Count = Rows.Count Then v.ClearSelection() Else v.SelectAll()
+                End If
+                _owner.GridMouseDown(e)
+                Return
+            End If
             _mouseDownOnCurrent = e.Button = MouseButtons.Left AndAlso CurrentCell IsNot Nothing AndAlso ht.RowIndex = CurrentCell.RowIndex AndAlso ht.ColumnIndex = CurrentCell.ColumnIndex
             View?.CloseEditor()
             MyBase.OnMouseDown(e)
@@ -547,6 +559,7 @@ Namespace DevExpress.XtraGrid
 
         Protected Overrides Sub OnSelectionChanged(e As EventArgs)
             MyBase.OnSelectionChanged(e)
+            View?.SyncSelector(Me)
             View?.OnGridSelectionChanged()
         End Sub
 
