@@ -895,7 +895,7 @@ Namespace DevExpress.XtraEditors
         End Function
 
         Private Function CheckedValueText() As String
-            Return String.Join(Properties.SeparatorChar & " ", Properties.Items.Where(Function(i) i.Checked).Select(Function(i) Convert.ToString(i.Value)))
+            Return String.Join(Properties.SeparatorChar & " ", Properties.Items.Where(Function(i) i.Checked).Select(Function(i) Convert.ToString(If(i.Value, CObj(i.ToString())))))
         End Function
 
         Protected Overrides Sub ShowEditValue()
