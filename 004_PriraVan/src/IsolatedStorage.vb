@@ -102,7 +102,7 @@ Namespace IsolatedStorage
             If Read(prefix & "Left", "") = "" OrElse Not System.Windows.Forms.Screen.AllScreens.Any(Function(s) s.WorkingArea.IntersectsWith(bounds)) Then Return
             form.StartPosition = System.Windows.Forms.FormStartPosition.Manual
             form.Location = bounds.Location
-            If locationOnly Then Return
+            If locationOnly OrElse form.AutoSize Then Return ' an auto-sized form sizes itself
             form.ClientSize = bounds.Size
             If ReadBoolean(prefix & "Maximized", False) Then form.WindowState = System.Windows.Forms.FormWindowState.Maximized
         End Sub
