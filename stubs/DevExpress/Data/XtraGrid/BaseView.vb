@@ -44,6 +44,11 @@ Namespace DevExpress.XtraGrid.Views.Base
             End Set
         End Property
 
+        ''' <summary>Belongs to the control without being one of its registered views (a detail view).</summary>
+        Friend Sub SetGridControlOnly(grid As GridControl)
+            _gridControl = grid
+        End Sub
+
         Public ReadOnly Property IsFocusedView As Boolean
             Get
                 Return _gridControl IsNot Nothing AndAlso _gridControl.FocusedView Is Me
@@ -570,8 +575,30 @@ Namespace DevExpress.XtraGrid.Views.Base
         Private _flushQueued As Boolean
 
         ''' <summary>The grid this view is shown in (Nothing unless it is its control's main view), with all rows in it.</summary>
+        Private _hostGrid As DataGridView
+        Private _isDetail As Boolean
+        Private _detailSource As Object
+
+        ''' <summary>Shows this view in another grid of the control (the detail grid).</summary>
+        Friend Sub HostIn(grid As GridControl, g As DataGridView)
+            SetGridControlOnly(grid)
+            _hostGrid = g
+            _isDetail = True
+            _columnsDirty = True
+        End Sub
+
+        ''' <summary>Shows the given rows (a master row's child rows).</summary>
+        Friend Sub BindDetail(list As Object)
+            _detailSource = list
+            BindData()
+        End Sub
+
         Friend ReadOnly Property Grid As DataGridView
             Get
+                If _hostGrid IsNot Nothing Then
+                    If _pendingAppend AndAlso Not _filling Then FlushAppended(_hostGrid)
+                    Return _hostGrid
+                End If
                 If GridControl Is Nothing OrElse GridControl.MainView IsNot Me Then Return Nothing
                 Dim g = GridControl.Grid
                 If _pendingAppend AndAlso Not _filling Then FlushAppended(g)
@@ -585,9 +612,9 @@ Namespace DevExpress.XtraGrid.Views.Base
         Friend Sub BindData()
             If _bindingList IsNot Nothing Then RemoveHandler _bindingList.ListChanged, AddressOf OnListChanged
             _list = Nothing : _props = Nothing : _bindingList = Nothing
-            Dim ds = GridControl?.DataSource
+            Dim ds = If(_isDetail, _detailSource, GridControl?.DataSource)
             If ds IsNot Nothing Then
-                _list = ResolveList(ds, If(GridControl.DataMember, ""))
+                _list = ResolveList(ds, If(_isDetail, "", If(GridControl.DataMember, "")))
                 _props = ItemProperties(_list)
                 _bindingList = TryCast(_list, IBindingList)
                 If _bindingList IsNot Nothing Then AddHandler _bindingList.ListChanged, AddressOf OnListChanged
@@ -620,6 +647,38 @@ Namespace DevExpress.XtraGrid.Views.Base
             If (itemType Is Nothing OrElse itemType Is GetType(Object)) AndAlso list.Count > 0 AndAlso list(0) IsNot Nothing Then Return TypeDescriptor.GetProperties(list(0))
             Return If(itemType Is Nothing, New PropertyDescriptorCollection(Nothing), TypeDescriptor.GetProperties(itemType))
         End Function
+
+        ''' <summary>The first field of the rows that holds child rows (a data relation), or "".</summary>
+        Friend Function DetailRelationName() As String
+            If _props Is Nothing OrElse _isDetail Then Return ""
+            For Each pd As PropertyDescriptor In _props
+                If GetType(IList).IsAssignableFrom(pd.PropertyType) AndAlso pd.PropertyType IsNot GetType(Byte()) Then Return pd.Name
+            Next
+            Return ""
+        End Function
+
+        ''' <summary>The child rows of a row through a relation field.</summary>
+        Friend Function GetChildList(rowHandle As Integer, relation As String) As Object
+            Dim item = GetRow(rowHandle)
+            If item Is Nothing Then Return Nothing
+            Dim drv = TryCast(item, DataRowView)
+            If drv IsNot Nothing Then Return drv.CreateChildView(relation)
+            Return FindProperty(relation)?.GetValue(item)
+        End Function
+
+        Private ReadOnly _expandedRows As New HashSet(Of Object)
+
+        Friend Function IsMasterRowExpanded(rowHandle As Integer) As Boolean
+            Dim key = ItemKey(GetRow(rowHandle))
+            Return key IsNot Nothing AndAlso _expandedRows.Contains(key)
+        End Function
+
+        Friend Sub SetMasterRowExpandedCore(rowHandle As Integer, expanded As Boolean)
+            Dim key = ItemKey(GetRow(rowHandle))
+            If key Is Nothing Then Return
+            If expanded Then _expandedRows.Add(key) Else _expandedRows.Remove(key)
+            If Not _isDetail AndAlso rowHandle = FocusedRowHandle Then GridControl?.UpdateDetail()
+        End Sub
 
         Friend Function FindProperty(fieldName As String) As PropertyDescriptor
             If _props Is Nothing OrElse String.IsNullOrEmpty(fieldName) Then Return Nothing
@@ -1448,6 +1507,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             End Try
             SyncSelector(g)
             CheckFocusChanged()
+            If Not _isDetail AndAlso GridControl IsNot Nothing AndAlso GridControl.MainView Is Me Then GridControl.UpdateDetail()
         End Sub
 
         Private _shownItems As New List(Of Object)
@@ -1577,6 +1637,7 @@ Namespace DevExpress.XtraGrid.Views.Base
                 Dim prev = _lastFocusedHandle
                 _lastFocusedHandle = h
                 RaiseEvent FocusedRowChanged(Me, New FocusedRowChangedEventArgs(prev, h))
+                If Not _isDetail AndAlso GridControl IsNot Nothing AndAlso GridControl.MainView Is Me Then GridControl.UpdateDetail()
             End If
             If col IsNot Nothing AndAlso col IsNot _lastFocusedColumn Then
                 Dim prevCol = _lastFocusedColumn
@@ -1754,7 +1815,7 @@ Namespace DevExpress.XtraGrid.Views.Base
         End Sub
 
         Private Sub Editor_KeyPress(sender As Object, e As KeyPressEventArgs)
-            GridControl?.EditorKeyPressed(e)
+            GridControl?.EditorKeyPressed(Me, e)
             If e.KeyChar = ChrW(13) OrElse e.KeyChar = ChrW(27) OrElse e.KeyChar = ChrW(9) Then e.Handled = True
         End Sub
 

@@ -157,13 +157,74 @@ Namespace DevExpress.XtraGrid
             End Set
         End Property
 
+        Private _focusedView As BaseView
+
+        ''' <summary>The view whose grid has the focus (the main view, or the detail view under it).</summary>
         Public Property FocusedView As BaseView
             Get
-                Return _mainView
+                Return If(_focusedView, _mainView)
             End Get
             Set(value As BaseView)
+                SetFocusedView(value)
             End Set
         End Property
+
+        Private Sub SetFocusedView(view As BaseView)
+            If view Is Nothing OrElse view Is FocusedView Then Return
+            Dim old = FocusedView
+            _focusedView = view
+            RaiseEvent FocusedViewChanged(Me, New ViewFocusEventArgs(old, view))
+        End Sub
+
+        ' ---- master-detail: the child rows of the focused master row (when it is expanded), in a second grid below ----
+
+        Private _detailGrid As GridDataGridView
+        Private _detailSplitter As Splitter
+        Private _detailView As GridView
+
+        Friend Function DetailViewFor(master As GridView, rowHandle As Integer) As BaseView
+            If _detailView Is Nothing OrElse Not _detailGrid.Visible OrElse master IsNot _mainView OrElse _detailView.SourceRowHandle <> rowHandle Then Return Nothing
+            Return _detailView
+        End Function
+
+        ''' <summary>Shows, refreshes or hides the detail grid for the main view's focused row.</summary>
+        Friend Sub UpdateDetail()
+            Dim master = TryCast(_mainView, GridView)
+            If master Is Nothing Then Return
+            Dim h = master.FocusedRowHandle
+            Dim relation = master.DetailRelationName()
+            If relation = "" OrElse Not master.OptionsDetail.EnableMasterViewMode OrElse Not master.GetMasterRowExpanded(h) Then
+                If _detailGrid IsNot Nothing AndAlso _detailGrid.Visible Then
+                    _detailGrid.Visible = False
+                    _detailSplitter.Visible = False
+                    If _focusedView Is _detailView Then SetFocusedView(master)
+                End If
+                Return
+            End If
+            If _detailGrid Is Nothing Then
+                _detailSplitter = New Splitter With {.Dock = DockStyle.Bottom, .Height = 4}
+                _detailGrid = New GridDataGridView(Me) With {.Dock = DockStyle.Bottom, .Height = Math.Max(80, Height \ 3), .AllowUserToAddRows = False,
+                    .AllowUserToDeleteRows = False, .SelectionMode = DataGridViewSelectionMode.FullRowSelect, .RowHeadersWidth = 24,
+                    .BackgroundColor = SystemColors.Window, .BorderStyle = BorderStyle.None, .StandardTab = True, .Font = Font}
+                Controls.Add(_detailSplitter)
+                Controls.Add(_detailGrid)
+            End If
+            Dim first = _detailView Is Nothing
+            If first Then
+                _detailView = New GridView With {.ParentView = master, .Name = master.Name & "Detail"}
+                _detailView.HostIn(Me, _detailGrid)
+                _detailGrid.ViewOverride = _detailView
+                If Not ViewCollection.Contains(_detailView) Then ViewCollection.Add(_detailView)
+            End If
+            _detailView.SourceRowHandle = h
+            _detailView.BindDetail(master.GetChildList(h, relation))
+            _detailGrid.Visible = True
+            _detailSplitter.Visible = True
+            If first Then
+                RaiseEvent ViewRegistered(Me, New ViewOperationEventArgs(_detailView))
+                _detailView.LayoutChanged()
+            End If
+        End Sub
 
         Public ReadOnly Property DefaultView As BaseView
             Get
@@ -284,99 +345,97 @@ Namespace DevExpress.XtraGrid
 
         ' ---- the DataGridView's events, handed on ----
 
-        Private ReadOnly Property View As ColumnView
-            Get
-                Return TryCast(_mainView, ColumnView)
-            End Get
-        End Property
-
-        Private Function ToOwn(e As MouseEventArgs) As MouseEventArgs
-            Dim p = PointToClient(Grid.PointToScreen(e.Location))
+        Private Function ToOwn(g As DataGridView, e As MouseEventArgs) As MouseEventArgs
+            Dim p = PointToClient(g.PointToScreen(e.Location))
             Return New MouseEventArgs(e.Button, e.Clicks, p.X, p.Y, e.Delta)
         End Function
 
-        Friend Sub GridMouseDown(e As MouseEventArgs)
-            Dim own = ToOwn(e)
-            View?.RaiseMouseDown(own)
+        Friend Sub GridMouseDown(g As GridDataGridView, e As MouseEventArgs)
+            Dim own = ToOwn(g, e)
+            g.View?.RaiseMouseDown(own)
             OnMouseDown(own)
         End Sub
 
-        Friend Sub GridMouseUp(e As MouseEventArgs)
-            Dim own = ToOwn(e)
-            View?.RaiseMouseUp(own)
+        Friend Sub GridMouseUp(g As GridDataGridView, e As MouseEventArgs)
+            Dim own = ToOwn(g, e)
+            g.View?.RaiseMouseUp(own)
             OnMouseUp(own)
         End Sub
 
-        Friend Sub GridMouseMove(e As MouseEventArgs)
-            Dim own = ToOwn(e)
-            View?.RaiseMouseMove(own)
+        Friend Sub GridMouseMove(g As GridDataGridView, e As MouseEventArgs)
+            Dim own = ToOwn(g, e)
+            g.View?.RaiseMouseMove(own)
             OnMouseMove(own)
         End Sub
 
-        Friend Sub GridMouseWheel(e As MouseEventArgs)
-            View?.RaiseMouseWheel(ToOwn(e))
+        Friend Sub GridMouseWheel(g As GridDataGridView, e As MouseEventArgs)
+            g.View?.RaiseMouseWheel(ToOwn(g, e))
         End Sub
 
-        Friend Sub GridClick(e As EventArgs)
-            View?.RaiseClick(e)
+        Friend Sub GridClick(g As GridDataGridView, e As EventArgs)
+            g.View?.RaiseClick(e)
             OnClick(e)
         End Sub
 
-        Friend Sub GridDoubleClick(e As MouseEventArgs)
-            Dim own = ToOwn(e)
-            View?.RaiseDoubleClick(own)
+        Friend Sub GridDoubleClick(g As GridDataGridView, e As MouseEventArgs)
+            Dim own = ToOwn(g, e)
+            g.View?.RaiseDoubleClick(own)
             OnDoubleClick(own)
         End Sub
 
-        Friend Function GridKeyDown(e As KeyEventArgs) As Boolean
+        Friend Function GridKeyDown(g As GridDataGridView, e As KeyEventArgs) As Boolean
             RaiseEvent ProcessGridKey(Me, e)
             If e.Handled Then Return True
-            View?.RaiseKeyDown(e)
+            g.View?.RaiseKeyDown(e)
             If Not e.Handled Then OnKeyDown(e)
             Return e.Handled
         End Function
 
-        Friend Sub GridKeyUp(e As KeyEventArgs)
-            View?.RaiseKeyUp(e)
+        Friend Sub GridKeyUp(g As GridDataGridView, e As KeyEventArgs)
+            g.View?.RaiseKeyUp(e)
             If Not e.Handled Then OnKeyUp(e)
         End Sub
 
-        Friend Sub GridKeyPress(e As KeyPressEventArgs)
-            View?.RaiseKeyPress(e)
+        Friend Sub GridKeyPress(g As GridDataGridView, e As KeyPressEventArgs)
+            g.View?.RaiseKeyPress(e)
             If Not e.Handled Then OnKeyPress(e)
         End Sub
 
-        Friend Sub EditorKeyPressed(e As KeyPressEventArgs)
+        Friend Sub EditorKeyPressed(view As ColumnView, e As KeyPressEventArgs)
             RaiseEvent EditorKeyPress(Me, e)
-            If Not e.Handled Then View?.RaiseKeyPress(e)
+            If Not e.Handled Then view?.RaiseKeyPress(e)
         End Sub
 
         Friend Sub EditorKeyDowned(e As KeyEventArgs)
             RaiseEvent EditorKeyDown(Me, e)
         End Sub
 
-        Friend Sub GridDragEnter(e As DragEventArgs)
+        Friend Sub GridDragEnter(g As GridDataGridView, e As DragEventArgs)
             OnDragEnter(e)
         End Sub
 
-        Friend Sub GridDragOver(e As DragEventArgs)
+        Friend Sub GridDragOver(g As GridDataGridView, e As DragEventArgs)
             OnDragOver(e)
         End Sub
 
-        Friend Sub GridDragDrop(e As DragEventArgs)
+        Friend Sub GridDragDrop(g As GridDataGridView, e As DragEventArgs)
             OnDragDrop(e)
         End Sub
 
-        Friend Sub GridDragLeave(e As EventArgs)
+        Friend Sub GridDragLeave(g As GridDataGridView, e As EventArgs)
             OnDragLeave(e)
         End Sub
 
-        Friend Sub GridGotFocus(e As EventArgs)
-            View?.RaiseGotFocus(e)
+        Friend Sub GridGotFocus(g As GridDataGridView, e As EventArgs)
+            ' An editor left open in the other grid (master or detail) is closed.
+            If _mainView IsNot g.View Then TryCast(_mainView, ColumnView)?.CloseEditor()
+            If _detailView IsNot Nothing AndAlso _detailView IsNot g.View Then _detailView.CloseEditor()
+            g.View?.RaiseGotFocus(e)
+            SetFocusedView(g.View)
         End Sub
 
-        Friend Sub GridLostFocus(e As EventArgs)
-            View?.RaiseLostFocus(e)
+        Friend Sub GridLostFocus(g As GridDataGridView, e As EventArgs)
+            g.View?.RaiseLostFocus(e)
         End Sub
     End Class
 
@@ -392,9 +451,12 @@ Namespace DevExpress.XtraGrid
             DoubleBuffered = True
         End Sub
 
-        Private ReadOnly Property View As ColumnView
+        ''' <summary>The view shown in this grid: the control's main view, or the detail view in the detail grid.</summary>
+        Friend Property ViewOverride As ColumnView
+
+        Friend ReadOnly Property View As ColumnView
             Get
-                Return TryCast(_owner.MainView, ColumnView)
+                Return If(ViewOverride, TryCast(_owner.MainView, ColumnView))
             End Get
         End Property
 
@@ -410,45 +472,45 @@ Namespace DevExpress.XtraGrid
                 ElseIf ht.Type = DataGridViewHitTestType.ColumnHeader Then
                     If SelectedRows.Count = Rows.Count Then v.ClearSelection() Else v.SelectAll()
                 End If
-                _owner.GridMouseDown(e)
+                _owner.GridMouseDown(Me, e)
                 Return
             End If
             _mouseDownOnCurrent = e.Button = MouseButtons.Left AndAlso CurrentCell IsNot Nothing AndAlso ht.RowIndex = CurrentCell.RowIndex AndAlso ht.ColumnIndex = CurrentCell.ColumnIndex
             View?.CloseEditor()
             MyBase.OnMouseDown(e)
-            _owner.GridMouseDown(e)
+            _owner.GridMouseDown(Me, e)
             TryCast(View, GridView)?.OnGridMouseDown(Me, e)
         End Sub
 
         Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
             MyBase.OnMouseUp(e)
-            _owner.GridMouseUp(e)
+            _owner.GridMouseUp(Me, e)
         End Sub
 
         Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
             ' A row drag for the view's drag-and-drop behaviour replaces the grid's own range selection.
             TryCast(View, GridView)?.OnGridMouseMove(Me, e)
             MyBase.OnMouseMove(e)
-            _owner.GridMouseMove(e)
+            _owner.GridMouseMove(Me, e)
         End Sub
 
         Protected Overrides Sub OnMouseWheel(e As MouseEventArgs)
             MyBase.OnMouseWheel(e)
-            _owner.GridMouseWheel(e)
+            _owner.GridMouseWheel(Me, e)
         End Sub
 
         Protected Overrides Sub OnClick(e As EventArgs)
             MyBase.OnClick(e)
-            _owner.GridClick(e)
+            _owner.GridClick(Me, e)
         End Sub
 
         Protected Overrides Sub OnMouseDoubleClick(e As MouseEventArgs)
             MyBase.OnMouseDoubleClick(e)
-            _owner.GridDoubleClick(e)
+            _owner.GridDoubleClick(Me, e)
         End Sub
 
         Protected Overrides Sub OnKeyDown(e As KeyEventArgs)
-            If _owner.GridKeyDown(e) Then Return
+            If _owner.GridKeyDown(Me, e) Then Return
             If e.KeyData = Keys.F2 Then
                 View?.ShowEditor()
                 e.Handled = True
@@ -458,7 +520,7 @@ Namespace DevExpress.XtraGrid
         End Sub
 
         Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
-            _owner.GridKeyPress(e)
+            _owner.GridKeyPress(Me, e)
             If e.Handled Then Return
             MyBase.OnKeyPress(e)
             ' Typing in a cell opens its editor with the typed character; a space flips a check box.
@@ -474,7 +536,7 @@ Namespace DevExpress.XtraGrid
         End Sub
 
         Protected Overrides Sub OnKeyUp(e As KeyEventArgs)
-            _owner.GridKeyUp(e)
+            _owner.GridKeyUp(Me, e)
             MyBase.OnKeyUp(e)
         End Sub
 
@@ -507,34 +569,34 @@ Namespace DevExpress.XtraGrid
 
         Protected Overrides Sub OnDragEnter(e As DragEventArgs)
             MyBase.OnDragEnter(e)
-            _owner.GridDragEnter(e)
+            _owner.GridDragEnter(Me, e)
         End Sub
 
         Protected Overrides Sub OnDragOver(e As DragEventArgs)
             MyBase.OnDragOver(e)
             If TryCast(View, GridView)?.OnGridDragOver(Me, e) Then Return
-            _owner.GridDragOver(e)
+            _owner.GridDragOver(Me, e)
         End Sub
 
         Protected Overrides Sub OnDragDrop(e As DragEventArgs)
             MyBase.OnDragDrop(e)
             If TryCast(View, GridView)?.OnGridDragDrop(Me, e) Then Return
-            _owner.GridDragDrop(e)
+            _owner.GridDragDrop(Me, e)
         End Sub
 
         Protected Overrides Sub OnDragLeave(e As EventArgs)
             MyBase.OnDragLeave(e)
-            _owner.GridDragLeave(e)
+            _owner.GridDragLeave(Me, e)
         End Sub
 
         Protected Overrides Sub OnGotFocus(e As EventArgs)
             MyBase.OnGotFocus(e)
-            _owner.GridGotFocus(e)
+            _owner.GridGotFocus(Me, e)
         End Sub
 
         Protected Overrides Sub OnLostFocus(e As EventArgs)
             MyBase.OnLostFocus(e)
-            _owner.GridLostFocus(e)
+            _owner.GridLostFocus(Me, e)
         End Sub
 
         ' Mono's grid drops its current cell and selection when its handle is made: keep the view's instead.
@@ -599,6 +661,13 @@ Namespace DevExpress.XtraGrid
         Protected Overrides Sub OnScroll(e As ScrollEventArgs)
             View?.CloseEditor()
             MyBase.OnScroll(e)
+        End Sub
+
+        Protected Overrides Sub OnRowHeaderMouseClick(e As DataGridViewCellMouseEventArgs)
+            MyBase.OnRowHeaderMouseClick(e)
+            Dim v = TryCast(View, GridView)
+            If v Is Nothing OrElse ViewOverride IsNot Nothing OrElse e.Button <> MouseButtons.Left OrElse v.DetailRelationName() = "" Then Return
+            v.SetMasterRowExpanded(e.RowIndex, Not v.GetMasterRowExpanded(e.RowIndex))
         End Sub
 
         Protected Overrides Sub OnColumnHeaderMouseClick(e As DataGridViewCellMouseEventArgs)

@@ -311,10 +311,15 @@ Namespace DevExpress.XtraGrid.Views.Grid
         End Function
         Public Sub SetRowExpanded(rowHandle As Integer, expanded As Boolean)
         End Sub
+        ''' <summary>Expands a master row: when it is focused, its child rows show in the detail grid under the rows.</summary>
         Public Sub SetMasterRowExpanded(rowHandle As Integer, expanded As Boolean)
+            SetMasterRowExpandedCore(rowHandle, expanded)
         End Sub
         Public Function GetMasterRowExpanded(rowHandle As Integer) As Boolean
-            Return False
+            Return IsMasterRowExpanded(rowHandle)
+        End Function
+        Public Function GetVisibleDetailView(rowHandle As Integer) As BaseView
+            Return GridControl?.DetailViewFor(Me, rowHandle)
         End Function
         Public Sub ShowFindPanel()
             OptionsFind.AlwaysVisible = True
@@ -472,8 +477,8 @@ Namespace DevExpress.XtraGrid.Views.Grid
 
         Friend Sub OnGridCellMouseClick(g As DataGridView, e As DataGridViewCellMouseEventArgs, clicks As Integer)
             If e.RowIndex < 0 Then Return
-            Dim p = GridControl.PointToClient(g.PointToScreen(g.GetCellDisplayRectangle(Math.Max(e.ColumnIndex, 0), e.RowIndex, False).Location + New Size(e.X, e.Y)))
-            If e.ColumnIndex < 0 Then p = GridControl.PointToClient(g.PointToScreen(g.GetRowDisplayRectangle(e.RowIndex, False).Location + New Size(e.X, e.Y)))
+            ' Where the mouse is, in the control's coordinates (the cell event's X/Y differ between runtimes).
+            Dim p = GridControl.PointToClient(Control.MousePosition)
             Dim me2 As New MouseEventArgs(e.Button, clicks, p.X, p.Y, 0)
             RaiseEvent RowClick(Me, New RowClickEventArgs(me2, e.RowIndex, CalcHitInfo(p)))
             If e.ColumnIndex >= 0 Then
