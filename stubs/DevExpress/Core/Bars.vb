@@ -66,16 +66,6 @@ Namespace DevExpress.XtraBars
 
     Public Delegate Sub ItemClickEventHandler(sender As Object, e As ItemClickEventArgs)
 
-    Public Class ListItemClickEventArgs
-        Inherits EventArgs
-        Public ReadOnly Property Index As Integer
-        Public Sub New(index As Integer)
-            Me.Index = index
-        End Sub
-    End Class
-
-    Public Delegate Sub ListItemClickEventHandler(sender As Object, e As ListItemClickEventArgs)
-
     <TypeConverter(GetType(ExpandableObjectConverter))>
     Public Class BarItemImageOptions
         Public Property Image As Image
@@ -236,7 +226,6 @@ Namespace DevExpress.XtraBars
         Public Property Manager As BarManager
         Public Property PaintStyle As BarItemPaintStyle
         Public Property SuperTip As SuperToolTip
-        Public Property ItemShortcut As BarShortcut
         Public Property CategoryGuid As Guid
         Public Property Description As String = ""
         Public Property AllowRightClickInMenu As Boolean = True
@@ -371,14 +360,6 @@ Namespace DevExpress.XtraBars
         End Sub
     End Class
 
-    Public Class BarShortcut
-        Public ReadOnly Property Key As Keys
-        Public Sub New(key As Keys)
-            Me.Key = key
-        End Sub
-        Public Shared ReadOnly Property Empty As New BarShortcut(Keys.None)
-    End Class
-
     Public Class BarButtonItem
         Inherits BarItem
 
@@ -444,10 +425,6 @@ Namespace DevExpress.XtraBars
         End Function
     End Class
 
-    Public Class BarLargeButtonItem
-        Inherits BarButtonItem
-    End Class
-
     ''' <summary>Item with a check mark: Checked, CheckedChanged.</summary>
     Public Class BarCheckItem
         Inherits BarItem
@@ -497,10 +474,6 @@ Namespace DevExpress.XtraBars
             If TypeOf t Is ToolStripMenuItem Then DirectCast(t, ToolStripMenuItem).Checked = _checked
             Return t
         End Function
-    End Class
-
-    Public Class BarToggleSwitchItem
-        Inherits BarCheckItem
     End Class
 
     ''' <summary>Text in a bar or menu.</summary>
@@ -612,10 +585,6 @@ Namespace DevExpress.XtraBars
         End Sub
     End Class
 
-    Public Class SkinPaletteDropDownButtonItem
-        Inherits BarButtonItem
-    End Class
-
     ''' <summary>List of strings shown as menu entries; a click sets ItemIndex and raises ListItemClick.</summary>
     Public Class BarListItem
         Inherits BarItem
@@ -626,8 +595,6 @@ Namespace DevExpress.XtraBars
         Public Property ShowNumbers As Boolean
         Public Property DataSource As Object
 
-        Public Event ListItemClick As ListItemClickEventHandler
-
         Friend Overrides Function CreateToolStripItem(link As BarItemLink, inMenu As Boolean) As ToolStripItem
             Dim d As ToolStripDropDownItem = If(inMenu, CType(New ToolStripMenuItem(link.Caption), ToolStripDropDownItem), New ToolStripDropDownButton(link.Caption))
             Dim fill = Sub()
@@ -637,7 +604,6 @@ Namespace DevExpress.XtraBars
                                Dim mi As New ToolStripMenuItem(If(ShowNumbers, (i + 1) & " ", "") & Strings(i)) With {.Checked = ShowChecks AndAlso i = ItemIndex}
                                AddHandler mi.Click, Sub()
                                                         ItemIndex = idx
-                                                        RaiseEvent ListItemClick(Me, New ListItemClickEventArgs(idx))
                                                         PerformClick(link)
                                                     End Sub
                                d.DropDownItems.Add(mi)
@@ -726,10 +692,6 @@ Namespace DevExpress.XtraBars
             If String.IsNullOrEmpty(Caption) Then Return Nothing
             Return New ToolStripLabel(Caption)
         End Function
-    End Class
-
-    Public Class BarButtonGroup
-        Inherits BarSubItem
     End Class
 
     Public Class BarItems
@@ -921,7 +883,6 @@ Namespace DevExpress.XtraBars
         Public Property AllowShowToolbarsPopup As Boolean = True
         Public Property ShowFullMenus As Boolean
         Public Property Controller As Object
-        Public Property ToolTipController As ToolTipController
         Public Property TransparentEditors As Boolean
         Public Property UseAltKeyForMenu As Boolean = True
         Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
@@ -1053,12 +1014,6 @@ Namespace DevExpress.XtraBars
             MyBase.OnCreateControl()
             If Controls.Count = 0 AndAlso _manager IsNot Nothing Then _manager.Build()
         End Sub
-    End Class
-
-    Public Class StandaloneBarDockControl
-        Inherits Panel
-        Public Property Manager As BarManager
-        Public Property AutoSize2 As Boolean
     End Class
 
     ''' <summary>Pop-up menu of links; shown as a ContextMenuStrip.</summary>

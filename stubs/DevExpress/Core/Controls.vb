@@ -26,12 +26,6 @@ Namespace DevExpress.XtraEditors
         Center = 5
     End Enum
 
-    Public Enum LineOrientation
-        [Default] = 0
-        Horizontal = 1
-        Vertical = 2
-    End Enum
-
     Public Enum ImageLocation
         [Default] = 0
         TopLeft
@@ -67,12 +61,6 @@ Namespace DevExpress.XtraEditors
         Panel2 = 2
     End Enum
 
-    Public Enum SplitPanelVisibility
-        Both = 0
-        Panel1 = 1
-        Panel2 = 2
-    End Enum
-
     Public Enum TileItemContentAlignment
         [Default] = 0
         TopLeft
@@ -96,11 +84,6 @@ Namespace DevExpress.XtraEditors
         ZoomInside
         ZoomOutside
         Squeeze
-    End Enum
-
-    Public Enum BaseButtonPaintStyle
-        [Default] = 0
-        Light = 1
     End Enum
 
     ''' <summary>Image settings of a button or label: Image is shown; the rest is kept.</summary>
@@ -249,7 +232,6 @@ Namespace DevExpress.XtraEditors
         Public ReadOnly Property ImageOptions As New BaseButtonImageOptions
         Public Property LineVisible As Boolean
         Public Property LineLocation As LineLocation
-        Public Property LineOrientation As LineOrientation
         Public Property LineColor As Color
         Public Property LineStyle As Drawing2D.DashStyle
         Public Property ShowLineShadow As Boolean
@@ -355,7 +337,6 @@ Namespace DevExpress.XtraEditors
         Public ReadOnly Property AppearanceDisabled As New AppearanceObject
         Public ReadOnly Property ImageOptions As New SimpleButtonImageOptions
         Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
-        Public Property PaintStyle As BaseButtonPaintStyle
         Public Property AllowFocus As Boolean = True
         Public Property ShowFocusRectangle As DefaultBoolean
         Public Property AllowHtmlDraw As DefaultBoolean
@@ -395,7 +376,6 @@ Namespace DevExpress.XtraEditors
         Public Property ButtonStyle As BorderStyles
         Public Property GroupIndex As Integer = -1
         Public Property AllowAllUnchecked As Boolean
-        Public Property PaintStyle As BaseButtonPaintStyle
         Public Property ToolTip As String = ""
 
         Public Sub New()
@@ -522,7 +502,6 @@ Namespace DevExpress.XtraEditors
         Private _horizontal As Boolean = True
         Private _fixed As SplitFixedPanel = SplitFixedPanel.Panel1
         Private _position As Integer = -1
-        Private _panelVisibility As SplitPanelVisibility
 
         Public Property ShowSplitGlyph As DefaultBoolean
         Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
@@ -570,17 +549,6 @@ Namespace DevExpress.XtraEditors
                 _fixed = value
                 MyBase.FixedPanel = If(value = SplitFixedPanel.Panel1, System.Windows.Forms.FixedPanel.Panel1, If(value = SplitFixedPanel.Panel2, System.Windows.Forms.FixedPanel.Panel2, System.Windows.Forms.FixedPanel.None))
                 ApplyPosition()
-            End Set
-        End Property
-
-        Public Property PanelVisibility As SplitPanelVisibility
-            Get
-                Return _panelVisibility
-            End Get
-            Set(value As SplitPanelVisibility)
-                _panelVisibility = value
-                Panel1Collapsed = (value = SplitPanelVisibility.Panel2)
-                Panel2Collapsed = (value = SplitPanelVisibility.Panel1)
             End Set
         End Property
 

@@ -61,7 +61,6 @@ Namespace DevExpress.XtraEditors
 
         Public Event EditValueChanged As EventHandler
         Public Event EditValueChanging As ChangingEventHandler
-        Public Event CustomDisplayText As CustomDisplayTextEventHandler
         Public Event Modified As EventHandler
 
         Public Sub New()
@@ -323,7 +322,6 @@ Namespace DevExpress.XtraEditors
 
         Public Property ToolTipTitle As String = ""
         Public Property ToolTipIconType As Integer
-        Public Property ToolTipController As ToolTipController
         Public Property ShowToolTips As Boolean = True
         Public Property AllowHtmlTextInToolTip As DefaultBoolean
         Public Property StyleController As Object
@@ -379,10 +377,6 @@ Namespace DevExpress.XtraEditors
 
         Public Sub BeginInvokeSafe(method As [Delegate])
             DevExpress.Utils.Extensions.BeginInvokeSafe(Me, method)
-        End Sub
-
-        Friend Sub RaiseCustomDisplayText(e As CustomDisplayTextEventArgs)
-            RaiseEvent CustomDisplayText(Me, e)
         End Sub
     End Class
 
@@ -1141,37 +1135,6 @@ Namespace DevExpress.XtraEditors
                 Return If(TypeOf EditValue Is TimeSpan, DirectCast(EditValue, TimeSpan), TimeSpan.Zero)
             End Get
             Set(value As TimeSpan)
-                EditValue = value
-            End Set
-        End Property
-    End Class
-
-    ''' <summary>Date box (DateTimePicker).</summary>
-    Public Class DateEdit
-        Inherits PopupBaseEdit
-
-        Protected Overrides Function CreateRepositoryItem() As RepositoryItem
-            Return New RepositoryItemDateEdit
-        End Function
-
-        Protected Overrides Function CreateInnerControl() As Control
-            Dim p As New DateTimePicker With {.Format = DateTimePickerFormat.Short}
-            AddHandler p.ValueChanged, Sub() If Updating = 0 Then SetEditValueCore(p.Value, False)
-            Return p
-        End Function
-
-        Protected Overrides Sub Inner_TextChanged(sender As Object, e As EventArgs)
-        End Sub
-
-        Protected Overrides Sub ShowEditValue()
-            If TypeOf EditValue Is DateTime Then DirectCast(InnerControl, DateTimePicker).Value = DirectCast(EditValue, DateTime)
-        End Sub
-
-        Public Property DateTime As DateTime
-            Get
-                Return If(TypeOf EditValue Is DateTime, DirectCast(EditValue, DateTime), DateTime.MinValue)
-            End Get
-            Set(value As DateTime)
                 EditValue = value
             End Set
         End Property

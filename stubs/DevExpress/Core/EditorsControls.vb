@@ -54,11 +54,6 @@ Namespace DevExpress.XtraEditors.Controls
         Broken = 2
     End Enum
 
-    Public Enum ProgressKind
-        Horizontal = 0
-        Vertical = 1
-    End Enum
-
     Public Enum PictureSizeMode
         Clip = 0
         Stretch = 1
@@ -82,13 +77,6 @@ Namespace DevExpress.XtraEditors.Controls
         SvgRadio1
         SvgRadio2
         SvgCheckBox2
-    End Enum
-
-    Public Enum CheckStyles
-        Standard = 0
-        Radio = 1
-        Style1 = 2
-        UserDefined = 3
     End Enum
 
     Public Enum ShowDropDown
@@ -115,12 +103,6 @@ Namespace DevExpress.XtraEditors.Controls
         [Default] = 0
         FrameResize = 1
         LiveResize = 2
-    End Enum
-
-    Public Enum ItemsLayoutMode
-        [Default] = 0
-        Flow = 1
-        Column = 2
     End Enum
 
     Public Class EditorButtonImageOptions
@@ -306,21 +288,7 @@ Namespace DevExpress.XtraEditors.Controls
 
     Public Delegate Sub CloseUpEventHandler(sender As Object, e As CloseUpEventArgs)
 
-    Public Class ConvertEditValueEventArgs
-        Inherits EventArgs
-        Public Property Value As Object
-        Public Property Handled As Boolean
-    End Class
 
-    Public Delegate Sub ConvertEditValueEventHandler(sender As Object, e As ConvertEditValueEventArgs)
-
-    Public Class CustomDisplayTextEventArgs
-        Inherits EventArgs
-        Public Property Value As Object
-        Public Property DisplayText As String
-    End Class
-
-    Public Delegate Sub CustomDisplayTextEventHandler(sender As Object, e As CustomDisplayTextEventArgs)
 
     ''' <summary>Base of list items with a value and a description (shown text).</summary>
     Public Class ListBoxItem

@@ -98,7 +98,6 @@ Namespace DevExpress.XtraEditors
 
         Public ReadOnly Property Appearance As New AppearanceObject
         Public Property CheckMode As Integer
-        Public Property CheckStyle As CheckStyles
 
         Public Sub New()
             CheckOnClick = True
@@ -166,61 +165,6 @@ Namespace DevExpress.XtraEditors
             Return MessageBox.Show(owner, text, caption, buttons, icon, defaultButton)
         End Function
 
-        Public Shared Function Show(text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon, allowHtml As DefaultBoolean) As DialogResult
-            Return MessageBox.Show(text, caption, buttons, icon)
-        End Function
-
-        ''' <summary>A message form with the given buttons; a Showing handler may change their texts.</summary>
-        Public Shared Function Show(args As XtraMessageBoxArgs) As DialogResult
-            Dim results = If(args.Buttons, {DialogResult.OK})
-            Using f As New Form With {.Text = args.Caption, .FormBorderStyle = FormBorderStyle.FixedDialog, .MaximizeBox = False, .MinimizeBox = False,
-                                      .ShowInTaskbar = False, .StartPosition = If(args.Owner Is Nothing, FormStartPosition.CenterScreen, FormStartPosition.CenterParent),
-                                      .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .Padding = New Padding(12)}
-                Dim panel As New FlowLayoutPanel With {.FlowDirection = FlowDirection.TopDown, .AutoSize = True}
-                panel.Controls.Add(New Label With {.Text = args.Text, .AutoSize = True, .MaximumSize = New Size(600, 0), .Margin = New Padding(0, 0, 0, 12)})
-                Dim bar As New FlowLayoutPanel With {.AutoSize = True, .FlowDirection = FlowDirection.LeftToRight}
-                Dim e As New XtraMessageShowingArgs With {.Form = f, .MessageBoxArgs = args}
-                For i = 0 To results.Length - 1
-                    Dim b As New Button With {.Text = results(i).ToString(), .DialogResult = results(i), .AutoSize = True}
-                    bar.Controls.Add(b)
-                    e.Buttons(results(i)) = b
-                    If i = args.DefaultButtonIndex Then f.AcceptButton = b
-                Next
-                panel.Controls.Add(bar)
-                f.Controls.Add(panel)
-                args.RaiseShowing(e)
-                Return If(args.Owner Is Nothing, f.ShowDialog(), f.ShowDialog(args.Owner))
-            End Using
-        End Function
-    End Class
-
-    Public Class XtraMessageBoxArgs
-        Public Property Owner As IWin32Window
-        Public Property Text As String = ""
-        Public Property Caption As String = ""
-        Public Property Buttons As DialogResult()
-        Public Property Icon As Icon
-        Public Property DefaultButtonIndex As Integer
-        Public Property AutoCloseOptions As New Object
-        Public Property AllowHtmlText As DefaultBoolean
-        Public Property DoNotShowAgainCheckBoxVisible As Boolean
-
-        Public Event Showing As XtraMessageShowingEventHandler
-
-        Public Sub New()
-        End Sub
-
-        Public Sub New(owner As IWin32Window, text As String, caption As String, buttons As DialogResult(), icon As Icon, defaultButtonIndex As Integer)
-            Me.Owner = owner : Me.Text = text : Me.Caption = caption : Me.Buttons = buttons : Me.Icon = icon : Me.DefaultButtonIndex = defaultButtonIndex
-        End Sub
-
-        Public Sub New(text As String, caption As String, buttons As DialogResult())
-            Me.Text = text : Me.Caption = caption : Me.Buttons = buttons
-        End Sub
-
-        Friend Sub RaiseShowing(e As XtraMessageShowingArgs)
-            RaiseEvent Showing(Me, e)
-        End Sub
     End Class
 
     ''' <summary>Shows a control (a user control) in a dialog with the given buttons.</summary>
@@ -466,17 +410,6 @@ Namespace DevExpress.XtraEditors
         End Sub
 
         Public Shared Sub LoadApplicationSettings()
-        End Sub
-    End Class
-
-    Public Class StyleController
-        Inherits Component
-        Public ReadOnly Property Appearance As New AppearanceObject
-        Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
-        Public Sub New()
-        End Sub
-        Public Sub New(container As IContainer)
-            If container IsNot Nothing Then container.Add(Me)
         End Sub
     End Class
 

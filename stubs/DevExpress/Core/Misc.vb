@@ -13,26 +13,6 @@ Namespace DevExpress.Data
         Descending = 2
     End Enum
 
-    Public Enum UnboundColumnType
-        Bound = 0
-        [Integer] = 1
-        [Decimal] = 2
-        DateTime = 3
-        [String] = 4
-        [Boolean] = 5
-        [Object] = 6
-    End Enum
-
-    Public Enum SummaryItemType
-        Sum = 0
-        Min = 1
-        Max = 2
-        Count = 3
-        Average = 4
-        Custom = 5
-        None = 6
-    End Enum
-
     Public Class SelectionChangedEventArgs
         Inherits EventArgs
         Public ReadOnly Property Action As CollectionChangeAction
@@ -65,11 +45,7 @@ Namespace DevExpress.Data.Mask
         TimeSpan = 2
     End Enum
 
-    Public Class MaskManager
-    End Class
-
     Public Class NumericMaskManager
-        Inherits MaskManager
     End Class
 
 End Namespace
@@ -195,15 +171,6 @@ Namespace DevExpress.Utils.Layout
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
 
-        Public Sub EndInit() Implements ISupportInitialize.EndInit
-        End Sub
-    End Class
-
-    Public Class TablePanel
-        Inherits TableLayoutPanel
-        Implements ISupportInitialize
-        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
-        End Sub
         Public Sub EndInit() Implements ISupportInitialize.EndInit
         End Sub
     End Class
@@ -346,10 +313,7 @@ Namespace DevExpress.XtraEditors
         Inherits EventArgs
         Public ReadOnly Property Buttons As New Dictionary(Of DialogResult, Button)
         Public Property Form As Form
-        Public Property MessageBoxArgs As XtraMessageBoxArgs
     End Class
-
-    Public Delegate Sub XtraMessageShowingEventHandler(sender As Object, e As XtraMessageShowingArgs)
 
 End Namespace
 
@@ -446,17 +410,6 @@ Namespace DevExpress.XtraBars.ToolbarForm
         Public Sub New(container As IContainer)
             MyBase.New(container)
         End Sub
-    End Class
-
-    Public Class ToolbarFormControl
-        Inherits Control
-        Public Property Manager As ToolbarFormManager
-        Public Property ToolbarForm As Form
-        Public ReadOnly Property TitleItemLinks As New BarItemLinkCollection
-    End Class
-
-    Public Class ToolbarForm
-        Inherits XtraForm
     End Class
 
 End Namespace
@@ -626,10 +579,6 @@ Namespace DevExpress.XtraLayout
         End Sub
     End Class
 
-    Public Class EmptySpaceItem
-        Inherits BaseLayoutItem
-    End Class
-
     Public Class LayoutItemCollection
         Inherits Collection(Of BaseLayoutItem)
     End Class
@@ -773,69 +722,6 @@ Namespace DevExpress.XtraLayout
                 c.Bounds = New Rectangle(left, y, Math.Max(20, If(li.MaxSize.Width > 0, Math.Min(li.MaxSize.Width, x + width - left), x + width - left)), h)
                 y += h + 4
             Next
-        End Sub
-    End Class
-
-End Namespace
-
-Namespace DevExpress.XtraSplashScreen
-
-    Public Enum SplashFormStartPosition
-        [Default] = 0
-        Manual = 1
-    End Enum
-
-    ''' <summary>Shows a wait form (a small window with a caption and a moving bar) while work runs.</summary>
-    Public Class SplashScreenManager
-        Inherits Component
-
-        Private Shared _form As Form
-
-        Public Shared ReadOnly Property [Default] As SplashScreenManager
-            Get
-                Return If(_form Is Nothing, Nothing, New SplashScreenManager)
-            End Get
-        End Property
-
-        Public Shared Sub ShowWaitForm()
-            ShowForm(Nothing, GetType(Object), True, True)
-        End Sub
-
-        Public Shared Sub ShowForm(formType As Type)
-            ShowForm(Nothing, formType, True, True)
-        End Sub
-
-        Public Shared Sub ShowForm(owner As Form, formType As Type, useFadeIn As Boolean, useFadeOut As Boolean)
-            If _form IsNot Nothing Then Return
-            _form = New Form With {.FormBorderStyle = FormBorderStyle.FixedToolWindow, .Text = "Please wait", .Size = New Size(260, 80),
-                                   .StartPosition = FormStartPosition.CenterScreen, .ShowInTaskbar = False, .TopMost = True}
-            _form.Controls.Add(New ProgressBar With {.Style = ProgressBarStyle.Marquee, .Dock = DockStyle.Fill})
-            _form.Show(owner)
-        End Sub
-
-        Public Shared Sub CloseForm()
-            CloseForm(False)
-        End Sub
-
-        Public Shared Sub CloseForm(throwException As Boolean)
-            If _form IsNot Nothing Then _form.Close() : _form.Dispose() : _form = Nothing
-        End Sub
-
-        Public Shared Sub CloseWaitForm()
-            CloseForm()
-        End Sub
-
-        Public Shared ReadOnly Property IsSplashFormVisible As Boolean
-            Get
-                Return _form IsNot Nothing
-            End Get
-        End Property
-
-        Public Sub SetWaitFormCaption(caption As String)
-            If _form IsNot Nothing Then _form.Text = caption
-        End Sub
-
-        Public Sub SetWaitFormDescription(description As String)
         End Sub
     End Class
 

@@ -128,10 +128,6 @@ Namespace DevExpress.XtraBars.Navigation
         Inherits NavigationPageBase
     End Class
 
-    Public Class NavigationPage
-        Inherits NavigationPageBase
-    End Class
-
     Public Class NavigationPageEventArgs
         Inherits EventArgs
         Public ReadOnly Property Page As NavigationPageBase
@@ -685,16 +681,6 @@ Namespace DevExpress.XtraBars.Ribbon
             If _initDepth > 0 Then _initDepth -= 1
             RebuildTiles()
         End Sub
-    End Class
-
-    Public Class RibbonControl
-        Inherits Control
-        Public ReadOnly Property Items As New List(Of BarItem)
-    End Class
-
-    Public Class RibbonStatusBar
-        Inherits StatusStrip
-        Public Property Ribbon As RibbonControl
     End Class
 
 End Namespace

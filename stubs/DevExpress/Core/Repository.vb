@@ -24,9 +24,6 @@ Namespace DevExpress.XtraEditors.Repository
 
         Public Event EditValueChanged As EventHandler
         Public Event EditValueChanging As ChangingEventHandler
-        Public Event CustomDisplayText As CustomDisplayTextEventHandler
-        Public Event ParseEditValue As ConvertEditValueEventHandler
-        Public Event FormatEditValue As ConvertEditValueEventHandler
         Public Shadows Event Click As EventHandler
         Public Shadows Event DoubleClick As EventHandler
         Public Event KeyDown As KeyEventHandler
@@ -131,10 +128,7 @@ Namespace DevExpress.XtraEditors.Repository
         End Function
 
         Public Overridable Function GetDisplayText(format As FormatInfo, editValue As Object) As String
-            Dim text = If(format, DisplayFormat).GetDisplayText(editValue)
-            Dim e As New CustomDisplayTextEventArgs With {.Value = editValue, .DisplayText = text}
-            RaiseEvent CustomDisplayText(Me, e)
-            Return e.DisplayText
+            Return If(format, DisplayFormat).GetDisplayText(editValue)
         End Function
 
         Friend Function RaiseEditValueChanging(sender As Object, oldValue As Object, newValue As Object) As Boolean
@@ -536,7 +530,6 @@ Namespace DevExpress.XtraEditors.Repository
         Private _caption As String = ""
 
         Public ReadOnly Property CheckBoxOptions As New CheckBoxOptions
-        Public Property CheckStyle As CheckStyles
         Public Property GlyphAlignment As HorzAlignment
         Public Property GlyphVAlignment As VertAlignment
         Public Property AllowGrayed As Boolean
@@ -629,7 +622,6 @@ Namespace DevExpress.XtraEditors.Repository
         Private _columns As Integer
 
         Public ReadOnly Property Items As New RadioGroupItemCollection
-        Public Property ItemsLayout As ItemsLayoutMode
         Public Property GlyphAlignment As HorzAlignment
         Public Property EnableFocusRect As Boolean
 
@@ -667,7 +659,6 @@ Namespace DevExpress.XtraEditors.Repository
         Public Property ShowTitle As Boolean
         Public Property PercentView As Boolean = True
         Public Property ProgressViewStyle As ProgressViewStyle
-        Public Property ProgressKind As ProgressKind
         Public Property ProgressPadding As Padding
         Public Property StartColor As Color = Color.Empty
         Public Property EndColor As Color = Color.Empty
@@ -705,7 +696,6 @@ Namespace DevExpress.XtraEditors.Repository
         Public Property MarqueeWidth As Integer
         Public Property Stopped As Boolean
         Public Property ProgressViewStyle As ProgressViewStyle
-        Public Property ProgressKind As ProgressKind
         Public Property ProgressPadding As Padding
         Public Property StartColor As Color = Color.Empty
         Public Property EndColor As Color = Color.Empty
@@ -748,24 +738,6 @@ Namespace DevExpress.XtraEditors.Repository
         End Function
     End Class
 
-    Public Class RepositoryItemHyperLinkEdit
-        Inherits RepositoryItemButtonEdit
-        Public Property Caption As String = ""
-        Public Property SingleClick As Boolean
-        Public Event OpenLink As EventHandler
-    End Class
-
-    Public Class RepositoryItemDateEdit
-        Inherits RepositoryItemPopupBase
-        Public Property MinValue As DateTime = DateTime.MinValue
-        Public Property MaxValue As DateTime = DateTime.MaxValue
-        Public Property CalendarTimeEditing As DefaultBoolean
-        Public Property VistaDisplayMode As DefaultBoolean
-        Public Overrides Function CreateEditor() As BaseEdit
-            Return New DateEdit()
-        End Function
-    End Class
-
     ''' <summary>A list of repository items held by a grid or bar manager.</summary>
     Public Class RepositoryItemCollection
         Inherits Collection(Of RepositoryItem)
@@ -775,11 +747,6 @@ Namespace DevExpress.XtraEditors.Repository
                 Add(i)
             Next
         End Sub
-    End Class
-
-    Public Class PersistentRepository
-        Inherits Component
-        Public ReadOnly Property Items As New RepositoryItemCollection
     End Class
 
 End Namespace

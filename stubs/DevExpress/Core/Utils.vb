@@ -39,13 +39,6 @@ Namespace DevExpress.Utils
         EllipsisPath = 6
     End Enum
 
-    Public Enum HKeyPrefix
-        [Default] = 0
-        None = 1
-        Show = 2
-        Hide = 3
-    End Enum
-
     Public Enum FormatType
         None = 0
         Numeric = 1
@@ -66,22 +59,6 @@ Namespace DevExpress.Utils
         [Default] = 0
         Cursor = 1
         [Object] = 2
-    End Enum
-
-    Public Enum ToolTipLocation
-        [Default] = 0
-        BottomLeft
-        BottomCenter
-        BottomRight
-        TopLeft
-        TopCenter
-        TopRight
-        LeftTop
-        LeftCenter
-        LeftBottom
-        RightTop
-        RightCenter
-        RightBottom
     End Enum
 
     ''' <summary>Display format: FormatType + FormatString, applied with String.Format.</summary>
@@ -126,7 +103,6 @@ Namespace DevExpress.Utils
         Public Property VAlignment As VertAlignment
         Public Property WordWrap As WordWrap
         Public Property Trimming As Trimming
-        Public Property HotkeyPrefix As HKeyPrefix
     End Class
 
     ''' <summary>Colours, font and text options; an owning control applies the font and colours it can.</summary>
@@ -257,29 +233,9 @@ Namespace DevExpress.Utils
         Inherits BaseToolTipItem
     End Class
 
-    Public Class ToolTipItem
-        Inherits BaseToolTipItem
-        Public Property LeftIndent As Integer
-    End Class
-
-    Public Class ToolTipSeparatorItem
-        Inherits BaseToolTipItem
-    End Class
-
     Public Class ToolTipItemCollection
         Inherits List(Of BaseToolTipItem)
 
-        Public Overloads Function Add(text As String) As ToolTipItem
-            Dim it As New ToolTipItem With {.Text = text}
-            MyBase.Add(it)
-            Return it
-        End Function
-
-        Public Function AddSeparator() As ToolTipSeparatorItem
-            Dim it As New ToolTipSeparatorItem
-            MyBase.Add(it)
-            Return it
-        End Function
     End Class
 
     Public Class SuperToolTip
@@ -292,30 +248,6 @@ Namespace DevExpress.Utils
         Public Overrides Function ToString() As String
             Return String.Join(Environment.NewLine, Items.Where(Function(i) Not String.IsNullOrEmpty(i.Text)).Select(Function(i) i.Text))
         End Function
-    End Class
-
-    Public Class ToolTipController
-        Inherits Component
-        Public Property AllowHtmlText As Boolean
-        Public Property AutoPopDelay As Integer = 5000
-        Public Property InitialDelay As Integer = 500
-        Public Property ToolTipType As Integer
-        Public Property Rounded As Boolean
-        Public Property ShowBeak As Boolean
-        Public ReadOnly Property Appearance As New AppearanceObject
-        Private ReadOnly _tip As New ToolTip
-
-        Public Sub ShowHint(text As String, location As Point)
-            Dim f = Form.ActiveForm
-            If f IsNot Nothing Then _tip.Show(text, f, f.PointToClient(location), AutoPopDelay)
-        End Sub
-
-        Public Sub HideHint()
-            Dim f = Form.ActiveForm
-            If f IsNot Nothing Then _tip.Hide(f)
-        End Sub
-
-        Public Shared ReadOnly Property DefaultController As New ToolTipController
     End Class
 
     ''' <summary>Keyboard shortcut (kept; a menu item shows it).</summary>
@@ -341,41 +273,6 @@ Namespace DevExpress.Utils
     End Class
 
     Public Delegate Sub HyperlinkClickEventHandler(sender As Object, e As HyperlinkClickEventArgs)
-
-    ''' <summary>Image collection (kept as a list of images).</summary>
-    Public Class ImageCollection
-        Inherits Component
-        Implements ISupportInitialize
-        Public ReadOnly Property Images As New List(Of Image)
-        Public Property ImageSize As New Size(16, 16)
-        Public Sub AddImage(img As Image)
-            Images.Add(img)
-        End Sub
-        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
-        End Sub
-        Public Sub EndInit() Implements ISupportInitialize.EndInit
-        End Sub
-    End Class
-
-    Public Class SvgImageCollection
-        Inherits Component
-        Implements ISupportInitialize
-        Private ReadOnly _items As New Dictionary(Of String, Svg.SvgImage)
-        Public Sub Add(key As String, image As Svg.SvgImage)
-            _items(key) = image
-        End Sub
-        Default Public ReadOnly Property Item(key As String) As Svg.SvgImage
-            Get
-                Dim v As Svg.SvgImage = Nothing
-                _items.TryGetValue(key, v)
-                Return v
-            End Get
-        End Property
-        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
-        End Sub
-        Public Sub EndInit() Implements ISupportInitialize.EndInit
-        End Sub
-    End Class
 
 End Namespace
 
