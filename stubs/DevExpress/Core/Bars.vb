@@ -69,13 +69,8 @@ Namespace DevExpress.XtraBars
     <TypeConverter(GetType(ExpandableObjectConverter))>
     Public Class BarItemImageOptions
         Public Property Image As Image
-        Public Property LargeImage As Image
         Public Property SvgImage As DevExpress.Utils.Svg.SvgImage
         Public Property SvgImageSize As Size
-        Public Property ImageIndex As Integer = -1
-        Public Property LargeImageIndex As Integer = -1
-        Public Property AllowGlyphSkinning As DefaultBoolean
-        Public Property DisabledImage As Image
     End Class
 
     Public Class BarOptions
@@ -85,10 +80,6 @@ Namespace DevExpress.XtraBars
         Public Property DrawDragBorder As Boolean = True
         Public Property MultiLine As Boolean
         Public Property UseWholeRow As Boolean
-        Public Property AllowCollapse As Boolean
-        Public Property AllowRename As Boolean
-        Public Property DrawSizeGrip As Boolean
-        Public Property RotateWhenVertical As Boolean = True
         Public Property Hidden As Boolean
     End Class
 
@@ -226,7 +217,6 @@ Namespace DevExpress.XtraBars
         Public Property Manager As BarManager
         Public Property PaintStyle As BarItemPaintStyle
         Public Property SuperTip As SuperToolTip
-        Public Property CategoryGuid As Guid
         Public Property Description As String = ""
         Public Property AllowRightClickInMenu As Boolean = True
         Public Property Alignment As Integer
@@ -235,7 +225,6 @@ Namespace DevExpress.XtraBars
         Public Property Size As Size
         Public ReadOnly Property ImageOptions As New BarItemImageOptions
         Public ReadOnly Property ItemAppearance As New StateAppearances
-        Public ReadOnly Property ItemInMenuAppearance As New StateAppearances
         Public ReadOnly Property Appearance As New AppearanceObject
         Public Property Glyph As Image
             Get
@@ -368,10 +357,7 @@ Namespace DevExpress.XtraBars
         Public Property ButtonStyle As BarButtonStyle
         Public Property ActAsDropDown As Boolean
         Public Property DropDownControl As PopupMenu
-        Public Property DropDownEnabled As Boolean = True
-        Public Property AllowAllUp As Boolean
         Public Property GroupIndex As Integer
-        Public Property RememberLastCommand As Boolean
 
         Public Event DownChanged As ItemClickEventHandler
 
@@ -431,10 +417,7 @@ Namespace DevExpress.XtraBars
 
         Private _checked As Boolean
 
-        Public Property CheckBoxVisibility As Integer
         Public Property GroupIndex As Integer
-        Public Property AllowAllUp As Boolean = True
-        Public Property CheckStyle As Integer
 
         Public Event CheckedChanged As ItemClickEventHandler
 
@@ -482,9 +465,6 @@ Namespace DevExpress.XtraBars
 
         Public Property TextAlignment As StringAlignment
         Public Property AutoSize As Integer
-        Public Property ShowImageInToolbar As Boolean = True
-        Public Property LeftIndent As Integer
-        Public Property RightIndent As Integer
 
         Friend Overrides Function CreateToolStripItem(link As BarItemLink, inMenu As Boolean) As ToolStripItem
             Dim t As New ToolStripLabel(link.Caption)
@@ -497,7 +477,6 @@ Namespace DevExpress.XtraBars
         Inherits BarStaticItem
 
         Public Property MultiColumn As DefaultBoolean
-        Public Property OptionsMultiColumn As New Object
 
         Friend Overrides Function CreateToolStripItem(link As BarItemLink, inMenu As Boolean) As ToolStripItem
             Return New ToolStripLabel(link.Caption) With {.Font = New Font(Control.DefaultFont, FontStyle.Bold)}
@@ -512,9 +491,6 @@ Namespace DevExpress.XtraBars
         Private ReadOnly _links As New BarItemLinkCollection
         Private ReadOnly _info As LinksInfo
 
-        Public Property MenuAppearance As New Object
-        Public Property MenuDrawMode As Integer
-        Public Property ShowMenuCaption As Boolean
 
         Public Event Popup As EventHandler
         Public Event CloseUp As EventHandler
@@ -624,10 +600,7 @@ Namespace DevExpress.XtraBars
         Private _updating As Boolean
 
         Public Property EditWidth As Integer = 100
-        Public Property EditHeight As Integer
         Public Property CaptionAlignment As HorzAlignment
-        Public Property CaptionToEditorIndent As Integer
-        Public Property AutoFillWidth As Boolean
         Public Property UseEditorPadding As Boolean = True
 
         Public Event EditValueChanged As EventHandler
@@ -735,13 +708,11 @@ Namespace DevExpress.XtraBars
         Public Property DockCol As Integer
         Public Property DockRow As Integer
         Public Property DockStyle As BarDockStyle = BarDockStyle.Top
-        Public Property FloatLocation As Point
         Public Property Offset As Integer
         Public Property Manager As BarManager
         Public Property StandaloneBarDockControl As Control
         Public Property AutoUpdateMergedBars As DefaultBoolean
         Public ReadOnly Property OptionsBar As New BarOptions
-        Public ReadOnly Property BarAppearance As New StateAppearances
         Public ReadOnly Property Appearance As New AppearanceObject
 
         Public Sub New()
@@ -855,7 +826,6 @@ Namespace DevExpress.XtraBars
         Private _built As Boolean
 
         Public Event ItemClick As ItemClickEventHandler
-        Public Event HighlightedLinkChanged As EventHandler
 
         Public Sub New()
             Bars = New Bars(Me)
@@ -877,14 +847,8 @@ Namespace DevExpress.XtraBars
         Public Property StatusBar As Bar
         Public Property MaxItemId As Integer
         Public Property Images As Object
-        Public Property LargeImages As Object
         Public Property AllowCustomization As Boolean = True
         Public Property AllowQuickCustomization As Boolean = True
-        Public Property AllowShowToolbarsPopup As Boolean = True
-        Public Property ShowFullMenus As Boolean
-        Public Property Controller As Object
-        Public Property TransparentEditors As Boolean
-        Public Property UseAltKeyForMenu As Boolean = True
         Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
 
         Friend Sub RaiseItemClick(e As ItemClickEventArgs)
@@ -1033,9 +997,7 @@ Namespace DevExpress.XtraBars
 
         Public Property Manager As BarManager
         Public Property Name As String = ""
-        Public Property MenuCaption As String = ""
         Public Property ShowCaption As Boolean
-        Public Property MenuDrawMode As Integer
         Public Property MinWidth As Integer
         Public Property Ribbon As Object
 

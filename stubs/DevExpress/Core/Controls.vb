@@ -103,13 +103,7 @@ Namespace DevExpress.XtraEditors
 
         Public Property SvgImage As DevExpress.Utils.Svg.SvgImage
         Public Property SvgImageSize As Size
-        Public Property SvgImageColorizationMode As Integer
         Public Property Location As ImageLocation
-        Public Property ImageToTextAlignment As ImageAlignToText
-        Public Property ImageToTextIndent As Integer
-        Public Property ImageList As Object
-        Public Property ImageIndex As Integer = -1
-        Public Property AllowGlyphSkinning As DefaultBoolean
         Public Property Alignment As ContentAlignment
     End Class
 
@@ -149,8 +143,6 @@ Namespace DevExpress.XtraEditors
         Public Property Image As Image
         Public Property SvgImage As DevExpress.Utils.Svg.SvgImage
         Public Property SvgImageSize As Size
-        Public Property HighlightingEnabled As Boolean
-        Public Property ColorizeInactiveIcon As DefaultBoolean
     End Class
 
     ''' <summary>A Form with the kept look-and-feel settings.</summary>
@@ -168,14 +160,6 @@ Namespace DevExpress.XtraEditors
 
         Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
         Public ReadOnly Property Appearance As New AppearanceObject
-        Public Property FormBorderEffect As Integer
-        Public Property ShowMdiChildCaptionInParentTitle As Boolean
-        Public Property AllowFormGlass As DefaultBoolean
-        Public Property AllowMdiBar As Boolean
-        Public Property ActiveGlowColor As Color
-        Public Property InactiveGlowColor As Color
-        Public Property HtmlText As String
-        Public Property SkinMaskColor As Color
 
         ''' <summary>When the form is first shown (kept; the stand-in always shows it after Load).</summary>
         Protected Overridable ReadOnly Property ShowMode As FormShowMode
@@ -226,24 +210,17 @@ Namespace DevExpress.XtraEditors
         Private _toolTip As String = ""
 
         Public ReadOnly Property Appearance As New AppearanceObject
-        Public ReadOnly Property AppearanceHovered As New AppearanceObject
         Public ReadOnly Property AppearancePressed As New AppearanceObject
-        Public ReadOnly Property AppearanceDisabled As New AppearanceObject
         Public ReadOnly Property ImageOptions As New BaseButtonImageOptions
-        Public Property LineVisible As Boolean
         Public Property LineLocation As LineLocation
         Public Property LineColor As Color
         Public Property LineStyle As Drawing2D.DashStyle
-        Public Property ShowLineShadow As Boolean
-        Public Property AllowHtmlString As Boolean
         Public Property TextPattern As String
-        Public Property IndentBetweenImageAndText As Integer
         Public Property ImageAlignToText As ImageAlignToText
         Public Property SuperTip As SuperToolTip
         Public Property ShowToolTips As Boolean = True
         Public Property UseMnemonic As Boolean = True
         Public Property ResolveOverlappingOptions As New Object
-        Public Property HtmlImages As Object
 
         Public Shadows Property BorderStyle As BorderStyles
             Get
@@ -332,19 +309,14 @@ Namespace DevExpress.XtraEditors
         Private _toolTip As String = ""
 
         Public ReadOnly Property Appearance As New AppearanceObject
-        Public ReadOnly Property AppearanceHovered As New AppearanceObject
         Public ReadOnly Property AppearancePressed As New AppearanceObject
-        Public ReadOnly Property AppearanceDisabled As New AppearanceObject
         Public ReadOnly Property ImageOptions As New SimpleButtonImageOptions
         Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
         Public Property AllowFocus As Boolean = True
         Public Property ShowFocusRectangle As DefaultBoolean
         Public Property AllowHtmlDraw As DefaultBoolean
-        Public Property AutoWidthInLayoutControl As Boolean
         Public Property SuperTip As SuperToolTip
         Public Property ButtonStyle As BorderStyles
-        Public Property AllowGlyphSkinning As DefaultBoolean
-        Public Property ImageIndex2 As Integer
 
         Public Sub New()
             AddHandler Appearance.Changed, Sub() ApplyAppearance(Appearance, Me)
@@ -371,11 +343,9 @@ Namespace DevExpress.XtraEditors
 
         Public ReadOnly Property Appearance2 As New AppearanceObject
         Public ReadOnly Property ImageOptions As New SimpleButtonImageOptions
-        Public ReadOnly Property AppearanceHovered As New AppearanceObject
         Public ReadOnly Property AppearancePressed As New AppearanceObject
         Public Property ButtonStyle As BorderStyles
         Public Property GroupIndex As Integer = -1
-        Public Property AllowAllUnchecked As Boolean
         Public Property ToolTip As String = ""
 
         Public Sub New()
@@ -405,10 +375,6 @@ Namespace DevExpress.XtraEditors
         Public ReadOnly Property AppearanceCaption As New AppearanceObject
         Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
         Public Property ShowCaption As Boolean = True
-        Public Property CaptionLocation As Integer
-        Public Property GroupStyle As Integer
-        Public Property CaptionImageOptions As New BaseButtonImageOptions
-        Public ReadOnly Property CustomHeaderButtons As New List(Of Object)
         Public Property BorderStyle As BorderStyles
 
         Public Sub New()
@@ -430,7 +396,6 @@ Namespace DevExpress.XtraEditors
 
         Public ReadOnly Property Appearance As New AppearanceObject
         Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
-        Public Property ContentImage As Image
         Public Property ContentImageAlignment As ContentAlignment
 
         Public Sub New()
@@ -453,8 +418,6 @@ Namespace DevExpress.XtraEditors
 
         Public ReadOnly Property Appearance As New AppearanceObject
         Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
-        Public Property FireScrollEventOnMouseWheel As Boolean
-        Public Property AlwaysScrollActiveControlIntoView As Boolean = True
 
         Public Sub New()
             AutoScroll = True
@@ -506,10 +469,7 @@ Namespace DevExpress.XtraEditors
         Public Property ShowSplitGlyph As DefaultBoolean
         Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
         Public ReadOnly Property Appearance As New AppearanceObject
-        Public Property AlwaysScrollActiveControlIntoView As Boolean
-        Public Property IsSplitterFixed2 As Boolean
 
-        Public Event SplitGroupPanelCollapsed As EventHandler
 
         Public Sub New()
             MyBase.Panel1.Controls.Add(_panel1)

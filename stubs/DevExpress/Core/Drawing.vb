@@ -71,23 +71,18 @@ Namespace DevExpress.XtraEditors
         Public Property Visible As Boolean = True
         Public Property Enabled As Boolean = True
         Public Property Hint As String = ""
-        Public Property ImageIndex As Integer = -1
     End Class
 
     ''' <summary>Buttons of a data navigator (settings only).</summary>
     Public Class ControlNavigatorButtons
         Public ReadOnly Property First As New NavigatorButton
-        Public ReadOnly Property PrevPage As New NavigatorButton
-        Public ReadOnly Property Prev As New NavigatorButton
         Public ReadOnly Property [Next] As New NavigatorButton
-        Public ReadOnly Property NextPage As New NavigatorButton
         Public ReadOnly Property Last As New NavigatorButton
         Public ReadOnly Property Append As New NavigatorButton
         Public ReadOnly Property Remove As New NavigatorButton
         Public ReadOnly Property Edit As New NavigatorButton
         Public ReadOnly Property EndEdit As New NavigatorButton
         Public ReadOnly Property CancelEdit As New NavigatorButton
-        Public Property ImageList As Object
     End Class
 
 End Namespace

@@ -297,7 +297,6 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
-        Public Property ErrorImageOptions As New EditorButtonImageOptions
         Public Property ErrorIconAlignment As ErrorIconAlignment
 
         Public Property ToolTip As String
@@ -320,15 +319,8 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
-        Public Property ToolTipTitle As String = ""
-        Public Property ToolTipIconType As Integer
         Public Property ShowToolTips As Boolean = True
-        Public Property AllowHtmlTextInToolTip As DefaultBoolean
-        Public Property StyleController As Object
-        Public Property EnterMoveNextControl As Boolean
         Public Property MenuManager As Object
-        Public Property InplaceType As Integer
-        Public Property CausesValidationOnEnter As Boolean
 
         Public ReadOnly Property LookAndFeel As DevExpress.LookAndFeel.UserLookAndFeel
             Get
@@ -1487,7 +1479,6 @@ Namespace DevExpress.XtraEditors
             Position -= value
         End Sub
 
-        Public Property ShowProgressInTaskBar As Boolean
     End Class
 
     ''' <summary>Moving (marquee) progress bar.</summary>

@@ -110,9 +110,6 @@ Namespace DevExpress.XtraEditors.Controls
         Public Property SvgImage As DevExpress.Utils.Svg.SvgImage
         Public Property SvgImageSize As Size
         Public Property Location As DevExpress.XtraEditors.ImageLocation
-        Public Property ImageToTextAlignment As DevExpress.XtraEditors.ImageAlignToText
-        Public Property ImageList As Object
-        Public Property ImageIndex As Integer = -1
     End Class
 
     ''' <summary>A button of a ButtonEdit; shown as a small push button beside the text.</summary>
@@ -148,11 +145,8 @@ Namespace DevExpress.XtraEditors.Controls
         Public Property ToolTip As String = ""
         Public Property Tag As Object
         Public Property SuperTip As SuperToolTip
-        Public Property IsDefaultButton As Boolean
         Public ReadOnly Property Appearance As New AppearanceObject
-        Public ReadOnly Property AppearanceHovered As New AppearanceObject
         Public ReadOnly Property AppearancePressed As New AppearanceObject
-        Public ReadOnly Property AppearanceDisabled As New AppearanceObject
         Public Property Collection As EditorButtonCollection
 
         Public Property Caption As String
@@ -539,10 +533,6 @@ Namespace DevExpress.XtraEditors.Mask
         Public Property UseMaskAsDisplayFormat As Boolean
         Public Property BeepOnError As Boolean
         Public Property AutoComplete As Integer
-        Public Property IgnoreMaskBlank As Boolean = True
-        Public Property SaveLiteral As Boolean = True
-        Public Property ShowPlaceHolders As Boolean = True
-        Public Property PlaceHolder As Char = "_"c
         Public Property Culture As Globalization.CultureInfo
     End Class
 

@@ -20,15 +20,10 @@ Namespace DevExpress.XtraEditors
         End Sub
 
         Public ReadOnly Property Appearance As New AppearanceObject
-        Public ReadOnly Property AppearanceSelected As New AppearanceObject
         Public ReadOnly Property Templates As New ItemTemplateCollection
         Public Property ItemAutoHeight As Boolean
         Public Property AllowHtmlDraw As DefaultBoolean
-        Public Property HighlightedItemStyle As Integer
-        Public Property HotTrackItems As Boolean
-        Public Property HotTrackSelectMode As Integer
         Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
-        Public Property BorderStyle2 As BorderStyles
         Private _sortOrder As SortOrder = SortOrder.None
 
         Public Sub New()
@@ -97,7 +92,6 @@ Namespace DevExpress.XtraEditors
         Inherits CheckedListBox
 
         Public ReadOnly Property Appearance As New AppearanceObject
-        Public Property CheckMode As Integer
 
         Public Sub New()
             CheckOnClick = True
@@ -122,8 +116,6 @@ Namespace DevExpress.XtraEditors
         Private Sub New()
         End Sub
 
-        Public Shared Property AllowHtmlText As Boolean
-        Public Shared Property SmartTextWrap As Boolean
 
         Public Shared Function Show(text As String) As DialogResult
             Return MessageBox.Show(text)
@@ -246,11 +238,6 @@ Namespace DevExpress.XtraEditors
         Public Property DefaultExt As String = ""
         Public Property AddExtension As Boolean = True
         Public Property StartPosition As FormStartPosition
-        Public Property KeepPosition As Boolean
-        Public Property ShowDragDropConfirmation As Boolean
-        Public Property AutoUpdateFilterDescription As Boolean
-        Public Property DereferenceLinks As Boolean = True
-        Public Property ValidateNames As Boolean = True
 
         Public Function ShowDialog() As DialogResult
             Return ShowDialog(Nothing)
@@ -298,7 +285,6 @@ Namespace DevExpress.XtraEditors
         Public Property CheckPathExists As Boolean = True
         Public Property RestoreDirectory As Boolean
         Public Property StartPosition As FormStartPosition
-        Public Property KeepPosition As Boolean
 
         Public ReadOnly Property FileNames As String()
             Get
@@ -348,8 +334,6 @@ Namespace DevExpress.XtraEditors
         Public Property Description As String = ""
         Public Property DialogStyle As DevExpress.Utils.CommonDialogs.FolderBrowserDialogStyle
         Public Property StartPosition As FormStartPosition
-        Public Property KeepPosition As Boolean
-        Public Property UseParentFormIcon As Boolean
 
         Public Function ShowDialog() As DialogResult
             Return ShowDialog(Nothing)
@@ -378,18 +362,11 @@ Namespace DevExpress.XtraEditors
         End Sub
 
         Public Shared Property DefaultFont As Font
-        Public Shared Property DefaultMenuFont As Font
         Public Shared Property AllowAutoScale As DefaultBoolean
         Public Shared Property AllowDpiScale As Boolean = True
         Public Shared Property AllowRoundedWindowCorners As DefaultBoolean
         Public Shared Property CompactUIMode As DefaultBoolean
         Public Shared Property TrackWindowsAccentColor As DefaultBoolean
-        Public Shared Property UseDXDialogs As DefaultBoolean
-        Public Shared Property AnimationMode As Integer
-        Public Shared Property ScrollUIMode As Integer
-        Public Shared Property AllowHoverAnimation As DefaultBoolean
-        Public Shared Property PopupMenuStyle As Integer
-        Public Shared Property FormThickBorder As Boolean
 
         Public Shared Sub EnableFormSkins()
         End Sub
@@ -430,15 +407,11 @@ Namespace DevExpress.XtraEditors.TableLayout
 
     Public Class TableColumnDefinition
         Public ReadOnly Property Length As New TableDefinitionLength
-        Public Property PaddingLeft As Integer
-        Public Property PaddingRight As Integer
     End Class
 
     Public Class TableRowDefinition
         Public ReadOnly Property Length As New TableDefinitionLength
         Public Property AutoHeight As Boolean
-        Public Property PaddingTop As Integer
-        Public Property PaddingBottom As Integer
     End Class
 
     Public Class TemplatedItemImageOptions
@@ -455,19 +428,13 @@ Namespace DevExpress.XtraEditors.TableLayout
         Public Property Text As String = ""
         Public Property ColumnIndex As Integer
         Public Property RowIndex As Integer
-        Public Property ColumnSpan As Integer = 1
-        Public Property RowSpan As Integer = 1
         Public Property TextVisible As Boolean = True
         Public Property Visible As Boolean = True
         Public Property MaxLineCount As Integer
-        Public Property AnchorElementIndex As Integer = -1
-        Public Property AnchorAlignment As Integer
         Public Property Width As Integer
         Public Property Height As Integer
         Public Property StretchHorizontal As Boolean
         Public Property StretchVertical As Boolean
-        Public Property TextLocation As Point
-        Public Property ImageToTextAlignment As Integer
         Public Property TextAlignment As DevExpress.XtraEditors.TileItemContentAlignment
         Public ReadOnly Property Appearance As New StateAppearances
         Public ReadOnly Property ImageOptions As New TemplatedItemImageOptions
@@ -495,7 +462,6 @@ Namespace DevExpress.XtraEditors.TableLayout
         Public ReadOnly Property Columns As New Collection(Of TableColumnDefinition)
         Public ReadOnly Property Rows As New Collection(Of TableRowDefinition)
         Public ReadOnly Property Elements As New TemplatedItemElementCollection
-        Public ReadOnly Property Spans As New Collection(Of Object)
     End Class
 
     Public Class ItemTemplateCollection

@@ -59,9 +59,6 @@ Namespace DevExpress.LookAndFeel
         Public Property ActiveSvgPaletteName As String = ""
         Public Property Style As LookAndFeelStyle = LookAndFeelStyle.Skin
         Public Property UseDefaultLookAndFeel As Boolean = True
-        Public Property UseWindowsXPTheme As Boolean
-        Public Property SkinMaskColor As Color = Color.Empty
-        Public Property SkinMaskColor2 As Color = Color.Empty
 
         Public Event StyleChanged As EventHandler
 
@@ -121,7 +118,6 @@ Namespace DevExpress.LookAndFeel
             End Get
         End Property
 
-        Public Property EnableBonusSkins As Boolean
     End Class
 
 End Namespace
@@ -154,7 +150,6 @@ Namespace DevExpress.Skins
     Public Class Skin
         Public Property Name As String = ""
         Public ReadOnly Property Colors As New SkinColors
-        Public ReadOnly Property SvgPalettes As New Dictionary(Of String, Object)
     End Class
 
     Public Class CommonSkins

@@ -147,7 +147,6 @@ Namespace DevExpress.Utils.Layout
         Private _direction As StackPanelLayoutDirection
 
         Public Property ContentImageAlignment As ContentAlignment
-        Public Property UseSkinIndents As Boolean
 
         Public Sub New()
             WrapContents = False
@@ -200,7 +199,6 @@ Namespace DevExpress.Utils.DragDrop
         Public Property AllowDrop As Boolean = True
         Public Property InsertIndicatorVisible As Boolean = True
         Public Property PreviewVisible As Boolean = True
-        Public Property PreviewOpacity As Double = 0.5
     End Class
 
     Public Class DragDropEventArgs
@@ -211,7 +209,6 @@ Namespace DevExpress.Utils.DragDrop
         Public Property Action As DragDropActions
         Public Property InsertType As InsertType
         Public Property Location As Point
-        Public Property KeyState As Keys
         Public Property Handled As Boolean
 
         Public Function GetData(Of T)() As T
@@ -241,8 +238,6 @@ Namespace DevExpress.Utils.DragDrop
         Public Event DragOver As DragOverEventHandler
         Public Event DragEnter As EventHandler
         Public Event DragLeave As EventHandler
-        Public Event BeginDragDrop As EventHandler
-        Public Event EndDragDrop As EventHandler
 
         Public Sub RaiseDragOver(e As DragOverEventArgs)
             RaiseEvent DragOver(Me, e)
@@ -322,7 +317,6 @@ Namespace DevExpress.XtraBars
     ''' <summary>Helper component of the form designer; nothing to do.</summary>
     Public Class FormAssistant
         Inherits Component
-        Public Property ParentControl As Control
     End Class
 
 End Namespace
@@ -333,7 +327,6 @@ Namespace DevExpress.XtraBars.Alerter
         Public Property Caption As String = ""
         Public Property Text As String = ""
         Public Property Image As Image
-        Public Property HotTrackedText As String = ""
         Public Property Tag As Object
 
         Public Sub New(caption As String, text As String)
@@ -353,12 +346,8 @@ Namespace DevExpress.XtraBars.Alerter
         Public Property AutoFormDelay As Integer = 7000
         Public Property ShowPinButton As Boolean = True
         Public Property ShowCloseButton As Boolean = True
-        Public Property AllowHtmlText As Boolean
-        Public Property FormLocation As Integer
-        Public Property FormShowingEffect As Integer
         Public ReadOnly Property HtmlTemplate As New DevExpress.Utils.Html.HtmlTemplate
         Public ReadOnly Property AppearanceCaption As New AppearanceObject
-        Public ReadOnly Property AppearanceText As New AppearanceObject
 
         Public Event AlertClick As EventHandler
 
@@ -439,7 +428,6 @@ Namespace DevExpress.XtraBars.Docking
         Public Property ShowAutoHideButton As Boolean = True
         Public Property ShowMaximizeButton As Boolean = True
         Public Property ShowCloseButton As Boolean = True
-        Public Property AllowDockFill As Boolean = True
     End Class
 
     ''' <summary>Panel docked to a side of the form; Dock takes the original's docking style.</summary>
@@ -448,10 +436,8 @@ Namespace DevExpress.XtraBars.Docking
 
         Public ReadOnly Property Options As New DockPanelOptions
         Public Property FloatSize As Size
-        Public Property FloatLocation As Point
         Public Property OriginalSize As Size
         Public Property ID As Guid
-        Public Property SavedDock As DockingStyle
         Public Property Manager As DockManager
 
         Public Property ControlContainer As Control
@@ -545,7 +531,6 @@ Namespace DevExpress.XtraLayout
         Public Property TextVisible As Boolean = True
         Public Property Parent As LayoutControlGroup
         Public Property Visibility As Integer
-        Public ReadOnly Property AppearanceItemCaption As New AppearanceObject
 
         ''' <summary>Puts this item next to another one (Bottom/Right: after it; Top/Left: before it) in that item's group.</summary>
         Public Sub Move(target As BaseLayoutItem, insertType As DevExpress.XtraLayout.Utils.InsertType)
@@ -568,7 +553,6 @@ Namespace DevExpress.XtraLayout
         Public Property SizeConstraintsType As SizeConstraintsType
         Public Property MaxSize As Size
         Public Property MinSize As Size
-        Public Property TextSize As Size
 
         Public Sub New()
         End Sub
@@ -589,7 +573,6 @@ Namespace DevExpress.XtraLayout
 
         Public ReadOnly Property Items As New LayoutItemCollection
         Public Property GroupBordersVisible As Boolean = True
-        Public Property EnableIndentsWithoutBorders As DefaultBoolean
         Public Property Owner As LayoutControl
 
         Friend Sub Changed()

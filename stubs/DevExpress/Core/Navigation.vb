@@ -83,8 +83,6 @@ Namespace DevExpress.XtraBars.Navigation
     Public Class NavigationPageProperties
         Public Property ShowMode As ItemShowMode
         Public ReadOnly Property AppearanceCaption As New AppearanceObject
-        Public Property ShowCollapseButton As DefaultBoolean
-        Public Property ShowExpandButton As DefaultBoolean
     End Class
 
     Public Class PageImageOptions
@@ -101,9 +99,6 @@ Namespace DevExpress.XtraBars.Navigation
         Public ReadOnly Property ImageOptions As New PageImageOptions
         Public ReadOnly Property Appearance As New AppearanceObject
         Public Property ItemShowMode As ItemShowMode
-        Public Property PageVisible As Boolean = True
-        Public Property BackgroundPadding As Padding
-        Public Property CustomHeaderButtons As New List(Of Object)
 
         Public Property Caption As String
             Get
@@ -203,10 +198,7 @@ Namespace DevExpress.XtraBars.Navigation
         Public ReadOnly Property AppearanceButton As New StateAppearances
         Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
         Public Property TransitionType As DevExpress.Utils.Animation.Transitions
-        Public Property AllowTransitionAnimation As DefaultBoolean
         Public Property RegularSize As Size
-        Public Property AllowCollapse As DefaultBoolean
-        Public Property TabAlignment As Integer
 
         Public Property SelectedPage As NavigationPageBase
             Get
@@ -257,7 +249,6 @@ Namespace DevExpress.XtraBars.Navigation
     Public Class AccordionOptionsMinimizing
         Public Property AllowMinimizeMode As DefaultBoolean
         Public Property State As AccordionControlState
-        Public Property NormalWidth As Integer
     End Class
 
     ''' <summary>An entry of the accordion: a header (unless HeaderVisible is False) and, when expanded, its content.</summary>
@@ -304,7 +295,6 @@ Namespace DevExpress.XtraBars.Navigation
         Public Property ShowGroupExpandButtons As Boolean = True
         Public Property ShowItemExpandButtons As Boolean = True
         Public Property ViewType As AccordionControlViewType
-        Public Property AllowItemSelection As Boolean
         Public ReadOnly Property Appearance As New StateAppearances
 
         Public Event ElementClick As EventHandler
@@ -510,7 +500,6 @@ Namespace DevExpress.XtraBars.Ribbon
 
         Public Event ItemClick As GalleryItemClickEventHandler
         Public Event ItemDoubleClick As GalleryItemClickEventHandler
-        Public Event ItemCheckedChanged As GalleryItemClickEventHandler
 
         Friend Sub New(owner As GalleryControl)
             _owner = owner
@@ -523,12 +512,7 @@ Namespace DevExpress.XtraBars.Ribbon
         Public Property ShowGroupCaption As Boolean = True
         Public Property FixedImageSize As Boolean
         Public Property ItemImageLayout As DevExpress.Utils.Drawing.ImageLayoutMode
-        Public Property ItemCheckMode As Integer
-        Public Property ColumnCount As Integer
-        Public Property StretchItems As Boolean
-        Public Property AllowHoverImages As Boolean
         Public Property ItemAutoSizeMode As DevExpress.XtraBars.Ribbon.Gallery.GalleryItemAutoSizeMode
-        Public Property ShowScrollBar As Integer
         Public ReadOnly Property Appearance As New StateAppearances
 
         Public Property ImageSize As Size

@@ -28,7 +28,6 @@ Namespace DevExpress.XtraEditors.Repository
         Public Shadows Event DoubleClick As EventHandler
         Public Event KeyDown As KeyEventHandler
         Public Event KeyPress As KeyPressEventHandler
-        Public Event Validating As CancelEventHandler
         Public Event Leave As EventHandler
         Public Event Enter As EventHandler
 
@@ -36,18 +35,11 @@ Namespace DevExpress.XtraEditors.Repository
         Public Property AutoHeight As Boolean = True
         Public Property Tag As Object
         Public Property Enabled As Boolean = True
-        Public Property AllowFocused As Boolean = True
-        Public Property AllowMouseWheel As Boolean = True
         Public Property AllowNullInput As DefaultBoolean = DefaultBoolean.Default
         Public Property BorderStyle As BorderStyles
         Public Property NullText As String = ""
-        Public Property ExportMode As Integer
-        Public Property AccessibleName As String
         Public ReadOnly Property LookAndFeel As New DevExpress.LookAndFeel.UserLookAndFeel
         Public ReadOnly Property Appearance As New AppearanceObject
-        Public ReadOnly Property AppearanceDisabled As New AppearanceObject
-        Public ReadOnly Property AppearanceFocused As New AppearanceObject
-        Public ReadOnly Property AppearanceReadOnly As New AppearanceObject
         Public ReadOnly Property DisplayFormat As New FormatInfo
         Public ReadOnly Property EditFormat As New FormatInfo
 
@@ -167,16 +159,9 @@ Namespace DevExpress.XtraEditors.Repository
 
         Public ReadOnly Property Mask As New DevExpress.XtraEditors.Mask.MaskProperties
         Public ReadOnly Property MaskSettings As New MaskSettings
-        Public Property NullValuePrompt As String = ""
-        Public Property NullValuePromptShowForEmptyValue As Boolean
-        Public Property ShowNullValuePrompt As Integer
         Public Property UseSystemPasswordChar As Boolean
         Public Property HideSelection As Boolean = True
-        Public Property ValidateOnEnterKey As Boolean
         Public Property AutoComplete As Boolean = True
-        Public Property EditValueChangedFiringMode As Integer
-        Public Property ContextImageOptions As New EditorButtonImageOptions
-        Public Property AdvancedModeOptions As New Object
 
         Public Property MaxLength As Integer
             Get
@@ -227,7 +212,6 @@ Namespace DevExpress.XtraEditors.Repository
 
         Public Property AcceptsReturn As Boolean = True
         Public Property AcceptsTab As Boolean
-        Public Property LinesCount As Integer
 
         Public Property WordWrap As Boolean
             Get
@@ -258,7 +242,6 @@ Namespace DevExpress.XtraEditors.Repository
         Private _textEditStyle As TextEditStyles = TextEditStyles.Standard
 
         Public ReadOnly Property Buttons As New EditorButtonCollection
-        Public Property ButtonsStyle As BorderStyles
 
         Public Event ButtonClick As ButtonPressedEventHandler
         Public Event ButtonPressed As ButtonPressedEventHandler
@@ -307,12 +290,7 @@ Namespace DevExpress.XtraEditors.Repository
         Inherits RepositoryItemButtonEdit
 
         Public Property ShowDropDown As ShowDropDown = ShowDropDown.SingleClick
-        Public Property PopupSizeable As Boolean
-        Public Property ShowPopupShadow As Boolean = True
         Public Property CloseUpKey As KeyShortcut
-        Public Property PopupFormSize As Size
-        Public Property PopupFormMinSize As Size
-        Public Property ImmediatePopup As Boolean
         Public ReadOnly Property AppearanceDropDown As New AppearanceObject
 
         Public Event CloseUp As CloseUpEventHandler
@@ -342,11 +320,6 @@ Namespace DevExpress.XtraEditors.Repository
 
         Public ReadOnly Property Items As New ComboBoxItemCollection
         Public Property DropDownRows As Integer = 7
-        Public Property DropDownItemHeight As Integer
-        Public Property HighlightedItemStyle As Integer
-        Public Property UseCtrlScroll As Boolean
-        Public Property CycleOnDblClick As Boolean = True
-        Public Property CaseSensitiveSearch As Boolean
 
         Public Event SelectedIndexChanged As EventHandler
         Public Event SelectedValueChanged As EventHandler
@@ -396,12 +369,9 @@ Namespace DevExpress.XtraEditors.Repository
         Public Property SelectAllItemCaption As String = "(Select All)"
         Public Property SeparatorChar As Char = ","c
         Public Property DropDownRows As Integer = 7
-        Public Property ShowButtons As Boolean = True
-        Public Property EditValueType As Integer
         Public Property DataSource As Object
         Public Property DisplayMember As String = ""
         Public Property ValueMember As String = ""
-        Public Property IncrementalSearch As Boolean
 
         Public Event ItemCheck As ItemCheckEventHandler
 
@@ -430,8 +400,6 @@ Namespace DevExpress.XtraEditors.Repository
         Private _increment As Decimal = 1D
         Private _isFloatValue As Boolean = True
 
-        Public Property AllowMouseWheelSpin As Boolean = True
-        Public Property SpinStyle As Integer
 
         Public Property MinValue As Decimal
             Get
@@ -498,16 +466,10 @@ Namespace DevExpress.XtraEditors.Repository
         Inherits RepositoryItemSpinEdit
 
         Public Property AllowEditDays As Boolean = True
-        Public Property AllowEditHours As Boolean = True
-        Public Property AllowEditMinutes As Boolean = True
-        Public Property AllowEditSeconds As Boolean = True
         Public Property AllowEditMilliseconds As Boolean
         Public Property MaxDays As Integer
         Public Property MaxHours As Integer
-        Public Property MaxMinutes As Integer
-        Public Property MaxSeconds As Integer
         Public Property TimeEditStyle As TimeEditStyle
-        Public Property DisplayFormatString As String = ""
         Public Property ShowDropDown As ShowDropDown
 
         ''' <summary>A copy with the same settings (a new item for another column).</summary>
@@ -531,19 +493,15 @@ Namespace DevExpress.XtraEditors.Repository
 
         Public ReadOnly Property CheckBoxOptions As New CheckBoxOptions
         Public Property GlyphAlignment As HorzAlignment
-        Public Property GlyphVAlignment As VertAlignment
         Public Property AllowGrayed As Boolean
         Public Property ValueChecked As Object = True
         Public Property ValueUnchecked As Object = False
         Public Property ValueGrayed As Object
-        Public Property NullStyle As Integer
-        Public Property RadioGroupIndex As Integer = -1
         Public Property ImageOptions As New EditorButtonImageOptions
         Public Property AllowHtmlDraw As DefaultBoolean
 
         Public Event CheckedChanged As EventHandler
         Public Event CheckStateChanged As EventHandler
-        Public Event QueryCheckStateByValue As EventHandler
 
         Public Property Caption As String
             Get
@@ -574,8 +532,6 @@ Namespace DevExpress.XtraEditors.Repository
 
     Public Class CheckBoxOptions
         Public Property Style As CheckBoxStyle
-        Public Property SvgColorChecked As Color
-        Public Property SvgColorUnchecked As Color
         Public Property SvgImageSize As Size
     End Class
 
@@ -623,7 +579,6 @@ Namespace DevExpress.XtraEditors.Repository
 
         Public ReadOnly Property Items As New RadioGroupItemCollection
         Public Property GlyphAlignment As HorzAlignment
-        Public Property EnableFocusRect As Boolean
 
         Public Event SelectedIndexChanged As EventHandler
 
@@ -659,11 +614,6 @@ Namespace DevExpress.XtraEditors.Repository
         Public Property ShowTitle As Boolean
         Public Property PercentView As Boolean = True
         Public Property ProgressViewStyle As ProgressViewStyle
-        Public Property ProgressPadding As Padding
-        Public Property StartColor As Color = Color.Empty
-        Public Property EndColor As Color = Color.Empty
-        Public Property FlowAnimationEnabled As Boolean
-        Public Property DisplayFormatString As String = ""
 
         Public Property Minimum As Integer
             Get
@@ -693,12 +643,8 @@ Namespace DevExpress.XtraEditors.Repository
 
         Public Property ShowTitle As Boolean
         Public Property MarqueeAnimationSpeed As Integer = 100
-        Public Property MarqueeWidth As Integer
         Public Property Stopped As Boolean
         Public Property ProgressViewStyle As ProgressViewStyle
-        Public Property ProgressPadding As Padding
-        Public Property StartColor As Color = Color.Empty
-        Public Property EndColor As Color = Color.Empty
 
         Public Overrides Function CreateEditor() As BaseEdit
             Return New MarqueeProgressBarControl()
@@ -711,18 +657,8 @@ Namespace DevExpress.XtraEditors.Repository
         Private _sizeMode As PictureSizeMode
 
         Public Property ShowCameraMenuItem As CameraMenuItemVisibility
-        Public Property ShowMenu As Boolean = True
         Public Property AllowDisposeImage As Boolean = True
         Public Property PictureAlignment As ContentAlignment = ContentAlignment.MiddleCenter
-        Public Property PictureStoreMode As Integer
-        Public Property ZoomPercent As Double = 100
-        Public Property ShowZoomSubMenu As DefaultBoolean
-        Public Property AllowScrollViaMouseDrag As Boolean
-        Public Property ShowScrollBars As Boolean
-        Public Property AllowZoom As DefaultBoolean
-        Public Property ShowEditMenuItem As DefaultBoolean
-        Public Property PictureInterpolationMode As Drawing2D.InterpolationMode
-        Public Property ReadOnlyMode As Integer
 
         Public Property SizeMode As PictureSizeMode
             Get

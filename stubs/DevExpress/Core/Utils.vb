@@ -155,13 +155,10 @@ Namespace DevExpress.Utils
             End Set
         End Property
 
-        Public Property BackColor2 As Color = Color.Empty
         Public Property BorderColor As Color = Color.Empty
         Public Property BorderSize As Integer
         Public Property Image As Image
         Public Property FontStyleDelta As FontStyle
-        Public Property FontSizeDelta As Integer
-        Public Property GradientMode As Drawing2D.LinearGradientMode
 
         Public Sub Reset()
             _font = Nothing : _foreColor = Color.Empty : _backColor = Color.Empty
@@ -226,7 +223,6 @@ Namespace DevExpress.Utils
         Public Property Text As String = ""
         Public Property Image As Image
         Public Property Appearance As New AppearanceObject
-        Public Property AllowHtmlText As DefaultBoolean
     End Class
 
     Public Class ToolTipTitleItem
@@ -240,8 +236,6 @@ Namespace DevExpress.Utils
 
     Public Class SuperToolTip
         Public ReadOnly Property Items As New ToolTipItemCollection
-        Public Property AllowHtmlText As DefaultBoolean
-        Public Property FixedTooltipWidth As Boolean
         Public Property MaxWidth As Integer
 
         ''' <summary>All item texts, one a line (what a plain tooltip shows).</summary>
