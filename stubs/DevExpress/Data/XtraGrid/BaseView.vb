@@ -1430,9 +1430,10 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         Friend Overridable Sub ApplyColumn(dc As DataGridViewColumn, c As GridColumn)
             dc.HeaderText = c.GetCaption()
-            dc.Width = Math.Max(c.Width, 5)
+            Dim minWidth = If(c.MinWidth > 0 AndAlso c.MinWidth < 65536, Math.Max(2, c.MinWidth), 5)
+            dc.MinimumWidth = Math.Min(minWidth, Math.Max(c.Width, 2))
+            dc.Width = Math.Max(c.Width, dc.MinimumWidth)
             dc.FillWeight = Math.Max(c.Width, 1)
-            If c.MinWidth > 0 AndAlso c.MinWidth < 65536 Then dc.MinimumWidth = Math.Max(2, c.MinWidth)
             dc.Resizable = If(c.OptionsColumn.AllowSize AndAlso Not c.OptionsColumn.FixedWidth, DataGridViewTriState.True, DataGridViewTriState.False)
             dc.ReadOnly = True
             dc.ToolTipText = c.ToolTip
