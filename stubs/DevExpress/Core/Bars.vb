@@ -344,9 +344,6 @@ Namespace DevExpress.XtraBars
             Caption = _caption
         End Sub
 
-        Public Sub ResetSuperTip()
-            SuperTip = Nothing
-        End Sub
     End Class
 
     Public Class BarButtonItem
@@ -433,15 +430,6 @@ Namespace DevExpress.XtraBars
                     If TypeOf t Is ToolStripMenuItem Then DirectCast(t, ToolStripMenuItem).Checked = value
                 Next
                 RaiseEvent CheckedChanged(Me, New ItemClickEventArgs(Me, Nothing))
-            End Set
-        End Property
-
-        Public Property BindableChecked As Boolean
-            Get
-                Return Checked
-            End Get
-            Set(value As Boolean)
-                Checked = value
             End Set
         End Property
 
@@ -765,8 +753,6 @@ Namespace DevExpress.XtraBars
             _links.Clear()
         End Sub
 
-        Public Sub ApplyDockRowCol()
-        End Sub
     End Class
 
     Public Class Bars
@@ -931,15 +917,6 @@ Namespace DevExpress.XtraBars
             Next
         End Sub
 
-        Public Function GetPopupContextMenu(control As Control) As PopupMenu
-            Return Nothing
-        End Function
-
-        Public Sub SetPopupContextMenu(control As Control, menu As PopupMenu)
-            If control Is Nothing Then Return
-            If menu Is Nothing Then control.ContextMenuStrip = Nothing Else control.ContextMenuStrip = menu.ToContextMenuStrip()
-        End Sub
-
         Public Sub ForceInitialize()
             Build()
         End Sub
@@ -1072,10 +1049,6 @@ Namespace DevExpress.XtraBars
 
         Public Sub ShowPopup(manager As BarManager, screenPoint As Point)
             ShowPopup(screenPoint)
-        End Sub
-
-        Public Sub HidePopup()
-            If _strip IsNot Nothing Then _strip.Close()
         End Sub
 
         Public ReadOnly Property Visible As Boolean

@@ -512,15 +512,6 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
-        Public Property Collapsed As Boolean
-            Get
-                Return Panel1Collapsed OrElse Panel2Collapsed
-            End Get
-            Set(value As Boolean)
-                If _fixed = SplitFixedPanel.Panel2 Then Panel2Collapsed = value Else Panel1Collapsed = value
-            End Set
-        End Property
-
         Public Property SplitterPosition As Integer
             Get
                 Dim total = If(Orientation = Orientation.Vertical, Width, Height)

@@ -51,14 +51,6 @@ Namespace DevExpress.Utils.Drawing
             Graphics.DrawRectangle(pen, bounds)
         End Sub
 
-        Public Function GetSolidBrush(color As Color) As Brush
-            Return New SolidBrush(color)
-        End Function
-
-        Public Function GetPen(color As Color) As Pen
-            Return New Pen(color)
-        End Function
-
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
     End Class

@@ -174,12 +174,6 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
-        Public ReadOnly Property OldEditValue As Object
-            Get
-                Return _oldEditValue
-            End Get
-        End Property
-
         ''' <summary>Stores a new value; False when an EditValueChanging handler cancelled it.</summary>
         Protected Function SetEditValueCore(value As Object, show As Boolean) As Boolean
             If Object.Equals(value, _editValue) Then
@@ -281,12 +275,6 @@ Namespace DevExpress.XtraEditors
             End Get
         End Property
 
-        Public ReadOnly Property IsEditorActive As Boolean
-            Get
-                Return Focused
-            End Get
-        End Property
-
         Public Property ErrorText As String
             Get
                 Return _errorText
@@ -337,16 +325,8 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
-        Public Overridable Function DoValidate() As Boolean
-            Return True
-        End Function
-
         Public Sub Reset()
             EditValue = Nothing
-        End Sub
-
-        Public Sub SendKey(e As KeyEventArgs)
-            OnKeyDown(e)
         End Sub
 
         Public Sub RefreshEditValue()
@@ -357,9 +337,6 @@ Namespace DevExpress.XtraEditors
         End Sub
 
         Public Sub EndInit() Implements ISupportInitialize.EndInit
-        End Sub
-
-        Public Sub CancelUpdateEditValue()
         End Sub
 
         ''' <summary>BeginInvoke when the window exists (also reachable without importing DevExpress.Utils.Extensions).</summary>
@@ -431,13 +408,6 @@ Namespace DevExpress.XtraEditors
             End Get
         End Property
 
-        ''' <summary>The inner text box.</summary>
-        Public ReadOnly Property MaskBox As TextBoxBase
-            Get
-                Return TextBox
-            End Get
-        End Property
-
         Public Property SelectionStart As Integer
             Get
                 If TextBox IsNot Nothing Then Return TextBox.SelectionStart
@@ -488,35 +458,14 @@ Namespace DevExpress.XtraEditors
             If TextBox IsNot Nothing Then TextBox.DeselectAll()
         End Sub
 
-        Public Sub ScrollToCaret()
-            If TextBox IsNot Nothing Then TextBox.ScrollToCaret()
-        End Sub
-
         Public Sub Copy()
             If TextBox IsNot Nothing Then TextBox.Copy()
-        End Sub
-
-        Public Sub Cut()
-            If TextBox IsNot Nothing Then TextBox.Cut()
         End Sub
 
         Public Sub Paste()
             If TextBox IsNot Nothing Then TextBox.Paste()
         End Sub
 
-        Public Sub Undo()
-            If TextBox IsNot Nothing Then TextBox.Undo()
-        End Sub
-
-        Public Sub ClearUndo()
-            If TextBox IsNot Nothing Then TextBox.ClearUndo()
-        End Sub
-
-        Public ReadOnly Property CanUndo As Boolean
-            Get
-                Return TextBox IsNot Nothing AndAlso TextBox.CanUndo
-            End Get
-        End Property
     End Class
 
     ''' <summary>Multi-line text box.</summary>
@@ -1475,10 +1424,6 @@ Namespace DevExpress.XtraEditors
             Position += Properties.Step
         End Sub
 
-        Public Sub Decrement(value As Integer)
-            Position -= value
-        End Sub
-
     End Class
 
     ''' <summary>Moving (marquee) progress bar.</summary>
@@ -1586,18 +1531,6 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
-        Public Sub LoadImage()
-            Using d As New OpenFileDialog With {.Filter = "Images|*.bmp;*.gif;*.jpg;*.jpeg;*.png;*.tif;*.tiff|All files|*.*"}
-                If d.ShowDialog() = DialogResult.OK Then Image = Image.FromFile(d.FileName)
-            End Using
-        End Sub
-
-        Public Sub SaveImage()
-            If Image Is Nothing Then Return
-            Using d As New SaveFileDialog With {.Filter = "PNG|*.png"}
-                If d.ShowDialog() = DialogResult.OK Then Image.Save(d.FileName)
-            End Using
-        End Sub
     End Class
 
 End Namespace

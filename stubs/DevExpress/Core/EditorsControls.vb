@@ -346,9 +346,6 @@ Namespace DevExpress.XtraEditors.Controls
             End Set
         End Property
 
-        Public Sub InvertCheckState()
-            Checked = Not Checked
-        End Sub
     End Class
 
     Public Class RadioGroupItem
@@ -505,9 +502,6 @@ Namespace DevExpress.XtraEditors.Controls
             End Get
         End Property
 
-        Public Function GetCheckedValues() As List(Of Object)
-            Return Me.Where(Function(i) i.Checked).Select(Function(i) i.Value).ToList()
-        End Function
     End Class
 
 End Namespace
@@ -553,15 +547,6 @@ Namespace DevExpress.XtraEditors.Controls
             _values.TryGetValue(name, v)
             Return v
         End Function
-
-        Public Property MaskExpression As String
-            Get
-                Return Convert.ToString([Get]("mask"))
-            End Get
-            Set(value As String)
-                [Set]("mask", value)
-            End Set
-        End Property
 
         Public Property MaskManagerType As Type
         Public Property UseMaskAsDisplayFormat As Boolean

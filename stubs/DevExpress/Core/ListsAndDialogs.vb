@@ -61,30 +61,6 @@ Namespace DevExpress.XtraEditors
             Return If(p Is Nothing, Nothing, p.GetValue(item))
         End Function
 
-        Public Function GetItemValue(index As Integer) As Object
-            If index < 0 OrElse index >= Items.Count Then Return Nothing
-            If String.IsNullOrEmpty(ValueMember) Then Return Items(index)
-            Return FilterItemOnProperty(Items(index), ValueMember)
-        End Function
-
-        Public Function GetDisplayItemValue(index As Integer) As Object
-            If index < 0 OrElse index >= Items.Count Then Return Nothing
-            Return GetItemText(Items(index))
-        End Function
-
-        Public Function GetItem(index As Integer) As Object
-            Return If(index >= 0 AndAlso index < Items.Count, Items(index), Nothing)
-        End Function
-
-        Public ReadOnly Property ItemCount As Integer
-            Get
-                Return Items.Count
-            End Get
-        End Property
-
-        Public Sub UnSelectAll()
-            ClearSelected()
-        End Sub
     End Class
 
     ''' <summary>List box with a check box per item.</summary>
@@ -377,17 +353,9 @@ Namespace DevExpress.XtraEditors
         Public Shared Sub ForceDirectXPaint()
         End Sub
 
-        Public Shared Sub ForceGDIPlusPaint()
-        End Sub
-
         Public Shared Sub SetPerMonitorDpiAware()
         End Sub
 
-        Public Shared Sub SetDPIAware()
-        End Sub
-
-        Public Shared Sub LoadApplicationSettings()
-        End Sub
     End Class
 
 End Namespace
@@ -509,10 +477,6 @@ Namespace DevExpress.Utils.Extensions
             BeginInvokeSafe(control, DirectCast(method, [Delegate]))
         End Sub
 
-        <Extension>
-        Public Sub InvokeSafe(control As Control, method As [Delegate])
-            If control IsNot Nothing AndAlso control.IsHandleCreated AndAlso Not control.IsDisposed Then control.Invoke(method)
-        End Sub
     End Module
 
 End Namespace

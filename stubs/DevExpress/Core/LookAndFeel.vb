@@ -85,20 +85,12 @@ Namespace DevExpress.LookAndFeel
             SetSkinStyle(skinName, If(palette Is Nothing, "", palette.Name))
         End Sub
 
-        Public Sub SetDefaultStyle()
-            UseDefaultLookAndFeel = True
-            RaiseEvent StyleChanged(Me, EventArgs.Empty)
-        End Sub
-
         Public Sub Assign(source As UserLookAndFeel)
             If source Is Nothing Then Return
             SkinName = source.SkinName : ActiveSvgPaletteName = source.ActiveSvgPaletteName
             Style = source.Style : UseDefaultLookAndFeel = source.UseDefaultLookAndFeel
         End Sub
 
-        Public Function GetActiveLookAndFeel() As UserLookAndFeel
-            Return If(UseDefaultLookAndFeel, _default, Me)
-        End Function
     End Class
 
     ''' <summary>Component that sets the program-wide look and feel (UserLookAndFeel.Default).</summary>
@@ -142,9 +134,6 @@ Namespace DevExpress.Skins
             End Get
         End Property
 
-        Public Function GetColor(name As String) As Color
-            Return Item(name)
-        End Function
     End Class
 
     Public Class Skin
@@ -173,15 +162,10 @@ Namespace DevExpress.Skins
         Public Shared Sub EnableMdiFormSkins()
         End Sub
 
-        Public Shared Sub DisableFormSkins()
-        End Sub
-
         ''' <summary>Names of the skins the stand-in knows (the ones the programs set).</summary>
         Public ReadOnly Property Skins As New List(Of SkinContainer) From {
             New SkinContainer("WXI"), New SkinContainer("DevExpress Style"), New SkinContainer("DevExpress Dark Style")}
 
-        Public Sub RegisterAssembly(asm As Reflection.Assembly)
-        End Sub
     End Class
 
     Public Class SkinContainer

@@ -283,10 +283,6 @@ Namespace DevExpress.Utils.Behaviors
             GetBehavior(Of T)(target)
         End Sub
 
-        Public Sub Detach(target As Object)
-            _all.RemoveAll(Function(x) x.Target Is target)
-        End Sub
-
         ''' <summary>The behaviours kept for a target (for the view that raises their events).</summary>
         Public Shared Function GetBehaviors(target As Object) As List(Of Behavior)
             Return _all.Where(Function(x) x.Target Is target).ToList()
@@ -439,14 +435,6 @@ Namespace DevExpress.XtraBars.Docking
         Public Property OriginalSize As Size
         Public Property ID As Guid
         Public Property Manager As DockManager
-
-        Public Property ControlContainer As Control
-            Get
-                Return Me
-            End Get
-            Set(value As Control)
-            End Set
-        End Property
 
         Public Shadows Property Dock As DockingStyle
             Get

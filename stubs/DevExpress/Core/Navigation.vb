@@ -109,14 +109,6 @@ Namespace DevExpress.XtraBars.Navigation
             End Set
         End Property
 
-        Public Property PageText As String
-            Get
-                Return Text
-            End Get
-            Set(value As String)
-                Text = value
-            End Set
-        End Property
     End Class
 
     Public Class TabNavigationPage
@@ -206,15 +198,6 @@ Namespace DevExpress.XtraBars.Navigation
             End Get
             Set(value As NavigationPageBase)
                 If value IsNot Nothing Then SelectedTab = value
-            End Set
-        End Property
-
-        Public Property SelectedPageIndex As Integer
-            Get
-                Return SelectedIndex
-            End Get
-            Set(value As Integer)
-                SelectedIndex = value
             End Set
         End Property
 
@@ -544,9 +527,6 @@ Namespace DevExpress.XtraBars.Ribbon
             Return Groups.SelectMany(Function(g) g.Items).Where(Function(i) i.Checked).ToList()
         End Function
 
-        Public Function GetAllItems() As List(Of GalleryItem)
-            Return Groups.SelectMany(Function(g) g.Items).ToList()
-        End Function
     End Class
 
     ''' <summary>Client area of a GalleryControl (where the tiles are laid out).</summary>

@@ -172,17 +172,6 @@ Namespace DevExpress.Utils
             RaiseEvent Changed(Me, EventArgs.Empty)
         End Sub
 
-        Public Function GetFont() As Font
-            Return Font
-        End Function
-
-        Public Function GetForeColor() As Color
-            Return ForeColor
-        End Function
-
-        Public Function GetBackColor() As Color
-            Return BackColor
-        End Function
     End Class
 
     Public Class SerializableAppearanceObject
@@ -212,9 +201,6 @@ Namespace DevExpress.Utils
             Me.X = x : Me.Y = y
         End Sub
 
-        Public Function ToPoint() As Point
-            Return New Point(CInt(X), CInt(Y))
-        End Function
     End Class
 
     ' ---- tooltips: kept; the first title/text item becomes the control's plain tooltip where one is shown ----
