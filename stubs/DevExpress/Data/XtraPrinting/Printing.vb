@@ -125,11 +125,11 @@ Namespace DevExpress.XtraPrinting
         Public Property Title As String
 
         Public Sub ShowPreview()
-            PlainPreview.Show(Title, _lines(), False)
+            PlainPreview.Show(Title, _lines(), False, PrintingSystem?.PageSettings)
         End Sub
 
         Public Sub ShowPreviewDialog()
-            PlainPreview.Show(Title, _lines(), True)
+            PlainPreview.Show(Title, _lines(), True, PrintingSystem?.PageSettings)
         End Sub
 
         Public Sub ShowRibbonPreview()
@@ -141,11 +141,11 @@ Namespace DevExpress.XtraPrinting
         End Sub
 
         Public Sub Print()
-            PlainPreview.PrintLines(Title, _lines(), False)
+            PlainPreview.PrintLines(Title, _lines(), False, PrintingSystem?.PageSettings)
         End Sub
 
         Public Function PrintDialog() As Boolean?
-            Return PlainPreview.PrintLines(Title, _lines(), True)
+            Return PlainPreview.PrintLines(Title, _lines(), True, PrintingSystem?.PageSettings)
         End Function
 
         Public Sub Dispose() Implements IDisposable.Dispose
@@ -157,7 +157,7 @@ Namespace DevExpress.XtraPrinting
         Private Sub New()
         End Sub
 
-        Public Shared Sub Show(title As String, lines As List(Of String), modal As Boolean)
+        Public Shared Sub Show(title As String, lines As List(Of String), modal As Boolean, Optional settings As XtraPageSettingsBase = Nothing)
             Dim f As New Form With {.Text = If(String.IsNullOrEmpty(title), "Print Preview", title & " - Print Preview"), .Size = New Size(900, 650), .StartPosition = FormStartPosition.CenterParent}
             Dim box As New TextBox With {.Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Both, .WordWrap = False, .Dock = DockStyle.Fill,
                                          .Font = New Font(FontFamily.GenericMonospace, 9.0F), .Text = String.Join(Environment.NewLine, lines)}
@@ -169,15 +169,19 @@ Namespace DevExpress.XtraPrinting
                                            If d.ShowDialog(f) = DialogResult.OK Then PlainExport.WritePdf(d.FileName, lines)
                                        End Using
                                    End Sub
-            AddHandler print.Click, Sub() PrintLines(title, lines, True)
+            AddHandler print.Click, Sub() PrintLines(title, lines, True, settings)
             bar.Controls.AddRange({save, print})
             f.Controls.Add(box)
             f.Controls.Add(bar)
             If modal Then f.ShowDialog() Else f.Show()
         End Sub
 
-        Public Shared Function PrintLines(title As String, lines As List(Of String), withDialog As Boolean) As Boolean?
+        Public Shared Function PrintLines(title As String, lines As List(Of String), withDialog As Boolean, Optional settings As XtraPageSettingsBase = Nothing) As Boolean?
             Dim doc As New PrintDocument With {.DocumentName = If(title, "")}
+            If settings IsNot Nothing Then
+                doc.DefaultPageSettings.Landscape = settings.Landscape
+                doc.DefaultPageSettings.Margins = New Margins(settings.LeftMargin, settings.RightMargin, settings.TopMargin, settings.BottomMargin)
+            End If
             Dim font As New Font(FontFamily.GenericMonospace, 8.0F)
             Dim index = 0
             AddHandler doc.PrintPage, Sub(s, e)
