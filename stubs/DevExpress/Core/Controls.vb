@@ -379,7 +379,25 @@ Namespace DevExpress.XtraEditors
 
         Public Sub New()
             AddHandler Appearance.Changed, Sub() ApplyAppearance(Appearance, Me)
-            AddHandler AppearanceCaption.Changed, Sub() If AppearanceCaption.FontSet AndAlso Not Appearance.FontSet Then Font = AppearanceCaption.Font
+            AddHandler AppearanceCaption.Changed, Sub() Invalidate()
+        End Sub
+
+        ''' <summary>With a caption font of its own, the frame and caption are drawn here so the children keep the group's font.</summary>
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            If Not AppearanceCaption.FontSet OrElse Not ShowCaption Then
+                MyBase.OnPaint(e)
+                Return
+            End If
+            Dim f = AppearanceCaption.Font
+            Dim sz = TextRenderer.MeasureText(Text, f)
+            Dim top = sz.Height \ 2
+            Using p As New Pen(SystemColors.ControlDark)
+                e.Graphics.DrawRectangle(p, 0, top, Width - 1, Height - top - 1)
+            End Using
+            Using b As New SolidBrush(BackColor)
+                e.Graphics.FillRectangle(b, 6, 0, sz.Width + 2, sz.Height)
+            End Using
+            TextRenderer.DrawText(e.Graphics, Text, f, New Point(7, 0), If(AppearanceCaption.ForeColor.IsEmpty, ForeColor, AppearanceCaption.ForeColor))
         End Sub
     End Class
 
