@@ -537,6 +537,9 @@ Namespace DevExpress.XtraLayout
     Public Class LayoutControlItem
         Inherits BaseLayoutItem
 
+        ''' <summary>Height of the control before the layout stretched it.</summary>
+        Friend NaturalHeight As Integer
+
         Public Property Control As Control
         Public Property SizeConstraintsType As SizeConstraintsType
         Public Property MaxSize As Size
@@ -606,6 +609,7 @@ Namespace DevExpress.XtraLayout
 
         Private _updating As Integer
         Private ReadOnly _captions As New List(Of Label)
+        Private _last As LayoutControlItem
 
         Public Sub New()
             AutoScroll = True
@@ -657,7 +661,10 @@ Namespace DevExpress.XtraLayout
             Next
             _captions.Clear()
             Dim y = 4
+            _last = Nothing
             LayoutGroup(Root, 4, ClientSize.Width - 8, y)
+            ' The last row without a height limit takes the space left (as the original's layout stretches it).
+            If _last IsNot Nothing AndAlso _last.MaxSize.Height = 0 AndAlso y < ClientSize.Height Then _last.Control.Height += ClientSize.Height - y
             ResumeLayout()
         End Sub
 
@@ -686,12 +693,14 @@ Namespace DevExpress.XtraLayout
                     _captions.Add(cap) : Controls.Add(cap)
                     left += captionWidth
                 End If
-                Dim h = c.Height
+                If li.NaturalHeight = 0 Then li.NaturalHeight = c.Height
+                Dim h = li.NaturalHeight
                 If li.MaxSize.Height > 0 Then h = Math.Min(Math.Max(h, li.MaxSize.Height), li.MaxSize.Height)
                 c.Anchor = AnchorStyles.Top Or AnchorStyles.Left
                 c.Dock = DockStyle.None
                 c.Bounds = New Rectangle(left, y, Math.Max(20, If(li.MaxSize.Width > 0, Math.Min(li.MaxSize.Width, x + width - left), x + width - left)), h)
                 y += h + 4
+                _last = li
             Next
         End Sub
     End Class
