@@ -682,17 +682,19 @@ Namespace DevExpress.XtraEditors
             MyBase.ApplyProperties()
             Updating += 1
             Try
-                Combo.DropDownStyle = If(Properties.TextEditStyle = TextEditStyles.Standard, ComboBoxStyle.DropDown, ComboBoxStyle.DropDownList)
-                Combo.Sorted = False
-                If Not Combo.Items.Cast(Of Object)().SequenceEqual(Properties.Items) Then
+                ' Only changed settings are set (Mono resets the text on some of these setters).
+                Dim style = If(Properties.TextEditStyle = TextEditStyles.Standard, ComboBoxStyle.DropDown, ComboBoxStyle.DropDownList)
+                If Combo.DropDownStyle <> style Then Combo.DropDownStyle = style
+                Dim wanted As IEnumerable(Of Object) = Properties.Items
+                If Properties.Sorted Then wanted = wanted.OrderBy(Function(o) Convert.ToString(o), StringComparer.CurrentCulture)
+                If Not Combo.Items.Cast(Of Object)().SequenceEqual(wanted) Then
                     Combo.BeginUpdate()
                     Combo.Items.Clear()
-                    Combo.Items.AddRange(Properties.Items.ToArray())
+                    Combo.Items.AddRange(wanted.ToArray())
                     Combo.EndUpdate()
                 End If
-                If Properties.Sorted Then Combo.Sorted = True
-                Combo.MaxDropDownItems = Math.Max(1, Math.Min(100, Properties.DropDownRows))
-                Combo.Enabled = Not Properties.ReadOnly OrElse True
+                Dim rows = Math.Max(1, Math.Min(100, Properties.DropDownRows))
+                If Combo.MaxDropDownItems <> rows Then Combo.MaxDropDownItems = rows
                 ShowEditValue()
             Finally
                 Updating -= 1
