@@ -250,8 +250,31 @@ Namespace DevExpress.XtraEditors
             Set(value As LabelAutoSizeMode)
                 _autoSizeMode = value
                 MyBase.AutoSize = (value = LabelAutoSizeMode.Default OrElse value = LabelAutoSizeMode.Horizontal)
+                FitHeight()
             End Set
         End Property
+
+        ''' <summary>Vertical mode: the width stays, the height follows the wrapped text.</summary>
+        Private Sub FitHeight()
+            If _autoSizeMode <> LabelAutoSizeMode.Vertical OrElse Width <= 0 Then Return
+            Dim h = TextRenderer.MeasureText(If(Text = "", " ", Text), Font, New Size(Math.Max(1, Width - Padding.Horizontal), Integer.MaxValue), TextFormatFlags.WordBreak).Height + Padding.Vertical
+            If Height <> h Then Height = h
+        End Sub
+
+        Protected Overrides Sub OnTextChanged(e As EventArgs)
+            MyBase.OnTextChanged(e)
+            FitHeight()
+        End Sub
+
+        Protected Overrides Sub OnFontChanged(e As EventArgs)
+            MyBase.OnFontChanged(e)
+            FitHeight()
+        End Sub
+
+        Protected Overrides Sub OnSizeChanged(e As EventArgs)
+            MyBase.OnSizeChanged(e)
+            FitHeight()
+        End Sub
 
         Public Property ToolTip As String
             Get
