@@ -220,7 +220,7 @@ Namespace DevExpress.XtraEditors
         End Function
 
         Public Function ShowDialog(owner As IWin32Window) As DialogResult
-            Using d As New OpenFileDialog With {.FileName = FileName, .Filter = Filter, .FilterIndex = FilterIndex, .InitialDirectory = InitialDirectory,
+            Using d As New OpenFileDialog With {.FileName = If(FileName, ""), .Filter = If(Filter, ""), .FilterIndex = FilterIndex, .InitialDirectory = InitialDirectory,
                                                 .Multiselect = Multiselect, .Title = Title, .CheckFileExists = CheckFileExists, .CheckPathExists = CheckPathExists,
                                                 .RestoreDirectory = RestoreDirectory, .DefaultExt = DefaultExt, .AddExtension = AddExtension}
                 Dim r = If(owner Is Nothing, d.ShowDialog(), d.ShowDialog(owner))
@@ -273,7 +273,7 @@ Namespace DevExpress.XtraEditors
         End Function
 
         Public Function ShowDialog(owner As IWin32Window) As DialogResult
-            Using d As New SaveFileDialog With {.FileName = FileName, .Filter = Filter, .FilterIndex = FilterIndex, .InitialDirectory = InitialDirectory,
+            Using d As New SaveFileDialog With {.FileName = If(FileName, ""), .Filter = If(Filter, ""), .FilterIndex = FilterIndex, .InitialDirectory = InitialDirectory,
                                                 .Title = Title, .DefaultExt = DefaultExt, .AddExtension = AddExtension, .OverwritePrompt = OverwritePrompt,
                                                 .CheckPathExists = CheckPathExists, .RestoreDirectory = RestoreDirectory}
                 Dim r = If(owner Is Nothing, d.ShowDialog(), d.ShowDialog(owner))
@@ -316,7 +316,7 @@ Namespace DevExpress.XtraEditors
         End Function
 
         Public Function ShowDialog(owner As IWin32Window) As DialogResult
-            Using d As New FolderBrowserDialog With {.SelectedPath = SelectedPath, .RootFolder = RootFolder, .ShowNewFolderButton = ShowNewFolderButton,
+            Using d As New FolderBrowserDialog With {.SelectedPath = If(SelectedPath, ""), .RootFolder = RootFolder, .ShowNewFolderButton = ShowNewFolderButton,
                                                      .Description = If(Title <> "", Title, Description)}
                 Dim r = If(owner Is Nothing, d.ShowDialog(), d.ShowDialog(owner))
                 If r = DialogResult.OK Then
