@@ -56,7 +56,7 @@ Partial Public Class frmFileManager
                 ' source's media directories are done.
                 listOfTasks.Add(Task.Run(Async Function()
                                              ' Execute processing logic here
-                                             Await ProcessMediaDirectoriesForSourceAsync(sourceDirectory, numberOfThreads)
+                                             Await GetFoldersToProcessAsync(New DirectoryInfo(sourceDirectory), sourceDirectory)
                                              semaphore.Release() ' Release after processing
                                              Return
                                          End Function))
