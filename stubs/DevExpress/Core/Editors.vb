@@ -1359,7 +1359,7 @@ Namespace DevExpress.XtraEditors
         End Function
 
         Protected Overrides Function CreateInnerControl() As Control
-            Return New ProgressBar
+            Return New TitledProgressBar
         End Function
 
         Protected Overrides ReadOnly Property DefaultSize As Size
@@ -1391,6 +1391,14 @@ Namespace DevExpress.XtraEditors
 
         Protected Overrides Sub ShowEditValue()
             Bar.Value = Math.Max(Bar.Minimum, Math.Min(Bar.Maximum, Position))
+            Dim t = DirectCast(Bar, TitledProgressBar)
+            If Not Properties.ShowTitle Then
+                t.Title = ""
+            ElseIf Properties.PercentView Then
+                t.Title = If(Bar.Maximum > Bar.Minimum, CInt(100L * (Bar.Value - Bar.Minimum) \ (Bar.Maximum - Bar.Minimum)), 0) & "%"
+            Else
+                t.Title = Bar.Value.ToString()
+            End If
         End Sub
 
         Public Property Position As Integer
@@ -1437,7 +1445,7 @@ Namespace DevExpress.XtraEditors
         End Function
 
         Protected Overrides Function CreateInnerControl() As Control
-            Return New ProgressBar With {.Style = ProgressBarStyle.Marquee, .MarqueeAnimationSpeed = 100}
+            Return New TitledProgressBar With {.Style = ProgressBarStyle.Marquee, .MarqueeAnimationSpeed = 100}
         End Function
 
         Protected Overrides ReadOnly Property DefaultSize As Size
@@ -1456,6 +1464,7 @@ Namespace DevExpress.XtraEditors
             MyBase.ApplyProperties()
             Dim b = DirectCast(InnerControl, ProgressBar)
             b.MarqueeAnimationSpeed = If(Properties.Stopped, 0, Math.Max(1, Properties.MarqueeAnimationSpeed))
+            DirectCast(b, TitledProgressBar).Title = If(Properties.ShowTitle, MyBase.Text, "")
         End Sub
 
         Public Overrides Property Text As String
@@ -1464,8 +1473,32 @@ Namespace DevExpress.XtraEditors
             End Get
             Set(value As String)
                 MyBase.Text = value
+                DirectCast(InnerControl, TitledProgressBar).Title = If(Properties.ShowTitle, value, "")
             End Set
         End Property
+    End Class
+
+    ''' <summary>Progress bar that writes its title (percent or text) over the bar.</summary>
+    Friend Class TitledProgressBar
+        Inherits ProgressBar
+
+        Private _title As String = ""
+
+        Public Property Title As String
+            Get
+                Return _title
+            End Get
+            Set(value As String)
+                If _title = value Then Return
+                _title = If(value, "")
+                Invalidate()
+            End Set
+        End Property
+
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            If _title <> "" Then TextRenderer.DrawText(e.Graphics, _title, Font, ClientRectangle, SystemColors.ControlText, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+        End Sub
     End Class
 
     ''' <summary>Picture box: Image/EditValue (an Image or image bytes).</summary>
