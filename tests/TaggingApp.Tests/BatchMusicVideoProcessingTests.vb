@@ -1,0 +1,115 @@
+''' <summary>
+''' Batch Creation Tools (frmBatchMusicVideoProcessing) over a tree of two concert folders: T29 Kodi
+''' NFO files, T30 CUE files from chapters, T31 M3U playlists, T32 JRiver sidecars, T33 scraping
+''' each folder; and the rules they rest on (folder names parsed into artist, title and year, play
+''' times in seconds, a folder without videos).
+''' </summary>
+<Collection("ConcertVideo")>
+Public Class BatchMusicVideoProcessingTests
+
+    Private Const Lanterns As String = "The Paper Lanterns - Live at Harbour Hall (2015)"
+    Private Const Solvang As String = "Mira Solvang - Northern Lights Tour (2019)"
+
+    ''' <summary>Concerts\Lanterns (chaptered MKV) and Concerts\Solvang (chaptered MP4), each with a concert.nfo when pNfo.</summary>
+    Private Shared Function MakeConcerts(pName As String, pNfo As Boolean) As String
+        Dim lRoot = CVFolder(pName)
+        For Each lConcert In {Lanterns, Solvang}
+            Dim lFolder = Directory.CreateDirectory(Path.Combine(lRoot, lConcert)).FullName
+            MakeConcertVideo(Path.Combine(lFolder, lConcert & If(lConcert = Lanterns, ".mkv", ".mp4")))
+            If pNfo Then
+                Dim lArtist = lConcert.Substring(0, lConcert.IndexOf(" - "))
+                Dim lAlbum = lConcert.Substring(lConcert.IndexOf(" - ") + 3, lConcert.IndexOf(" (") - lConcert.IndexOf(" - ") - 3)
+                File.WriteAllText(Path.Combine(lFolder, "concert.nfo"), $"<?xml version=""1.0"" encoding=""UTF-8"" standalone=""yes""?>{vbLf}<musicvideo>{vbLf}" &
+                                  $"    <artist>{lArtist}</artist>{vbLf}    <album>{lAlbum}</album>{vbLf}    <year>{lConcert.Substring(lConcert.Length - 5, 4)}</year>{vbLf}    <genre>Rock</genre>{vbLf}</musicvideo>{vbLf}")
+            End If
+        Next
+        Return lRoot
+    End Function
+
+    Private Shared Function RunTools(pRoot As String, pTool As String, Optional pSetUp As Action(Of frmBatchMusicVideoProcessing) = Nothing) As List(Of String)
+        Using lForm = CVShow(New frmBatchMusicVideoProcessing)
+            lForm.txtStartFolder.Text = pRoot
+            For Each lCheck In {lForm.chkCreateNFOs, lForm.chkCreateCUEs, lForm.chkCreateM3Us, lForm.chkCreateJRiverXML, lForm.chkScrapeFolders}
+                lCheck.Checked = lCheck.Name = pTool
+            Next
+            lForm.chkShowDialogIfDataMissing.Checked = True
+            lForm.chkCUECheckOnly.Checked = False
+            lForm.chkIncludeDuration.Checked = True
+            pSetUp?.Invoke(lForm)
+            CVCall(lForm, "btnStart_Click", Nothing, EventArgs.Empty)
+            Return lForm.ListBoxLog.Items.Cast(Of Object).Select(Function(x) x.ToString).ToList
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub T29_CreatesAKodiNfoForEachConcertVideo()
+        Dim lRoot = MakeConcerts("t29", False)
+        Dim lLog = RunTools(lRoot, "chkCreateNFOs")
+        Dim lNfo = File.ReadAllText(Path.Combine(lRoot, Solvang, Solvang & ".nfo"))
+        Assert.Contains("<artist>Mira Solvang</artist>", lNfo)
+        Assert.Contains("<album>Northern Lights Tour</album>", lNfo)
+        Assert.Contains("<year>2019</year>", lNfo)
+        Assert.Contains("<codec>AVC</codec>", lNfo)
+        Assert.DoesNotContain("NoTrackNumber", lNfo)
+        Assert.Contains("Warning: Folder: t29 Does Not contain any supported video files", lLog)
+    End Sub
+
+    <Fact>
+    Public Sub T30_CreatesCueFilesFromTheChapters()
+        Dim lRoot = MakeConcerts("t30", True)
+        RunTools(lRoot, "chkCreateCUEs")
+        For Each lConcert In {Lanterns, Solvang}
+            Dim lCue = File.ReadAllText(Path.Combine(lRoot, lConcert, lConcert & ".cue"))
+            Assert.Contains("TRACK 03 AUDIO", lCue)
+            Assert.Contains("TITLE ""Second Song""", lCue)
+            Assert.Contains("INDEX 01 00:16:00", lCue)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub T31_CreatesM3uPlaylistsWithPlayTimes()
+        Dim lRoot = MakeConcerts("t31", True)
+        RunTools(lRoot, "chkCreateM3Us")
+        Dim lM3u = File.ReadAllLines(Path.Combine(lRoot, Solvang & ".m3u"))
+        Assert.Equal({"#EXTM3U", "#EXTINF:24," & Solvang, Path.Combine(lRoot, Solvang, Solvang & ".mp4")}, lM3u)
+    End Sub
+
+    <Fact>
+    Public Sub T32_CreatesJRiverSidecars()
+        Dim lRoot = MakeConcerts("t32", True)
+        RunTools(lRoot, "chkCreateJRiverXML")
+        Dim lXml = File.ReadAllText(Path.Combine(lRoot, Lanterns, Lanterns & "_mkv_JRSidecar.xml"))
+        Assert.Contains("<Field Name=""Album Artist"">The Paper Lanterns</Field>", lXml)
+        Assert.Contains("<Field Name=""Album"">Live at Harbour Hall</Field>", lXml)
+        Assert.Contains("<Field Name=""Genre"">Rock</Field>", lXml)
+    End Sub
+
+    <Fact>
+    Public Sub T33_ScrapesEveryConcertFolderAutomatically()
+        CVStartService()
+        Dim lRoot = MakeConcerts("t33", False)
+        RunTools(lRoot, "chkScrapeFolders", Sub(f)
+                                                f.chkAutoScrape.Checked = True
+                                                f.chkAutoScrapeOnlyNew.Checked = True
+                                                f.chkAutoSave.Checked = True
+                                            End Sub)
+        Assert.Contains("<tmdbid>90001</tmdbid>", File.ReadAllText(Path.Combine(lRoot, Lanterns, "concert.nfo")))
+        Assert.Contains("<tmdbid>90002</tmdbid>", File.ReadAllText(Path.Combine(lRoot, Solvang, "concert.nfo")))
+    End Sub
+
+    <Theory>
+    <InlineData("The Paper Lanterns - Live at Harbour Hall (2015)", "The Paper Lanterns|Live at Harbour Hall|2015")>
+    <InlineData("Mira Solvang - Northern Lights Tour", "Mira Solvang|Northern Lights Tour|")>
+    Public Sub FolderNamesGiveArtistTitleAndYear(pFolder As String, pExpected As String)
+        Dim lArtist = "", lTitle = "", lYear = ""
+        VelsaVo.modUtils.GetArtistTitleAndYearFromFileFolderName(pFolder, lArtist, lTitle, lYear)
+        Assert.Equal(pExpected, lArtist & "|" & lTitle & "|" & lYear)
+    End Sub
+
+    <Fact>
+    Public Sub PlayTimesInMillisecondsBecomeWholeSecondsForM3u()
+        Assert.Equal("24", VelsaVo.modUtils.ConvertPlayTimeInMilliSeconds("24005"))
+        Assert.Equal("4", VelsaVo.modUtils.ConvertPlayTimeInMilliSeconds("3600"))
+    End Sub
+
+End Class

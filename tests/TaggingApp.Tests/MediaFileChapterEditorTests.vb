@@ -1,0 +1,79 @@
+''' <summary>
+''' Chapter Editor (frmMediaFileChapterEditor): T47 open an MKV and show its chapters and default
+''' audio stream, T48 edit and save the chapters into the file and export them, T49 a CUE with an
+''' audio-only MKA named from the album tags, T50 change the default audio stream; and the CUE time
+''' rule (75 frames a second).
+''' </summary>
+<Collection("ConcertVideo")>
+Public Class MediaFileChapterEditorTests
+
+    ''' <summary>The editor with a new concert MKV loaded the way Open Media File loads it.</summary>
+    Private Shared Function OpenConcert(pName As String) As frmMediaFileChapterEditor
+        Dim lFile = MakeConcertVideo(Path.Combine(CVFolder(pName), "Harbour Hall.mkv"))
+        Dim lForm = CVShow(New frmMediaFileChapterEditor)
+        CVSet(lForm, "_FileType", ".mkv")
+        CVSet(lForm, "_LastFolderSelected", Path.GetDirectoryName(lFile))
+        CVCall(lForm, "ProcessInputFile", lFile, "Harbour Hall")
+        CVCall(lForm, "EnableDisableControls")
+        Return lForm
+    End Function
+
+    Private Shared Function WorkingFile(pForm As frmMediaFileChapterEditor) As String
+        Return CStr(CVGet(pForm, "mWorkingFile"))
+    End Function
+
+    <Fact>
+    Public Sub T47_ShowsTheChaptersAndTheDefaultAudioStream()
+        Using lForm = OpenConcert("t47")
+            Dim lRows = DirectCast(CVGet(lForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow)
+            Assert.Equal({"Opening Song", "Second Song", "Encore"}, lRows.Select(Function(r) CStr(r("Title"))))
+            Assert.Equal({0D, 8D, 16D}, lRows.Select(Function(r) CDec(r("StartTimeDec"))))
+            Assert.StartsWith("Default Audio Stream: AC-3 2Ch", lForm.lblAudioStream.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub T48_SavesEditedChaptersIntoTheFileAndExportsThem()
+        Using lForm = OpenConcert("t48")
+            lForm.GridView1.SetRowCellValue(1, "Title", "Second Song (Live)")
+            CVClickAndWait(lForm, "btnSave_Click", "Chapters saved to original file")
+            CVClickAndWait(lForm, "btnSaveChapterFile_Click", "Chapter file Saved")
+            Assert.Equal("Opening Song|Second Song (Live)|Encore", MkvChapterNames(WorkingFile(lForm)))
+            Assert.Contains("<ChapterString>Second Song (Live)</ChapterString>", File.ReadAllText(Path.Combine(Path.GetDirectoryName(WorkingFile(lForm)), "ChaptersExported.txt")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub T49_SavesACueWithAnAudioOnlyMka()
+        Using lForm = OpenConcert("t49")
+            CVPickStream = 0
+            CVClickAndWait(lForm, "btnSaveCue_Click", "Cue file Saved")
+            Dim lFolder = Path.GetDirectoryName(WorkingFile(lForm))
+            Dim lMka = Path.Combine(lFolder, "The Lanterns - Harbour Hall Live (Stereo).mka")
+            Assert.Equal("AC-3:1", MkvTracks(lMka))
+            Assert.Equal("Opening Song|Second Song|Encore", MkvChapterNames(lMka))
+            Dim lCue = File.ReadAllLines(Path.Combine(lFolder, "The Lanterns - Harbour Hall Live (Stereo).cue"))
+            Assert.Contains("FILE ""The Lanterns - Harbour Hall Live (Stereo).mka"" WAVE", lCue)
+            Assert.Contains("    INDEX 01 00:08:00", lCue)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub T50_ChangesTheDefaultAudioStream()
+        Using lForm = OpenConcert("t50")
+            CVPickStream = 1
+            CVClickAndWait(lForm, "btnSetAudioStream_Click", "Default Audio Stream saved")
+            Assert.Equal("AVC/H.264/MPEG-4p10:0 AC-3:0 AAC:1", MkvTracks(WorkingFile(lForm)))
+        End Using
+    End Sub
+
+    <Theory>
+    <InlineData(0, "00:00:00")>
+    <InlineData(8, "00:08:00")>
+    <InlineData(10.021, "00:10:01")>
+    <InlineData(61.5, "01:01:37")>
+    Public Sub CueTimesAreMinutesSecondsAndFrames(pSeconds As Double, pExpected As String)
+        Assert.Equal(pExpected, VelsaVo.modUtils.GetTimeFromSecsInCueFileFormatWithFrames(pSeconds))
+    End Sub
+
+End Class

@@ -1,0 +1,46 @@
+''' <summary>
+''' Merge Video &amp; FLAC files (frmMergeMKVandAudio): T54 each video of a folder is remuxed with the
+''' FLAC of the same place in name order into MergedMKVs, the FLAC made the default stream; a folder
+''' whose video and audio counts differ is refused.
+''' </summary>
+<Collection("ConcertVideo")>
+Public Class MergeMKVandAudioTests
+
+    Private Shared Function MakePairs(pName As String, pFlacs As Integer) As String
+        Dim lFolder = CVFolder(pName)
+        For Each lName In {"01 Opening", "02 Encore"}
+            MakeConcertVideo(Path.Combine(lFolder, lName & ".mkv"))
+        Next
+        For Each lName In {"01 Opening", "02 Encore"}.Take(pFlacs)
+            CVRun("ffmpeg", $"-v error -y -f lavfi -i sine=frequency=550:duration=24:sample_rate=48000 -ac 2 -c:a flac ""{Path.Combine(lFolder, lName & ".flac")}""")
+        Next
+        Return lFolder
+    End Function
+
+    <Fact>
+    Public Sub T54_MergesEachVideoWithItsFlacIntoMergedMKVs()
+        Dim lFolder = MakePairs("t54", 2)
+        Using lForm = CVShow(New frmMergeMKVandAudio(False))
+            Assert.Equal(2, CVCall(lForm, "ProcessInputFolderMediaFiles", New DirectoryInfo(lFolder)))
+            lForm.cboOutputFormat.Text = "MKV"
+            CVClickAndWait(lForm, "btnConvert_Click", "Completed")
+        End Using
+        For Each lName In {"01 Opening", "02 Encore"}
+            Dim lMerged = Path.Combine(lFolder, "MergedMKVs", lName & ".mkv")
+            Assert.Equal("AVC/H.264/MPEG-4p10:0 AC-3:0 AAC:0 FLAC:1", MkvTracks(lMerged))
+            Assert.Equal("Opening Song|Second Song|Encore", MkvChapterNames(lMerged))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub AFolderWithMoreVideosThanFlacsIsRefused()
+        Dim lFolder = MakePairs("uneven", 1)
+        Dim lCount = CVMessages.Count
+        Using lForm = CVShow(New frmMergeMKVandAudio(False))
+            Assert.Equal(0, CVCall(lForm, "ProcessInputFolderMediaFiles", New DirectoryInfo(lFolder)))
+            Assert.Equal(0, lForm.GridView1.DataRowCount)
+        End Using
+        Assert.Contains(CVMessages.Skip(lCount), Function(m) m.Contains("Number of input Video files not same as Number of Audio files"))
+    End Sub
+
+End Class

@@ -1,0 +1,45 @@
+''' <summary>
+''' Split &amp; Rename Concerts (frmRenameMusicVideos opened with NoSpltMKVOption False, as the
+''' launcher does): T37 a chaptered MKV split into per-chapter MKVs, T38 per-chapter MP4s with the
+''' chosen audio stream; a file with a FLAC stream is refused.
+''' </summary>
+<Collection("ConcertVideo")>
+Public Class RenameMusicVideosSplitTests
+
+    Private Shared Function Split(pName As String, pFormat As String, pSecondCodec As String, pStream As Integer) As String
+        Dim lFolder = CVFolder(pName)
+        Dim lFile = MakeConcertVideo(Path.Combine(lFolder, "Harbour Hall.mkv"), True, pSecondCodec)
+        CVPickStream = pStream
+        Using lForm = CVShow(New frmRenameMusicVideos With {.NoSpltMKVOption = False})
+            lForm.cboOutputFormat.Text = pFormat
+            CVAwait(lForm, "ProcessSplitMKV", lFile)
+            Return lFolder
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub T37_SplitsAChapteredMkvIntoChapterFiles()
+        Dim lFolder = Split("t37", "MKV", "aac", 0)
+        Dim lParts = Directory.GetFiles(lFolder, "Output-*.mkv").OrderBy(Function(f) f).ToList
+        Assert.Equal(3, lParts.Count)
+        Assert.Equal(8, Duration(lParts(1)))
+        Assert.Equal("AVC/H.264/MPEG-4p10:0 AC-3:1 AAC:0", MkvTracks(lParts(0)))
+    End Sub
+
+    <Fact>
+    Public Sub T38_SplitsIntoChapterMp4sWithTheChosenAudioStream()
+        Dim lFolder = Split("t38", "MP4", "aac", 1)
+        Dim lParts = Directory.GetFiles(lFolder, "Output-*.mp4").OrderBy(Function(f) f).ToList
+        Assert.Equal(3, lParts.Count)
+        Assert.Equal({"h264", "aac,1"}, CVRun("ffprobe", $"-v error -show_entries stream=codec_name,channels -of csv=p=0 ""{lParts(2)}""").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))
+    End Sub
+
+    <Fact>
+    Public Sub AFileWithAFlacStreamIsNotSplit()
+        Dim lCount = CVMessages.Count
+        Dim lFolder = Split("flac", "MKV", "flac", 0)
+        Assert.Empty(Directory.GetFiles(lFolder, "Output-*"))
+        Assert.Contains(CVMessages.Skip(lCount), Function(m) m.Contains("Matroska files with FLAC streams cannot be split"))
+    End Sub
+
+End Class
