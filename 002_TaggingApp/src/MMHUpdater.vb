@@ -48,7 +48,7 @@ Public Class MMHUpdater
         Dim Day As Integer = GetInt(VersionList(2))
         lNumVersion = GetSingle(Year & "." & VersionList(1).ToString.PadLeft(2, "0"c) & VersionList(2).PadLeft(2, "0"c))
         If gBetaReleaseOptIn AndAlso lVNumeric.ToLower.Contains("beta ") Then 'we should add the beta numbers to the version no
-            pVersionString = lVNumeric.Replace(" Beta ", " ", StringComparison.CurrentCultureIgnoreCase)
+            pVersionString = lVNumeric.Replace(" Beta ", " ", StringComparison.OrdinalIgnoreCase) ' culture-aware Replace is not implemented in Mono 6.8
             If pVersionString.Contains(" ") Then
                 Dim parts As String() = pVersionString.Split(" ", StringSplitOptions.None)
                 If Day = 0 Then

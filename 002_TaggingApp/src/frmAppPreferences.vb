@@ -80,6 +80,7 @@ Public Class frmAppPreferences
         gUsePropercaseTags = ConfigManager.ReadBoolean("UsePropercaseTags", False)
         gUseRestrictedWordProperCase = ConfigManager.ReadBoolean("UseRestrictedWordProperCase", False)
         gListOfPropercaseExemptions = MakePropercaseExemptionsWordArray(gProperCaseWordExemptions)
+        Me.meRestrictedWords.EditValue = String.Join(" ", gListOfPropercaseExemptions)
         Me.chkUsePropercaseTags.Checked = gUsePropercaseTags
         Me.chkExlcudeRestrictedWords.Checked = gUseRestrictedWordProperCase
         Me.chkOptInToBetaReleases.Checked = gBetaReleaseOptIn
@@ -242,6 +243,7 @@ Public Class frmAppPreferences
         Me.ConfigManager.Write("UseRestrictedWordProperCase", gUseRestrictedWordProperCase)
         gProperCaseWordExemptions = Me.meRestrictedWords.EditValue.trim
         MakeDictionaryOfPropercaseExemptions(gProperCaseWordExemptions)
+        Me.ConfigManager.Write("ProperCaseWordExemptions", gProperCaseWordExemptions)
 
         If Not _SelectedSkin = "" Then
             gCurrentLookAndFeel = _SelectedSkin

@@ -558,7 +558,7 @@ Partial Class frmLauncher
         Bar2.DockCol = 0
         Bar2.DockRow = 0
         Bar2.DockStyle = DevExpress.XtraBars.BarDockStyle.Top
-        Bar2.LinksPersistInfo.AddRange(New DevExpress.XtraBars.LinkPersistInfo() {New DevExpress.XtraBars.LinkPersistInfo(BaBtnPreferences), New DevExpress.XtraBars.LinkPersistInfo(barBtnAbout), New DevExpress.XtraBars.LinkPersistInfo(bbtnHelp), New DevExpress.XtraBars.LinkPersistInfo(btnCheckForUpdate)})
+        Bar2.LinksPersistInfo.AddRange(New DevExpress.XtraBars.LinkPersistInfo() {New DevExpress.XtraBars.LinkPersistInfo(BaBtnPreferences), New DevExpress.XtraBars.LinkPersistInfo(barBtnAbout), New DevExpress.XtraBars.LinkPersistInfo(bbtnHelp), New DevExpress.XtraBars.LinkPersistInfo(btnCheckForUpdate), New DevExpress.XtraBars.LinkPersistInfo(BarSubItem2)})
         Bar2.OptionsBar.AllowQuickCustomization = False
         Bar2.OptionsBar.DrawDragBorder = False
         Bar2.OptionsBar.UseWholeRow = True
@@ -650,6 +650,7 @@ Partial Class frmLauncher
         ' 
         BarSubItem2.Caption = "Skin Colours"
         BarSubItem2.Id = 4
+        BarSubItem2.LinksPersistInfo.AddRange(New DevExpress.XtraBars.LinkPersistInfo() {New DevExpress.XtraBars.LinkPersistInfo(BarButtonItem1), New DevExpress.XtraBars.LinkPersistInfo(BarButtonItem2), New DevExpress.XtraBars.LinkPersistInfo(BarButtonItem3), New DevExpress.XtraBars.LinkPersistInfo(BarButtonItem4), New DevExpress.XtraBars.LinkPersistInfo(BarButtonItem5), New DevExpress.XtraBars.LinkPersistInfo(BarButtonItem6), New DevExpress.XtraBars.LinkPersistInfo(BarButtonItem7)})
         BarSubItem2.Name = "BarSubItem2"
         ' 
         ' BarButtonItem1

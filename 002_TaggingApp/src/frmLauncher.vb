@@ -346,12 +346,13 @@ Public Class frmLauncher
     Private Sub BarButtonItem1_ItemClick_1(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BarButtonItem7.ItemClick, BarButtonItem6.ItemClick, BarButtonItem5.ItemClick, BarButtonItem4.ItemClick, BarButtonItem3.ItemClick, BarButtonItem2.ItemClick, BarButtonItem1.ItemClick
         Select Case e.Item.Caption
             Case "Windows Light"
-                SetLookAndFeelSkinStyle("DevExpress Style")
+                gCurrentLookAndFeel = "DevExpress Style"
             Case "Windows Dark"
-                SetLookAndFeelSkinStyle("DevExpress Dark Style")
+                gCurrentLookAndFeel = "DevExpress Dark Style"
             Case Else
-                SetLookAndFeelSkinStyle(e.Item.Caption)
+                gCurrentLookAndFeel = e.Item.Caption
         End Select
+        SetLookAndFeelSkinStyle(gCurrentLookAndFeel)
 
     End Sub
 
