@@ -40,6 +40,7 @@ Public Class SilentChannelChecker
                     .StartInfo.ArgumentList.Add(pFileName)
                     .StartInfo.ArgumentList.Add("-n")
                     .StartInfo.ArgumentList.Add("stats")
+                    .StartInfo = .StartInfo.ForMono()
                     .Start()
                     ' BeginErrorReadLine is only valid after Start. sox writes stats to standard
                     ' error, so the result arrives through OnErrorReceived.

@@ -123,7 +123,7 @@ Partial Public Class frmMusicAudioBatchLauncher
         Dim tArgument As String = """" & tAudioFilePath & """" & " --replaygain -f " & """" & Path.Combine(pSelectedFolder, "ReplayGain.txt") & """" & " --unit=ebu"
         ' For a folder C:\Music\A this gives "C:\Music\A\*.flac" --replaygain -f
         ' "C:\Music\A\ReplayGain.txt" --unit=ebu, with each path quoted so spaces survive.
-        Dim Task = New Task(Sub() invokeWriteToFile.StartProcess(tBS1770Path, tArgument), TaskCreationOptions.LongRunning Or TaskCreationOptions.PreferFairness)
+        Dim Task = New Task(Sub() RunReplyaGainAndCaptureOutput(tBS1770Path, tArgument, pSelectedFolder), TaskCreationOptions.LongRunning Or TaskCreationOptions.PreferFairness)
         Task.Start()
         Await Task
         Application.DoEvents()

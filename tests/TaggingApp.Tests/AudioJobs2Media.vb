@@ -53,8 +53,12 @@ Friend Module AudioJobs2Media
         Dim lPort = 18000 + Process.GetCurrentProcess.Id Mod 1000
         Environment.SetEnvironmentVariable("MMH_STUB_SERVICE_URL", $"http://127.0.0.1:{lPort}/")
         mService = Process.Start(New ProcessStartInfo("mono", $"""{lExe}"" --port {lPort}") With {.UseShellExecute = False})
-        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If Not mService.HasExited Then mService.Kill()
         Threading.Thread.Sleep(3000)
+    End Sub
+
+    Friend Sub StopStubService()
+        If mService IsNot Nothing AndAlso Not mService.HasExited Then mService.Kill()
+        mService = Nothing
     End Sub
 
     Friend Function NewFolder(pName As String) As String

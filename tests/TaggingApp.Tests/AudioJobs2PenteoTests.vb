@@ -64,20 +64,24 @@ Public Class AudioJobs2AlbumArtTests
         StartStubService()
         Dim lFolder = NewFolder("The Paper Lanterns - Lamplight")
         Dim lSaved As String = ""
-        Using lArt = New frmShowAlbumArt("")
-            lArt.Artist = "The Paper Lanterns"
-            lArt.Album = "Lamplight"
-            lArt.AlbumFolder = lFolder
-            AddHandler lArt.CoverArtSaved, Sub(s) lSaved = s
-            ShowForm(lArt)
-            ' Xvfb has no window manager to activate the window, which ends its loading state.
-            CallPrivate(lArt, "OnActivated", EventArgs.Empty)
-            CallPrivate(lArt, "btnScrape_Click", Nothing, EventArgs.Empty)
-            Dim lCovers = lArt.GalleryControl1.Gallery.Groups(0)
-            PumpUntil(Function() lCovers.Items.Cast(Of DevExpress.XtraBars.Ribbon.GalleryItem).Any(Function(i) CStr(i.Tag) = "Download"), 60)
-            Dim lWebCover = lCovers.Items.Cast(Of DevExpress.XtraBars.Ribbon.GalleryItem).First(Function(i) CStr(i.Tag) = "Download")
-            CallPrivate(lArt, "GalleryControlClient1_MouseDoubleClick", lArt.GalleryControl1, New DevExpress.XtraBars.Ribbon.GalleryItemClickEventArgs(lArt.GalleryControl1.Gallery, lWebCover))
-        End Using
+        Try
+            Using lArt = New frmShowAlbumArt("")
+                lArt.Artist = "The Paper Lanterns"
+                lArt.Album = "Lamplight"
+                lArt.AlbumFolder = lFolder
+                AddHandler lArt.CoverArtSaved, Sub(s) lSaved = s
+                ShowForm(lArt)
+                ' Xvfb has no window manager to activate the window, which ends its loading state.
+                CallPrivate(lArt, "OnActivated", EventArgs.Empty)
+                CallPrivate(lArt, "btnScrape_Click", Nothing, EventArgs.Empty)
+                Dim lCovers = lArt.GalleryControl1.Gallery.Groups(0)
+                PumpUntil(Function() lCovers.Items.Cast(Of DevExpress.XtraBars.Ribbon.GalleryItem).Any(Function(i) CStr(i.Tag) = "Download"), 60)
+                Dim lWebCover = lCovers.Items.Cast(Of DevExpress.XtraBars.Ribbon.GalleryItem).First(Function(i) CStr(i.Tag) = "Download")
+                CallPrivate(lArt, "GalleryControlClient1_MouseDoubleClick", lArt.GalleryControl1, New DevExpress.XtraBars.Ribbon.GalleryItemClickEventArgs(lArt.GalleryControl1.Gallery, lWebCover))
+            End Using
+        Finally
+            StopStubService()
+        End Try
         Assert.True(File.Exists(Path.Combine(lFolder, "folder.jpg")), String.Join(" / ", Messages))
         Using lImage = Drawing.Image.FromFile(Path.Combine(lFolder, "folder.jpg"))
             Assert.Equal(lImage.Height & "x" & lImage.Width, lSaved)
