@@ -438,8 +438,9 @@ Public Class frmSelectAudioStream
     End Function
 
     Private Sub btnUseAll_Click(sender As Object, e As EventArgs) Handles btnUseAll.Click
-        ' No stream is added to SelectedStreams, so the caller receives an empty list.
-        Me.DialogResult = DialogResult.None
+        ' No stream is added to SelectedStreams, so the caller receives an empty list. (None would
+        ' close the dialog as Cancel.)
+        Me.DialogResult = DialogResult.OK
         Me.Close()
     End Sub
 
