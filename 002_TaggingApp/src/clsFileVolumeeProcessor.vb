@@ -52,6 +52,7 @@ Public Class clsFileVolumeeProcessor
                 .Arguments = pArguments,
                 .CreateNoWindow = True,
                 .WindowStyle = ProcessWindowStyle.Hidden,
+                .UseShellExecute = False,
                 .RedirectStandardOutput = True,
                 .RedirectStandardError = True,
                 .StandardOutputEncoding = System.Text.Encoding.UTF8
@@ -83,6 +84,7 @@ Public Class clsFileVolumeeProcessor
                 .Arguments = pArguments,
                 .CreateNoWindow = True,
                 .WindowStyle = ProcessWindowStyle.Hidden,
+                .UseShellExecute = False,
                 .RedirectStandardOutput = True,
                 .RedirectStandardError = True,
                 .StandardOutputEncoding = System.Text.Encoding.UTF8

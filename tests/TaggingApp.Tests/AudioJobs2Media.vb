@@ -15,13 +15,19 @@ Friend Module AudioJobs2Media
     ''' <summary>The answer given to the next message boxes.</summary>
     Friend Answer As DialogResult = DialogResult.Yes
 
+    ''' <summary>What to do when a window of the named type opens modally (choose, then close it).</summary>
+    Friend ReadOnly Dialogs As New Dictionary(Of String, Action(Of Form))
+
     Private WithEvents mBoxCloser As New Timer With {.Interval = 100}
+    Private ReadOnly mHandled As New HashSet(Of Form)
 
     Sub New()
         gAppDataPath = Path.Combine(Work, "settings")
         Environment.SetEnvironmentVariable("PATH", AppContext.BaseDirectory & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
         Environment.CurrentDirectory = AppContext.BaseDirectory
         mBoxCloser.Start()
+        ' An exception a screen does not catch is remembered (unhandled, Mono would close every window).
+        AddHandler Application.ThreadException, Sub(s, e) Messages.Add("EXCEPTION " & e.Exception.ToString)
     End Sub
 
     Private Sub mBoxCloser_Tick(sender As Object, e As EventArgs) Handles mBoxCloser.Tick
@@ -30,6 +36,12 @@ Friend Module AudioJobs2Media
                 Dim lText = lForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(lForm)
                 Messages.Add(lForm.Text & ": " & CStr(lText))
                 lForm.DialogResult = Answer
+            ElseIf lForm.GetType Is GetType(Form) AndAlso lForm.Modal Then
+                ' The program's auto-closing message box (ShowAutoCloseMessageBox).
+                Messages.Add(lForm.Text & ": " & String.Join(" ", lForm.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.OfType(Of Label)).Select(Function(l) l.Text)))
+                lForm.Close()
+            ElseIf Dialogs.ContainsKey(lForm.GetType.Name) AndAlso lForm.Visible AndAlso mHandled.Add(lForm) Then
+                Dialogs(lForm.GetType.Name)(lForm)
             End If
         Next
     End Sub
@@ -60,6 +72,25 @@ Friend Module AudioJobs2Media
         If mService IsNot Nothing AndAlso Not mService.HasExited Then mService.Kill()
         mService = Nothing
     End Sub
+
+    ''' <summary>
+    ''' A concert video: a small picture, a 5.1 FLAC stream and a stereo AC-3 stream, and one
+    ''' chapter per title given, pSeconds each.
+    ''' </summary>
+    Friend Function MakeConcertMkv(pFile As String, pTitles As String(), Optional pSeconds As Integer = 3) As String
+        Dim lMeta = Path.ChangeExtension(pFile, ".ffmeta")
+        Dim lLines As New List(Of String) From {";FFMETADATA1", "title=Live at Harbour Hall", "artist=The Paper Lanterns"}
+        For i = 0 To pTitles.Length - 1
+            lLines.AddRange({"[CHAPTER]", "TIMEBASE=1/1000", $"START={i * pSeconds * 1000}", $"END={(i + 1) * pSeconds * 1000}", "title=" & pTitles(i)})
+        Next
+        File.WriteAllLines(lMeta, lLines)
+        Dim lDuration = pTitles.Length * pSeconds
+        Run("ffmpeg", $"-v error -y -f lavfi -i color=c=navy:s=160x90:r=5:d={lDuration} -f lavfi -i sine=frequency=440:duration={lDuration}:sample_rate=48000 -i ""{lMeta}"" " &
+            $"-filter_complex ""[1]pan=5.1|c0=0.9*c0|c1=0.5*c0|c2=0.4*c0|c3=0.1*c0|c4=0.3*c0|c5=0.2*c0[s];[1]pan=stereo|c0=c0|c1=0.5*c0[t]"" " &
+            $"-map 0:v -map [s] -map [t] -map_metadata 2 -map_chapters 2 -c:v mpeg4 -c:a:0 flac -c:a:1 ac3 ""{pFile}""")
+        Assert.True(File.Exists(pFile), "ffmpeg did not write " & pFile)
+        Return pFile
+    End Function
 
     Friend Function NewFolder(pName As String) As String
         Return Directory.CreateDirectory(Path.Combine(Work, pName & "-" & Guid.NewGuid().ToString("N").Substring(0, 6), pName)).FullName

@@ -1,0 +1,66 @@
+''' <summary>
+''' Extract Audio from MKV (frmConvertMKVtoFLAC): T24 a chaptered MKV split into per-chapter audio
+''' from a chosen stream, T25 whole files converted, T26 output tracks tagged and renamed, T27
+''' ReplayGain added to the output folder; and the chapter-to-track naming rule.
+''' </summary>
+<Collection("AudioJobs2")>
+Public Class AudioJobs2ExtractTests
+
+    Private Shared Function Dump(pForm As frmConvertMKVtoFLAC) As String
+        Return String.Join(" || ", DirectCast(GetPrivate(pForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow).Select(Function(r) String.Join(" | ", r.Table.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName & "=" & CStr(If(TypeOf r(c) Is DBNull, "", r(c)))))))
+    End Function
+
+    <Fact>
+    Public Sub T24_T26_T27_SplitsAChapteredMkvTagsAndRenamesTheTracksThenAddsReplayGain()
+        Dim lFolder = NewFolder("t24")
+        Dim lMkv = MakeConcertMkv(Path.Combine(lFolder, "The Paper Lanterns - Live at Harbour Hall.mkv"), {"Intro", "Lamplight", "Harbour Song"})
+        ' The stream list: the first stream (5.1 FLAC) is chosen.
+        Dialogs("frmSelectAudioStream") = Sub(f)
+                                              DirectCast(Ctl(f, "GridView1"), DevExpress.XtraGrid.Views.Grid.GridView).FocusedRowHandle = 0
+                                              CallPrivate(f, "btnSelect_Click", Nothing, EventArgs.Empty)
+                                          End Sub
+        Using lForm = ShowForm(New frmConvertMKVtoFLAC)
+            lForm.cboOutputFormat.Text = "FLAC"
+            Dim lTask = DirectCast(CallPrivate(lForm, "ProcessInputFile", lMkv), Task(Of Boolean))
+            PumpUntil(Function() lTask.IsCompleted)
+            Assert.True(lTask.Result)
+            Assert.Contains(Messages, Function(m) m.Contains("Split and Conversion Completed"))
+            Dim lRows = DirectCast(GetPrivate(lForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow).ToList
+            Assert.Equal({"01. Intro.flac", "02. Lamplight.flac", "03. Harbour Song.flac"}, lRows.Select(Function(r) CStr(r("NewName"))).ToArray)
+            Assert.Equal("48000 6 5.1 3", Probe(Path.Combine(lFolder, "Output-02.flac")))
+
+            ' T26: the tracks are tagged from the grid and renamed.
+            ClickAndWait(lForm, "btnRename_Click", "")
+            ' T27: ReplayGain for the output folder.
+            CallPrivate(lForm, "btnReplayGain_Click", Nothing, EventArgs.Empty)
+            PumpUntil(Function() FlacTag(Path.Combine(lFolder, "03. Harbour Song.flac"), "REPLAYGAIN_ALBUM_GAIN") <> "", 60)
+            lForm.Close()
+        End Using
+        Dim lTrack = Path.Combine(lFolder, "02. Lamplight.flac")
+        Assert.Equal("Lamplight", FlacTag(lTrack, "TITLE"))
+        Assert.Equal("Live at Harbour Hall", FlacTag(lTrack, "ALBUM"))
+        Assert.Equal("The Paper Lanterns", FlacTag(lTrack, "ARTIST"))
+        Assert.Equal("02", FlacTag(lTrack, "TRACKNUMBER"))
+        Assert.NotEqual("", FlacTag(lTrack, "REPLAYGAIN_TRACK_GAIN"))
+        Assert.False(File.Exists(Path.Combine(lFolder, "Output-01.flac")))
+    End Sub
+
+    <Fact>
+    Public Sub T25_ConvertsWholeFilesToAnotherFormat()
+        Dim lFolder = NewFolder("t25")
+        Dim lFiles = {MakeAudio(Path.Combine(lFolder, "one.flac"), "5.1", 6, 2), MakeAudio(Path.Combine(lFolder, "two.flac"), "stereo", 2, 2)}
+        Using lForm = ShowForm(New frmConvertMKVtoFLAC)
+            lForm.cboOutputFormat.Text = "WAV"
+            ' As the open-file button does before it converts several files.
+            SetPrivate(lForm, "_OutputMode", "WAV")
+            Dim lTask = DirectCast(CallPrivate(lForm, "ProcessMultipleFileConversions", CObj(lFiles)), Task(Of Boolean))
+            PumpUntil(Function() lTask.IsCompleted)
+            Assert.True(lTask.Result)
+            Assert.Equal({"one.wav", "two.wav"}, DirectCast(GetPrivate(lForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Original"))).OrderBy(Function(n) n).ToArray)
+            lForm.Close()
+        End Using
+        Assert.Equal("48000 6 5.1 2", Probe(Path.Combine(lFolder, "one.wav")))
+        Assert.Equal("48000 2 unknown 2", Probe(Path.Combine(lFolder, "two.wav")))
+    End Sub
+
+End Class
