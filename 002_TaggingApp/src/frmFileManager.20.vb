@@ -70,6 +70,7 @@ Partial Public Class frmFileManager
                     AddMovieFolderInfo(lFolderInfo, True)
                 Case "Music"
                     AddFolderInfoToGrid(lFolderInfo, AddAlbumFolderInfo(lFolderInfo, True))
+                    UpdateAlbumInDatabase(lFolderInfo)
                 Case "Music Videos"
                     AddFolderInfoToGrid(lFolderInfo, AddMusicVideoFolderInfo(lFolderInfo, True))
                 Case "TV Series"

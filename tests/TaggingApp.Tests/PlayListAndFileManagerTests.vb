@@ -1,0 +1,126 @@
+''' <summary>
+''' Play List Editor (frmPlayList2): T52 an M3U saved with the path form the playlist preferences
+''' choose, T53 a track handed over by the Media File Manager. Media File Manager (frmFileManager):
+''' T55 a music source scanned into the database and a changed album folder rewritten in place,
+''' T57 a selected folder copied to the destination; and the rules they rest on.
+''' </summary>
+<Collection("ConcertVideo")>
+Public Class PlayListAndFileManagerTests
+
+''' <summary>Saves settings as the preference screens do (a store read afresh, as each screen reads it).</summary>
+    Private Shared Sub SetPrefs(ParamArray pKeysAndValues() As Object)
+        ' the program's own store: its screens name it by the product of the TaggingApp assembly
+        Dim lProduct = DirectCast(Attribute.GetCustomAttribute(GetType(frmPlayList2).Assembly, GetType(Reflection.AssemblyProductAttribute)), Reflection.AssemblyProductAttribute).Product
+        Dim lStore = TaggingApp.IsolatedStorage.ConfigurationManager.GetConfigurationManager(lProduct)
+        For i = 0 To pKeysAndValues.Length - 1 Step 2
+            lStore.Write(CStr(pKeysAndValues(i)), pKeysAndValues(i + 1))
+        Next
+        lStore.Persist()
+    End Sub
+
+    Private Shared Function MakeTrack(pFolder As String, pName As String, pTitle As String) As String
+        Dim lFile = Path.Combine(Directory.CreateDirectory(pFolder).FullName, pName)
+        CVRun("ffmpeg", $"-v error -y -f lavfi -i sine=frequency=500:duration=3 -ac 2 -sample_fmt s16 -metadata ARTIST=Lanterns -metadata ALBUM=""Harbour Lights"" -metadata TITLE=""{pTitle}"" ""{lFile}""")
+        Return lFile
+    End Function
+
+    ''' <summary>The M3U the editor writes for two tracks of Music/Album, saved in Lists/.</summary>
+    Private Shared Function SavedPlaylist(pAbsoluteOrRelative As String, pForwardSlashes As Boolean) As String()
+        Dim lRoot = CVFolder("pl")
+        SetPrefs("PLPrefsAbsoluteOrRelative", pAbsoluteOrRelative, "PLPrefsUseForwardSlashes", pForwardSlashes)
+        Using lForm = CVShow(New frmPlayList2)
+            lForm.AddNewSongToPlayList(MakeTrack(Path.Combine(lRoot, "Music", "Album"), "01 Song 1.flac", "Song 1"))
+            lForm.AddNewSongToPlayList(MakeTrack(Path.Combine(lRoot, "Music", "Album"), "02 Song 2.flac", "Song 2"))
+            lForm.AddNewSongToPlayList(Path.Combine(lRoot, "missing.flac"))
+            Dim lList = Path.Combine(Directory.CreateDirectory(Path.Combine(lRoot, "Lists")).FullName, "Mix.m3u")
+            CVCall(lForm, "SavePlaylist", lList, CVCall(lForm, "GetTracks"))
+            Return File.ReadAllLines(lList).Select(Function(l) l.Replace(lRoot, "<root>")).ToArray
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub T52_SavesAnExtendedM3uWithPathsRelativeToThePlaylist()
+        Assert.Equal({"#EXTM3U", "#EXTINF:3,Lanterns - Song 1", "..\Music\Album\01 Song 1.flac", "#EXTINF:3,Lanterns - Song 2", "..\Music\Album\02 Song 2.flac"},
+                     SavedPlaylist("Relative", False))
+    End Sub
+
+    <Fact>
+    Public Sub M3uPathsAreAbsoluteOrUseForwardSlashesAsThePreferencesSay()
+        Assert.Equal("<root>/Music/Album/01 Song 1.flac", SavedPlaylist("Absolute", False)(2))
+        Assert.Equal("../Music/Album/02 Song 2.flac", SavedPlaylist("Relative", True)(4))
+    End Sub
+
+    <Fact>
+    Public Sub T53_ATrackFromTheMediaFileManagerIsAddedToTheOpenPlaylist()
+        Dim lTrack = MakeTrack(CVFolder("t53"), "05 Harbour Song.flac", "Harbour Song")
+        Using lLauncher = New frmLauncher, lManager = New frmFileManager, lPlaylist = CVShow(New frmPlayList2)
+            CVSet(lLauncher, "_frmManager", lManager)
+            CVSet(lLauncher, "_frmPlayList", lPlaylist)
+            lManager.GetType.GetField("AddNewSongToPlayListEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(lManager).Invoke(lTrack)
+            Dim lRows = DirectCast(CVGet(lPlaylist, "mdtTracks"), DataTable).Rows
+            Assert.Equal(1, lRows.Count)
+            Assert.Equal("Harbour Song", CStr(lRows(0)("Title")))
+            Assert.Equal(lTrack, CStr(lRows(0)("FileName")))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub T55_ScansAMusicSourceIntoTheDatabaseAndRewritesAChangedFolder()
+        Dim lConfig = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", CVFolder("t55config"))
+        Try
+            Dim lRoot = CVFolder("t55")
+            Dim lAlbum = Path.Combine(lRoot, "Lanterns", "Harbour Lights (2019)")
+            MakeTrack(lAlbum, "01 Song 1.flac", "Song 1")
+            MakeTrack(lAlbum, "02 Song 2.flac", "Song 2")
+            SetPrefs("SMusicFolders", lRoot, "SMediaMode", "Music")
+            Using lForm = CVShow(New frmFileManager)
+                lForm.chkAddFolderFiles.Checked = True
+                Assert.Equal("Music", lForm.cboSetSourceType.Text)
+                CVCall(lForm, "btnScan_Click", Nothing, EventArgs.Empty)
+                CVPumpUntil(Function() Not lForm.btnCancel.Enabled AndAlso lForm.lblProgressInfo.Text = "")
+                Dim lId As Integer
+                Using lDb As New MMHDatabase.MediaContext
+                    Dim lRow = lDb.Albums.Single
+                    Assert.Equal({"Lanterns", "Harbour Lights", "2"}, {lRow.Artist, lRow.AlbumName, CStr(lRow.Tracks)})
+                    Assert.Equal(lAlbum, lRow.Folder)
+                    Assert.Equal(2, lDb.AlbumTracks.Count(Function(t) t.AlbumId = lRow.AlbumId))
+                    lId = lRow.AlbumId
+                End Using
+
+                ' a third track changes the folder's hash: Refresh rewrites the same album record
+                MakeTrack(lAlbum, "03 Song 3.flac", "Song 3")
+                CVCall(lForm, "btnRefresh_Click", Nothing, EventArgs.Empty)
+                CVPumpUntil(Function() lForm.lblProgressInfo.Text = "Refresh complete")
+                Using lDb As New MMHDatabase.MediaContext
+                    Dim lRow = lDb.Albums.Single
+                    Assert.Equal(lId, lRow.AlbumId)
+                    Assert.True(3 = lRow.Tracks, "tracks " & lRow.Tracks & "; messages: " & String.Join(" / ", CVMessages))
+                    Assert.Equal({"Song 1", "Song 2", "Song 3"}, lDb.AlbumTracks.Where(Function(t) t.AlbumId = lId).Select(Function(t) t.Title).ToList.OrderBy(Function(t) t))
+                End Using
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", lConfig)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub T57_CopiesASelectedFolderToTheDestination()
+        Dim lRoot = CVFolder("t57")
+        Dim lAlbum = Path.Combine(lRoot, "Lanterns", "Harbour Lights (2019)")
+        MakeTrack(lAlbum, "01 Song 1.flac", "Song 1")
+        File.WriteAllText(Path.Combine(lAlbum, "notes.txt"), "liner notes")
+        Dim lDest = CVFolder("t57dest")
+        Using lForm = CVShow(New frmFileManager)
+            Done(DirectCast(CVCall(lForm, "CopyFolders", lAlbum, lDest, "*.*", lRoot), Task(Of Integer)))
+        End Using
+        Dim lCopied = Path.Combine(lDest, "Lanterns", "Harbour Lights (2019)")
+        Assert.True(File.Exists(Path.Combine(lCopied, "01 Song 1.flac")), String.Join(", ", Directory.GetFiles(lDest, "*", SearchOption.AllDirectories)))
+        Assert.Equal("liner notes", File.ReadAllText(Path.Combine(lCopied, "notes.txt")))
+    End Sub
+
+    Private Shared Function Done(Of T)(pTask As Task(Of T)) As T
+        CVPumpUntil(Function() pTask.IsCompleted)
+        Return pTask.Result
+    End Function
+End Class

@@ -1,0 +1,144 @@
+''' <summary>
+''' Tag &amp; Rename (frmRenameMusicVideos opened with NoSpltMKVOption True, as the launcher does):
+''' T42 files loaded into the grid and their tags edited with Find &amp; Replace, T44 grid tags written
+''' to a FLAC and to a chaptered MKV, T45 files renamed from their tags (duplicate names refused),
+''' T46 a CUE sheet saved; and the track-to-file-name rule they rest on.
+''' </summary>
+<Collection("ConcertVideo")>
+Public Class TagAndRenameTests
+
+    ''' <summary>Two tagged FLACs of one album in a folder of their own.</summary>
+    Private Shared Function MakeAlbum(pName As String) As String()
+        Dim lFolder = CVFolder(pName)
+        Return Enumerable.Range(1, 2).Select(Function(i)
+                                                 Dim lFile = Path.Combine(lFolder, $"0{i} - Song {i}.flac")
+                                                 CVRun("ffmpeg", $"-v error -y -f lavfi -i sine=frequency={300 + i * 100}:duration=2 -ac 2 -sample_fmt s16 " &
+                                                       $"-metadata ARTIST=Lanterns -metadata ALBUM=""Harbour Lights"" -metadata TITLE=""Song {i}"" -metadata TRACKNUMBER={i} -metadata DATE=2019 ""{lFile}""")
+                                                 Return lFile
+                                             End Function).ToArray
+    End Function
+
+    Private Shared Function Open(pFiles As String()) As frmRenameMusicVideos
+        Dim lForm = CVShow(New frmRenameMusicVideos With {.NoSpltMKVOption = True})
+        For Each lFile In pFiles
+            CVCall(lForm, "LoadFileIntoGrid", New FileInfo(lFile))
+        Next
+        lForm.GridView1.SelectAll()
+        Return lForm
+    End Function
+
+    Private Shared Function Rows(pForm As frmRenameMusicVideos) As List(Of DataRow)
+        Return DirectCast(CVGet(pForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow).ToList
+    End Function
+
+    Private Shared Function FlacTags(pFile As String) As String
+        Return CVRun("metaflac", $"--export-tags-to=- ""{pFile}""").Replace(vbLf, ";")
+    End Function
+
+    <Fact>
+    Public Sub T42_LoadsFilesIntoTheGridAndReplacesTextInTheirTags()
+        Using lForm = Open(MakeAlbum("t42"))
+            Assert.Equal({"Song 1", "Song 2"}, Rows(lForm).Select(Function(r) CStr(r("Title"))))
+            Assert.Equal("Harbour Lights", CStr(Rows(lForm)(1)("Album")))
+            Using lFind As New frmGridFindAndReplace(lForm.GridView1)
+                lFind.Show()
+                Application.DoEvents()
+                lFind.cboFindText.Text = "Song"
+                lFind.cboReplaceWith.Text = "Tune"
+                CVCall(lFind, "btnReplaceAll_Click", Nothing, EventArgs.Empty)
+            End Using
+            Assert.Equal({"Tune 1", "Tune 2"}, Rows(lForm).Select(Function(r) CStr(r("Title"))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub T44_WritesTheGridTagsToTheFile()
+        Dim lFiles = MakeAlbum("t44")
+        Using lForm = Open(lFiles)
+            Dim lRow = Rows(lForm)(0)
+            lRow("AlbumArtist") = "Lanterns"
+            lRow("Genre") = "Folk Rock"
+            lRow("Title") = "Harbour Song"
+            CVCall(lForm, "TagMediaFileFromRow", lRow, 1)
+        End Using
+        Dim lTags = FlacTags(lFiles(0))
+        Assert.Contains("TITLE=Harbour Song;", lTags)
+        Assert.Contains("ALBUMARTIST=Lanterns;", lTags)
+        Assert.Contains("GENRE=Folk Rock;", lTags)
+        Assert.Contains("TITLE=Song 2;", FlacTags(lFiles(1)))
+    End Sub
+
+    <Fact>
+    Public Sub T44_WritesChapterTitlesAndAlbumTagsIntoAMatroskaFile()
+        Dim lFile = MakeConcertVideo(Path.Combine(CVFolder("t44mkv"), "Harbour Hall.mkv"))
+        Using lForm = Open({lFile})
+            Dim lRows = Rows(lForm)
+            Assert.Equal(3, lRows.Count)
+            For i = 0 To 2
+                lRows(i)("Title") = "Part " & (i + 1)
+                lRows(i)("Album") = "Live at Harbour Hall"
+            Next
+            CVCall(lForm, "UpdateMatrokaFilefromGridData", CInt(lRows(0)("MatroskaFileID")))
+        End Using
+        Assert.Equal("Part 1|Part 2|Part 3", MkvChapterNames(lFile))
+        Assert.Contains("<String>Live at Harbour Hall</String>", CVRun("mkvextract", $"""{lFile}"" tags -"))
+    End Sub
+
+    <Fact>
+    Public Sub T45_RenamesTheFilesFromTheirTags()
+        Dim lFiles = MakeAlbum("t45")
+        Using lForm = Open(lFiles)
+            Dim lRow = Rows(lForm)(1)
+            lRow("Title") = "Harbour Song"
+            UpdateTrackNewName(lRow, False, "")
+            CVCall(lForm, "RenameFilesByGroupHandle", -1)
+        End Using
+        Dim lFolder = Path.GetDirectoryName(lFiles(0))
+        ' the untouched first row keeps its name; the edited one is named track + separator + title
+        Assert.Equal({"01 - Song 1.flac", "02" & gFilenameTrackSeparator & " Harbour Song.flac"},
+                     Directory.GetFiles(lFolder, "*.flac").Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
+    End Sub
+
+    <Fact>
+    Public Sub T45_RefusesTwoFilesWithTheSameNewName()
+        Dim lFiles = MakeAlbum("t45dup")
+        Dim lCount = CVMessages.Count
+        Using lForm = Open(lFiles)
+            For Each lRow In Rows(lForm)
+                lRow("NewName") = "Same.flac"
+            Next
+            CVCall(lForm, "RenameFilesByGroupHandle", -1)
+        End Using
+        Assert.Contains(CVMessages.Skip(lCount), Function(m) m.Contains("Duplicate file Names"))
+        Assert.True(lFiles.All(Function(f) File.Exists(f)))
+    End Sub
+
+    <Fact>
+    Public Sub T46_SavesACueSheetForTheAlbum()
+        Dim lFiles = MakeAlbum("t46")
+        Using lForm = Open(lFiles)
+            CVCall(lForm, "SaveCueFileForGroupHandle", -1)
+        End Using
+        Dim lCue = File.ReadAllText(Directory.GetFiles(Path.GetDirectoryName(lFiles(0)), "*.cue").Single)
+        Assert.Contains("TITLE ""Harbour Lights""", lCue)
+        Assert.Contains("FILE ""02 - Song 2.flac"" WAVE" & Environment.NewLine & "  TRACK 02 AUDIO" & Environment.NewLine & "    TITLE ""Song 2""", lCue)
+    End Sub
+
+    <Fact>
+    Public Sub NewFileNameIsTrackThenTitleWithDiscAndArtistWhenAsked()
+        Dim lTable As New DataTable
+        For Each lColumn In {"Track", "Disc", "Title", "Artist", "Type", "NewName", "MatroskaFileID", "NoOfChapters"}
+            lTable.Columns.Add(lColumn)
+        Next
+        Dim lRow = lTable.Rows.Add("3", "0", "Song", "Lanterns", ".flac", "", "0", "0")
+        UpdateTrackNewName(lRow, False, "")
+        Assert.Equal("03" & gFilenameTrackSeparator & " Song.flac", CStr(lRow("NewName")))
+        lRow("Disc") = "2"
+        UpdateTrackNewName(lRow, True, "")
+        Assert.Equal("2.03" & gFilenameTrackSeparator & " Lanterns - Song.flac", CStr(lRow("NewName")))
+        ' a chaptered Matroska file keeps its name
+        lRow("MatroskaFileID") = "1" : lRow("NoOfChapters") = "3" : lRow("NewName") = "Concert.mkv"
+        UpdateTrackNewName(lRow, False, "")
+        Assert.Equal("Concert.mkv", CStr(lRow("NewName")))
+    End Sub
+End Class
