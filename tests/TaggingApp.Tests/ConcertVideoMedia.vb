@@ -19,6 +19,7 @@ Friend Module ConcertVideoMedia
     Private mService As Process
 
     Sub New()
+        gAppDataPath = Path.Combine(CVWork, "settings")
         Environment.SetEnvironmentVariable("PATH", AppContext.BaseDirectory & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
         Environment.CurrentDirectory = AppContext.BaseDirectory
         mDialogCloser.Start()
