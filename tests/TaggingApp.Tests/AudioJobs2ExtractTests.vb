@@ -63,4 +63,33 @@ Public Class AudioJobs2ExtractTests
         Assert.Equal("48000 2 unknown 2", Probe(Path.Combine(lFolder, "two.wav")))
     End Sub
 
+    <Fact>
+    Public Sub ChapterTitlesNameTheSplitTracksAndAFlacStreamCannotBecomeMatroska()
+        Dim lFolder = NewFolder("mka")
+        Dim lMkv = MakeConcertMkv(Path.Combine(lFolder, "Live.mkv"), {"Intro", "Lamplight"})
+        Dim lStream As Integer = 0
+        Dialogs("frmSelectAudioStream") = Sub(f)
+                                              DirectCast(Ctl(f, "GridView1"), DevExpress.XtraGrid.Views.Grid.GridView).FocusedRowHandle = lStream
+                                              CallPrivate(f, "btnSelect_Click", Nothing, EventArgs.Empty)
+                                          End Sub
+        Using lForm = ShowForm(New frmConvertMKVtoFLAC)
+            lForm.cboOutputFormat.Text = "MKA"
+            ' The FLAC stream is refused for Matroska output.
+            Dim lTask = DirectCast(CallPrivate(lForm, "ProcessInputFile", lMkv), Task(Of Boolean))
+            PumpUntil(Function() lTask.IsCompleted)
+            Assert.False(lTask.Result)
+            Assert.Contains(Messages, Function(m) m.Contains("A FLAC stream cannot be split into Matroska files"))
+
+            ' The AC-3 stream is split into one Matroska audio file per chapter, named from the chapter titles.
+            lStream = 1
+            lTask = DirectCast(CallPrivate(lForm, "ProcessInputFile", lMkv), Task(Of Boolean))
+            PumpUntil(Function() lTask.IsCompleted)
+            Assert.True(lTask.Result)
+            Dim lRows = DirectCast(GetPrivate(lForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow).ToList
+            Assert.Equal({"01. Intro.mka", "02. Lamplight.mka"}, lRows.Select(Function(r) CStr(r("NewName"))).ToArray)
+            Assert.Equal("48000 2 stereo 3", Probe(Path.Combine(lFolder, CStr(lRows(1)("Original")))))
+            lForm.Close()
+        End Using
+    End Sub
+
 End Class
