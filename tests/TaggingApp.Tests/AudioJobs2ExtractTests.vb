@@ -30,7 +30,9 @@ Public Class AudioJobs2ExtractTests
             Assert.Equal("48000 6 5.1 3", Probe(Path.Combine(lFolder, "Output-02.flac")))
 
             ' T26: the tracks are tagged from the grid and renamed.
-            ClickAndWait(lForm, "btnRename_Click", "")
+            ClickAndWait(lForm, "btnRename_Click", "Renaming and Tagging Completed")
+            ' T26: a CUE sheet for the renamed tracks.
+            ClickAndWait(lForm, "btnSaveCue_Click_1", "Cue file Saved")
             ' T27: ReplayGain for the output folder.
             CallPrivate(lForm, "btnReplayGain_Click", Nothing, EventArgs.Empty)
             PumpUntil(Function() FlacTag(Path.Combine(lFolder, "03. Harbour Song.flac"), "REPLAYGAIN_ALBUM_GAIN") <> "", 60)
@@ -43,6 +45,10 @@ Public Class AudioJobs2ExtractTests
         Assert.Equal("02", FlacTag(lTrack, "TRACKNUMBER"))
         Assert.NotEqual("", FlacTag(lTrack, "REPLAYGAIN_TRACK_GAIN"))
         Assert.False(File.Exists(Path.Combine(lFolder, "Output-01.flac")))
+        Dim lCue = File.ReadAllLines(Path.Combine(lFolder, "The Paper Lanterns - Live at Harbour Hall.cue"))
+        Assert.Contains("TITLE ""Live at Harbour Hall""", lCue)
+        Assert.Equal(3, lCue.Count(Function(l) l.StartsWith("FILE ")))
+        Assert.Contains(lCue, Function(l) l.Contains("FILE ""03. Harbour Song.flac"""))
     End Sub
 
     <Fact>
