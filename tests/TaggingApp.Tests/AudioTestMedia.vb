@@ -114,6 +114,38 @@ Public MustInherit Class AudioTestMedia
         Application.DoEvents()
     End Sub
 
+    Private Shared mUiThreadControl As Control
+
+    ''' <summary>
+    ''' Runs a test's body on one thread kept for all screens, with its own message loop, as the
+    ''' program runs its screens on one UI thread (Mono's WinForms serves a single UI thread).
+    ''' </summary>
+    Protected Shared Sub OnUiThread(pBody As Action)
+        SyncLock GetType(AudioTestMedia)
+            If mUiThreadControl Is Nothing Then
+                Dim lReady As New Threading.ManualResetEventSlim
+                Dim lThread As New Threading.Thread(Sub()
+                                                        mUiThreadControl = New Control
+                                                        mUiThreadControl.CreateControl()
+                                                        lReady.Set()
+                                                        Application.Run()
+                                                    End Sub) With {.IsBackground = True}
+                lThread.SetApartmentState(Threading.ApartmentState.STA)
+                lThread.Start()
+                lReady.Wait()
+            End If
+        End SyncLock
+        Dim lError As Exception = Nothing
+        mUiThreadControl.Invoke(Sub()
+                                    Try
+                                        pBody()
+                                    Catch ex As Exception
+                                        lError = ex
+                                    End Try
+                                End Sub)
+        If lError IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(lError).Throw()
+    End Sub
+
     ''' <summary>
     ''' The result of a screen's task. A screen made on this thread puts its awaits back on this
     ''' thread's message loop, so the loop is run while the task goes on (as the program's own loop would).

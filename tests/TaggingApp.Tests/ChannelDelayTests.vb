@@ -14,34 +14,38 @@ Public Class ChannelDelayTests
 
     <Fact>
     Public Sub DelayShiftsTheChosenChannelInPlace()
-        Dim lFile = MakeNoise("delay me.flac", 6, 4, "-ar 48000 -sample_fmt s32 -metadata TITLE=Kept")
-        GetType(frmLauncher).Assembly.GetType("TaggingApp.modGlobals").GetField("gVolumeBackupLocation").SetValue(Nothing, "")
-        Using lForm As New frmChannelDelay
-            lForm.Show()
-            CallMember(lForm, "LoadFile", lFile)
-            Assert.Equal(6, lForm.UctrlChannelDelays1.NumberOfChannels)
-            lForm.UctrlChannelDelays1.UctrlChannelDelay5.Delay = 250
-            Assert.True(Done(lForm.UctrlChannelDelays1.ApplyDelayToFile()))
-        End Using
+        OnUiThread(Sub()
+            Dim lFile = MakeNoise("delay me.flac", 6, 4, "-ar 48000 -sample_fmt s32 -metadata TITLE=Kept")
+            GetType(frmLauncher).Assembly.GetType("TaggingApp.modGlobals").GetField("gVolumeBackupLocation").SetValue(Nothing, "")
+            Using lForm As New frmChannelDelay
+                lForm.Show()
+                CallMember(lForm, "LoadFile", lFile)
+                Assert.Equal(6, lForm.UctrlChannelDelays1.NumberOfChannels)
+                lForm.UctrlChannelDelays1.UctrlChannelDelay5.Delay = 250
+                Assert.True(Done(lForm.UctrlChannelDelays1.ApplyDelayToFile()))
+            End Using
 
-        ' Channel 5 (index 4) starts with 250 ms of silence, the others do not; the file grows by the delay.
-        Assert.Equal("-inf", PeakOf(lFile, 4, 0, 0.24))
-        Assert.NotEqual("-inf", PeakOf(lFile, 0, 0, 0.24))
-        Assert.NotEqual("-inf", PeakOf(lFile, 4, 0.26, 1))
-        Assert.InRange(Seconds(lFile), 4.2, 4.3)
-        Assert.Equal("6", Probe(lFile, "stream=channels"))
-        Assert.Equal("Kept", Probe(lFile, "format_tags=TITLE"))
+            ' Channel 5 (index 4) starts with 250 ms of silence, the others do not; the file grows by the delay.
+            Assert.Equal("-inf", PeakOf(lFile, 4, 0, 0.24))
+            Assert.NotEqual("-inf", PeakOf(lFile, 0, 0, 0.24))
+            Assert.NotEqual("-inf", PeakOf(lFile, 4, 0.26, 1))
+            Assert.InRange(Seconds(lFile), 4.2, 4.3)
+            Assert.Equal("6", Probe(lFile, "stream=channels"))
+            Assert.Equal("Kept", Probe(lFile, "format_tags=TITLE"))
+                   End Sub)
     End Sub
 
     <Fact>
     Public Sub DelayWithNoChannelSetLeavesTheFile()
-        Dim lFile = MakeNoise("no delay.wav", 2, 2, "-ar 44100 -c:a pcm_s16le")
-        Dim lStamp = File.GetLastWriteTimeUtc(lFile)
-        Using lForm As New frmChannelDelay
-            lForm.Show()
-            CallMember(lForm, "LoadFile", lFile)
-            Assert.False(Done(lForm.UctrlChannelDelays1.ApplyDelayToFile()))
-        End Using
-        Assert.Equal(lStamp, File.GetLastWriteTimeUtc(lFile))
+        OnUiThread(Sub()
+            Dim lFile = MakeNoise("no delay.wav", 2, 2, "-ar 44100 -c:a pcm_s16le")
+            Dim lStamp = File.GetLastWriteTimeUtc(lFile)
+            Using lForm As New frmChannelDelay
+                lForm.Show()
+                CallMember(lForm, "LoadFile", lFile)
+                Assert.False(Done(lForm.UctrlChannelDelays1.ApplyDelayToFile()))
+            End Using
+            Assert.Equal(lStamp, File.GetLastWriteTimeUtc(lFile))
+                   End Sub)
     End Sub
 End Class

@@ -26,30 +26,32 @@ Public Class JoinSplitAudioTests
 
     <Fact>
     Public Sub CueSheetWrittenByTheScreenReadsBackAsTracks()
-        Dim lAlbum = MakeTone("album.flac", 10)
-        Dim lCue = Path.Combine(Folder, "album.cue")
-        Using lForm As New frmMergeSplitAudio
-            ' 4.5 s is 4 s and 37.5 frames of 1/75 s, rounded up to frame 38.
-            Dim lSecondStart = CStr(CallMember(lForm, "ConvertStartTimeToCUETimeString", TimeSpan.FromMilliseconds(4500)))
-            Assert.Equal("00:04:38", lSecondStart)
-            CallMember(lForm, "WriteHeaderToCUEFile", lCue, "Rock", "1999", "The Band", "Live Album", ".flac", "album.flac")
-            CallMember(lForm, "WriteTrackToCUEFile", lCue, "1", "Opening", "The Band", "00:00:00", ".flac")
-            CallMember(lForm, "WriteTrackToCUEFile", lCue, "2", "Closing ""Song""", "Guest", lSecondStart, ".flac")
-        End Using
+        OnUiThread(Sub()
+            Dim lAlbum = MakeTone("album.flac", 10)
+            Dim lCue = Path.Combine(Folder, "album.cue")
+            Using lForm As New frmMergeSplitAudio
+                ' 4.5 s is 4 s and 37.5 frames of 1/75 s, rounded up to frame 38.
+                Dim lSecondStart = CStr(CallMember(lForm, "ConvertStartTimeToCUETimeString", TimeSpan.FromMilliseconds(4500)))
+                Assert.Equal("00:04:38", lSecondStart)
+                CallMember(lForm, "WriteHeaderToCUEFile", lCue, "Rock", "1999", "The Band", "Live Album", ".flac", "album.flac")
+                CallMember(lForm, "WriteTrackToCUEFile", lCue, "1", "Opening", "The Band", "00:00:00", ".flac")
+                CallMember(lForm, "WriteTrackToCUEFile", lCue, "2", "Closing ""Song""", "Guest", lSecondStart, ".flac")
+            End Using
 
-        Dim lSheet As New clsCUEfile
-        Assert.True(lSheet.ProcessCUEtoGetTracks(lCue))
+            Dim lSheet As New clsCUEfile
+            Assert.True(lSheet.ProcessCUEtoGetTracks(lCue))
 
-        Assert.Equal("The Band", lSheet.AlbumArtist)
-        Assert.Equal("Live Album", lSheet.AlbumName)
-        Assert.Equal("1999", lSheet.Year)
-        Assert.Equal("album.flac", lSheet.File)
-        Assert.Equal({"Opening", "Closing"}, lSheet.TrackList.Select(Function(t) t.TrackName))
-        Assert.Equal({"The Band", "Guest"}, lSheet.TrackList.Select(Function(t) t.Artist))
-        Assert.Equal("00:04:38", lSheet.TrackList(1).StartTime)
-        ' The last track runs to the end of the FILE the sheet names.
-        Assert.InRange(lSheet.TrackList(0).Duration, 4.49, 4.52)
-        Assert.InRange(lSheet.TrackList(1).Duration, 5.48, 5.51)
+            Assert.Equal("The Band", lSheet.AlbumArtist)
+            Assert.Equal("Live Album", lSheet.AlbumName)
+            Assert.Equal("1999", lSheet.Year)
+            Assert.Equal("album.flac", lSheet.File)
+            Assert.Equal({"Opening", "Closing"}, lSheet.TrackList.Select(Function(t) t.TrackName))
+            Assert.Equal({"The Band", "Guest"}, lSheet.TrackList.Select(Function(t) t.Artist))
+            Assert.Equal("00:04:38", lSheet.TrackList(1).StartTime)
+            ' The last track runs to the end of the FILE the sheet names.
+            Assert.InRange(lSheet.TrackList(0).Duration, 4.49, 4.52)
+            Assert.InRange(lSheet.TrackList(1).Duration, 5.48, 5.51)
+                   End Sub)
     End Sub
 
     <Fact>
@@ -59,41 +61,45 @@ Public Class JoinSplitAudioTests
 
     <Fact>
     Public Sub SilenceLinesGiveEndAndDurationWhateverTheirPrefix()
-        Using lForm As New frmMergeSplitAudio
-            SetMember(lForm, "_ListOfSilences", New List(Of String))
-            CallMember(lForm, "OnErrorReceived", Nothing, StdErrLine("[silencedetect @ 0x55f5d17d0d40] silence_end: 15.577393 | silence_duration: 3.003811"))
-            CallMember(lForm, "OnErrorReceived", Nothing, StdErrLine("[silencedetect @ 0000020a8f5e4c40] silence_end: 4.996395 | silence_duration: 4.9925855"))
-            CallMember(lForm, "OnErrorReceived", Nothing, StdErrLine("size=N/A time=00:00:20.00 bitrate=N/A speed= 541x"))
-            CallMember(lForm, "OnErrorReceived", Nothing, StdErrLine(Nothing))
+        OnUiThread(Sub()
+            Using lForm As New frmMergeSplitAudio
+                SetMember(lForm, "_ListOfSilences", New List(Of String))
+                CallMember(lForm, "OnErrorReceived", Nothing, StdErrLine("[silencedetect @ 0x55f5d17d0d40] silence_end: 15.577393 | silence_duration: 3.003811"))
+                CallMember(lForm, "OnErrorReceived", Nothing, StdErrLine("[silencedetect @ 0000020a8f5e4c40] silence_end: 4.996395 | silence_duration: 4.9925855"))
+                CallMember(lForm, "OnErrorReceived", Nothing, StdErrLine("size=N/A time=00:00:20.00 bitrate=N/A speed= 541x"))
+                CallMember(lForm, "OnErrorReceived", Nothing, StdErrLine(Nothing))
 
-            Dim lSilences = CType(GetMember(lForm, "_ListOfSilences"), List(Of String))
-            Assert.Equal({"15.577393 | 3.003811", "4.996395 | 4.9925855"}, lSilences)
-        End Using
+                Dim lSilences = CType(GetMember(lForm, "_ListOfSilences"), List(Of String))
+                Assert.Equal({"15.577393 | 3.003811", "4.996395 | 4.9925855"}, lSilences)
+            End Using
+                   End Sub)
     End Sub
 
     <Fact>
     Public Sub SplitFindsTheSilencesAndCutsTheTracks()
-        ' Three 8 s tones with 2 s of silence between them: boundaries in the middle of each silence.
-        Dim lAlbum = Path.Combine(Folder, "album.flac")
-        Run("ffmpeg", "-v error -y -f lavfi -i sine=f=440:d=8 -f lavfi -i anullsrc=r=44100:cl=mono:d=2 -f lavfi -i sine=f=660:d=8 -f lavfi -i anullsrc=r=44100:cl=mono:d=2 -f lavfi -i sine=f=880:d=8 " &
-            "-filter_complex ""[0][1][2][3][4]concat=n=5:v=0:a=1"" -ar 44100 -ac 2 -sample_fmt s16 """ & lAlbum & """")
-        Using lForm As New frmMergeSplitAudio
-            lForm.Show()
-            Application.DoEvents()
-            CallMember(lForm, "LoadFileAndFindSilence", lAlbum)
-            Dim lRows = CType(GetMember(lForm, "mdtFileData"), DataTable)
-            PumpUntil(Function() lRows.Rows.Count > 0)
+        OnUiThread(Sub()
+            ' Three 8 s tones with 2 s of silence between them: boundaries in the middle of each silence.
+            Dim lAlbum = Path.Combine(Folder, "album.flac")
+            Run("ffmpeg", "-v error -y -f lavfi -i sine=f=440:d=8 -f lavfi -i anullsrc=r=44100:cl=mono:d=2 -f lavfi -i sine=f=660:d=8 -f lavfi -i anullsrc=r=44100:cl=mono:d=2 -f lavfi -i sine=f=880:d=8 " &
+                "-filter_complex ""[0][1][2][3][4]concat=n=5:v=0:a=1"" -ar 44100 -ac 2 -sample_fmt s16 """ & lAlbum & """")
+            Using lForm As New frmMergeSplitAudio
+                lForm.Show()
+                Application.DoEvents()
+                CallMember(lForm, "LoadFileAndFindSilence", lAlbum)
+                Dim lRows = CType(GetMember(lForm, "mdtFileData"), DataTable)
+                PumpUntil(Function() lRows.Rows.Count > 0)
 
-            Dim lStarts = lRows.Rows.Cast(Of DataRow).Select(Function(r) CType(r("StartTime"), TimeSpan).TotalSeconds).ToList
-            Assert.Equal(3, lStarts.Count)
-            Assert.Equal(0, lStarts(0))
-            Assert.InRange(lStarts(1), 8.9, 9.1)
-            Assert.InRange(lStarts(2), 18.9, 19.1)
+                Dim lStarts = lRows.Rows.Cast(Of DataRow).Select(Function(r) CType(r("StartTime"), TimeSpan).TotalSeconds).ToList
+                Assert.Equal(3, lStarts.Count)
+                Assert.Equal(0, lStarts(0))
+                Assert.InRange(lStarts(1), 8.9, 9.1)
+                Assert.InRange(lStarts(2), 18.9, 19.1)
 
-            Dim lTrack = Path.Combine(Folder, "02. Second.flac")
-            Assert.True(Done(CType(CallMember(lForm, "SplitAudioIntoTracks", lAlbum, lTrack, CSng(lStarts(1)), CSng(lStarts(2) - lStarts(1))), Task(Of Boolean))))
-            Assert.InRange(DecodedSeconds(lTrack), 9.8, 10.1)
-            lForm.Close()
-        End Using
+                Dim lTrack = Path.Combine(Folder, "02. Second.flac")
+                Assert.True(Done(CType(CallMember(lForm, "SplitAudioIntoTracks", lAlbum, lTrack, CSng(lStarts(1)), CSng(lStarts(2) - lStarts(1))), Task(Of Boolean))))
+                Assert.InRange(DecodedSeconds(lTrack), 9.8, 10.1)
+                lForm.Close()
+            End Using
+                   End Sub)
     End Sub
 End Class

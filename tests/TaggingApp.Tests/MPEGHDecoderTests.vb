@@ -13,36 +13,40 @@ Public Class MPEGHDecoderTests
 
     <Fact>
     Public Sub QueueDecodesEachFileToFlacInTheLayoutFolder()
-        Dim lFiles = {MakeM4a("one"), MakeM4a("two")}
-        Using lQueue As New frmMPEGHDecoderQueue
-            lQueue.Show()
-            For Each lFile In lFiles
-                Assert.True(lQueue.LoadDecodeJobToQueue(lFile, 0, "Source Sub-folder", -31, VelsaVo.modUtils.GetDecoderTempFolder(), "5.1", True))
-            Next
-            lQueue.btnStart.PerformClick()
-            PumpUntil(Function() lQueue.Label1.Text = "Queue Completed", 120)
-            Assert.Equal("Queue Completed", lQueue.Label1.Text)
-        End Using
+        OnUiThread(Sub()
+            Dim lFiles = {MakeM4a("one"), MakeM4a("two")}
+            Using lQueue As New frmMPEGHDecoderQueue
+                lQueue.Show()
+                For Each lFile In lFiles
+                    Assert.True(lQueue.LoadDecodeJobToQueue(lFile, 0, "Source Sub-folder", -31, VelsaVo.modUtils.GetDecoderTempFolder(), "5.1", True))
+                Next
+                lQueue.btnStart.PerformClick()
+                PumpUntil(Function() lQueue.Label1.Text = "Queue Completed", 120)
+                Assert.Equal("Queue Completed", lQueue.Label1.Text)
+            End Using
 
-        For Each lName In {"one", "two"}
-            Dim lOut = Path.Combine(Folder, "5.1", lName & ".flac")
-            Assert.Equal("6", Probe(lOut, "stream=channels"))
-            Assert.Equal("48000", Probe(lOut, "stream=sample_rate"))
-            Assert.InRange(Seconds(lOut), 2.9, 3.1)
-            ' Tags come over from the source file.
-            Assert.Equal(lName, Probe(lOut, "format_tags=TITLE"))
-        Next
+            For Each lName In {"one", "two"}
+                Dim lOut = Path.Combine(Folder, "5.1", lName & ".flac")
+                Assert.Equal("6", Probe(lOut, "stream=channels"))
+                Assert.Equal("48000", Probe(lOut, "stream=sample_rate"))
+                Assert.InRange(Seconds(lOut), 2.9, 3.1)
+                ' Tags come over from the source file.
+                Assert.Equal(lName, Probe(lOut, "format_tags=TITLE"))
+            Next
+                   End Sub)
     End Sub
 
     <Fact>
     Public Sub LayoutsOtherThanQuad51And71StayWav()
-        Dim lFile = MakeM4a("height")
-        Using lJob As New utrlMPEGHDecodeProgress
-            lJob.DecoderSettings(lFile, 0, "Same as Source", -24, VelsaVo.modUtils.GetDecoderTempFolder(), "5.1.4", True)
-            Assert.True(Done(lJob.RunDecoding()))
-        End Using
-        Dim lOut = Path.Combine(Folder, "height.wav")
-        Assert.Equal("10", Probe(lOut, "stream=channels"))
-        Assert.False(File.Exists(Path.ChangeExtension(lOut, ".flac")))
+        OnUiThread(Sub()
+            Dim lFile = MakeM4a("height")
+            Using lJob As New utrlMPEGHDecodeProgress
+                lJob.DecoderSettings(lFile, 0, "Same as Source", -24, VelsaVo.modUtils.GetDecoderTempFolder(), "5.1.4", True)
+                Assert.True(Done(lJob.RunDecoding()))
+            End Using
+            Dim lOut = Path.Combine(Folder, "height.wav")
+            Assert.Equal("10", Probe(lOut, "stream=channels"))
+            Assert.False(File.Exists(Path.ChangeExtension(lOut, ".flac")))
+                   End Sub)
     End Sub
 End Class
