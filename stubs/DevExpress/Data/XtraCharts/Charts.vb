@@ -58,6 +58,7 @@ Namespace DevExpress.XtraCharts
 
     ''' <summary>Any part of a chart; TypeNameSerializable names its kind.</summary>
     Public Class ChartElement
+        Implements ISupportInitialize
         ''' <summary>Raised when a shown setting of any chart element changes, so the charts draw again.</summary>
         Friend Shared Event ElementChanged As EventHandler
 
@@ -71,6 +72,10 @@ Namespace DevExpress.XtraCharts
             End Get
         End Property
         Public Property Tag As Object
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+        End Sub
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+        End Sub
     End Class
 
     Public Class ChartTitle
@@ -208,12 +213,7 @@ Namespace DevExpress.XtraCharts
 
     Public Class SeriesViewBase
         Inherits ChartElement
-        Implements ISupportInitialize
         Public Property Color As Color = Color.Empty
-        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
-        End Sub
-        Public Sub EndInit() Implements ISupportInitialize.EndInit
-        End Sub
     End Class
 
     Public Class XYDiagramSeriesViewBase
@@ -585,12 +585,7 @@ Namespace DevExpress.XtraCharts
 
     Public Class Diagram
         Inherits ChartElement
-        Implements ISupportInitialize
         Friend Chart As ChartControl
-        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
-        End Sub
-        Public Sub EndInit() Implements ISupportInitialize.EndInit
-        End Sub
     End Class
 
     ''' <summary>A diagram of stacked panes over one argument axis.</summary>
