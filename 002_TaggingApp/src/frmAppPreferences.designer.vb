@@ -136,7 +136,7 @@ Partial Class frmAppPreferences
         RadioGroup1.Location = New Point(131, 61)
         RadioGroup1.Name = "RadioGroup1"
         RadioGroup1.Properties.Columns = 2
-        RadioGroup1.Properties.Items.AddRange(New XtraEditors.Controls.RadioGroupItem() {New XtraEditors.Controls.RadioGroupItem(Nothing, "Compact Layout"), New XtraEditors.Controls.RadioGroupItem(Nothing, "Wide Layout")})
+        RadioGroup1.Properties.Items.AddRange(New XtraEditors.Controls.RadioGroupItem() {New XtraEditors.Controls.RadioGroupItem(0, "Compact Layout"), New XtraEditors.Controls.RadioGroupItem(1, "Wide Layout")})
         RadioGroup1.Size = New Size(275, 24)
         RadioGroup1.TabIndex = 75
         ' 

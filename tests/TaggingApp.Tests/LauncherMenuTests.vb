@@ -39,6 +39,7 @@ Public Class LauncherMenuTests
             lPrefs.chkUseArtistNameInFileNames.Checked = True
             lPrefs.chkUseLeaving.Checked = True
             lPrefs.chkOptInToBetaReleases.Checked = True
+            lPrefs.RadioGroup1.SelectedIndex = 1
             lPrefs.btnSave.PerformClick()
         End Using
 
@@ -49,6 +50,7 @@ Public Class LauncherMenuTests
         Assert.True(lStore.ReadBoolean("UseRestrictedWordProperCase", False))
         Assert.Equal("Leave", lStore.Read("CellUpdateFromTagEditorMode", ""))
         Assert.True(lStore.ReadBoolean("OptInToBetaReleseNotifications", False))
+        Assert.False(lStore.ReadBoolean("FolderDialogStyleCompact", True))
         ' Tags in proper case keep the exemptions in lower case after the first word.
         Assert.Equal("The Sound of the Music", "the sound OF the music".ToProper)
 
@@ -57,6 +59,7 @@ Public Class LauncherMenuTests
             Assert.True(lPrefs.chkUseSeparatorDash.Checked)
             Assert.True(lPrefs.chkUseArtistNameInFileNames.Checked)
             Assert.True(lPrefs.chkUseLeaving.Checked)
+            Assert.Equal(1, lPrefs.RadioGroup1.SelectedIndex)
         End Using
     End Sub
 
