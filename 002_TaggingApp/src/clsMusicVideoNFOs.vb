@@ -1115,22 +1115,23 @@ Public Class clsMusicVideoNFOs
     Private Sub TagVideoFileWithFFmpeg(pInpuFilePath As String, pVideoFileName As String, pTrack As String, pSongTitle As String, pArtist As String, pAlbum As String, pGenre As String, pYear As String, pTMDBID As String)
         ' Track is not quoted, so it must not contain spaces.
         Dim sMetaData = " track=" & GetSafeMetaDataValue(pTrack) &
-            " title=""" & GetSafeMetaDataValue(pSongTitle) & """" &
-            " artist=""" & GetSafeMetaDataValue(pArtist) & """" &
-            " album=""" & GetSafeMetaDataValue(pAlbum) & """" &
-            " genre=""" & GetSafeMetaDataValue(pGenre) & """" &
-            " year=""" & GetSafeMetaDataValue(pYear) & """"
+            " -metadata title=""" & GetSafeMetaDataValue(pSongTitle) & """" &
+            " -metadata artist=""" & GetSafeMetaDataValue(pArtist) & """" &
+            " -metadata album=""" & GetSafeMetaDataValue(pAlbum) & """" &
+            " -metadata genre=""" & GetSafeMetaDataValue(pGenre) & """" &
+            " -metadata year=""" & GetSafeMetaDataValue(pYear) & """"
         Try
             ' ffmpeg writes to a sibling "-temp" file, and the original is replaced only if
             ' that file appears, so a failed run leaves the original untouched. A leftover
             ' temp from an earlier run is removed first so it cannot be mistaken for new
             ' output.
-            Dim outputfilename = pInpuFilePath & "-temp"
+            ' "-temp" goes before the extension, so ffmpeg can tell the container from the name.
+            Dim outputfilename = Path.ChangeExtension(pInpuFilePath, Nothing) & "-temp" & Path.GetExtension(pInpuFilePath)
             If File.Exists(outputfilename) Then
                 File.Delete(outputfilename)
             End If
 
-            Dim args = "-i """ & pInpuFilePath & """ -metadata " & sMetaData & " """ & outputfilename & """"
+            Dim args = "-i """ & pInpuFilePath & """ -map 0 -c copy -metadata " & sMetaData & " """ & outputfilename & """"
             _BGWorker.RunExeInBackGround("ffmpeg.exe", args)
             Application.DoEvents()
 
