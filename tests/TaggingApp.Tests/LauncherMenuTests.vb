@@ -12,6 +12,7 @@ Public Class LauncherMenuTests
 
     Private ReadOnly mFolder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "launcher-tests-" & Guid.NewGuid().ToString("N"))).FullName
     Private ReadOnly mVersion As String = gVersionNumber
+    Private ReadOnly mPlayerName As String = gLastChannelPlayProcessName
     Private Const StoppedService As String = "http://127.0.0.1:1/"
 
     Public Sub New()
@@ -19,10 +20,13 @@ Public Class LauncherMenuTests
         gBetaVersionNumber = ""
         gBetaReleaseOptIn = False
         UseService(StoppedService)
+        ' Closing a launcher ends every process of this name: one that no other program uses.
+        gLastChannelPlayProcessName = "mmhplayer12"
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         gVersionNumber = mVersion
+        gLastChannelPlayProcessName = mPlayerName
         gBetaVersionNumber = ""
         gBetaReleaseOptIn = False
     End Sub
@@ -171,22 +175,15 @@ Public Class LauncherMenuTests
 
     <Fact>
     Public Sub ClosingTheLauncherEndsLeftoverChannelPlayers()
-        ' A player under a name of its own, so that no other program's process is ended.
-        Dim lPlayer = Path.Combine(mFolder, "mmhplayer12")
+        Dim lPlayer = Path.Combine(mFolder, gLastChannelPlayProcessName)
         File.Copy("/bin/sleep", lPlayer)
         Process.Start("chmod", $"+x ""{lPlayer}""").WaitForExit()
-        Dim lName = gLastChannelPlayProcessName
-        gLastChannelPlayProcessName = "mmhplayer12"
-        Try
-            Using lProcess = Process.Start(New ProcessStartInfo(lPlayer, "60") With {.UseShellExecute = False})
-                Using lLauncher = Shown(New frmLauncher)
-                    lLauncher.Close()
-                End Using
-                Assert.True(lProcess.WaitForExit(5000))
+        Using lProcess = Process.Start(New ProcessStartInfo(lPlayer, "60") With {.UseShellExecute = False})
+            Using lLauncher = Shown(New frmLauncher)
+                lLauncher.Close()
             End Using
-        Finally
-            gLastChannelPlayProcessName = lName
-        End Try
+            Assert.True(lProcess.WaitForExit(5000))
+        End Using
     End Sub
 
     Private Shared Sub UseService(pBase As String)
