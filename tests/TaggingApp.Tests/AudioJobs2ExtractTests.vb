@@ -5,6 +5,12 @@
 ''' </summary>
 <Collection("AudioJobs2")>
 Public Class AudioJobs2ExtractTests
+    Implements IDisposable
+
+    ' The answers given to this class's windows do not reach other tests.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dialogs.Clear()
+    End Sub
 
     Private Shared Function Dump(pForm As frmConvertMKVtoFLAC) As String
         Return String.Join(" || ", DirectCast(GetPrivate(pForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow).Select(Function(r) String.Join(" | ", r.Table.Columns.Cast(Of DataColumn).Select(Function(c) c.ColumnName & "=" & CStr(If(TypeOf r(c) Is DBNull, "", r(c)))))))

@@ -7,6 +7,12 @@ Imports DevExpress.XtraDiagram
 ''' </summary>
 <Collection("AudioJobs2")>
 Public Class AudioJobs2RemixTests
+    Implements IDisposable
+
+    ' The answers given to this class's windows do not reach other tests.
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Dialogs.Clear()
+    End Sub
 
     Private Shared Function LoadRemixScreen(pFolder As String, pTick As Action(Of frmRemixAudio)) As frmRemixAudio
         Dim lForm = ShowForm(New frmRemixAudio)
@@ -84,6 +90,32 @@ Public Class AudioJobs2RemixTests
             Assert.Equal("stereo|c0=0.707*c0+0.707*c2|c1=0.707*c1+0.707*c2", lDef.RemixChannelsList)
             Assert.Equal(6, lDef.UserDefinedRemixNoOfInputChannels)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub T22_AppliesTheUserMatrixDrawnInTheMatrixEditor()
+        Dim lFolder = NewFolder("t22user")
+        MakeAudio(Path.Combine(lFolder, "01 five.flac"), "5.1", 6)
+        MakeAudio(Path.Combine(lFolder, "02 quad.flac"), "quad", 4)
+        ' The matrix editor: 5.1 in, stereo out, centre shared by both sides; saved under a name.
+        Dialogs("frmRemixDef") = Sub(f)
+                                     Dim lDef = DirectCast(f, frmRemixDef)
+                                     lDef.cboInputLayout.SelectedIndex = lDef.cboInputLayout.Properties.Items.IndexOf("5.1")
+                                     lDef.cboOutputLayout.SelectedIndex = lDef.cboOutputLayout.Properties.Items.IndexOf("Stereo")
+                                     Dim lPoint = Function(pTag As String) DirectCast(lDef.DiagramControl1.Items.Cast(Of Object).First(Function(i) CStr(DirectCast(i, DiagramItem).Tag) = pTag), DiagramContainer).Items(1)
+                                     For Each lLine In {("iFL|1", "oFL|1"), ("iFC|3", "oFL|1"), ("iFR|2", "oFR|2"), ("iFC|3", "oFR|2")}
+                                         lDef.DiagramControl1.Items.Add(New DiagramConnector With {.BeginItem = lPoint(lLine.Item1), .EndItem = lPoint(lLine.Item2)})
+                                     Next
+                                     lDef.txtChannelMappingName.Text = "Fold"
+                                     CallPrivate(lDef, "btnSave_Click", Nothing, EventArgs.Empty)
+                                 End Sub
+        Using lForm = LoadRemixScreen(lFolder, Sub(f) f.ChkRemixUserDefined.Checked = True)
+            ' Only the file with the matrix's input channel count is listed.
+            Assert.Equal(1, lForm.GridView1.DataRowCount)
+            ClickAndWait(lForm, "btnConvert_Click", "Completed 1 files")
+        End Using
+        Assert.Equal("48000 2 stereo 3", Probe(Path.Combine(lFolder, "Remixed", "01 five.flac")))
+        Assert.True(File.Exists(Path.Combine(gAppDataPath, "ChannelMapping-Fold.xml")))
     End Sub
 
 End Class

@@ -1,3 +1,5 @@
+Imports VelsaVo
+
 ''' <summary>
 ''' Rename Audio Folders (frmMusicFolderRename): T15 "Artist - Album" folders split into
 ''' Artist\Album, T16 Artist\Album folders joined into "Artist - Album"; and the folder-name rule
