@@ -390,11 +390,11 @@ Module modTagging
         If lDisc = 0 Then
             ' With disc 0, track 3, title "Song" and Type ".flac", NewName is "03" & separator & "
             ' Song.flac". Tracks of 100 or more are not truncated, so track 123 gives "123".
-            pRow("NewName") = String.Format("{0} {1}", lTrack.ToString.PadLeft(2, "0"c) & gFilenameTrackSeparator, lTitle & lType)
+            pRow("NewName") = String.Format("{0} {1}", lTrack.ToString.PadLeft(2, "0"c) & gFilenameTrackSeparator.TrimEnd, lTitle & lType)
         Else
             ' With disc 2 the disc number is prefixed with a dot, giving "2.03" & separator & "
             ' Song.flac".
-            pRow("NewName") = String.Format("{0}.{1} {2}", lDisc.ToString, lTrack.ToString.PadLeft(2, "0"c) & gFilenameTrackSeparator, lTitle & lType)
+            pRow("NewName") = String.Format("{0}.{1} {2}", lDisc.ToString, lTrack.ToString.PadLeft(2, "0"c) & gFilenameTrackSeparator.TrimEnd, lTitle & lType)
         End If
     End Sub
 
@@ -421,9 +421,9 @@ Module modTagging
         Catch ex As Exception
         End Try
         If lDisc = 0 Then
-            pGV.SetRowCellValue(pRowHandle, "NewName", String.Format("{0} {1}", lTrack.ToString.PadLeft(2, "0"c) & gFilenameTrackSeparator, lTitle & lType))
+            pGV.SetRowCellValue(pRowHandle, "NewName", String.Format("{0} {1}", lTrack.ToString.PadLeft(2, "0"c) & gFilenameTrackSeparator.TrimEnd, lTitle & lType))
         Else
-            pGV.SetRowCellValue(pRowHandle, "NewName", String.Format("{0}.{1} {2}", lDisc.ToString, lTrack.ToString.PadLeft(2, "0"c) & gFilenameTrackSeparator, lTitle & lType))
+            pGV.SetRowCellValue(pRowHandle, "NewName", String.Format("{0}.{1} {2}", lDisc.ToString, lTrack.ToString.PadLeft(2, "0"c) & gFilenameTrackSeparator.TrimEnd, lTitle & lType))
         End If
     End Sub
 

@@ -95,7 +95,7 @@ Public Class TagAndRenameTests
         End Using
         Dim lFolder = Path.GetDirectoryName(lFiles(0))
         ' the untouched first row keeps its name; the edited one is named track + separator + title
-        Assert.Equal({"01 - Song 1.flac", "02" & gFilenameTrackSeparator & " Harbour Song.flac"},
+        Assert.Equal({"01 - Song 1.flac", "02" & gFilenameTrackSeparator.TrimEnd & " Harbour Song.flac"},
                      Directory.GetFiles(lFolder, "*.flac").Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
     End Sub
 
@@ -125,17 +125,25 @@ Public Class TagAndRenameTests
     End Sub
 
     <Fact>
-    Public Sub NewFileNameIsTrackThenTitleWithDiscAndArtistWhenAsked()
+    Public Sub NewFileNameIsTrackSeparatorTitleWithDiscAndArtistWhenAsked()
         Dim lTable As New DataTable
         For Each lColumn In {"Track", "Disc", "Title", "Artist", "Type", "NewName", "MatroskaFileID", "NoOfChapters"}
             lTable.Columns.Add(lColumn)
         Next
         Dim lRow = lTable.Rows.Add("3", "0", "Song", "Lanterns", ".flac", "", "0", "0")
-        UpdateTrackNewName(lRow, False, "")
-        Assert.Equal("03" & gFilenameTrackSeparator & " Song.flac", CStr(lRow("NewName")))
-        lRow("Disc") = "2"
-        UpdateTrackNewName(lRow, True, "")
-        Assert.Equal("2.03" & gFilenameTrackSeparator & " Lanterns - Song.flac", CStr(lRow("NewName")))
+        Dim lSeparator = gFilenameTrackSeparator
+        Try
+            ' the separators the preferences offer (". ", " - ", " ") each give one space before the title
+            gFilenameTrackSeparator = ". "
+            UpdateTrackNewName(lRow, False, "")
+            Assert.Equal("03. Song.flac", CStr(lRow("NewName")))
+            gFilenameTrackSeparator = " - "
+            lRow("Disc") = "2"
+            UpdateTrackNewName(lRow, True, "")
+            Assert.Equal("2.03 - Lanterns - Song.flac", CStr(lRow("NewName")))
+        Finally
+            gFilenameTrackSeparator = lSeparator
+        End Try
         ' a chaptered Matroska file keeps its name
         lRow("MatroskaFileID") = "1" : lRow("NoOfChapters") = "3" : lRow("NewName") = "Concert.mkv"
         UpdateTrackNewName(lRow, False, "")
