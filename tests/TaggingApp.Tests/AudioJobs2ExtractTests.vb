@@ -100,8 +100,15 @@ Public Class AudioJobs2ExtractTests
             Dim lRows = DirectCast(GetPrivate(lForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow).ToList
             Assert.Equal({"01. Intro.mka", "02. Lamplight.mka"}, lRows.Select(Function(r) CStr(r("NewName"))).ToArray)
             Assert.Equal("48000 2 stereo 3", Probe(Path.Combine(lFolder, CStr(lRows(1)("Original")))))
+            ' T26: Matroska tracks are renamed and, with the JRiver option, get JRiver XML tag files.
+            SetPrivate(lForm, "_UseJRiverXMLfiles", True)
+            ClickAndWait(lForm, "btnRename_Click", "Renaming and Tagging Completed")
             lForm.Close()
         End Using
+        Assert.True(File.Exists(Path.Combine(lFolder, "01. Intro.mka")))
+        Dim lSidecar = File.ReadAllText(Path.Combine(lFolder, "02. Lamplight_mka_JRSidecar.xml"))
+        Assert.Contains("<Field Name=""Name"">02. Lamplight</Field>", lSidecar)
+        Assert.Contains("<Field Name=""Album"">Live at Harbour Hall</Field>", lSidecar)
     End Sub
 
 End Class
