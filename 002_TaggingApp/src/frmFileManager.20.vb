@@ -73,6 +73,7 @@ Partial Public Class frmFileManager
                     UpdateAlbumInDatabase(lFolderInfo)
                 Case "Music Videos"
                     AddFolderInfoToGrid(lFolderInfo, AddMusicVideoFolderInfo(lFolderInfo, True))
+                    UpdateMusicVideoInDatabase(lFolderInfo)
                 Case "TV Series"
                     AddFolderInfoToGrid(lFolderInfo, AddTVSeriesFolderInfo(lFolderInfo, True))
             End Select

@@ -479,7 +479,7 @@ Partial Public Class frmFileManager
             Dim lRows() As DataRow
             Dim lCount As Integer
 
-            lRows = _mdtVideoFiles.Select("FolderKey=" & pFolderKey)
+            lRows = _mdtVideoFiles.Select("FileFKey=" & pFolderKey)
             For lCount = 0 To lRows.Length - 1
                 Dim row As DataRow = lRows(lCount)
                 GridControl1.BeginInvoke(Sub() _mdtVideoFiles.Rows.Remove(row))
@@ -495,7 +495,7 @@ Partial Public Class frmFileManager
             Dim lRows() As DataRow
             Dim lCount As Integer
 
-            lRows = _mdtEpisodeFiles.Select("FolderKey=" & pFolderKey)
+            lRows = _mdtEpisodeFiles.Select("FileFKey=" & pFolderKey)
             For lCount = 0 To lRows.Length - 1
                 Dim row As DataRow = lRows(lCount)
                 GridControl1.BeginInvoke(Sub() _mdtEpisodeFiles.Rows.Remove(row))
