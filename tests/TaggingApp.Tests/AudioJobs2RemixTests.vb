@@ -60,10 +60,19 @@ Public Class AudioJobs2RemixTests
             SetPrivate(lForm, "_UsesEAC3", True)
             lForm.cboResampleRate.Text = "44.1 kHz"
             ClickAndWait(lForm, "btnConvert_Click", "Completed 2 files")
+
+            ' The same files re-encoded as FLAC at a compression level, resampled to 96 kHz.
+            lForm.chkUseEAC3.Checked = False
+            SetPrivate(lForm, "_UsesEAC3", False)
+            lForm.cboCompression.Text = "8"
+            lForm.cboResampleRate.Text = "96 kHz"
+            ClickAndWait(lForm, "btnConvert_Click", "Completed 2 files")
         End Using
         Dim lOut = Path.Combine(lFolder, "Remixed")
         Assert.Equal("44100 6 5.1(side) 3", Probe(Path.Combine(lOut, "01 five.eac3")))
         Assert.Equal("44100 4 quad(side) 3", Probe(Path.Combine(lOut, "02 quad.eac3")))
+        Assert.Equal("96000 6 5.1 3", Probe(Path.Combine(lOut, "01 five.flac")))
+        Assert.Equal("96000 4 quad 3", Probe(Path.Combine(lOut, "02 quad.flac")))
     End Sub
 
     <Fact>
