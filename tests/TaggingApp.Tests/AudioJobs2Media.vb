@@ -47,6 +47,7 @@ Friend Module AudioJobs2Media
     End Sub
 
     Private mService As Process
+    Private mServiceUrlBefore As String
 
     ''' <summary>
     ''' Starts the local web stand-in (MusicBrainz, fanart.tv, images) from the repository's
@@ -63,6 +64,7 @@ Friend Module AudioJobs2Media
         End While
         If lExe = "" Then lExe = "/work/main/stubs/StubService/bin/Debug/net48/StubService.exe"
         Dim lPort = 18000 + Process.GetCurrentProcess.Id Mod 1000
+        mServiceUrlBefore = Environment.GetEnvironmentVariable("MMH_STUB_SERVICE_URL")
         Environment.SetEnvironmentVariable("MMH_STUB_SERVICE_URL", $"http://127.0.0.1:{lPort}/")
         mService = Process.Start(New ProcessStartInfo("mono", $"""{lExe}"" --port {lPort}") With {.UseShellExecute = False})
         Threading.Thread.Sleep(3000)
@@ -71,6 +73,8 @@ Friend Module AudioJobs2Media
     Friend Sub StopStubService()
         If mService IsNot Nothing AndAlso Not mService.HasExited Then mService.Kill()
         mService = Nothing
+        ' Other tests in the run may have their own service.
+        Environment.SetEnvironmentVariable("MMH_STUB_SERVICE_URL", mServiceUrlBefore)
     End Sub
 
     ''' <summary>
