@@ -842,12 +842,13 @@ Namespace DevExpress.XtraGrid.Views.Base
             End Get
         End Property
 
+        ''' <summary>True for a data row and for a group row (handles -1, -2, ...).</summary>
         Public Function IsValidRowHandle(rowHandle As Integer) As Boolean
-            Return rowHandle >= 0 AndAlso rowHandle < Order.Count
+            Return IsDataRow(rowHandle) OrElse GroupIndexOf(rowHandle) >= 0
         End Function
 
         Public Function IsDataRow(rowHandle As Integer) As Boolean
-            Return IsValidRowHandle(rowHandle)
+            Return rowHandle >= 0 AndAlso rowHandle < Order.Count
         End Function
 
         Public Function IsNewItemRow(rowHandle As Integer) As Boolean
@@ -864,11 +865,11 @@ Namespace DevExpress.XtraGrid.Views.Base
         End Function
 
         Public Function GetVisibleIndex(rowHandle As Integer) As Integer
-            Return If(IsValidRowHandle(rowHandle), rowHandle, -1)
+            Return If(IsDataRow(rowHandle), rowHandle, -1)
         End Function
 
         Public Function GetVisibleRowHandle(rowVisibleIndex As Integer) As Integer
-            Return If(IsValidRowHandle(rowVisibleIndex), rowVisibleIndex, GridControl.InvalidRowHandle)
+            Return If(IsDataRow(rowVisibleIndex), rowVisibleIndex, GridControl.InvalidRowHandle)
         End Function
 
         ''' <summary>The row object (a DataRowView for a DataTable source).</summary>
@@ -979,7 +980,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             Get
                 Dim g = Grid
                 If g Is Nothing OrElse g.CurrentCell Is Nothing Then
-                    Return If(g Is Nothing AndAlso IsValidRowHandle(_lastFocusedHandle), _lastFocusedHandle, GridControl.InvalidRowHandle)
+                    Return If(g Is Nothing AndAlso IsDataRow(_lastFocusedHandle), _lastFocusedHandle, GridControl.InvalidRowHandle)
                 End If
                 Return g.CurrentCell.RowIndex
             End Get
@@ -989,7 +990,7 @@ Namespace DevExpress.XtraGrid.Views.Base
                     _lastFocusedHandle = value
                     Return
                 End If
-                If Not IsValidRowHandle(value) Then
+                If Not IsDataRow(value) Then
                     Try
                         g.CurrentCell = Nothing
                     Catch ex As Exception
@@ -1051,7 +1052,7 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         Public Function GetSelectedRows() As Integer()
             Dim g = Grid
-            If g Is Nothing Then Return If(IsValidRowHandle(_lastFocusedHandle), {_lastFocusedHandle}, New Integer() {})
+            If g Is Nothing Then Return If(IsDataRow(_lastFocusedHandle), {_lastFocusedHandle}, New Integer() {})
             Dim rows = g.SelectedRows.Cast(Of DataGridViewRow).Select(Function(r) r.Index).Where(Function(i) i >= 0).OrderBy(Function(i) i).ToArray()
             If rows.Length = 0 AndAlso Not OptionsSelection.MultiSelect AndAlso g.CurrentCell IsNot Nothing Then Return {g.CurrentCell.RowIndex}
             Return rows
@@ -1063,12 +1064,12 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         Public Sub SelectRow(rowHandle As Integer)
             Dim g = Grid
-            If g IsNot Nothing AndAlso IsValidRowHandle(rowHandle) Then g.Rows(rowHandle).Selected = True
+            If g IsNot Nothing AndAlso IsDataRow(rowHandle) Then g.Rows(rowHandle).Selected = True
         End Sub
 
         Public Sub UnselectRow(rowHandle As Integer)
             Dim g = Grid
-            If g IsNot Nothing AndAlso IsValidRowHandle(rowHandle) Then g.Rows(rowHandle).Selected = False
+            If g IsNot Nothing AndAlso IsDataRow(rowHandle) Then g.Rows(rowHandle).Selected = False
         End Sub
 
         Public Sub SelectRange(startRowHandle As Integer, endRowHandle As Integer)
@@ -1128,7 +1129,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             End Get
             Set(value As Integer)
                 Dim g = Grid
-                If g IsNot Nothing AndAlso IsValidRowHandle(value) Then
+                If g IsNot Nothing AndAlso IsDataRow(value) Then
                     Try
                         g.FirstDisplayedScrollingRowIndex = value
                     Catch ex As Exception
@@ -1139,7 +1140,7 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         Public Sub MakeRowVisible(rowHandle As Integer)
             Dim g = Grid
-            If g Is Nothing OrElse Not IsValidRowHandle(rowHandle) OrElse g.Rows(rowHandle).Displayed Then Return
+            If g Is Nothing OrElse Not IsDataRow(rowHandle) OrElse g.Rows(rowHandle).Displayed Then Return
             TopRowIndex = rowHandle
         End Sub
 
@@ -1215,7 +1216,7 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         Public Sub RefreshRow(rowHandle As Integer)
             Dim g = Grid
-            If g Is Nothing OrElse Not IsValidRowHandle(rowHandle) OrElse rowHandle >= g.Rows.Count Then Return
+            If g Is Nothing OrElse Not IsDataRow(rowHandle) OrElse rowHandle >= g.Rows.Count Then Return
             FillRow(g, rowHandle)
         End Sub
 
@@ -1230,7 +1231,7 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         Public Sub InvalidateRow(rowHandle As Integer)
             Dim g = Grid
-            If g IsNot Nothing AndAlso IsValidRowHandle(rowHandle) Then g.InvalidateRow(rowHandle)
+            If g IsNot Nothing AndAlso IsDataRow(rowHandle) Then g.InvalidateRow(rowHandle)
         End Sub
 
         Public Sub InvalidateRows()
@@ -1369,7 +1370,7 @@ Namespace DevExpress.XtraGrid.Views.Base
         End Function
 
         Friend Function GroupOfRow(rowHandle As Integer) As Integer
-            If Not IsValidRowHandle(rowHandle) OrElse GroupStarts.Count = 0 Then Return -1
+            If Not IsDataRow(rowHandle) OrElse GroupStarts.Count = 0 Then Return -1
             Dim k = GroupStarts.BinarySearch(rowHandle)
             Return If(k >= 0, k, (Not k) - 1)
         End Function
@@ -1488,7 +1489,7 @@ Namespace DevExpress.XtraGrid.Views.Base
                 Dim newHandle = -1
                 If prevItem IsNot Nothing Then newHandle = _shownItems.IndexOf(prevItem)
                 If newHandle < 0 AndAlso prevHandle >= 0 Then newHandle = Math.Min(prevHandle, Order.Count - 1)
-                If newHandle < 0 AndAlso IsValidRowHandle(_lastFocusedHandle) Then newHandle = _lastFocusedHandle
+                If newHandle < 0 AndAlso IsDataRow(_lastFocusedHandle) Then newHandle = _lastFocusedHandle
                 If newHandle < 0 AndAlso Order.Count > 0 Then newHandle = 0
                 Dim col = FirstVisibleGridColumn(g)
                 Dim keep = g.Columns.Cast(Of DataGridViewColumn).FirstOrDefault(Function(dc) prevColumn IsNot Nothing AndAlso dc.Tag Is prevColumn)
@@ -1613,7 +1614,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             Try
                 If g Is Nothing Then Return
                 Dim col = FirstVisibleGridColumn(g)
-                If IsValidRowHandle(kept(0)) AndAlso col >= 0 AndAlso kept(0) < g.Rows.Count Then g.CurrentCell = g.Rows(kept(0)).Cells(col)
+                If IsDataRow(kept(0)) AndAlso col >= 0 AndAlso kept(0) < g.Rows.Count Then g.CurrentCell = g.Rows(kept(0)).Cells(col)
                 g.ClearSelection()
                 For Each h In kept.Skip(1)
                     If h >= 0 AndAlso h < g.Rows.Count Then g.Rows(h).Selected = True
@@ -1769,7 +1770,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             If g Is Nothing OrElse g.CurrentCell Is Nothing OrElse _editor IsNot Nothing Then Return
             Dim h = g.CurrentCell.RowIndex
             Dim c = TryCast(g.Columns(g.CurrentCell.ColumnIndex).Tag, GridColumn)
-            If c Is Nothing OrElse Not IsValidRowHandle(h) OrElse IsColumnReadOnly(c) OrElse IsCheckColumn(c) Then Return
+            If c Is Nothing OrElse Not IsDataRow(h) OrElse IsColumnReadOnly(c) OrElse IsCheckColumn(c) Then Return
             Dim ce As New CancelEventArgs
             RaiseEvent ShowingEditor(Me, ce)
             If ce.Cancel Then Return
@@ -1834,7 +1835,7 @@ Namespace DevExpress.XtraGrid.Views.Base
             If _editor Is Nothing OrElse _posting Then Return True
             Dim value = _editor.EditValue
             If Equals(value, _editOriginal) OrElse (value Is Nothing AndAlso _editOriginal Is DBNull.Value) Then Return True
-            If Not IsValidRowHandle(_editRow) Then Return False
+            If Not IsDataRow(_editRow) Then Return False
             Dim listIndex = Order(_editRow)
             _posting = True
             Try
@@ -1886,7 +1887,7 @@ Namespace DevExpress.XtraGrid.Views.Base
 
         ''' <summary>A click on a check box cell flips its value.</summary>
         Friend Sub ToggleCheck(rowHandle As Integer, column As GridColumn)
-            If Not IsValidRowHandle(rowHandle) OrElse column Is Nothing OrElse IsColumnReadOnly(column) Then Return
+            If Not IsDataRow(rowHandle) OrElse column Is Nothing OrElse IsColumnReadOnly(column) Then Return
             Dim ce As New CancelEventArgs
             RaiseEvent ShowingEditor(Me, ce)
             If ce.Cancel Then Return
