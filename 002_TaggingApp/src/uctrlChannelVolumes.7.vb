@@ -95,6 +95,21 @@ Partial Public Class uctrlChannelVolumes
 
     Private Async Sub uctrlChannelPlayer1_Play_Click() Handles uctrlChannelPlayer1.Play_Click
 
+        If _ChannelPlayer Is Nothing Then _ChannelPlayer = New clsChannelPlayer(_NoOfChannels)
+
+        ' Plays the channels chosen in the selector (all of them until one is chosen) from the start.
+        Task.Run(Sub() _ChannelPlayer.PlaySelectedChannels(_FileNameToPlay, _ChannelsToPlay, "").ConfigureAwait(False))
+        _NowPlayingSingleChannel = False
+
+        Await Task.Delay(50)
+
+        ResetHighlightedBorders()
+        RaiseEvent ChannelPlayStarted(_FileName)
+        uctrlChannelPlayer1.btnStop.Enabled = True
+
+        Await Task.Delay(200)
+
+        HighLightPlayingChannelBorders(_ChannelPlayer.ChannelsPlaying)
 
     End Sub
 
