@@ -42,6 +42,27 @@ Namespace DevExpress.XtraEditors
             End Set
         End Property
 
+        Private _rereading As Boolean
+        Private _listRead As Object() = {}
+
+        ''' <summary>The items. A plain list bound as DataSource tells nothing of later changes, so it is read again here when it changed since it was last read.</summary>
+        Public Shadows ReadOnly Property Items As ObjectCollection
+            Get
+                Dim list = TryCast(DataSource, Collections.IList)
+                If list IsNot Nothing AndAlso Not TypeOf list Is IBindingList AndAlso DataManager IsNot Nothing AndAlso Not list.Cast(Of Object).SequenceEqual(_listRead) Then
+                    _listRead = list.Cast(Of Object).ToArray()
+                    _rereading = True
+                    DataManager.Refresh()
+                    _rereading = False
+                End If
+                Return MyBase.Items
+            End Get
+        End Property
+
+        Protected Overrides Sub OnSelectedIndexChanged(e As EventArgs)
+            If Not _rereading Then MyBase.OnSelectedIndexChanged(e)
+        End Sub
+
         Protected Overrides Sub OnFormat(e As ListControlConvertEventArgs)
             MyBase.OnFormat(e)
             If Templates.Count = 0 OrElse e.ListItem Is Nothing Then Return
