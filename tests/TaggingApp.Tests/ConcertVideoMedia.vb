@@ -71,6 +71,10 @@ Friend Module ConcertVideoMedia
         Threading.Thread.Sleep(3000)
     End Sub
 
+    Friend Sub CVStopService()
+        If mService IsNot Nothing AndAlso Not mService.HasExited Then mService.Kill()
+    End Sub
+
     Friend Function CVFolder(pName As String) As String
         Return Directory.CreateDirectory(Path.Combine(CVWork, Guid.NewGuid().ToString("N").Substring(0, 6), pName)).FullName
     End Function
@@ -192,4 +196,13 @@ End Module
 ''' <summary>The concert-video tests share the settings file and the Windows Forms thread: one at a time.</summary>
 <CollectionDefinition("ConcertVideo", DisableParallelization:=True)>
 Public Class ConcertVideoCollection
+    Implements ICollectionFixture(Of ConcertVideoService)
+End Class
+
+''' <summary>Stops the web stand-in when the collection is done (the test host does not always raise ProcessExit).</summary>
+Public Class ConcertVideoService
+    Implements IDisposable
+    Public Sub Dispose() Implements IDisposable.Dispose
+        CVStopService()
+    End Sub
 End Class

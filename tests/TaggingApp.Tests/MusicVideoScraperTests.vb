@@ -20,6 +20,7 @@ Public Class MusicVideoScraperTests
         Dim lFolder = CVFolder(Lanterns)
         MakeConcertVideo(Path.Combine(lFolder, pName & ".mkv"))
         Dim lForm = CVShow(New frmMusicVideoScraper2 With {.CurrentFolderToProcess = New DirectoryInfo(lFolder)})
+        CVPumpUntil(Function() lForm.txtArtist.Text <> "")
         CVCall(lForm, "btnScrape_Click", Nothing, EventArgs.Empty)
         CVPumpUntil(Function() Items(lForm.GalleryControl1).Count >= 2 AndAlso Items(lForm.GalleryControl3).Count >= 1 AndAlso Items(lForm.GalleryControl2).Count >= 2)
         Return lForm
