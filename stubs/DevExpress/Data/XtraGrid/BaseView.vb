@@ -703,7 +703,7 @@ Namespace DevExpress.XtraGrid.Views.Base
                     Dim h = Order.IndexOf(e.NewIndex)
                     If h >= 0 AndAlso UpdateLock = 0 AndAlso Not NeedsResort(h) Then RefreshRow(h) Else RefreshData()
                 Case ListChangedType.ItemAdded
-                    If UpdateLock = 0 AndAlso SortInfo.Count = 0 AndAlso GroupStarts.Count = 0 AndAlso e.NewIndex = _list.Count - 1 AndAlso Order.Count = _list.Count - 1 AndAlso Grid IsNot Nothing Then
+                    If UpdateLock = 0 AndAlso SortInfo.Count = 0 AndAlso GroupedColumns().Count = 0 AndAlso e.NewIndex = _list.Count - 1 AndAlso Order.Count = _list.Count - 1 AndAlso Grid IsNot Nothing Then
                         Order.Add(e.NewIndex)
                         AppendGridRow(Order.Count - 1)
                     Else
