@@ -252,7 +252,7 @@ Namespace DevExpress.DataAccess.Sql
             Dim p = TryCast(ConnectionParameters, SQLiteConnectionParameters)
             If p Is Nothing OrElse String.IsNullOrEmpty(p.FileName) Then Throw New InvalidOperationException("The data source has no SQLite file to read.")
             table = New DataTable(q.Name)
-            Dim cs As New SqliteConnectionStringBuilder With {.DataSource = p.FileName, .ReadOnly = True}
+            Dim cs As New SqliteConnectionStringBuilder With {.DataSource = p.FileName, .FailIfMissing = True}
             If Not String.IsNullOrEmpty(p.Password) Then cs.Password = p.Password
             Using cn As New SqliteConnection(cs.ToString())
                 cn.Open()
