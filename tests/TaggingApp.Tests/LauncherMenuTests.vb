@@ -11,9 +11,11 @@ Public Class LauncherMenuTests
     Implements IDisposable
 
     Private ReadOnly mFolder As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "launcher-tests-" & Guid.NewGuid().ToString("N"))).FullName
-    Private ReadOnly mVersion As String = gVersionNumber
-    Private ReadOnly mPlayerName As String = gLastChannelPlayProcessName
     Private Const StoppedService As String = "http://127.0.0.1:1/"
+    ''' <summary>The program's globals (settings folder, web addresses, options the screens set) as they were before the test.</summary>
+    Private ReadOnly mGlobals As Dictionary(Of FieldInfo, Object) =
+        {GetType(frmLauncher).Assembly.GetType("TaggingApp.modGlobals"), GetType(VelsaVo.modUtils)}.SelectMany(Function(t) t.GetFields(BindingFlags.Public Or BindingFlags.Static)).
+            Where(Function(f) Not f.IsInitOnly AndAlso Not f.IsLiteral).ToDictionary(Function(f) f, Function(f) f.GetValue(Nothing))
 
     Public Sub New()
         gAppDataPath = Path.Combine(mFolder, "settings")
@@ -25,10 +27,10 @@ Public Class LauncherMenuTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        gVersionNumber = mVersion
-        gLastChannelPlayProcessName = mPlayerName
-        gBetaVersionNumber = ""
-        gBetaReleaseOptIn = False
+        For Each lGlobal In mGlobals
+            lGlobal.Key.SetValue(Nothing, lGlobal.Value)
+        Next
+        MakeDictionaryOfPropercaseExemptions(gProperCaseWordExemptions)
     End Sub
 
     <Fact>
