@@ -11,39 +11,53 @@ Friend Module AudioJobs2Media
     Friend ReadOnly Work As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "audiojobs2-tests-" & Guid.NewGuid().ToString("N"))).FullName
 
     ''' <summary>Texts of the message boxes shown so far (caption and text).</summary>
-    Friend ReadOnly Messages As New List(Of String)
+    Friend ReadOnly Messages As New Concurrent.ConcurrentQueue(Of String)
     ''' <summary>The answer given to the next message boxes.</summary>
     Friend Answer As DialogResult = DialogResult.Yes
 
     ''' <summary>What to do when a window of the named type opens modally (choose, then close it).</summary>
-    Friend ReadOnly Dialogs As New Dictionary(Of String, Action(Of Form))
+    Friend ReadOnly Dialogs As New Concurrent.ConcurrentDictionary(Of String, Action(Of Form))
 
-    Private WithEvents mBoxCloser As New Timer With {.Interval = 100}
+    ' A background watcher (not a window timer) sees each box as soon as it opens, so its text is
+    ' remembered even when another test module's closer answers it first; the answer itself is
+    ' given on the window's own thread.
+    Private ReadOnly mWatcher As New Threading.Thread(AddressOf WatchWindows) With {.IsBackground = True}
     Private ReadOnly mHandled As New HashSet(Of Form)
 
     Sub New()
         gAppDataPath = Path.Combine(Work, "settings")
         Environment.SetEnvironmentVariable("PATH", AppContext.BaseDirectory & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
         Environment.CurrentDirectory = AppContext.BaseDirectory
-        mBoxCloser.Start()
+        mWatcher.Start()
         ' An exception a screen does not catch is remembered (unhandled, Mono would close every window).
-        AddHandler Application.ThreadException, Sub(s, e) Messages.Add("EXCEPTION " & e.Exception.ToString)
+        AddHandler Application.ThreadException, Sub(s, e) Messages.Enqueue("EXCEPTION " & e.Exception.ToString)
     End Sub
 
-    Private Sub mBoxCloser_Tick(sender As Object, e As EventArgs) Handles mBoxCloser.Tick
-        For Each lForm In Application.OpenForms.Cast(Of Form).ToList
-            If lForm.GetType.Name = "MessageBoxForm" Then
-                Dim lText = lForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(lForm)
-                Messages.Add(lForm.Text & ": " & CStr(lText))
-                lForm.DialogResult = Answer
-            ElseIf lForm.GetType Is GetType(Form) AndAlso lForm.Modal Then
-                ' The program's auto-closing message box (ShowAutoCloseMessageBox).
-                Messages.Add(lForm.Text & ": " & String.Join(" ", lForm.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.OfType(Of Label)).Select(Function(l) l.Text)))
-                lForm.Close()
-            ElseIf Dialogs.ContainsKey(lForm.GetType.Name) AndAlso lForm.Visible AndAlso mHandled.Add(lForm) Then
-                Dialogs(lForm.GetType.Name)(lForm)
-            End If
-        Next
+    Private Sub WatchWindows()
+        Do
+            Threading.Thread.Sleep(5)
+            Try
+                For Each lForm In Application.OpenForms.Cast(Of Form).ToList
+                    If Not lForm.IsHandleCreated OrElse mHandled.Contains(lForm) Then Continue For
+                    If lForm.GetType.Name = "MessageBoxForm" Then
+                        mHandled.Add(lForm)
+                        Messages.Enqueue(lForm.Text & ": " & CStr(lForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(lForm)))
+                        lForm.BeginInvoke(Sub() lForm.DialogResult = Answer)
+                    ElseIf lForm.GetType Is GetType(Form) AndAlso lForm.Modal Then
+                        ' The program's auto-closing message box (ShowAutoCloseMessageBox).
+                        mHandled.Add(lForm)
+                        Messages.Enqueue(lForm.Text & ": " & String.Join(" ", lForm.Controls.Cast(Of Control).SelectMany(Function(c) c.Controls.OfType(Of Label)).Select(Function(l) l.Text)))
+                        lForm.BeginInvoke(Sub() lForm.Close())
+                    ElseIf Dialogs.ContainsKey(lForm.GetType.Name) AndAlso lForm.Visible Then
+                        mHandled.Add(lForm)
+                        Dim lHandler = Dialogs(lForm.GetType.Name)
+                        lForm.BeginInvoke(Sub() lHandler(lForm))
+                    End If
+                Next
+            Catch ex As Exception
+                ' The window list changed while it was read: look again.
+            End Try
+        Loop
     End Sub
 
     Private mService As Process
