@@ -44,6 +44,7 @@ Public Class AudioJobs2ExtractTests
             PumpUntil(Function() FlacTag(Path.Combine(lFolder, "03. Harbour Song.flac"), "REPLAYGAIN_ALBUM_GAIN") <> "", 60)
             lForm.Close()
         End Using
+        Dialogs.TryRemove("frmSelectAudioStream", Nothing)
         Dim lTrack = Path.Combine(lFolder, "02. Lamplight.flac")
         Assert.Equal("Lamplight", FlacTag(lTrack, "TITLE"))
         Assert.Equal("Live at Harbour Hall", FlacTag(lTrack, "ALBUM"))
@@ -105,6 +106,7 @@ Public Class AudioJobs2ExtractTests
             ClickAndWait(lForm, "btnRename_Click", "Renaming and Tagging Completed")
             lForm.Close()
         End Using
+        Dialogs.TryRemove("frmSelectAudioStream", Nothing)
         Assert.True(File.Exists(Path.Combine(lFolder, "01. Intro.mka")))
         Dim lSidecar = File.ReadAllText(Path.Combine(lFolder, "02. Lamplight_mka_JRSidecar.xml"))
         Assert.Contains("<Field Name=""Name"">02. Lamplight</Field>", lSidecar)

@@ -123,6 +123,7 @@ Public Class AudioJobs2RemixTests
             Assert.Equal(1, lForm.GridView1.DataRowCount)
             ClickAndWait(lForm, "btnConvert_Click", "Completed 1 files")
         End Using
+        Dialogs.TryRemove("frmRemixDef", Nothing)
         Assert.Equal("48000 2 stereo 3", Probe(Path.Combine(lFolder, "Remixed", "01 five.flac")))
         Assert.True(File.Exists(Path.Combine(gAppDataPath, "ChannelMapping-Fold.xml")))
     End Sub

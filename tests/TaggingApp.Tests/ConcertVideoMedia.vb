@@ -10,8 +10,12 @@ Friend Module ConcertVideoMedia
 
     Friend ReadOnly CVWork As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "concertvideo-tests-" & Guid.NewGuid().ToString("N"))).FullName
 
-    ''' <summary>Texts of the message boxes shown so far (caption: text).</summary>
-    Friend ReadOnly CVMessages As New List(Of String)
+    ''' <summary>Texts of the message boxes shown so far (caption: text); one watcher (AudioJobs2Media) answers them for every test.</summary>
+    Friend ReadOnly Property CVMessages As IEnumerable(Of String)
+        Get
+            Return AudioJobs2Media.Messages
+        End Get
+    End Property
     ''' <summary>The audio stream (from 0) the stream picker chooses.</summary>
     Friend CVPickStream As Integer = 0
 
@@ -19,6 +23,7 @@ Friend Module ConcertVideoMedia
     Private mService As Process
 
     Sub New()
+        AudioJobs2Media.Answer = DialogResult.Yes
         gAppDataPath = Path.Combine(CVWork, "settings")
         Environment.SetEnvironmentVariable("PATH", AppContext.BaseDirectory & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
         Environment.CurrentDirectory = AppContext.BaseDirectory
@@ -27,11 +32,8 @@ Friend Module ConcertVideoMedia
 
     Private Sub mDialogCloser_Tick(sender As Object, e As EventArgs) Handles mDialogCloser.Tick
         For Each lForm In Application.OpenForms.Cast(Of Form).ToList
+            If AudioJobs2Media.Dialogs.ContainsKey(lForm.GetType.Name) Then Continue For
             Select Case lForm.GetType.Name
-                Case "MessageBoxForm"
-                    Dim lText = lForm.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(lForm)
-                    CVMessages.Add(lForm.Text & ": " & CStr(lText))
-                    lForm.DialogResult = DialogResult.Yes
                 Case "frmSelectAudioStream"
                     Dim lStreams = DirectCast(CVGet(lForm, "mAudioStreamList"), List(Of clsAudioStream))
                     If lStreams Is Nothing OrElse lStreams.Count = 0 Then Continue For
