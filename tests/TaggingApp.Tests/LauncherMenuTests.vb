@@ -31,6 +31,7 @@ Public Class LauncherMenuTests
             lGlobal.Key.SetValue(Nothing, lGlobal.Value)
         Next
         MakeDictionaryOfPropercaseExemptions(gProperCaseWordExemptions)
+        AudioJobs2Media.StopStubService()
     End Sub
 
     <Fact>
