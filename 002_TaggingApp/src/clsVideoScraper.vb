@@ -87,7 +87,7 @@ Public Class clsVideoScraper
                 client.SetConfig(JsonConvert.DeserializeObject(Of TMDbConfig)(configJson))
             Else
 
-                client.GetConfigAsync()
+                client.GetConfigAsync().Wait()
                 Dim configJson As String = JsonConvert.SerializeObject(client.Config)
                 File.WriteAllText(configFileInfo.FullName, configJson, Encoding.UTF8)
 
