@@ -20,7 +20,6 @@ Friend Module ConcertVideoMedia
     Friend CVPickStream As Integer = 0
 
     Private WithEvents mDialogCloser As New Timer With {.Interval = 100}
-    Private mService As Process
 
     Sub New()
         AudioJobs2Media.Answer = DialogResult.Yes
@@ -53,28 +52,15 @@ Friend Module ConcertVideoMedia
     ''' program's WebServiceURL setting (image addresses) at it.
     ''' </summary>
     Friend Sub CVStartService()
-        If mService IsNot Nothing Then Exit Sub
-        Dim lFolder = New DirectoryInfo(AppContext.BaseDirectory)
-        Dim lExe As String = ""
-        While lFolder IsNot Nothing AndAlso lExe = ""
-            Dim lCandidate = Path.Combine(lFolder.FullName, "stubs", "StubService", "bin", "Debug", "net48", "StubService.exe")
-            If File.Exists(lCandidate) Then lExe = lCandidate
-            lFolder = lFolder.Parent
-        End While
-        Dim lPort = 19000 + Process.GetCurrentProcess.Id Mod 1000
-        Dim lUrl = $"http://127.0.0.1:{lPort}/"
-        Environment.SetEnvironmentVariable("MMH_STUB_SERVICE_URL", lUrl)
+        AudioJobs2Media.StartStubService()
         With TaggingApp.IsolatedStorage.ConfigurationManager.GetConfigurationManager(Application.ProductName)
-            .Write("WebServiceURL", lUrl)
+            .Write("WebServiceURL", Environment.GetEnvironmentVariable("MMH_STUB_SERVICE_URL"))
             .Persist()
         End With
-        mService = Process.Start(New ProcessStartInfo("mono", $"""{lExe}"" --port {lPort}") With {.UseShellExecute = False})
-        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() If Not mService.HasExited Then mService.Kill()
-        Threading.Thread.Sleep(3000)
     End Sub
 
     Friend Sub CVStopService()
-        If mService IsNot Nothing AndAlso Not mService.HasExited Then mService.Kill()
+        AudioJobs2Media.StopStubService()
     End Sub
 
     Friend Function CVFolder(pName As String) As String
