@@ -124,15 +124,21 @@ Public MustInherit Class AudioTestMedia
         SyncLock GetType(AudioTestMedia)
             If mUiThreadControl Is Nothing Then
                 Dim lReady As New Threading.ManualResetEventSlim
+                Dim lStartError As Exception = Nothing
                 Dim lThread As New Threading.Thread(Sub()
-                                                        mUiThreadControl = New Control
-                                                        mUiThreadControl.CreateControl()
+                                                        Try
+                                                            mUiThreadControl = New Control
+                                                            mUiThreadControl.CreateControl()
+                                                        Catch ex As Exception
+                                                            lStartError = ex : mUiThreadControl = Nothing
+                                                        End Try
                                                         lReady.Set()
-                                                        Application.Run()
+                                                        If lStartError Is Nothing Then Application.Run()
                                                     End Sub) With {.IsBackground = True}
                 lThread.SetApartmentState(Threading.ApartmentState.STA)
                 lThread.Start()
                 lReady.Wait()
+                If lStartError IsNot Nothing Then Throw New InvalidOperationException("The UI thread did not start", lStartError)
             End If
         End SyncLock
         Dim lError As Exception = Nothing
