@@ -13,10 +13,8 @@ rc=0
 MONO_IOMAP=all timeout -k 20 1200 dotnet test MMH.slnx || { echo "Failed! - solution tests ended with $?"; rc=1; }
 dotnet build tests/TaggingApp.Tests || exit 1
 for c in $(grep -ho 'Public Class [A-Za-z0-9_]*Tests\b' tests/TaggingApp.Tests/*.vb | awk '{print $3}' | sort -u); do
-  # The concert-scraping tests (T33–T36) fail in this tree (README, "Known faults").
-  [ "$c" = MusicVideoScraperTests ] && continue
   timeout -k 20 600 dotnet test tests/TaggingApp.Tests --no-build \
-    --filter "FullyQualifiedName~TaggingApp.Tests.$c&FullyQualifiedName!~T33_ScrapesEveryConcertFolderAutomatically" ||
+    --filter "FullyQualifiedName~TaggingApp.Tests.$c" ||
     { echo "Failed! - $c ended with $?"; rc=1; }
 done
 exit $rc

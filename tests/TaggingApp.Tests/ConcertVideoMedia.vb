@@ -53,7 +53,7 @@ Friend Module ConcertVideoMedia
     ''' </summary>
     Friend Sub CVStartService()
         AudioJobs2Media.StartStubService()
-        With TaggingApp.IsolatedStorage.ConfigurationManager.GetConfigurationManager(Application.ProductName)
+        With TaggingApp.IsolatedStorage.ConfigurationManager.GetConfigurationManager("TaggingApp")
             .Write("WebServiceURL", Environment.GetEnvironmentVariable("MMH_STUB_SERVICE_URL"))
             .Persist()
         End With
