@@ -59,6 +59,12 @@ Namespace DevExpress.XtraEditors
             End Get
         End Property
 
+        ''' <summary>Reads a plain bound list again (see Items) before repainting, as the screens call it after adding to that list.</summary>
+        Public Overrides Sub Refresh()
+            Dim lItems = Items
+            MyBase.Refresh()
+        End Sub
+
         Protected Overrides Sub OnSelectedIndexChanged(e As EventArgs)
             If Not _rereading Then MyBase.OnSelectedIndexChanged(e)
         End Sub
