@@ -266,6 +266,22 @@ Namespace DevExpress.XtraEditors
             FitHeight()
         End Sub
 
+        ''' <summary>
+        ''' A label lower than a line of its font shows that line cut at its bottom, as the DevExpress
+        ''' label does; Mono's Label leaves out a line that does not fit whole.
+        ''' </summary>
+        Protected Overrides Sub OnPaint(e As PaintEventArgs)
+            MyBase.OnPaint(e)
+            If Text = "" OrElse ClientSize.Height >= Font.Height Then Return
+            Dim lCentre = Array.IndexOf({ContentAlignment.TopCenter, ContentAlignment.MiddleCenter, ContentAlignment.BottomCenter}, TextAlign) >= 0
+            Dim lFar = Array.IndexOf({ContentAlignment.TopRight, ContentAlignment.MiddleRight, ContentAlignment.BottomRight}, TextAlign) >= 0
+            Using lBrush As New SolidBrush(If(Enabled, ForeColor, SystemColors.GrayText)),
+                  lFormat As New StringFormat With {.FormatFlags = StringFormatFlags.NoWrap,
+                                                    .Alignment = If(lCentre, StringAlignment.Center, If(lFar, StringAlignment.Far, StringAlignment.Near))}
+                e.Graphics.DrawString(Text, Font, lBrush, New RectangleF(0, 0, ClientSize.Width, Font.Height), lFormat)
+            End Using
+        End Sub
+
         Protected Overrides Sub OnFontChanged(e As EventArgs)
             MyBase.OnFontChanged(e)
             FitHeight()
