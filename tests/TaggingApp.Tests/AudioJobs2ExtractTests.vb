@@ -77,6 +77,36 @@ Public Class AudioJobs2ExtractTests
     End Sub
 
     <Fact>
+    Public Sub T25_MpegHFilesGoThroughTheMpegHDecoder()
+        Dim lFolder = NewFolder("t25mpegh")
+        Dim lFiles = {"Track one", "Track two"}.Select(Function(n) MakeAudio(Path.Combine(lFolder, n & ".m4a"), "5.1", 6, 2)).ToArray
+        ' ffmpeg writes no MPEG-H: the AAC sample entry and its box take MPEG-H's names (mhm1, mhaC),
+        ' and MediaInfo reports the stream as MPEG-H 3D Audio.
+        For Each lFile In lFiles
+            Dim lBytes = File.ReadAllBytes(lFile)
+            Dim lText = Text.Encoding.GetEncoding(28591).GetString(lBytes)
+            Dim lAt = lText.IndexOf("stsd")
+            For Each lName In {("mp4a", "mhm1"), ("esds", "mhaC")}
+                lAt = lText.IndexOf(lName.Item1, lAt)
+                Text.Encoding.ASCII.GetBytes(lName.Item2).CopyTo(lBytes, lAt)
+            Next
+            File.WriteAllBytes(lFile, lBytes)
+        Next
+        Dialogs("frmMpegH") = Sub(f) CallPrivate(f, "btnConvert_Click", Nothing, EventArgs.Empty)
+        Using lForm = ShowForm(New frmConvertMKVtoFLAC)
+            SetPrivate(lForm, "_OutputMode", "FLAC")
+            Dim lTask = DirectCast(CallPrivate(lForm, "ProcessMultipleFileConversions", CObj(lFiles)), Task(Of Boolean))
+            PumpUntil(Function() lTask.IsCompleted)
+            Assert.True(lTask.Result)
+            lForm.Close()
+        End Using
+        ' The decoder's output for "Same as Input", in a sub-folder named after the layout.
+        For Each lName In {"Track one", "Track two"}
+            Assert.StartsWith("48000 ", Probe(Path.Combine(lFolder, "t25mpegh (Same)", lName & ".flac")))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ChapterTitlesNameTheSplitTracksAndAFlacStreamCannotBecomeMatroska()
         Dim lFolder = NewFolder("mka")
         Dim lMkv = MakeConcertMkv(Path.Combine(lFolder, "Live.mkv"), {"Intro", "Lamplight"})
