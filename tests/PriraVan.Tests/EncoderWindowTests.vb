@@ -26,6 +26,20 @@ Public Class EncoderWindowTests
     End Sub
 
     <Fact>
+    Public Sub P1_AFolderDroppedOnTheListAddsTheFilesInItsSubfolders()
+        Dim lFolder = NewFolder("p1drop")
+        MakeAudio(Path.Combine(Directory.CreateDirectory(Path.Combine(lFolder, "Disc 1")).FullName, "concert 712.wav"), 10)
+        MakeAudio(Path.Combine(lFolder, "stereo.wav"), 2)
+        Using lForm = ShowEncoderWindow()
+            Dim lDrop As New System.Windows.Forms.DataObject(System.Windows.Forms.DataFormats.FileDrop, New String() {lFolder})
+            CallPrivate(lForm, "gridControl1_DragDrop", lForm.GridControl1, New System.Windows.Forms.DragEventArgs(lDrop, 0, 0, 0, System.Windows.Forms.DragDropEffects.Copy, System.Windows.Forms.DragDropEffects.Copy))
+
+            Dim lRow = Assert.Single(GridRows(lForm))
+            Assert.Equal("concert 712.wav", lRow("FileName"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub P2_CreatesAnAtmosMasterFileSetFromAWavAndAChannelLayout()
         Dim lFolder = NewFolder("p2")
         MakeAudio(Path.Combine(lFolder, "Song. One.wav"), 12)
