@@ -76,12 +76,20 @@ Friend Module AudioJobs2Media
             If File.Exists(lCandidate) Then lExe = lCandidate
             lFolder = lFolder.Parent
         End While
-        If lExe = "" Then lExe = "/work/main/stubs/StubService/bin/Debug/net48/StubService.exe"
         Dim lPort = 18000 + Process.GetCurrentProcess.Id Mod 1000
         mServiceUrlBefore = Environment.GetEnvironmentVariable("MMH_STUB_SERVICE_URL")
         Environment.SetEnvironmentVariable("MMH_STUB_SERVICE_URL", $"http://127.0.0.1:{lPort}/")
         mService = Process.Start(New ProcessStartInfo("mono", $"""{lExe}"" --port {lPort}") With {.UseShellExecute = False})
-        Threading.Thread.Sleep(3000)
+        ' Until it answers (at most 30 s).
+        For i = 1 To 300
+            Try
+                Using lClient As New Net.Sockets.TcpClient("127.0.0.1", lPort)
+                End Using
+                Exit For
+            Catch ex As Net.Sockets.SocketException
+                Threading.Thread.Sleep(100)
+            End Try
+        Next
     End Sub
 
     Friend Sub StopStubService()
