@@ -150,12 +150,7 @@ Friend Module ConcertVideoMedia
 
     ''' <summary>Lets the forms handle their messages until pDone holds (or the time is up).</summary>
     Friend Sub CVPumpUntil(pDone As Func(Of Boolean), Optional pSeconds As Integer = 120)
-        Dim lUntil = DateTime.Now.AddSeconds(pSeconds)
-        While Not pDone() AndAlso DateTime.Now < lUntil
-            Application.DoEvents()
-            Threading.Thread.Sleep(20)
-        End While
-        Assert.True(pDone(), "timed out; messages: " & String.Join(" / ", CVMessages))
+        AudioJobs2Media.PumpUntil(pDone, pSeconds)
     End Sub
 
     ''' <summary>Runs a screen's async step (a Task-returning private method) to its end while the forms pump messages.</summary>
@@ -174,9 +169,7 @@ Friend Module ConcertVideoMedia
     End Sub
 
     Friend Function CVShow(Of T As {Form})(pForm As T) As T
-        pForm.Show()
-        Application.DoEvents()
-        Return pForm
+        Return AudioJobs2Media.ShowForm(pForm)
     End Function
 
 End Module
