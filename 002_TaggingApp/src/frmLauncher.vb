@@ -346,13 +346,12 @@ Public Class frmLauncher
     Private Sub BarButtonItem1_ItemClick_1(sender As Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles BarButtonItem7.ItemClick, BarButtonItem6.ItemClick, BarButtonItem5.ItemClick, BarButtonItem4.ItemClick, BarButtonItem3.ItemClick, BarButtonItem2.ItemClick, BarButtonItem1.ItemClick
         Select Case e.Item.Caption
             Case "Windows Light"
-                gCurrentLookAndFeel = "DevExpress Style"
+                SetLookAndFeelSkinStyle("DevExpress Style")
             Case "Windows Dark"
-                gCurrentLookAndFeel = "DevExpress Dark Style"
+                SetLookAndFeelSkinStyle("DevExpress Dark Style")
             Case Else
-                gCurrentLookAndFeel = e.Item.Caption
+                SetLookAndFeelSkinStyle(e.Item.Caption)
         End Select
-        SetLookAndFeelSkinStyle(gCurrentLookAndFeel)
 
     End Sub
 

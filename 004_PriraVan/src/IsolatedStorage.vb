@@ -14,12 +14,18 @@ Namespace IsolatedStorage
         Private ReadOnly _FileName As String
         Private ReadOnly _Settings As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
         Private ReadOnly _Changed As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+        ' Persist calls per settings file in this program, and how many of them this store has read: every store of a
+        ' name reads the file anew once another has persisted to it, keeping its own changes not yet persisted.
+        Private Shared ReadOnly _Persists As New Dictionary(Of String, Integer)(StringComparer.OrdinalIgnoreCase)
+        Private _PersistsRead As Integer
 
         ''' <summary>True when the store's settings file already existed when it was loaded.</summary>
         Public ReadOnly Property ConfigUpgraded As Boolean
 
         Private Sub New(fileName As String)
             _FileName = fileName
+            _Persists.TryGetValue(fileName, _PersistsRead)
+            _Persists(fileName) = _PersistsRead
             ConfigUpgraded = File.Exists(fileName)
             If ConfigUpgraded Then LoadFile(_Settings)
         End Sub
@@ -55,6 +61,7 @@ Namespace IsolatedStorage
 
         Public Function Read(key As String, Optional defaultValue As Object = "") As String
             Dim value As String = Nothing
+            If _Persists(_FileName) <> _PersistsRead Then ReadPersisted()
             If _Settings.TryGetValue(key, value) Then Return value
             Return If(defaultValue Is Nothing, String.Empty, CStr(defaultValue))
         End Function
@@ -76,6 +83,17 @@ Namespace IsolatedStorage
 
         ''' <summary>Writes this store's changes to the file; settings written meanwhile by another instance of the same store are kept.</summary>
         Public Sub Persist()
+            Dim merged = ReadPersisted()
+            Dim doc As New XDocument(New XElement("Settings",
+                From pair In merged Order By pair.Key Select New XElement("Setting", New XAttribute("Key", pair.Key), New XAttribute("Value", pair.Value))))
+            doc.Save(_FileName)
+            _Changed.Clear()
+            _Persists(_FileName) += 1
+            _PersistsRead = _Persists(_FileName)
+        End Sub
+
+        ''' <summary>Reads the file anew with this store's own changes over it; returns the merged settings.</summary>
+        Private Function ReadPersisted() As Dictionary(Of String, String)
             Dim merged As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase)
             If File.Exists(_FileName) Then LoadFile(merged)
             For Each key In _Changed
@@ -84,11 +102,9 @@ Namespace IsolatedStorage
             For Each pair In merged
                 _Settings(pair.Key) = pair.Value
             Next
-            Dim doc As New XDocument(New XElement("Settings",
-                From pair In merged Order By pair.Key Select New XElement("Setting", New XAttribute("Key", pair.Key), New XAttribute("Value", pair.Value))))
-            doc.Save(_FileName)
-            _Changed.Clear()
-        End Sub
+            _PersistsRead = _Persists(_FileName)
+            Return merged
+        End Function
 
         ''' <summary>
         ''' Restores the form's position (and, unless locationOnly, its client size and maximized state)

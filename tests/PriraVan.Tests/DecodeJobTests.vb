@@ -28,6 +28,11 @@ Public Class DecodeJobTests
         Dim lOutput = Pump(lConverter.CreateFinalOutputForDecodedWavs(lMkv, 0, lFolder, True, "5.1"))
         Assert.Equal("film.wav", Path.GetFileName(lOutput))
         Assert.Equal("pcm_s24le s32 6", Probe(Path.Combine(lFolder, "film.wav")))
+
+        ' Mono WAVs of a height layout (7.1.2, config 15): one file per channel.
+        Assert.True(Pump(lDecoder.DecodeFileAsync(lMkv, 0, "EAC3", lAudio.StreamNo + lAudio.VideoCount, lAudio.DialNorm, 15, 16)))
+        Pump(lConverter.CreateFinalOutputForDecodedWavs(lMkv, 0, lFolder, False, "7.1.2"))
+        Assert.Equal(10, Directory.GetFiles(lFolder, "film.*.wav").Length)
     End Sub
 
     <Fact>

@@ -47,6 +47,14 @@ Public Class BatchSplitAndJoinVideoTests
     Public Sub T41_PreferencesSplitInATemporaryFolder()
         Dim lTemporary = CVFolder("temp")
         Dim lRoot = SplitTwoFolders("t41", lTemporary)
+        ' Preferences saved while the screen is open (its Preferences item) hold for its next split.
+        Using lForm = CVShow(New frmBatchSplitAndJoinVideo)
+            lForm.rbtnSplitMKVsIntoChapters.Checked = True
+            CVCall(lForm, "ImportSplitFolderFiles", New DirectoryInfo(Path.Combine(lRoot, "A")), True)
+            UseTemporaryFolder(Path.Combine(lTemporary, "missing"))
+            CVCall(lForm, "GetPreferenceSettings")
+            CVClickAndWait(lForm, "btnConvert_Click", "The Temporary Folder does not Exist")
+        End Using
         UseTemporaryFolder("")
         Assert.Equal(3, Directory.GetFiles(Path.Combine(lRoot, "A"), "Output-*.mkv").Length)
         Assert.Empty(Directory.GetFiles(lTemporary))

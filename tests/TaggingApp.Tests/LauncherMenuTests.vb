@@ -147,15 +147,21 @@ Public Class LauncherMenuTests
     End Function
 
     <Fact>
-    Public Sub SkinMenuItemsChangeTheStoredSkin()
+    Public Sub SkinMenuItemsChangeTheSkinButNotTheStoredOne()
+        With ConfigurationManager.GetConfigurationManager("TaggingApp")
+            .Write("LookAndFeelSkinStyle", "WXI Office White")
+            .Persist()
+        End With
         Using lLauncher = Shown(New frmLauncher)
             Dim lBar = CType(Member(lLauncher, "Bar2"), DevExpress.XtraBars.Bar)
             Dim lMenu = lBar.ItemLinks.Select(Function(l) l.Item).OfType(Of DevExpress.XtraBars.BarSubItem).Single(Function(s) s.Caption = "Skin Colours")
             Assert.Equal(7, lMenu.ItemLinks.Count)
             lMenu.ItemLinks.Single(Function(l) l.Item.Caption = "Windows Light").Item.PerformClick()
+            Assert.Equal(DevExpress.LookAndFeel.SkinSvgPalette.WXICompact.Darkness.Name, DevExpress.LookAndFeel.UserLookAndFeel.Default.ActiveSvgPaletteName)
             lLauncher.Close()
         End Using
-        Assert.Equal("DevExpress Style", ConfigurationManager.GetConfigurationManager("TaggingApp").Read("LookAndFeelSkinStyle", ""))
+        ' The stored skin, which Preferences show, stays a name of their list.
+        Assert.Equal("WXI Office White", ConfigurationManager.GetConfigurationManager("TaggingApp").Read("LookAndFeelSkinStyle", ""))
     End Sub
 
     <Fact>
@@ -214,6 +220,7 @@ Public Class LauncherMenuTests
     Private Shared Function HistoryLines(pDialog As UpdateAvailableDialog) As List(Of String)
         Using pDialog
             Dim lList = AllControls(pDialog).OfType(Of DevExpress.XtraEditors.ListBoxControl).Single
+            If lList.Items.Count > 0 Then lList.SelectedIndex = 0 ' a click on a line
             Return lList.Items.Cast(Of Object).Select(Function(i) i.ToString).ToList
         End Using
     End Function

@@ -65,6 +65,13 @@ Namespace DevExpress.XtraEditors
             MyBase.Refresh()
         End Sub
 
+        ''' <summary>The selected value; in a list with no data source, the selected item itself.</summary>
+        Public Shadows ReadOnly Property SelectedValue As Object
+            Get
+                Return If(DataSource Is Nothing, SelectedItem, MyBase.SelectedValue)
+            End Get
+        End Property
+
         Protected Overrides Sub OnSelectedIndexChanged(e As EventArgs)
             If Not _rereading Then MyBase.OnSelectedIndexChanged(e)
         End Sub
