@@ -378,19 +378,16 @@ Public Class clsJRiverXMLfiles
         End If
 
         'Try to extract Artist name - Album name from sub directory
-        If mArtist = "" And mConcertName = "" Then
-            If Not File.Exists(Path.Combine(pDirectory.FullName, "concert.nfo")) Then
-                'NO NFO file exists
-                'See if we can get data from folder name
-                If pDirectory.Name.Contains(" - ") Or pDirectory.Name.Contains(" " & ChrW(&H200E) & "– ") Then
-                    Dim pFolderName As String
-                    pFolderName = pDirectory.Name
-                    Dim pYearFromFolderName As String = ""
-                    GetArtistTitleAndYearFromFileFolderName(
-                                                pFolderName, pArtistName, pAlbumName, pYear, pYearFromFolderName)
-                End If
+        If Not File.Exists(Path.Combine(pDirectory.FullName, "concert.nfo")) Then
+            'NO NFO file exists
+            'See if we can get data from folder name
+            If pDirectory.Name.Contains(" - ") Or pDirectory.Name.Contains(" " & ChrW(&H200E) & "– ") Then
+                Dim pFolderName As String
+                pFolderName = pDirectory.Name
+                Dim pYearFromFolderName As String = ""
+                GetArtistTitleAndYearFromFileFolderName(
+                                            pFolderName, pArtistName, pAlbumName, pYear, pYearFromFolderName)
             End If
-
         End If
         Application.DoEvents()
         'Harvest audio file information from NFO file

@@ -117,8 +117,8 @@ Public Class clsMusicVideoNFOs
     End Property
     ''' <summary>
     ''' Processes the start folder itself, then each subfolder tree in name order. Batch mode is
-    ''' forced on. Artist, concert, year and genre are not reset, so values from a previous run
-    ''' or folder carry into the next.
+    ''' forced on. Artist, concert and year are not reset, so values from a previous run or
+    ''' folder are the defaults of the next, unless its folder name or NFO gives them.
     ''' </summary>
     Public Sub StartProcessing(pStartFolder As String, pShowDialogIfDataMissing As Boolean)
         If Not Directory.Exists(pStartFolder) Then
@@ -211,8 +211,7 @@ Public Class clsMusicVideoNFOs
         End If
         Application.DoEvents()
 
-        ' Folder-name values are parsed here every time, unlike ProcessMusicDirectory, which
-        ' parses only when artist and concert are both empty.
+        ' Folder-name values are parsed here every time.
         GetArtistTitleAndYearFromFileFolderName(pDirectory.Name, mArtist, mConcertName, mYear, "")
         folderArtist = GetValueFromNFO(pDirectory, "artist", mArtist)
         folderAlbum = GetValueFromNFO(pDirectory, "album", mConcertName)
@@ -411,12 +410,13 @@ Public Class clsMusicVideoNFOs
         End Try
     End Sub
     Public Sub ProcessMusicDirectory(pDirectory As DirectoryInfo)
-        ' Defaults come from the values left by the previous folder. GetValueFromNFO below
-        ' replaces them only when an NFO in this folder supplies a value.
+        ' Artist, concert and year default to the values left by the previous folder; genre
+        ' starts empty. GetValueFromNFO below replaces them only when an NFO in this folder
+        ' supplies a value.
         Dim folderArtist As String = mArtist
         Dim folderAlbum As String = mConcertName
         Dim folderYear As String = mYear
-        Dim folderGenre As String = mGenre
+        Dim folderGenre As String = ""
 
         Dim tmpartist As String
         Dim tmpconcertname As String
@@ -430,14 +430,11 @@ Public Class clsMusicVideoNFOs
             Exit Sub
         End If
 
-        ' Folder-name parsing runs only when no artist and no concert are carried over, no
-        ' concert.nfo exists, and the name contains one of the two separator forms. Once set,
-        ' mArtist and mConcertName seed the defaults for every later folder in the run.
-        If mArtist = "" And mConcertName = "" Then
-            If File.Exists(Path.Combine(pDirectory.FullName, "concert.nfo")) = False Then
-                If pDirectory.Name.Contains(" - ") Or pDirectory.Name.Contains(" ‎– ") Then
-                    GetArtistTitleAndYearFromFileFolderName(pDirectory.Name, folderArtist, folderAlbum, folderYear, "")
-                End If
+        ' Folder-name parsing runs when no concert.nfo exists and the name contains one of the
+        ' two separator forms; its artist, concert and year replace those carried over.
+        If File.Exists(Path.Combine(pDirectory.FullName, "concert.nfo")) = False Then
+            If pDirectory.Name.Contains(" - ") Or pDirectory.Name.Contains(" ‎– ") Then
+                GetArtistTitleAndYearFromFileFolderName(pDirectory.Name, folderArtist, folderAlbum, folderYear, "")
             End If
         End If
 
@@ -478,8 +475,8 @@ Public Class clsMusicVideoNFOs
                         New clsNFOtag With {.TagName = "album", .TagValue = mConcertName},
                         New clsNFOtag With {.TagName = "title", .TagValue = mArtist & ": " & mConcertName},
                         New clsNFOtag With {.TagName = "tbmid", .TagValue = mTMDBID},
-                        New clsNFOtag With {.TagName = "year", .TagValue = folderYear},
-                        New clsNFOtag With {.TagName = "genre", .TagValue = folderGenre}
+                        New clsNFOtag With {.TagName = "year", .TagValue = mYear},
+                        New clsNFOtag With {.TagName = "genre", .TagValue = mGenre}
                     }
 
                     CreateConcertNfoFileNew(pDirectory.FullName, mtags)
@@ -514,8 +511,8 @@ Public Class clsMusicVideoNFOs
                     New clsNFOtag With {.TagName = "artist", .TagValue = mArtist},
                     New clsNFOtag With {.TagName = "album", .TagValue = mConcertName},
                     New clsNFOtag With {.TagName = "title", .TagValue = mArtist & ": " & mConcertName},
-                    New clsNFOtag With {.TagName = "year", .TagValue = folderYear},
-                    New clsNFOtag With {.TagName = "genre", .TagValue = folderGenre}
+                    New clsNFOtag With {.TagName = "year", .TagValue = mYear},
+                    New clsNFOtag With {.TagName = "genre", .TagValue = mGenre}
                 }
 
                 CreateConcertNfoFileNew(pDirectory.FullName, mtags)
@@ -925,7 +922,7 @@ Public Class clsMusicVideoNFOs
                     If Duration <> "" Then
                         ' An empty duration becomes "0". Text that cannot be converted keeps
                         ' the raw MediaInfo value because the exception is ignored.
-                        Dim durationinsecs As Integer = CType(Duration, Integer)
+                        Dim durationinsecs As Integer = CType(Duration, Integer) \ 1000
                         Duration = durationinsecs.ToString
                     Else
                         Duration = "0"

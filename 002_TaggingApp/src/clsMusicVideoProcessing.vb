@@ -302,7 +302,7 @@ Public Class clsMusicVideoProcessing
         Do While reader.Peek() >= 0
           linestr = reader.ReadLine().Trim
           If linestr.StartsWith("FILE") Then
-            mMediaFileName = GetTxtBetweenQuotes(linestr)
+            mMediaFileName = Path.Combine(Path.GetDirectoryName(pFileName), GetTxtBetweenQuotes(linestr))
           ElseIf linestr.StartsWith("TITLE") Then
             mTrackName = GetTxtBetweenQuotes(linestr)
           ElseIf linestr.StartsWith("PERFORMER") Then
@@ -398,7 +398,7 @@ Public Class clsMusicVideoProcessing
             End If
             sw.Write(Environment.NewLine)
 
-            Dim mMediaFileLongName As String = mFolderName & "\" & Item.FileName
+            Dim mMediaFileLongName As String = Item.FileName
             If _RemoveDrive = True Or _AboluteOrRelative = "Relative" Then
               mMediaFileLongName = RemoveDriveLetter(mMediaFileLongName)
             End If

@@ -27,6 +27,11 @@ Public Class BatchMusicVideoProcessingTests
     End Function
 
     Private Shared Function RunTools(pRoot As String, pTool As String, Optional pSetUp As Action(Of frmBatchMusicVideoProcessing) = Nothing) As List(Of String)
+        ' The folder-data dialog, where it opens, is saved with the genre typed in.
+        Dialogs("frmMusicVideoInfo") = Sub(f)
+                                           DirectCast(f, frmMusicVideoInfo).txtGenre.Text = "Rock"
+                                           CVCall(f, "btnCopyTracks_Click", Nothing, EventArgs.Empty)
+                                       End Sub
         Using lForm = CVShow(New frmBatchMusicVideoProcessing)
             lForm.txtStartFolder.Text = pRoot
             For Each lCheck In {lForm.chkCreateNFOs, lForm.chkCreateCUEs, lForm.chkCreateM3Us, lForm.chkCreateJRiverXML, lForm.chkScrapeFolders}
@@ -44,12 +49,15 @@ Public Class BatchMusicVideoProcessingTests
     <Fact>
     Public Sub T29_CreatesAKodiNfoForEachConcertVideo()
         Dim lRoot = MakeConcerts("t29", False)
-        Dim lLog = RunTools(lRoot, "chkCreateNFOs")
+        Dim lLog = RunTools(lRoot, "chkCreateNFOs", Sub(f) f.chkShowDialogIfDataMissing.Checked = False)
         Dim lNfo = File.ReadAllText(Path.Combine(lRoot, Solvang, Solvang & ".nfo"))
         Assert.Contains("<artist>Mira Solvang</artist>", lNfo)
         Assert.Contains("<album>Northern Lights Tour</album>", lNfo)
         Assert.Contains("<year>2019</year>", lNfo)
+        Assert.Contains("<genre>Rock</genre>", lNfo)
         Assert.Contains("<codec>AVC</codec>", lNfo)
+        Assert.Contains("<durationinseconds>24</durationinseconds>", lNfo)
+        Assert.Contains("<artist>The Paper Lanterns</artist>", File.ReadAllText(Path.Combine(lRoot, Lanterns, Lanterns & ".nfo")))
         Assert.DoesNotContain("NoTrackNumber", lNfo)
         Assert.Contains("Warning: Folder: t29 Does Not contain any supported video files", lLog)
     End Sub
@@ -69,14 +77,16 @@ Public Class BatchMusicVideoProcessingTests
     <Fact>
     Public Sub T31_CreatesM3uPlaylistsWithPlayTimes()
         Dim lRoot = MakeConcerts("t31", True)
-        RunTools(lRoot, "chkCreateM3Us")
+        RunTools(lRoot, "chkCreateM3Us", Sub(f) f.chkCreateCUEs.Checked = True)
         Dim lM3u = File.ReadAllLines(Path.Combine(lRoot, Solvang & ".m3u"))
         Assert.Equal({"#EXTM3U", "#EXTINF:24," & Solvang, Path.Combine(lRoot, Solvang, Solvang & ".mp4")}, lM3u)
+        ' The MKV folder has a CUE now: its playlist lists the chapters, each naming the video in its folder.
+        Assert.Equal(Path.Combine(lRoot, Lanterns, Lanterns & ".mkv"), File.ReadAllLines(Path.Combine(lRoot, Lanterns & ".m3u")).Last)
     End Sub
 
     <Fact>
     Public Sub T32_CreatesJRiverSidecars()
-        Dim lRoot = MakeConcerts("t32", True)
+        Dim lRoot = MakeConcerts("t32", False)
         RunTools(lRoot, "chkCreateJRiverXML")
         Dim lXml = File.ReadAllText(Path.Combine(lRoot, Lanterns, Lanterns & "_mkv_JRSidecar.xml"))
         Assert.Contains("<Field Name=""Album Artist"">The Paper Lanterns</Field>", lXml)
