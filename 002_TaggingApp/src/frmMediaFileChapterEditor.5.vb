@@ -132,7 +132,6 @@ Partial Public Class frmMediaFileChapterEditor
 
             End If
         ElseIf _AudioStreams.Count = 1 Then
-            Await MatroskaSaveAsAndCUECreation(lWorkingFile, Nothing, True, False)
         Else
             Return
         End If

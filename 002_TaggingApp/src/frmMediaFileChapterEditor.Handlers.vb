@@ -1,5 +1,6 @@
 Imports System.IO
 Imports DevExpress.XtraEditors
+Imports DevExpress.XtraGrid.Views.Grid.ViewInfo
 Imports VelsaVo
 
 ''' <summary>
@@ -121,12 +122,39 @@ Partial Public Class frmMediaFileChapterEditor
 
 #Region "Grid"
 
-    Private Sub GridControl1_DragOver(sender As Object, e As DragEventArgs) Handles GridControl1.DragOver
-        If e.Data.GetDataPresent(DataFormats.FileDrop) Then e.Effect = DragDropEffects.Copy
+    Private Sub GridView1_MouseDown(sender As Object, e As MouseEventArgs) Handles GridView1.MouseDown
+        Dim hitInfo As GridHitInfo = GridView1.CalcHitInfo(New Point(e.X, e.Y))
+        downHitInfo = If(e.Button = MouseButtons.Left AndAlso hitInfo.InRow, hitInfo, Nothing)
     End Sub
 
-    ''' <summary>A dropped MKV/MKA/MP4/M4A file opens as the working file.</summary>
+    ''' <summary>A chapter row dragged with the left button past the system drag size starts a drag of that row.</summary>
+    Private Sub GridView1_MouseMove(sender As Object, e As MouseEventArgs) Handles GridView1.MouseMove
+        If e.Button <> MouseButtons.Left OrElse downHitInfo Is Nothing Then Return
+        Dim dragSize As Size = SystemInformation.DragSize
+        Dim dragRect As New Rectangle(New Point(CInt(downHitInfo.HitPoint.X - dragSize.Width / 2), CInt(downHitInfo.HitPoint.Y - dragSize.Height / 2)), dragSize)
+        If Not dragRect.Contains(New Point(e.X, e.Y)) Then
+            GridControl1.DoDragDrop(downHitInfo, DragDropEffects.Move)
+            downHitInfo = Nothing
+        End If
+    End Sub
+
+    Private Sub GridControl1_DragOver(sender As Object, e As DragEventArgs) Handles GridControl1.DragOver
+        If e.Data.GetDataPresent(DataFormats.FileDrop) Then e.Effect = DragDropEffects.Copy
+        If e.Data.GetDataPresent(GetType(GridHitInfo)) Then e.Effect = DragDropEffects.Move
+    End Sub
+
+    ''' <summary>A dragged chapter row moves to the row it is dropped on (below the rows: to the end); a dropped MKV/MKA/MP4/M4A file opens as the working file.</summary>
     Private Sub GridControl1_DragDrop(sender As Object, e As DragEventArgs) Handles GridControl1.DragDrop
+        Dim lDragged = TryCast(e.Data.GetData(GetType(GridHitInfo)), GridHitInfo)
+        If lDragged IsNot Nothing Then
+            Dim lDrop As GridHitInfo = GridView1.CalcHitInfo(GridControl1.PointToClient(New Point(e.X, e.Y)))
+            Dim lMoved As DataRow = mdtFiles.NewRow
+            lMoved.ItemArray = GridView1.GetDataRow(lDragged.RowHandle).ItemArray
+            mdtFiles.Rows.Remove(GridView1.GetDataRow(lDragged.RowHandle))
+            mdtFiles.Rows.InsertAt(lMoved, If(lDrop.InRow, lDrop.RowHandle, mdtFiles.Rows.Count))
+            ReIndexChapterNos()
+            Return
+        End If
         Dim lFiles = TryCast(e.Data.GetData(DataFormats.FileDrop), String())
         If lFiles Is Nothing OrElse lFiles.Length = 0 OrElse Not File.Exists(lFiles(0)) Then Return
         Dim lFile As New FileInfo(lFiles(0))
@@ -248,10 +276,10 @@ Partial Public Class frmMediaFileChapterEditor
         End If
     End Sub
 
-    ''' <summary>Makes audio stream pStreamNo the only default one of an MP4/M4A file (ffmpeg stream copy, then the file is replaced).</summary>
+    ''' <summary>Makes audio stream pStreamNo the only default one of an MP4/M4A file (ffmpeg stream copy without the old chapter data track, which ffmpeg writes anew from the chapters; then the file is replaced).</summary>
     Private Sub RunFFmpegChangeDEfaultAudio(pFile As FileInfo, pStreamNo As Integer)
         Dim lTemp As String = Path.Combine(pFile.DirectoryName, Path.GetFileNameWithoutExtension(pFile.Name) & ".default" & pFile.Extension)
-        Dim lArguments As String = $"-y -hide_banner -i ""{pFile.FullName}"" -map 0 -c copy -disposition:a 0 -disposition:a:{pStreamNo} default ""{lTemp}"""
+        Dim lArguments As String = $"-y -hide_banner -i ""{pFile.FullName}"" -map 0 -map -0:d -c copy -disposition:a 0 -disposition:a:{pStreamNo} default ""{lTemp}"""
         If RunProcessAndWait(Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe"), lArguments) = 0 AndAlso File.Exists(lTemp) Then
             FileIO.FileSystem.MoveFile(lTemp, pFile.FullName, True)
             _CurrentFefaultAudioStream = pStreamNo

@@ -759,7 +759,7 @@ Public Class frmMergeMKVandAudio
                     If AudioStreamInfo.StreamInfo.Contains("FLAC") Then
                         ' If more than one audio stream mentions FLAC, each match overwrites the
                         ' last, so only the final match in the list is dropped from the output.
-                        MKVCurrentFLACStream = AudioStreamInfo.StreamNo
+                        MKVCurrentFLACStream = AudioStreamInfo.StreamNo + 1
                     End If
                 Next
             End If
@@ -779,8 +779,8 @@ Public Class frmMergeMKVandAudio
                     If MKVCurrentFLACStream >= 0 Then
                         ' In mkvmerge, options apply to the file named after them. "-a !N" drops
                         ' audio track N from the video file only. --track-name and --default-track
-                        ' then label track 0 of the audio file. N is taken from StreamNo, so it
-                        ' must use the same numbering as mkvmerge track IDs.
+                        ' then label track 0 of the audio file. N is the mkvmerge track ID,
+                        ' StreamNo + 1 (audio streams count from 0, the video is track 0).
                         MyCommand = "-o " & Chr(34) & OutputPath & Chr(34) & " -a !" & MKVCurrentFLACStream & " " & Chr(34) & VideoFile & Chr(34) & " --track-name 0:FLAC --default-track 0:yes " & Chr(34) & AudioFile & Chr(34)
                     Else
                         MyCommand = "-o " & Chr(34) & OutputPath & Chr(34) & " " & Chr(34) & VideoFile & Chr(34) & " --track-name 0:FLAC --default-track 0:yes " & Chr(34) & AudioFile & Chr(34)

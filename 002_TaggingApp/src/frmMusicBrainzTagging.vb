@@ -429,6 +429,7 @@ Public Class frmMusicBrainzTagging
             mSelectedRelease = CurrentRelease
             MyBase.DialogResult = DialogResult.OK
             Me.Close()
+            Exit Sub
         End If
 
         ' The returned release always has a single disc numbered 1, whichever disc was shown.

@@ -1,17 +1,18 @@
 ''' <summary>
 ''' Chapter Editor (frmMediaFileChapterEditor): T47 open an MKV and show its chapters and default
-''' audio stream, T48 edit and save the chapters into the file and export them, T49 a CUE with an
-''' audio-only MKA named from the album tags, T50 change the default audio stream; and the CUE time
-''' rule (75 frames a second).
+''' audio stream, T48 edit (a dragged row moves), save the chapters into the file and export them,
+''' T49 a CUE with an audio-only MKA named from the album tags (made once for a one-stream file),
+''' T50 change the default audio stream (an MP4 keeps its streams), T51 chapter starts from the
+''' track lengths of a MusicBrainz release; and the CUE time rule (75 frames a second).
 ''' </summary>
 <Collection("ConcertVideo")>
 Public Class MediaFileChapterEditorTests
 
-    ''' <summary>The editor with a new concert MKV loaded the way Open Media File loads it.</summary>
-    Private Shared Function OpenConcert(pName As String) As frmMediaFileChapterEditor
-        Dim lFile = MakeConcertVideo(Path.Combine(CVFolder(pName), "Harbour Hall.mkv"))
+    ''' <summary>The editor with a new concert MKV (or pExtension file) loaded the way Open Media File loads it.</summary>
+    Private Shared Function OpenConcert(pName As String, Optional pExtension As String = ".mkv") As frmMediaFileChapterEditor
+        Dim lFile = MakeConcertVideo(Path.Combine(CVFolder(pName), "Harbour Hall" & pExtension))
         Dim lForm = CVShow(New frmMediaFileChapterEditor)
-        CVSet(lForm, "_FileType", ".mkv")
+        CVSet(lForm, "_FileType", pExtension)
         CVSet(lForm, "_LastFolderSelected", Path.GetDirectoryName(lFile))
         CVCall(lForm, "ProcessInputFile", lFile, "Harbour Hall")
         CVCall(lForm, "EnableDisableControls")
@@ -44,6 +45,17 @@ Public Class MediaFileChapterEditorTests
     End Sub
 
     <Fact>
+    Public Sub T48_ADraggedChapterRowMovesToTheRowItIsDroppedOn()
+        Using lForm = OpenConcert("t48drag")
+            Dim lRowAt = Function(pRow As Integer) Enumerable.Range(0, lForm.GridControl1.Height).Select(Function(y) New Drawing.Point(60, y)).First(Function(p) lForm.GridView1.CalcHitInfo(p).RowHandle = pRow)
+            Dim lDrop = lForm.GridControl1.PointToScreen(lRowAt(0))
+            CVCall(lForm, "GridControl1_DragDrop", lForm.GridControl1, New DragEventArgs(New DataObject(lForm.GridView1.CalcHitInfo(lRowAt(2))), 0, lDrop.X, lDrop.Y, DragDropEffects.Move, DragDropEffects.Move))
+            Dim lRows = DirectCast(CVGet(lForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow)
+            Assert.Equal({"Encore|16|0", "Opening Song|0|1", "Second Song|8|2"}, lRows.Select(Function(r) $"{r("Title")}|{CDbl(r("StartTimeDec"))}|{CDbl(r("Order"))}"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub T49_SavesACueWithAnAudioOnlyMka()
         Using lForm = OpenConcert("t49")
             CVPickStream = 0
@@ -59,11 +71,53 @@ Public Class MediaFileChapterEditorTests
     End Sub
 
     <Fact>
+    Public Sub T49_ACueOfAOneStreamFileIsMadeOnce()
+        Using lForm = OpenConcert("t49one")
+            Dim lOne = Path.Combine(Path.GetDirectoryName(WorkingFile(lForm)), "Harbour Hall Stereo.mka")
+            CVRun("mkvmerge", $"-o ""{lOne}"" --no-video -a 1 ""{WorkingFile(lForm)}""")
+            CVSet(lForm, "_FileType", ".mka")
+            CVCall(lForm, "ProcessInputFile", lOne, "Harbour Hall Stereo")
+            Dim lCount = CVMessages.Count
+            CVClickAndWait(lForm, "btnSaveCue_Click", "Cue file Saved")
+            Dim lUntil = DateTime.Now.AddSeconds(5)
+            CVPumpUntil(Function() DateTime.Now > lUntil)
+            Assert.Single(CVMessages.Skip(lCount), Function(m) m.Contains("Cue file Saved"))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub T50_ChangesTheDefaultAudioStream()
         Using lForm = OpenConcert("t50")
             CVPickStream = 1
             CVClickAndWait(lForm, "btnSetAudioStream_Click", "Default Audio Stream saved")
             Assert.Equal("AVC/H.264/MPEG-4p10:0 AC-3:0 AAC:1", MkvTracks(WorkingFile(lForm)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub T50_ChangesTheDefaultAudioStreamOfAnMp4AndKeepsItsStreams()
+        Using lForm = OpenConcert("t50mp4", ".mp4")
+            CVPickStream = 1
+            CVClickAndWait(lForm, "btnSetAudioStream_Click", "Default Audio Stream saved")
+            Assert.Equal("video audio audio data", String.Join(" ", CVRun("ffprobe", $"-v error -show_entries stream=codec_type -of csv=p=0 ""{WorkingFile(lForm)}""").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).Select(Function(l) l.TrimEnd(","c))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub T51_ChapterStartsFromTheTrackLengthsOfAMusicBrainzRelease()
+        CVStartService()
+        Using lForm = OpenConcert("t51")
+            CVSet(lForm, "_Artist", "The Paper Lanterns")
+            CVSet(lForm, "_Album", "Live at Harbour Hall")
+            AudioJobs2Media.Dialogs("frmMusicBrainzTagging") = Sub(f)
+                                                                   DirectCast(CVGet(f, "cboReleaseFormat"), Control).Text = "All"
+                                                                   CVCall(f, "btnFind_Click", Nothing, EventArgs.Empty)
+                                                                   CVPumpUntil(Function() CVGet(f, "CurrentRelease") IsNot Nothing AndAlso Not CBool(CVGet(f, "_IsLoading")))
+                                                                   CVCall(f, "btnCopyTracks_Click", Nothing, EventArgs.Empty)
+                                                               End Sub
+            CVCall(lForm, "btnGetChaptersFromMBZ_Click", Nothing, EventArgs.Empty)
+            Dim lRows = DirectCast(CVGet(lForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow)
+            Assert.Equal({"Intro|0", "Lamplight|200", "Paper Boats|417", "Encore|651"}, lRows.Select(Function(r) $"{r("Title")}|{CDbl(r("StartTimeDec"))}"))
         End Using
     End Sub
 

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Merge Video &amp; FLAC files (frmMergeMKVandAudio): T54 each video of a folder is remuxed with the
-''' FLAC of the same place in name order into MergedMKVs, the FLAC made the default stream; a folder
-''' whose video and audio counts differ is refused.
+''' FLAC of the same place in name order into MergedMKVs, the video's old FLAC left out and the new
+''' one made the default stream; a folder whose video and audio counts differ is refused.
 ''' </summary>
 <Collection("ConcertVideo")>
 Public Class MergeMKVandAudioTests
@@ -9,7 +9,7 @@ Public Class MergeMKVandAudioTests
     Private Shared Function MakePairs(pName As String, pFlacs As Integer) As String
         Dim lFolder = CVFolder(pName)
         For Each lName In {"01 Opening", "02 Encore"}
-            MakeConcertVideo(Path.Combine(lFolder, lName & ".mkv"))
+            MakeConcertVideo(Path.Combine(lFolder, lName & ".mkv"), pSecondCodec:="flac")
         Next
         For Each lName In {"01 Opening", "02 Encore"}.Take(pFlacs)
             CVRun("ffmpeg", $"-v error -y -f lavfi -i sine=frequency=550:duration=24:sample_rate=48000 -ac 2 -c:a flac ""{Path.Combine(lFolder, lName & ".flac")}""")
@@ -27,7 +27,7 @@ Public Class MergeMKVandAudioTests
         End Using
         For Each lName In {"01 Opening", "02 Encore"}
             Dim lMerged = Path.Combine(lFolder, "MergedMKVs", lName & ".mkv")
-            Assert.Equal("AVC/H.264/MPEG-4p10:0 AC-3:0 AAC:0 FLAC:1", MkvTracks(lMerged))
+            Assert.Equal("AVC/H.264/MPEG-4p10:0 AC-3:0 FLAC:1", MkvTracks(lMerged))
             Assert.Equal("Opening Song|Second Song|Encore", MkvChapterNames(lMerged))
         Next
     End Sub
