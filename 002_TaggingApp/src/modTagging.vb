@@ -20,8 +20,8 @@ Module modTagging
         Try
             ' Extensions not listed here read no tags and return an empty clsAlbumTrackTags.
             Select Case Path.GetExtension(pFullFilePathName).ToLower
-                Case ".flac", ".dsf", ".mkv", ".mka", ".mp4", ".m4a", ".wav"
-                    If Path.GetExtension(pFullFilePathName).ToLower = ".flac" Or Path.GetExtension(pFullFilePathName).ToLower = ".dsf" Or Path.GetExtension(pFullFilePathName).ToLower = ".mp4" Or Path.GetExtension(pFullFilePathName).ToLower = ".m4a" Or Path.GetExtension(pFullFilePathName).ToLower = ".wav" Then
+                Case ".flac", ".dsf", ".mkv", ".mka", ".mp4", ".m4a", ".wav", ".mp3"
+                    If Path.GetExtension(pFullFilePathName).ToLower = ".flac" Or Path.GetExtension(pFullFilePathName).ToLower = ".dsf" Or Path.GetExtension(pFullFilePathName).ToLower = ".mp4" Or Path.GetExtension(pFullFilePathName).ToLower = ".m4a" Or Path.GetExtension(pFullFilePathName).ToLower = ".wav" Or Path.GetExtension(pFullFilePathName).ToLower = ".mp3" Then
                         Dim mediaObjectCount As Integer
                         Using lTagFile As TagLib.File = TagLib.File.Create(pFullFilePathName)
                             'Taglib# Performers = music artists

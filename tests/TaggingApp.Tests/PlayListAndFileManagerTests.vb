@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Play List Editor (frmPlayList2): T52 an M3U saved with the path form the playlist preferences
-''' choose, T53 a track handed over by the Media File Manager. Media File Manager (frmFileManager):
+''' choose, T53 a track double-clicked in the Media File Manager. Media File Manager (frmFileManager):
 ''' T55 a music source scanned into the database and a changed album folder rewritten in place,
 ''' T57 a selected folder copied to the destination; and the rules they rest on.
 ''' </summary>
@@ -51,12 +51,31 @@ Public Class PlayListAndFileManagerTests
     End Sub
 
     <Fact>
-    Public Sub T53_ATrackFromTheMediaFileManagerIsAddedToTheOpenPlaylist()
-        Dim lTrack = MakeTrack(CVFolder("t53"), "05 Harbour Song.flac", "Harbour Song")
-        Using lLauncher = New frmLauncher, lManager = New frmFileManager, lPlaylist = CVShow(New frmPlayList2)
+    Public Sub T53_ATrackDoubleClickedInTheMediaFileManagerIsAddedToTheOpenPlaylist()
+        Dim lFolder = CVFolder("t53")
+        Dim lTrack = MakeTrack(lFolder, "05 Harbour Song.flac", "Harbour Song")
+        SetPrefs("SMusicFolders", lFolder, "SMediaMode", "Music")
+        Using lLauncher = New frmLauncher, lManager = CVShow(New frmFileManager), lPlaylist = CVShow(New frmPlayList2)
             CVSet(lLauncher, "_frmManager", lManager)
             CVSet(lLauncher, "_frmPlayList", lPlaylist)
-            lManager.GetType.GetField("AddNewSongToPlayListEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(lManager).Invoke(lTrack)
+            ' Music chosen as the source type, an album row of a scan with its track, expanded as Show All Tracklists does
+            CVCall(lManager, "cboSetSourceType_SelectedIndexChanged", Nothing, EventArgs.Empty)
+            DirectCast(CVGet(lManager, "_mdtFolders"), DataTable).Rows.Add(7).Item("Folder") = lFolder
+            DirectCast(CVGet(lManager, "_mdtFiles"), DataTable).Rows.Add(7, Path.GetFileName(lTrack))
+            lManager.GridView1.SetMasterRowExpanded(0, True)
+            Application.DoEvents()
+            ' a double click on the track's current cell, each click going to the control under the pointer as X delivers it
+            Dim lGrid = lManager.GridControl1.Controls.OfType(Of DataGridView).Last
+            Dim lCell = lGrid.GetCellDisplayRectangle(lGrid.CurrentCell.ColumnIndex, 0, False)
+            Dim lPoint As New Drawing.Point(lCell.X + 5, lCell.Y + lCell.Height \ 2)
+            Cursor.Position = lGrid.PointToScreen(lPoint)
+            For Each lClicks In {1, 2}
+                Dim lTarget As Control = If(lGrid.GetChildAtPoint(lPoint), lGrid)
+                Dim lArgs As New MouseEventArgs(MouseButtons.Left, lClicks, lPoint.X, lPoint.Y, 0)
+                CVCall(lTarget, "OnMouseDown", lArgs)
+                CVCall(lTarget, If(lClicks = 1, "OnMouseClick", "OnMouseDoubleClick"), lArgs)
+                CVCall(lTarget, "OnMouseUp", lArgs)
+            Next
             Dim lRows = DirectCast(CVGet(lPlaylist, "mdtTracks"), DataTable).Rows
             Assert.Equal(1, lRows.Count)
             Assert.Equal("Harbour Song", CStr(lRows(0)("Title")))

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Tag &amp; Rename (frmRenameMusicVideos opened with NoSpltMKVOption True, as the launcher does):
 ''' T42 files loaded into the grid and their tags edited with Find &amp; Replace, T44 grid tags written
-''' to a FLAC and to a chaptered MKV, T45 files renamed from their tags (duplicate names refused),
+''' to a FLAC, an MP3 and a chaptered MKV, T45 files renamed from their tags (duplicate names refused),
 ''' T46 a CUE sheet saved; and the track-to-file-name rule they rest on.
 ''' </summary>
 <Collection("ConcertVideo")>
@@ -54,18 +54,24 @@ Public Class TagAndRenameTests
     <Fact>
     Public Sub T44_WritesTheGridTagsToTheFile()
         Dim lFiles = MakeAlbum("t44")
-        Using lForm = Open(lFiles)
+        ' and an MP3 of the second song with the same tags: only its title is changed
+        Dim lMp3 = Path.ChangeExtension(lFiles(1), ".mp3")
+        CVRun("ffmpeg", $"-v error -y -i ""{lFiles(1)}"" ""{lMp3}""")
+        Using lForm = Open(lFiles.Append(lMp3).ToArray)
             Dim lRow = Rows(lForm)(0)
             lRow("AlbumArtist") = "Lanterns"
             lRow("Genre") = "Folk Rock"
             lRow("Title") = "Harbour Song"
             CVCall(lForm, "TagMediaFileFromRow", lRow, 1)
+            Rows(lForm)(2)("Title") = "Harbour Tune"
+            CVCall(lForm, "TagMediaFileFromRow", Rows(lForm)(2), 3)
         End Using
         Dim lTags = FlacTags(lFiles(0))
         Assert.Contains("TITLE=Harbour Song;", lTags)
         Assert.Contains("ALBUMARTIST=Lanterns;", lTags)
         Assert.Contains("GENRE=Folk Rock;", lTags)
         Assert.Contains("TITLE=Song 2;", FlacTags(lFiles(1)))
+        Assert.Equal({"Harbour Lights", "Harbour Tune", "Lanterns"}, CVRun("ffprobe", $"-v error -show_entries format_tags=artist,album,title -of default=nw=1:nk=1 ""{lMp3}""").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries).OrderBy(Function(t) t))
     End Sub
 
     <Fact>

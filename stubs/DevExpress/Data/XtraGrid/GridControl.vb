@@ -212,6 +212,7 @@ Namespace DevExpress.XtraGrid
             Dim first = _detailView Is Nothing
             If first Then
                 _detailView = New GridView With {.ParentView = master, .Name = master.Name & "Detail"}
+                _detailView.OptionsBehavior.Editable = master.OptionsBehavior.Editable ' with no view of its own a detail takes the master view's settings
                 _detailView.HostIn(Me, _detailGrid)
                 _detailGrid.ViewOverride = _detailView
                 If Not ViewCollection.Contains(_detailView) Then ViewCollection.Add(_detailView)
@@ -477,6 +478,7 @@ Namespace DevExpress.XtraGrid
             End If
             _mouseDownOnCurrent = e.Button = MouseButtons.Left AndAlso CurrentCell IsNot Nothing AndAlso ht.RowIndex = CurrentCell.RowIndex AndAlso ht.ColumnIndex = CurrentCell.ColumnIndex
             View?.CloseEditor()
+            Focus() ' the clicked grid's view becomes the focused view (under Mono a click does not focus a grid of a form never activated)
             MyBase.OnMouseDown(e)
             _owner.GridMouseDown(Me, e)
             TryCast(View, GridView)?.OnGridMouseDown(Me, e)
