@@ -417,7 +417,7 @@ Partial Public Class frmConvertMKVtoFLAC
 
     ''' <summary>
     ''' Returns False when the file is not in the list or setting its tags fails. Otherwise it
-    ''' returns whatever SaveChaptersAndTags reports.
+    ''' returns whatever SaveChaptersAndTagsForMKA reports.
     ''' </summary>
     Private Function UpdateMatrokaFilefromGridData(MatroskaFileID As Integer)
         ' The dictionary indexer throws KeyNotFoundException for an unknown ID. The Nothing check
@@ -471,7 +471,7 @@ Partial Public Class frmConvertMKVtoFLAC
                 Return False
             End Try
             'save all tags to MatroskaFile Object
-            Return pMatroskaFile.SaveChaptersAndTags()
+            Return pMatroskaFile.SaveChaptersAndTagsForMKA(IO.Path.Combine(GetString(dr.Item("Folder")), GetString(dr.Item("Original"))))
         End If
         Return False
     End Function

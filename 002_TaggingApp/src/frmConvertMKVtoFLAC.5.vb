@@ -415,6 +415,8 @@ Partial Public Class frmConvertMKVtoFLAC
             oGridHelper.GetMusicBrainzReleaseAndUpdateGridTags(rowList, sArtist, sAlbum, sFolder, _UseArtistInFileName, _
                   Me, _MKVAlbumTags)
         End If
+        _SelectedReleaseID = _MKVAlbumTags.MUSICBRAINZ_RELEASEGROUPID
+        EnableDisableControls()
 
 
 

@@ -69,7 +69,7 @@ Partial Public Class frmFileManager
                 'get folder name from grid
                 If GridView1.GetRowCellValue(lMovieCounter, "Folder").ToString.Contains(lFolderName) Then
 
-                    lDataRow = GridView1.GetRow(GridView1.GetRowHandle(lMovieCounter))
+                    lDataRow = GridView1.GetDataRow(lMovieCounter)
                     ' Only the first matching row is marked; the search stops there.
                     lDataRow("Copied") = "Found"
                     Return True

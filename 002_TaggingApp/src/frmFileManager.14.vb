@@ -77,19 +77,19 @@ Partial Public Class frmFileManager
                 Exit Sub
             Case "Music"
                 mCSVFileName = "MusicAlbums.csv"
-                mCSVFolderNameIndex = 5
+                mCSVFolderNameIndex = 7
                 Call SetDataAsMusic()
             Case "Music Videos"
                 mCSVFileName = "MusicVideos.csv"
-                mCSVFolderNameIndex = 6
+                mCSVFolderNameIndex = 7
                 Call SetDataAsMusicVideo()
             Case "Movies"
                 mCSVFileName = "Movies.csv"
-                mCSVFolderNameIndex = 4
+                mCSVFolderNameIndex = 5
                 Call SetDataAsMovies()
             Case "TV Series"
                 mCSVFileName = "TVSeries.csv"
-                mCSVFolderNameIndex = 4
+                mCSVFolderNameIndex = 5
                 Call SetDataAsTVSeries()
         End Select
         ConfigManager.Write("SMediaMode", mMEDIATYPE_MODE)

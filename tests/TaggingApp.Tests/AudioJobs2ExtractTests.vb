@@ -131,6 +131,24 @@ Public Class AudioJobs2ExtractTests
             Dim lRows = DirectCast(GetPrivate(lForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow).ToList
             Assert.Equal({"01. Intro.mka", "02. Lamplight.mka"}, lRows.Select(Function(r) CStr(r("NewName"))).ToArray)
             Assert.Equal("48000 2 stereo 3", Probe(Path.Combine(lFolder, CStr(lRows(1)("Original")))))
+            ' T26: a MusicBrainz lookup (by release ID) tags the rows and enables Get Artwork for the
+            ' release's group, whose art fanart.tv serves.
+            Dialogs("frmMusicBrainzTagging") = Async Sub(f)
+                                                   DirectCast(f, frmMusicBrainzTagging).TextAlbum.Text = "87c44b32-368c-417e-9c1e-40882dad3a8a"
+                                                   CallPrivate(f, "btnFind_Click", Nothing, EventArgs.Empty)
+                                                   While GetPrivate(f, "CurrentRelease") Is Nothing
+                                                       Await Task.Delay(100)
+                                                   End While
+                                                   CallPrivate(f, "btnCopyTracks_Click", Nothing, EventArgs.Empty)
+                                               End Sub
+            StartStubService()
+            Try
+                CallPrivate(lForm, "bbGetTracksFromMusicBrainz_ItemClick", Nothing, Nothing)
+            Finally
+                StopStubService()
+            End Try
+            Assert.True(lForm.btnGetArtwork.Enabled, String.Join(" / ", Messages))
+            Assert.Equal("20b8c78d-234b-4edc-8c60-9d09ed41144f", GetPrivate(lForm, "_SelectedReleaseID"))
             ' T26: Matroska tracks are renamed and, with the JRiver option, get JRiver XML tag files.
             SetPrivate(lForm, "_UseJRiverXMLfiles", True)
             ClickAndWait(lForm, "btnRename_Click", "Renaming and Tagging Completed")
@@ -139,8 +157,14 @@ Public Class AudioJobs2ExtractTests
         Dialogs.TryRemove("frmSelectAudioStream", Nothing)
         Assert.True(File.Exists(Path.Combine(lFolder, "01. Intro.mka")))
         Dim lSidecar = File.ReadAllText(Path.Combine(lFolder, "02. Lamplight_mka_JRSidecar.xml"))
-        Assert.Contains("<Field Name=""Name"">02. Lamplight</Field>", lSidecar)
+        Assert.Contains("<Field Name=""Name"">Lamplight</Field>", lSidecar)
         Assert.Contains("<Field Name=""Album"">Live at Harbour Hall</Field>", lSidecar)
+        ' and their own Matroska tags and one chapter each
+        Dim lInfo = Run("ffprobe", $"-v error -show_entries format_tags -show_chapters ""{Path.Combine(lFolder, "02. Lamplight.mka")}""")
+        For Each lTag In {"TITLE=Lamplight", "ARTIST=The Paper Lanterns", "ALBUM=Live at Harbour Hall"}
+            Assert.Contains("TAG:" & lTag & vbLf, lInfo)
+        Next
+        Assert.Single(Text.RegularExpressions.Regex.Matches(lInfo, "\[CHAPTER\]"))
     End Sub
 
 End Class

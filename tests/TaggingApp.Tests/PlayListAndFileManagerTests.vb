@@ -2,7 +2,8 @@
 ''' Play List Editor (frmPlayList2): T52 an M3U saved with the path form the playlist preferences
 ''' choose, T53 a track handed over by the Media File Manager. Media File Manager (frmFileManager):
 ''' T55 a music source scanned into the database and a changed album folder rewritten in place,
-''' T57 a selected folder copied to the destination; and the rules they rest on.
+''' T57 a selected folder copied to the destination and the program's own CSV export imported as a
+''' selection; and the rules they rest on.
 ''' </summary>
 <Collection("ConcertVideo")>
 Public Class PlayListAndFileManagerTests
@@ -117,6 +118,32 @@ Public Class PlayListAndFileManagerTests
         Dim lCopied = Path.Combine(lDest, "Lanterns", "Harbour Lights (2019)")
         Assert.True(File.Exists(Path.Combine(lCopied, "01 Song 1.flac")), String.Join(", ", Directory.GetFiles(lDest, "*", SearchOption.AllDirectories)))
         Assert.Equal("liner notes", File.ReadAllText(Path.Combine(lCopied, "notes.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub T57_ItsOwnCsvExportIsAcceptedAndItsFolderRowIsMarked()
+        Dim lConfig = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", CVFolder("t57csvconfig"))
+        Try
+            ' the folders sort otherwise than the grid's artists, so row handles are not table rows
+            Dim lRoot = CVFolder("t57csv"), lCsvFolder = CVFolder("t57csvout")
+            Dim lAlbum = Path.Combine(lRoot, "A", "Harbour Lights (2019)")
+            MakeTrack(lAlbum, "01 Song 1.flac", "Song 1")
+            CVRun("ffmpeg", $"-v error -y -f lavfi -i sine=duration=3 -metadata ARTIST=Aardvark -metadata ALBUM=Tide ""{Path.Combine(Directory.CreateDirectory(Path.Combine(lRoot, "Z", "Tide (2020)")).FullName, "01 Tide.flac")}""")
+            SetPrefs("SMusicFolders", lRoot, "SMediaMode", "Music", "CSVExportFolder", lCsvFolder)
+            Using lForm = CVShow(New frmFileManager)
+                lForm.chkAddFolderFiles.Checked = False
+                CVCall(lForm, "btnScan_Click", Nothing, EventArgs.Empty)
+                CVPumpUntil(Function() Not lForm.btnCancel.Enabled AndAlso lForm.lblProgressInfo.Text = "")
+                CVCall(lForm, "btnExportCSV_Click", Nothing, EventArgs.Empty)
+                Assert.True(CBool(CVCall(lForm, "CheckIfValidCSVImportFile", Path.Combine(lCsvFolder, "MusicAlbums.csv"))))
+                ' as the import does for each folder of the CSV
+                Assert.True(CBool(CVCall(lForm, "FindFolderNameInGrid", lAlbum)), String.Join(" / ", CVMessages))
+                Assert.Equal(lAlbum, DirectCast(CVGet(lForm, "_mdtFolders"), DataTable).Rows.Cast(Of DataRow).Single(Function(r) r("Copied").ToString = "Found")("Folder"))
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", lConfig)
+        End Try
     End Sub
 
     Private Shared Function Done(Of T)(pTask As Task(Of T)) As T
