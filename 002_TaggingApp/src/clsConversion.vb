@@ -177,14 +177,16 @@ Public Class clsConversion
         Return RunFilter(pFileName, pBackUpParentFolder, "pan=5.1|c0=c0|c1=c1|c2=c2|c3=0*c0|c4=c3|c5=c4") <> ""
     End Function
 
+    ' The two quad outputs below use channelmap: ffmpeg 5.1's pan takes "c0=c0|c1=c1|…" as a pure
+    ' channel mapping and mixes the kept channels as 4.0 (FL FR FC BC) into quad.
     ''' <summary>5.0 to quad, dropping the centre.</summary>
     Public Function DoDoRemoveCentreChannel(pFileName As String, pBackUpParentFolder As String) As Boolean
-        Return RunFilter(pFileName, pBackUpParentFolder, "pan=quad|c0=c0|c1=c1|c2=c3|c3=c4") <> ""
+        Return RunFilter(pFileName, pBackUpParentFolder, "channelmap=map=0|1|3|4:channel_layout=quad") <> ""
     End Function
 
     ''' <summary>5.1 to quad, dropping the centre and the LFE.</summary>
     Public Function DoRemoveCentreAndSubChannels(pFileName As String, pBackUpParentFolder As String) As Boolean
-        Return RunFilter(pFileName, pBackUpParentFolder, "pan=quad|c0=c0|c1=c1|c2=c4|c3=c5") <> ""
+        Return RunFilter(pFileName, pBackUpParentFolder, "channelmap=map=0|1|4|5:channel_layout=quad") <> ""
     End Function
 
     ''' <summary>7.1 to 5.1: each side channel is folded into the back channel of its side.</summary>

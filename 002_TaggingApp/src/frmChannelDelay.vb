@@ -51,6 +51,13 @@ Public Class frmChannelDelay
         End If
         _LastFolderSelected = Path.GetDirectoryName(pFileName)
         ConfigManager.Write("ChannelDelayFolder", _LastFolderSelected)
+        ' Each file gets a fresh control: its setup narrows the control it is given and keeps the boxes' delays.
+        If UctrlChannelDelays1.FileName <> "" Then
+            Dim lControl As New uctrlChannelDelays With {.Location = UctrlChannelDelays1.Location, .TabIndex = UctrlChannelDelays1.TabIndex}
+            UctrlChannelDelays1.Dispose()
+            UctrlChannelDelays1 = lControl
+            Me.Controls.Add(lControl)
+        End If
         UctrlChannelDelays1.FileName = pFileName
         ' The control narrows to the file's channel count; the window follows it.
         Me.ClientSize = New Size(Math.Max(UctrlChannelDelays1.Right, lblInfo.Right) + 12, Me.ClientSize.Height)

@@ -467,7 +467,7 @@ Partial Public Class frmConvertMKVtoFLAC
         ' the parent folder name.
         If _Artist.Trim = "" Or _Album.Trim = "" Then
             'try by the parent folder name and if not get it from the file name
-            GetArtistTitleAndYearFromFileFolderName(pFile.Name, _Artist, _Album, _Year, "")
+            GetArtistTitleAndYearFromFileFolderName(Path.GetFileNameWithoutExtension(pFile.Name), _Artist, _Album, _Year, "")
             GetArtistTitleAndYearFromFileFolderName(pFile.Directory.Name, _Artist, _Album, _Year, "")
         End If
     End Sub

@@ -8,11 +8,11 @@ Public Module mGainControlFFMPEG
 
     ''' <summary>
     ''' Applies the gains in pGainTargets ("1p1.50 2p-3.00 …": channel number from 1, "p", gain in
-    ''' dB) to pFileName in place, keeping its channel layout, rate, bit depth and tags. Channels not
-    ''' listed keep their level; when every gain is 0 the file is not touched. Errors are added to
-    ''' pErrors and give False.
+    ''' dB) to pFileName into pOutputFileName (pFileName itself for in place), keeping its channel
+    ''' layout, rate, bit depth and tags. Channels not listed keep their level; when every gain is 0
+    ''' nothing is written. Errors are added to pErrors and give False.
     ''' </summary>
-    Public Function IntelligentGain(pGainTargets As String, pFileName As String, pFFmpegPath As String, pErrors As List(Of String)) As Boolean
+    Public Function IntelligentGain(pGainTargets As String, pFileName As String, pFFmpegPath As String, pErrors As List(Of String), pOutputFileName As String) As Boolean
         Dim lGains As New Dictionary(Of Integer, Double)
         For Each lTarget In pGainTargets.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)
             Dim lParts = lTarget.Split("p"c)
@@ -79,8 +79,8 @@ Public Module mGainControlFFMPEG
             Return False
         End If
         Try
-            File.Delete(pFileName)
-            File.Move(lTemp, pFileName)
+            File.Delete(pOutputFileName)
+            File.Move(lTemp, pOutputFileName)
         Catch ex As Exception
             pErrors.Add(ex.Message)
             Return False

@@ -37,8 +37,12 @@ Partial Public Class uctrlChannelVolumes
 
         Dim lErrorCheck As Boolean = False
 
+        ' The gained file goes where the output choice says: over the source when none is set,
+        ' else into the Remixed subfolder or the user's folder (MakeOutputPaths).
+        Dim lOutputFileName As String = If(_BackUpParentFolder = "", _FileName, MakeOutputPaths(_FileName, _BackUpParentFolder))
+
         Dim lTask As New System.Threading.Tasks.Task(Sub()
-                                                         lErrorCheck = mGainControlFFMPEG.IntelligentGain(lFFmpegGainTargets, _FileName, modFFMPEGPath.FFMPEGPath, lErrorList)
+                                                         lErrorCheck = mGainControlFFMPEG.IntelligentGain(lFFmpegGainTargets, _FileName, modFFMPEGPath.FFMPEGPath, lErrorList, lOutputFileName)
                                                      End Sub, Threading.Tasks.TaskCreationOptions.LongRunning Or Threading.Tasks.TaskCreationOptions.PreferFairness)
 
         lTask.Start()

@@ -20,6 +20,8 @@ Public Class AudioJobs2ExtractTests
     Public Sub T24_T26_T27_SplitsAChapteredMkvTagsAndRenamesTheTracksThenAddsReplayGain()
         Dim lFolder = NewFolder("t24")
         Dim lMkv = MakeConcertMkv(Path.Combine(lFolder, "The Paper Lanterns - Live at Harbour Hall.mkv"), {"Intro", "Lamplight", "Harbour Song"})
+        ' Without a Title the album comes from the file name.
+        Run("mkvpropedit", $"""{lMkv}"" --edit info --delete title")
         ' The stream list: the first stream (5.1 FLAC) is chosen.
         Dialogs("frmSelectAudioStream") = Sub(f)
                                               DirectCast(Ctl(f, "GridView1"), DevExpress.XtraGrid.Views.Grid.GridView).FocusedRowHandle = 0

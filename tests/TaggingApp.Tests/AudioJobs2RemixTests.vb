@@ -31,14 +31,16 @@ Public Class AudioJobs2RemixTests
         MakeAudio(Path.Combine(lFolder, "02 quad.flac"), "quad", 4)
         MakeAudio(Path.Combine(lFolder, "03 seven.flac"), "7.1", 8)
         MakeAudio(Path.Combine(lFolder, "04 stereo.flac"), "stereo", 2)
+        Dim lSix = MakeAudio(Path.Combine(lFolder, "05 six.flac"), "5.1", 6)
         Using lForm = LoadRemixScreen(lFolder, Sub(f)
                                                    f.chkExpertMode.Checked = True
                                                    f.chkAddSilentChannelToQuad.Checked = True
                                                    f.chkRemix7pt1To5pt1.Checked = True
+                                                   f.chkRemoveCentreAndSubChannels.Checked = True
                                                End Sub)
             ' The stereo file fits none of the ticked remixes and is not listed.
-            Assert.Equal(3, lForm.GridView1.DataRowCount)
-            ClickAndWait(lForm, "btnConvert_Click", "Completed 3 files")
+            Assert.Equal(4, lForm.GridView1.DataRowCount)
+            ClickAndWait(lForm, "btnConvert_Click", "Completed 4 files")
         End Using
         Dim lOut = Path.Combine(lFolder, "Remixed")
         Assert.Equal("48000 5 5.0 3", Probe(Path.Combine(lOut, "01 quad.flac")))
@@ -46,6 +48,9 @@ Public Class AudioJobs2RemixTests
         Assert.Equal("-inf", ChannelPeaks(Path.Combine(lOut, "02 quad.flac"))(2))
         Assert.Equal("48000 6 5.1 3", Probe(Path.Combine(lOut, "03 seven.flac")))
         Assert.False(File.Exists(Path.Combine(lOut, "04 stereo.flac")))
+        ' Dropping the centre and LFE keeps each other channel (each at its own level) in its place.
+        Dim lPeaks = ChannelPeaks(lSix)
+        Assert.Equal({lPeaks(0), lPeaks(1), lPeaks(4), lPeaks(5)}, ChannelPeaks(Path.Combine(lOut, "05 six.flac")).ToArray)
         Assert.Equal("48000 4 quad 3", Probe(Path.Combine(lFolder, "01 quad.flac")))
     End Sub
 

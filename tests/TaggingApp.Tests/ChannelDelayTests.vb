@@ -21,8 +21,13 @@ Public Class ChannelDelayTests
                 lForm.Show()
                 CallMember(lForm, "LoadFile", lFile)
                 Assert.Equal(6, lForm.UctrlChannelDelays1.NumberOfChannels)
+                Dim lWidth = lForm.UctrlChannelDelays1.Width
                 lForm.UctrlChannelDelays1.UctrlChannelDelay5.Delay = 250
                 Assert.True(Done(lForm.UctrlChannelDelays1.ApplyDelayToFile()))
+                ' A second file opened in the same window gets the control as the first did: full width, no delays.
+                CallMember(lForm, "LoadFile", MakeNoise("second.flac", 6, 1, "-ar 48000"))
+                Assert.Equal(lWidth, lForm.UctrlChannelDelays1.Width)
+                Assert.Equal(0D, lForm.UctrlChannelDelays1.UctrlChannelDelay5.Delay)
             End Using
 
             ' Channel 5 (index 4) starts with 250 ms of silence, the others do not; the file grows by the delay.

@@ -98,6 +98,10 @@ Public Class ChannelVolumeTests
                 Assert.Equal(CDec(Math.Round(lBefore(1), 2)), Math.Round(lPanel.GetChannelControl(2).Peak, 2))
 
                 lPanel.GetChannelControl(2).Gain = -6.02D
+                ' With the Remixed choice the gained file goes to Source/Remixed and the source is kept.
+                Assert.True(Done(lPanel.ApplyGainToFile("#REMIXED#")))
+                Assert.Equal(lBefore, Measure(lFile, "astats", "Peak level dB:"))
+                Assert.InRange(Measure(Path.Combine(Folder, "Remixed", "gain.flac"), "astats", "Peak level dB:")(1), lBefore(1) - 6.1, lBefore(1) - 5.9)
                 Assert.True(Done(lPanel.ApplyGainToFile("")))
             End Using
 
