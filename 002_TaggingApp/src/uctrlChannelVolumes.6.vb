@@ -7,6 +7,8 @@ Imports MMHDatabase
 Partial Public Class uctrlChannelVolumes
     Inherits XtraUserControl
 
+    Private _GainedFileName As String
+
     Async Function ApplyGainToFile(pBackUpOriginalToFolder As String) As Task(Of Boolean)
 
         If Not ValidateGain() Then Return False
@@ -38,11 +40,11 @@ Partial Public Class uctrlChannelVolumes
         Dim lErrorCheck As Boolean = False
 
         ' The gained file goes where the output choice says: over the source when none is set,
-        ' else into the Remixed subfolder or the user's folder (MakeOutputPaths).
-        Dim lOutputFileName As String = If(_BackUpParentFolder = "", _FileName, MakeOutputPaths(_FileName, _BackUpParentFolder))
+        ' else into the Remixed subfolder or the user's folder (MakeOutputPaths); the limiter works on that file.
+        _GainedFileName = If(_BackUpParentFolder = "", _FileName, MakeOutputPaths(_FileName, _BackUpParentFolder))
 
         Dim lTask As New System.Threading.Tasks.Task(Sub()
-                                                         lErrorCheck = mGainControlFFMPEG.IntelligentGain(lFFmpegGainTargets, _FileName, modFFMPEGPath.FFMPEGPath, lErrorList, lOutputFileName)
+                                                         lErrorCheck = mGainControlFFMPEG.IntelligentGain(lFFmpegGainTargets, _FileName, modFFMPEGPath.FFMPEGPath, lErrorList, _GainedFileName)
                                                      End Sub, Threading.Tasks.TaskCreationOptions.LongRunning Or Threading.Tasks.TaskCreationOptions.PreferFairness)
 
         lTask.Start()
@@ -240,7 +242,7 @@ Partial Public Class uctrlChannelVolumes
             Invalidate()
 
             Dim lTask As New Threading.Tasks.Task(Sub()
-                                                      RunFFmpegAndGetOutput(_FileName)
+                                                      RunFFmpegAndGetOutput(_GainedFileName)
                                                   End Sub, Threading.Tasks.TaskCreationOptions.LongRunning Or Threading.Tasks.TaskCreationOptions.PreferFairness)
 
             lTask.Start()
@@ -294,7 +296,7 @@ Partial Public Class uctrlChannelVolumes
         Try
 
             Dim lTask As New Threading.Tasks.Task(Sub()
-                                                      RunFFmpegAndSaveLimiterCompressor(_FileName, pLimit, pTarget)
+                                                      RunFFmpegAndSaveLimiterCompressor(_GainedFileName, pLimit, pTarget)
                                                   End Sub, Threading.Tasks.TaskCreationOptions.LongRunning Or Threading.Tasks.TaskCreationOptions.PreferFairness)
 
             lTask.Start()

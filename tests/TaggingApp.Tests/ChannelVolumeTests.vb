@@ -90,7 +90,8 @@ Public Class ChannelVolumeTests
         OnUiThread(Sub()
             Dim lFile = MakeNoise("gain.flac", 2, 5, "-ar 44100 -sample_fmt s16 -metadata TITLE=Kept")
             Dim lBefore = Measure(lFile, "astats", "Peak level dB:")
-            SetGlobal("gApplyVolumeLimiter", False)
+            SetGlobal("gApplyVolumeLimiter", True)
+            SetGlobal("gLimiterMode", 1)
             SetGlobal("gVolumeBackupLocation", "")
             Using lHost As New Form
                 lHost.Show()
@@ -98,10 +99,11 @@ Public Class ChannelVolumeTests
                 Assert.Equal(CDec(Math.Round(lBefore(1), 2)), Math.Round(lPanel.GetChannelControl(2).Peak, 2))
 
                 lPanel.GetChannelControl(2).Gain = -6.02D
-                ' With the Remixed choice the gained file goes to Source/Remixed and the source is kept.
+                ' With the Remixed choice the gained (and limited) file goes to Source/Remixed and the source is kept.
                 Assert.True(Done(lPanel.ApplyGainToFile("#REMIXED#")))
                 Assert.Equal(lBefore, Measure(lFile, "astats", "Peak level dB:"))
                 Assert.InRange(Measure(Path.Combine(Folder, "Remixed", "gain.flac"), "astats", "Peak level dB:")(1), lBefore(1) - 6.1, lBefore(1) - 5.9)
+                SetGlobal("gApplyVolumeLimiter", False)
                 Assert.True(Done(lPanel.ApplyGainToFile("")))
             End Using
 
