@@ -10,7 +10,7 @@ Public Module mGainControlFFMPEG
     ''' Applies the gains in pGainTargets ("1p1.50 2p-3.00 …": channel number from 1, "p", gain in
     ''' dB) to pFileName into pOutputFileName (pFileName itself for in place), keeping its channel
     ''' layout, rate, bit depth and tags. Channels not listed keep their level; when every gain is 0
-    ''' nothing is written. Errors are added to pErrors and give False.
+    ''' the source is only copied to pOutputFileName (left as it is in place). Errors are added to pErrors and give False.
     ''' </summary>
     Public Function IntelligentGain(pGainTargets As String, pFileName As String, pFFmpegPath As String, pErrors As List(Of String), pOutputFileName As String) As Boolean
         Dim lGains As New Dictionary(Of Integer, Double)
@@ -26,7 +26,16 @@ Public Module mGainControlFFMPEG
                 Return False
             End If
         Next
-        If lGains.Values.All(Function(g) g = 0) Then Return True
+        If lGains.Values.All(Function(g) g = 0) Then
+            ' Nothing to change: an output elsewhere is the source's copy (the limiter then works on it).
+            Try
+                If pOutputFileName <> pFileName Then File.Copy(pFileName, pOutputFileName, True)
+            Catch ex As Exception
+                pErrors.Add(ex.Message)
+                Return False
+            End Try
+            Return True
+        End If
         If Not File.Exists(pFileName) Then
             pErrors.Add("File not found: " & pFileName)
             Return False
