@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Threading.Tasks
 
 Public Class clsMKVAlbumTags
 
@@ -282,12 +283,12 @@ Public Class clsMKVtagging
             mvalue = ""
         End Try
 
-        'check if any ampersand has been incorrectly escaped, turn it back to ampersand. Not sure why the xml did not contain the ampersand but &amp;
-        Return mvalue.Replace("&amp;", "&")
+        'turn the escaped XML entities back into their characters, ampersand last so it is not decoded twice
+        Return mvalue.Replace("&lt;", "<").Replace("&gt;", ">").Replace("&quot;", """").Replace("&apos;", "'").Replace("&amp;", "&")
 
     End Function
 
-    Private Async Sub RunMKVPropertyEdit(pMKVFileName As String, pXMLFileName As String)
+    Private Sub RunMKVPropertyEdit(pMKVFileName As String, pXMLFileName As String)
         'run the mkvpropedit.exe to edit the tags in an mka file
         '----------------------------------------------------------
         'This will merge the file as for eq if your file is
@@ -312,7 +313,9 @@ Public Class clsMKVtagging
 
 
             Dim objRunMKVMergeWithProgress As New VelsaVo.RunMKVMergeWithProgress
-            Await objRunMKVMergeWithProgress.RunExeAndGetOutputAsync("mkvpropedit.exe", strParam)
+            Task.Run(Async Function()
+                         Await objRunMKVMergeWithProgress.RunExeAndGetOutputAsync("mkvpropedit.exe", strParam)
+                     End Function).GetAwaiter().GetResult()
 
         Catch ex As Exception
             ' Errors are reported through ErrorEvent and are not thrown to the caller.
@@ -323,7 +326,7 @@ Public Class clsMKVtagging
 
     End Sub
 
-    Private Async Sub RunMKVExtract(pMKVFileName As String, pXMLFileName As String)
+    Private Sub RunMKVExtract(pMKVFileName As String, pXMLFileName As String)
         'run the mkvextract.exe to extract the tags of an mka file into an xml file
         '----------------------------------------------------------
 
@@ -334,7 +337,9 @@ Public Class clsMKVtagging
 
         Try
             Dim objRunMKVMergeWithProgress As New VelsaVo.RunMKVMergeWithProgress
-            Await objRunMKVMergeWithProgress.RunExeAndGetOutputAsync("mkvextract.exe", strParam)
+            Task.Run(Async Function()
+                         Await objRunMKVMergeWithProgress.RunExeAndGetOutputAsync("mkvextract.exe", strParam)
+                     End Function).GetAwaiter().GetResult()
         Catch ex As Exception
             RaiseEvent ErrorEvent("Error in RunMKVExtract: " & ex.Message)
         End Try

@@ -273,8 +273,8 @@ Public Class clsMKVtagging
             pValue = ""
         End Try
 
-        ' Only &amp; is turned back into &; other entities stay as written.
-        Return pValue.Replace("&amp;", "&")
+        ' The escaped XML entities are turned back into their characters, ampersand last so it is not decoded twice.
+        Return pValue.Replace("&lt;", "<").Replace("&gt;", ">").Replace("&quot;", """").Replace("&apos;", "'").Replace("&amp;", "&")
     End Function
 
 
