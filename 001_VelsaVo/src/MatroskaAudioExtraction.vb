@@ -52,7 +52,7 @@ Public Class MatroskaAudioExtraction
         New MediaStreamAudioCodecChannelsInfo With {.Codec = "7.1", .CodecChannels = "7.1", .NoOfChannels = 8},
         New MediaStreamAudioCodecChannelsInfo With {.Codec = "5.1", .CodecChannels = "5.1", .NoOfChannels = 6},
         New MediaStreamAudioCodecChannelsInfo With {.Codec = "Quad", .CodecChannels = "Quad", .NoOfChannels = 4},
-        New MediaStreamAudioCodecChannelsInfo With {.Codec = "Stereo", .CodecChannels = "Quad", .NoOfChannels = 2},
+        New MediaStreamAudioCodecChannelsInfo With {.Codec = "Stereo", .CodecChannels = "Stereo", .NoOfChannels = 2},
         New MediaStreamAudioCodecChannelsInfo With {.Codec = "Mono", .CodecChannels = "Mono", .NoOfChannels = 1}
     }
 
@@ -171,6 +171,7 @@ Public Class MatroskaAudioExtraction
         If lSplitAudio Then
             Return Await DoAudioSplitAudioExtraction(lExtractionType, lOutputStreamID)
         Else
+            GetOutputFolder()
             Return Await DoAudioExtractionKeepChapters(lExtractionType, lOutputStreamID,
                                                        _OutputFolder, False)
         End If
