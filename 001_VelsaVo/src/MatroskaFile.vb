@@ -176,7 +176,7 @@ Public Class MatroskaFile
         Dim Artist As String = ""
         Dim Title As String = ""
         Dim Year As String = ""
-        Dim FileName As String = _FileInfo.Name
+        Dim FileName As String = Path.GetFileNameWithoutExtension(_FileInfo.Name)
         Dim Album As String = ""
 
         GetArtistTitleAndYearFromFileFolderName(FileName, Artist, Title, Year, Album)
@@ -186,6 +186,11 @@ Public Class MatroskaFile
 
         GetArtistTitleAndYearFromFileFolderName(FolderName, Artist, Title, Year, Album)
 
+        _Tags("ALBUMARTIST") = Artist
+        _Tags("ARTIST") = Artist
+        _Tags("TITLE") = Title
+        If _Tags("YEAR") = "" Then _Tags("YEAR") = Year
+        If _Tags("ALBUM") = "" Then _Tags("ALBUM") = Album
     End Sub
 
     ''' <summary>
@@ -512,9 +517,9 @@ Public Class MatroskaFile
             Return 6
         ElseIf pChannelInfo.contains("4.0")
             Return 4
-        ElseIf pChannelInfo.contains("2 channels")
+        ElseIf pChannelInfo.contains("2 channels") OrElse pChannelInfo.contains("stereo")
             Return 2
-        ElseIf pChannelInfo.contains("1 channel")
+        ElseIf pChannelInfo.contains("1 channel") OrElse pChannelInfo.contains("mono")
             Return 1
         Else
             Return 0
@@ -528,9 +533,9 @@ Public Class MatroskaFile
             Return "5.1"
         ElseIf pChannelInfo.contains("4.0")
             Return "Quad"
-        ElseIf pChannelInfo.contains("2 channels")
+        ElseIf pChannelInfo.contains("2 channels") OrElse pChannelInfo.contains("stereo")
             Return "Stereo"
-        ElseIf pChannelInfo.contains("1 channel")
+        ElseIf pChannelInfo.contains("1 channel") OrElse pChannelInfo.contains("mono")
             Return "Mono"
         Else
             Return pChannelInfo
@@ -648,7 +653,12 @@ Public Class MatroskaFile
     ''' Removes every tag from the file in place. Chapters are left untouched.
     ''' </summary>
     Public Function ClearTags() As Boolean
-        RunMKVpropedit(_FileName, "--tags", "all:")
+        Try
+            RunMKVpropedit(_FileName, "--tags", "all:")
+        Catch ex As Exception
+            Return False
+        End Try
+        Return True
     End Function
     ''' <summary>
     ''' Chapters and tags are built from this object's state but written into pMKAFileName. The
@@ -749,7 +759,7 @@ Public Class MatroskaFile
             End If
         Catch ex As Exception
             RaiseEvent ErrorEvent("Can Not Delete the temporary Chapter file: " & tmpXMLFileName & " - " & ex.Message.ToString)
-            Return False
+            Return ""
         End Try
 
         Try
@@ -938,13 +948,13 @@ Public Class MatroskaFile
                         Next
 
                         If iNumChap > 1 Then
-                            If Not _Tags.ContainsKey("TOTAL_PARTS") Then
+                            If Not _Tags.ContainsKey("TOTAL_PARTS") OrElse _Tags("TOTAL_PARTS") = "" Then
                                 WriteMatroskaSimpleTag("TOTAL_PARTS", GetInt(_Chapters.Count), oWrite)
                             End If
                         End If
 
                         .WriteLine(" </Tag>")
-                    Else
+                    ElseIf iNumChap <> 1 Then
                         .WriteLine(" <Tag>")
                         .WriteLine("   <Targets>")
                         .WriteLine("     <EditionUID>" & _EditionUID & "</EditionUID>")        '--- this should be unique to all chapter and edition tags
@@ -1074,13 +1084,18 @@ Public Class MatroskaFile
                 pctr.StartInfo = pct.ForMono()
                 pctr.Start()
                 ' Output is drained in the background so mkvpropedit cannot block on a full pipe.
-                ' Failures are reported through ErrorEvent and not rethrown.
+                ' Failures are reported through ErrorEvent and rethrown to the caller.
                 pctr.BeginOutputReadLine()
 
                 pctr.WaitForExit()
+                ' Exit code 1 means warnings only; 2 means an error.
+                If pctr.ExitCode > 1 Then
+                    Throw New Exception("mkvpropedit.exe exited with code " & pctr.ExitCode)
+                End If
             End Using
         Catch ex As Exception
             RaiseEvent ErrorEvent("Error running external program: mkvpropedit.exe " & ex.Message)
+            Throw
         End Try
     End Sub
 
