@@ -552,6 +552,11 @@ Public Class MatroskaHelper
                             If File.Exists(strOutputFile) Then File.Delete(strOutputFile)
                             strOutputFileExt = ".ac3"
                             strCommand = " -c:a copy """ & strOutputFile & """"
+                        Case Else
+                            RaiseEvent ErrorEvent("Error in SplitMKVIntoChaptersAndConvertUsingStream: unsupported audio codec for native output: " & strAudioCodec)
+                            ' Every chapter has the same stream, so the split stops after one report.
+                            _CancelProcess = True
+                            Return False
                     End Select
                 Catch ex As Exception
                     RaiseEvent ErrorEvent("Error in SplitMKVIntoChaptersAndConvertUsingStream: " & ex.Message)

@@ -125,6 +125,13 @@ Public Class AudioJobs2ExtractTests
             Assert.False(lTask.Result)
             Assert.Contains(Messages, Function(m) m.Contains("A FLAC stream cannot be split into Matroska files"))
 
+            ' Native output has no file type for a FLAC stream: one error for the file, not one per chapter.
+            lForm.cboOutputFormat.Text = "Native"
+            lTask = DirectCast(CallPrivate(lForm, "ProcessInputFile", lMkv), Task(Of Boolean))
+            PumpUntil(Function() lTask.IsCompleted)
+            Assert.Single(Messages, Function(m) m.Contains("unsupported audio codec for native output: A_FLAC"))
+            lForm.cboOutputFormat.Text = "MKA"
+
             ' The AC-3 stream is split into one Matroska audio file per chapter, named from the chapter titles.
             lStream = 1
             lTask = DirectCast(CallPrivate(lForm, "ProcessInputFile", lMkv), Task(Of Boolean))
