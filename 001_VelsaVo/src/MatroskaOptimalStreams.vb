@@ -13,11 +13,11 @@ Public Class MatroskaOptimalStreams
         Dim strInputFile As String = pInputFile.FullName
         ' The extension is removed and dots become spaces, so Show.S06E01.mkv gives Show
         ' S06E01.mkv.
-        Dim strOutputFile As String = "X:\TV Series (UHD)\Game of Thrones (2010)\Season 06\" & pInputFile.Name.Replace(pInputFile.Extension, "").Replace(".", " ") & ".mkv"
+        Dim strOutputFile As String = System.IO.Path.Combine(pOutputFile, pInputFile.Name.Replace(pInputFile.Extension, "").Replace(".", " ") & ".mkv")
 
         GetMediaStreamInfo(strInputFile)
-        ' This needs both lists to be assigned. GetMediaStreamInfo swallows any exception, so a
-        ' failure before the assignments leaves them Nothing.
+        ' This needs both lists to be assigned. GetMediaStreamInfo passes on any exception, so
+        ' both lists are set when it returns.
         If _ListOfAudioStreams.Count > 0 Then
             GetBestAudioStream()
         End If
@@ -28,6 +28,7 @@ Public Class MatroskaOptimalStreams
 
 
         Dim strCommand As String = """C:\Program Files\Music Media Helper 8\mkvmerge.exe"" -o """ & strOutputFile & """"
+        Dim strSubtitleTracks As String = ""
 
         ' This first pass only selects tracks. Names, languages and flags are added in the second
         ' pass.
@@ -36,13 +37,15 @@ Public Class MatroskaOptimalStreams
                 Case "Audio"
                     strCommand &= " --audio-tracks " & objStream.StreamNo
                 Case "Subtitle"
-                    strCommand &= " --subtitle-tracks " & objStream.StreamNo
+                    strSubtitleTracks &= If(strSubtitleTracks = "", "", ",") & objStream.StreamNo
                     _BestSubTitlesFound = True
             End Select
         Next
         ' When no subtitle track was selected, all subtitle tracks are dropped.
         If _BestSubTitlesFound = False Then
             strCommand &= " --no-subtitles"
+        Else
+            strCommand &= " --subtitle-tracks " & strSubtitleTracks
         End If
         If _VideoStream IsNot Nothing Then
             strCommand &= " --language " & QuoteArgument(_VideoStream.StreamNo & ":" & _VideoStream.Language)
@@ -74,7 +77,7 @@ Public Class MatroskaOptimalStreams
 
         ' The input file goes after all track options, because mkvmerge applies the options given
         ' before a file name to that file.
-        strCommand &= " """ & strInputFile & """  --title ''"
+        strCommand &= " """ & strInputFile & """  --title """""
 
 
         ProcessInputFileStreams = strCommand
@@ -158,7 +161,7 @@ Public Class MatroskaOptimalStreams
                     objSubtitleStream.Title = DLLMediaInfo.Get_(StreamKind.Text, c, "Title", InfoKind.Text, InfoKind.Name)
                     objSubtitleStream.Language = GetString(DLLMediaInfo.Get_(StreamKind.Text, c, "Language", InfoKind.Text, InfoKind.Name))
                     objSubtitleStream.DefaultStream = GetInt(DLLMediaInfo.Get_(StreamKind.Text, c, "Default", InfoKind.Text, InfoKind.Name))
-                    objSubtitleStream.ForcedStream = GetInt(DLLMediaInfo.Get_(StreamKind.Text, c, "Default", InfoKind.Text, InfoKind.Name))
+                    objSubtitleStream.ForcedStream = GetInt(DLLMediaInfo.Get_(StreamKind.Text, c, "Forced", InfoKind.Text, InfoKind.Name))
                     objSubtitleStream.Priority = 100
                     objSubtitleStreams.Add(objSubtitleStream)
                 Next
@@ -167,7 +170,7 @@ Public Class MatroskaOptimalStreams
 
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Function
     Private Function GetBestAudioStream() As Boolean
