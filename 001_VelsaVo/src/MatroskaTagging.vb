@@ -25,7 +25,7 @@ Public Class MatroskaTagging
         Dim objFileInfo As New FileInfo(pMediaFileFullName)
 
         '* The .xml is COMPLETELY different format from the .json.
-        Dim strXMLTagsFileName As String = Path.Combine(objFileInfo.Directory.FullName, objFileInfo.Name.Replace(objFileInfo.Extension.ToLower, ".xml"))
+        Dim strXMLTagsFileName As String = Path.Combine(objFileInfo.Directory.FullName, Path.ChangeExtension(objFileInfo.Name, ".xml"))
 
         '* For now, just use an XML file
 
@@ -110,7 +110,7 @@ Public Class MatroskaTagging
 
 
         '* The .xml is COMPLETELY different format from the .json.
-        Dim strXMLTagsFileName As String = Path.Combine(pMediaFile.Directory.FullName, pMediaFile.Name.Replace(pMediaFile.Extension.ToLower, ".xml"))
+        Dim strXMLTagsFileName As String = Path.Combine(pMediaFile.Directory.FullName, Path.ChangeExtension(pMediaFile.Name, ".xml"))
 
         '* These things specify if we create chapter tags for every chapter or just one overall chapter tag.
         Dim intChapterCount As Integer = GetInt(pTags.Chapters.Count)
@@ -202,7 +202,7 @@ Public Class MatroskaTagging
 
                     '* Write the chapter tags
                     Dim i As Integer = 1
-                    If intChapterCount > 0 Then
+                    If intChapterCount > 1 Then
 
                         For Each cht In pTags.Chapters
                             .WriteLine(" <Tag>")
@@ -380,9 +380,9 @@ Public Class MatroskaTagging
                         ' hit. One line can therefore set more than one property; a DiscSubTitle
                         ' line also matches Disc.
                         If ffprobeLine.StartsWith(tagName, StringComparison.OrdinalIgnoreCase) Then
-                            ' Only the text between the first and second colon is kept: "Title :
-                            ' Part 1: Intro" gives "Part 1".
-                            Dim spos As String() = ffprobeLine.Split(":")
+                            ' All the text after the first colon is kept: "Title :
+                            ' Part 1: Intro" gives "Part 1: Intro".
+                            Dim spos As String() = ffprobeLine.Split({":"c}, 2)
 
                             If (spos.Length > 1) Then
                                 tagValue = spos(1).Trim()
@@ -483,8 +483,8 @@ Public Class MatroskaTagging
                         '* EG [MUSICBRAINZ_ARTISTID].
                         '* Store the tag value for the appropriate meta-field, when met.
                         If ffprobeLine.StartsWith(chapterMetaField, StringComparison.OrdinalIgnoreCase) Then
-                            '* Split the line on a :
-                            Dim spos As String() = ffprobeLine.Split(":")
+                            '* Split the line on the first :
+                            Dim spos As String() = ffprobeLine.Split({":"c}, 2)
 
                             If (spos.Length > 1) Then
                                 chapterTagValue = spos(1).Trim()
