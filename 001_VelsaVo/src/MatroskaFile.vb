@@ -1086,6 +1086,7 @@ Public Class MatroskaFile
                 ' Output is drained in the background so mkvpropedit cannot block on a full pipe.
                 ' Failures are reported through ErrorEvent and rethrown to the caller.
                 pctr.BeginOutputReadLine()
+                pctr.BeginErrorReadLine()
 
                 pctr.WaitForExit()
                 ' Exit code 1 means warnings only; 2 means an error.

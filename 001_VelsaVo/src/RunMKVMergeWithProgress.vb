@@ -46,6 +46,7 @@ Public Class RunMKVMergeWithProgress
                 ' kill.
                 _CurrentProcess = process
                 process.BeginOutputReadLine()
+                process.BeginErrorReadLine()
                 process.WaitForExit()
                 RemoveHandler process.OutputDataReceived, AddressOf OnDataReceived
 
@@ -53,7 +54,7 @@ Public Class RunMKVMergeWithProgress
                 ' it.
                 _CurrentProcess = Nothing
             End Using
-            Return True
+            Return Not _CancelProcess
         Catch ex As Exception
             RaiseEvent ErrorEvent("Error running external program: " & ex.Message)
         End Try
@@ -85,25 +86,22 @@ Public Class RunMKVMergeWithProgress
         Dim pExeName As String = """" & System.IO.Path.Combine(AppContext.BaseDirectory, "mkvextract.exe") & """"
         ' LongRunning gives the blocking WaitForExit its own thread instead of holding a pool
         ' thread for the whole job.
-        Dim t As New Task(Sub() RunExeBGAndGetOutput(pExeName, pCommandLineArgs), TaskCreationOptions.LongRunning Or TaskCreationOptions.PreferFairness)
+        Dim t As New Task(Of Boolean)(Function() RunExeBGAndGetOutput(pExeName, pCommandLineArgs), TaskCreationOptions.LongRunning Or TaskCreationOptions.PreferFairness)
         t.Start()
-        Await t
-        Return True
+        Return Await t
     End Function
     Public Async Function RunRunMKVMergeAndGetOutputAsync(pCommandLineArgs As String) As Task(Of Boolean)
         Dim pExeName As String = """" & System.IO.Path.Combine(AppContext.BaseDirectory, "mkvmerge.exe") & """"
         ' mkvmerge runs with "--priority highest" ahead of the caller's arguments.
-        Dim t As New Task(Sub() RunExeBGAndGetOutput(pExeName, "--priority highest " & pCommandLineArgs), TaskCreationOptions.LongRunning Or TaskCreationOptions.PreferFairness)
+        Dim t As New Task(Of Boolean)(Function() RunExeBGAndGetOutput(pExeName, "--priority highest " & pCommandLineArgs), TaskCreationOptions.LongRunning Or TaskCreationOptions.PreferFairness)
         t.Start()
-        Await t
-        Return True
+        Return Await t
     End Function
     Public Async Function RunMKVMergeAsync(pCommandLineArgs As String) As Task(Of Boolean)
         Dim pExeName As String = """" & System.IO.Path.Combine(AppContext.BaseDirectory, "mkvmerge.exe") & """"
-        Dim t As New Task(Sub() RunExeBGAndGetOutput(pExeName, "--priority highest " & pCommandLineArgs), TaskCreationOptions.LongRunning Or TaskCreationOptions.PreferFairness)
+        Dim t As New Task(Of Boolean)(Function() RunExeBGAndGetOutput(pExeName, "--priority highest " & pCommandLineArgs), TaskCreationOptions.LongRunning Or TaskCreationOptions.PreferFairness)
         t.Start()
-        Await t
-        Return True
+        Return Await t
     End Function
     Public Async Function RunExeAndGetOutputAsync(pExeName As String, pCommandLineArgs As String) As Task(Of Boolean)
         Dim pExePathAndName As String = """" & System.IO.Path.Combine(AppContext.BaseDirectory, pExeName) & """"
@@ -121,10 +119,19 @@ Public Class RunMKVMergeWithProgress
                 process.StartInfo = oProcessStartInfo.ForMono()
                 process.Start()
                 process.BeginOutputReadLine()
+                process.BeginErrorReadLine()
 
                 ' A cancelled token makes this throw, so the catch below raises ErrorEvent and
                 ' returns False.
-                Await process.WaitForExitAsync(_CancellationTokenSource.Token)
+                Try
+                    Await process.WaitForExitAsync(_CancellationTokenSource.Token)
+                Catch ex As OperationCanceledException
+                    Try
+                        process.Kill()
+                    Catch
+                    End Try
+                    Throw
+                End Try
 
                 RemoveHandler process.OutputDataReceived, AddressOf OnDataReceived
             End Using

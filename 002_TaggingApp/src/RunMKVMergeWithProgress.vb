@@ -31,6 +31,7 @@ Public Class RunMKVMergeWithProgress
             Using exeProcess As New Diagnostics.Process
                 exeProcess.StartInfo = processStartInfo
                 exeProcess.Start()
+                exeProcess.BeginErrorReadLine()
 
                 While Not exeProcess.HasExited
                     Dim sLine As String = exeProcess.StandardOutput.ReadLine()
@@ -50,9 +51,9 @@ Public Class RunMKVMergeWithProgress
                 End While
             End Using
 
-            ' True also after a cancel or a failing exit code. False only when an exception is
+            ' True also after a failing exit code. False after a cancel or when an exception is
             ' thrown, such as when the program cannot start.
-            RunExeBGAndGetOutput = True
+            RunExeBGAndGetOutput = Not _CancelProcess
         Catch ex As Exception
             RunExeBGAndGetOutput = False
         End Try
@@ -63,7 +64,7 @@ Public Class RunMKVMergeWithProgress
     End Sub
 
     ''' <summary>
-    ''' Always returns True. ProgressChanged is raised on the worker thread, so UI handlers must
+    ''' Returns False after a cancel or when the program cannot start. ProgressChanged is raised on the worker thread, so UI handlers must
     ''' marshal to the UI thread.
     ''' </summary>
     Public Async Function RunExeBGAndGetOutputAsync(pExePathAndName As String, pCommandLineArgs As String) As Task(Of Boolean)
@@ -71,14 +72,13 @@ Public Class RunMKVMergeWithProgress
         ' Prevent mKV Merge from using 2 threads on Mono-Core CPUs
         If pExePathAndName.ToLower.Contains("mkvmerge.exe") Then pCommandLineArgs = "--priority highest " & pCommandLineArgs
         ' LongRunning because the polling loop holds its thread for the whole run.
-        Dim myTask = New Task(
-                Sub()
-                    Me.RunExeBGAndGetOutput(pExePathAndName, pCommandLineArgs)
-                End Sub,
+        Dim myTask = New Task(Of Boolean)(
+                Function()
+                    Return Me.RunExeBGAndGetOutput(pExePathAndName, pCommandLineArgs)
+                End Function,
                     TaskCreationOptions.LongRunning Or TaskCreationOptions.PreferFairness)
         myTask.Start()
-        Await myTask
-        Return True
+        Return Await myTask
 
     End Function
 
