@@ -78,7 +78,7 @@ Public Class clsFileConversions
             oRow.Item("Disc") = .Disc
             oRow.Item("DiscCount") = .DiscCount
             oRow.Item("DiscSubTitle") = .DiscSubTitle
-            oRow.Item("Track") = .Remixed
+            oRow.Item("Remixed") = .Remixed
             oRow.Item("MUSICBRAINZ_ArtistID") = .MUSICBRAINZ_ARTISTID
             oRow.Item("MUSICBRAINZ_AlbumArtistID") = .MUSICBRAINZ_ALBUMARTISTID
             oRow.Item("MUSICBRAINZ_AlbumID") = .MUSICBRAINZ_ALBUMID
@@ -114,7 +114,7 @@ Public Class clsFileConversions
 
             Select Case pOutputMode
                 Case "FLAC"
-                    vOutputFileName = vFullFileName.Replace(vExt, ".flac")
+                    vOutputFileName = ChangeExtension(vFullFileName, ".flac")
                     If pFLACCompressionLevel = 5 Then
                         ' Only Matroska sources pick a track with -map 0:a:N. For other containers
                         ' FFmpeg chooses the audio stream itself, so the bit depth below is read
@@ -159,7 +159,7 @@ Public Class clsFileConversions
                         vMediaOptions = vMediaOptions.Replace("[BITS]", "")
                     End If
                 Case "M4A", "MP4"
-                    vOutputFileName = vFullFileName.Replace(vExt, ".mp4")
+                    vOutputFileName = ChangeExtension(vFullFileName, ".mp4")
                     vMediaOptions = $"-i ""{vFullFileName}"" -map 0:a:{vSelectedTrack} -c:a copy -strict -2 -map_chapters -1 ""{vOutputFileName}"""
                     ' PCM cannot be stream-copied into MP4 here, so it is encoded to FLAC instead.
                     ' -strict -2 allows FFmpeg's experimental codecs, and -map_chapters -1 drops
@@ -168,7 +168,7 @@ Public Class clsFileConversions
                         vMediaOptions = vMediaOptions.Replace("-c:a copy", "-acodec flac")
                     End If
                 Case "WAV"
-                    vOutputFileName = vFullFileName.Replace(vExt, ".wav")
+                    vOutputFileName = ChangeExtension(vFullFileName, ".wav")
                     Dim vFirstStreamBitDepth As String = ""
 
                     If vExt = ".mkv" Or vExt = ".mka" Then
@@ -200,14 +200,14 @@ Public Class clsFileConversions
                         End If
                     End If
                 Case "MKA"
-                    vOutputFileName = vFullFileName.Replace(vExt, ".mka")
+                    vOutputFileName = ChangeExtension(vFullFileName, ".mka")
                     vMediaOptions = $"-i ""{vFullFileName}"" -map 0:a:{vSelectedTrack} -c:a copy ""{vOutputFileName}"""
                 Case "MKV"
-                    vOutputFileName = vFullFileName.Replace(vExt, ".mkv")
+                    vOutputFileName = ChangeExtension(vFullFileName, ".mkv")
                     vMediaOptions = $"-i ""{vFullFileName}"" -map 0:a:{vSelectedTrack} -c:a copy ""{vOutputFileName}"""
 
                 Case "MLP", "MLP no split"
-                    vOutputFileName = vFullFileName.Replace(vExt, ".mlp")
+                    vOutputFileName = ChangeExtension(vFullFileName, ".mlp")
                     Dim vAudioCodec As String = ""
                     Dim vAudioFormat As String = GetMediaAudioCodec(vFullFileName, pFile.SelectedStream, vAudioCodec)
                     If vAudioCodec = "A_TRUEHD" Then
@@ -226,7 +226,7 @@ Public Class clsFileConversions
                         ' MP4Box numbers tracks from 1 while SelectedStream counts from 0, so
                         ' stream 0 is passed as track 1. The output is given as a bare file name
                         ' next to the folder passed to the runner, not as a full path.
-                        vMediaOptions = $"-raw {pFile.SelectedStream + 1}:output=""{oSourceFileInfo.Name.Replace(vExt, ".mlp")}"" ""{vFullFileName}"""
+                        vMediaOptions = $"-raw {pFile.SelectedStream + 1}:output=""{ChangeExtension(oSourceFileInfo.Name, ".mlp")}"" ""{vFullFileName}"""
                     Else
                         vMediaOptions = $"-i ""{vFullFileName}"" -map 0:a:{vSelectedTrack} -strict -2 ""{vOutputFileName}"""
                     End If
@@ -234,7 +234,7 @@ Public Class clsFileConversions
                     Dim vAudioCodec As String = ""
                     Dim vAudioFormat As String = GetMediaAudioCodec(vFullFileName, pFile.SelectedStream, vAudioCodec)
                     If vAudioCodec = "A_TRUEHD" Then
-                        vOutputFileName = vFullFileName.Replace(vExt, ".truehd")
+                        vOutputFileName = ChangeExtension(vFullFileName, ".truehd")
                         If vExt = ".mkv" Or vExt = ".mka" Then
                             vUsingTracksOption = True
                             vMediaOptions = $"""{vFullFileName}"" tracks ""{pFile.SelectedStream}:{vOutputFileName}"""
@@ -243,26 +243,34 @@ Public Class clsFileConversions
                         End If
                     ElseIf vAudioCodec = "mlpa" Then
                         If vExt = ".m4a" Or vExt = ".mp4" Then
-                            vOutputFileName = vFullFileName.Replace(vExt, ".mlp")
+                            vOutputFileName = ChangeExtension(vFullFileName, ".mlp")
                             vIsUsingMP4Box = True
-                            vMediaOptions = $"-raw {pFile.SelectedStream + 1}:output=""{oSourceFileInfo.Name.Replace(vExt, ".mlp")}"" ""{vFullFileName}"""
+                            vMediaOptions = $"-raw {pFile.SelectedStream + 1}:output=""{ChangeExtension(oSourceFileInfo.Name, ".mlp")}"" ""{vFullFileName}"""
 
                         End If
                     ElseIf vAudioCodec = "A_DTS" Then
-                        vOutputFileName = vFullFileName.Replace(vExt, ".dts")
+                        vOutputFileName = ChangeExtension(vFullFileName, ".dts")
                         vMediaOptions = $"-i ""{vFullFileName}"" -map 0:a:{vSelectedTrack} -c:a copy ""{vOutputFileName}"""
                     ElseIf vAudioCodec = "ec-3" Then
-                        vOutputFileName = vFullFileName.Replace(vExt, ".eac3")
+                        vOutputFileName = ChangeExtension(vFullFileName, ".eac3")
                         vMediaOptions = $"-i ""{vFullFileName}"" -map 0:a:{vSelectedTrack} -c:a copy ""{vOutputFileName}"""
                     ElseIf vAudioCodec = "A_AC3" Then
-                        vOutputFileName = vFullFileName.Replace(vExt, ".ac3")
+                        vOutputFileName = ChangeExtension(vFullFileName, ".ac3")
                         vMediaOptions = $"-i ""{vFullFileName}"" -map 0:a:{vSelectedTrack} -c:a copy ""{vOutputFileName}"""
+                    End If
+                    If vMediaOptions = "" Then
+                        RaiseEvent ErrorEvent("Unsupported audio stream for native extraction: " & vFullFileName)
+                        Return True
                     End If
             End Select
 
             ' FFmpeg is run without -y and would stop to ask about overwriting, so any old output
             ' is deleted first. If the delete fails, the error is reported and the conversion
             ' still runs.
+            If String.Equals(vOutputFileName, vFullFileName, StringComparison.OrdinalIgnoreCase) Then
+                RaiseEvent ErrorEvent("Output file would replace the source file: " & vFullFileName)
+                Return True
+            End If
             Try
                 If File.Exists(vOutputFileName) Then
                     File.Delete(vOutputFileName)

@@ -63,7 +63,8 @@ Public Class AudioJobs2ExtractTests
     <Fact>
     Public Sub T25_ConvertsWholeFilesToAnotherFormat()
         Dim lFolder = NewFolder("t25")
-        Dim lFiles = {MakeAudio(Path.Combine(lFolder, "one.flac"), "5.1", 6, 2), MakeAudio(Path.Combine(lFolder, "two.flac"), "stereo", 2, 2)}
+        ' An upper-case extension too: the source stays and its output gets the new extension.
+        Dim lFiles = {MakeAudio(Path.Combine(lFolder, "one.flac"), "5.1", 6, 2), MakeAudio(Path.Combine(lFolder, "two.flac"), "stereo", 2, 2), MakeAudio(Path.Combine(lFolder, "Three.FLAC"), "stereo", 2, 2)}
         Using lForm = ShowForm(New frmConvertMKVtoFLAC)
             lForm.cboOutputFormat.Text = "WAV"
             ' As the open-file button does before it converts several files.
@@ -71,11 +72,13 @@ Public Class AudioJobs2ExtractTests
             Dim lTask = DirectCast(CallPrivate(lForm, "ProcessMultipleFileConversions", CObj(lFiles)), Task(Of Boolean))
             PumpUntil(Function() lTask.IsCompleted)
             Assert.True(lTask.Result)
-            Assert.Equal({"one.wav", "two.wav"}, DirectCast(GetPrivate(lForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Original"))).OrderBy(Function(n) n).ToArray)
+            Assert.Equal({"one.wav", "Three.wav", "two.wav"}, DirectCast(GetPrivate(lForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Original"))).OrderBy(Function(n) n).ToArray)
             lForm.Close()
         End Using
         Assert.Equal("48000 6 5.1 2", Probe(Path.Combine(lFolder, "one.wav")))
         Assert.Equal("48000 2 unknown 2", Probe(Path.Combine(lFolder, "two.wav")))
+        Assert.Equal("48000 2 unknown 2", Probe(Path.Combine(lFolder, "Three.wav")))
+        Assert.True(File.Exists(Path.Combine(lFolder, "Three.FLAC")))
     End Sub
 
     <Fact>
