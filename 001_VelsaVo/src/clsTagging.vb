@@ -38,7 +38,7 @@ Public Class clsTagging
               TrackTags.AlbumArtist = GetString(tagFile.Tag.AlbumArtists(0))
             End If
             If tagFile.Tag.Year <= 0 Then
-              TrackTags.Year = GetString(tagFile.Tag.Year)
+              TrackTags.Year = ""
             End If
             If tagFile.Tag.Comment IsNot Nothing Then
               TrackTags.Comment = GetString(tagFile.Tag.Comment)
@@ -156,7 +156,9 @@ Public Class clsTagging
         Dim binData As Byte() = pPict.Data.Data
         Using mStream As New System.IO.MemoryStream
           mStream.Write(binData, 0, Convert.ToInt32(binData.Length))
-          mImg = System.Drawing.Image.FromStream(mStream)
+          Using tmpImg As System.Drawing.Image = System.Drawing.Image.FromStream(mStream)
+            mImg = New System.Drawing.Bitmap(tmpImg)
+          End Using
         End Using
       End If
     Catch ex As Exception

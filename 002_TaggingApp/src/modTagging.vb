@@ -154,7 +154,9 @@ Module modTagging
                 Dim lByteArray As Byte() = pPict.Data.Data
                 Using strm As MemoryStream = New MemoryStream()
                     strm.Write(lByteArray, 0, Convert.ToInt32(lByteArray.Length))
-                    lAlbumArt = System.Drawing.Image.FromStream(strm)
+                    Using lImage As System.Drawing.Image = System.Drawing.Image.FromStream(strm)
+                        lAlbumArt = New System.Drawing.Bitmap(lImage)
+                    End Using
                 End Using
             End If
         Catch ex As Exception
