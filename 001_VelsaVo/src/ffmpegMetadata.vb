@@ -126,6 +126,11 @@ Public Class ffmpegMetadata
                 ' one bad line does not drop the stream.
                 Try
                     Select Case property1.tag
+                        Case "codec_type"
+                            If property1.value <> "audio" Then
+                                isAudioStream = False
+                                currentStream = Nothing
+                            End If
                         Case "index"
                             currentStream.Index = GetInt(property1.value)
                         Case "codec_name"
@@ -133,7 +138,7 @@ Public Class ffmpegMetadata
                         Case "sample_rate"
                             currentStream.SamplingRate = GetInt(property1.value)
                         Case "sample_fmt"
-                            currentStream.SamplingRate = GetGetDitDepth(property1.value)
+                            currentStream.Bitdepth = GetGetDitDepth(property1.value)
                         Case "channels"
                             currentStream.Channels = GetInt(property1.value)
                         Case "channel_layout"
@@ -215,6 +220,8 @@ Public Class ffmpegMetadata
                     translatedChannelName = "Lb"
                 ElseIf chn = "BR" Then
                     translatedChannelName = "Rb"
+                Else
+                    translatedChannelName = chn
                 End If
             ElseIf chn.StartsWith("T") Then
                 translatedChannelName = "T" & chn.Substring(1).ToLower()
