@@ -273,8 +273,8 @@ Partial Public Module modUtils
                 pAlbumName = strAlbum.Replace(MatchResults.Item(0).ToString, "").Trim
             Else
                 MatchResults = Regex.Matches(strAlbum, "\[[0-9]{4}\]") 'will look for 4 consecutive digits between square brackets e.g. [2019]
-                ' With no [yyyy] either, Item(0) throws. pYear is cleared here, and the Item(0)
-                ' below throws into the outer Catch, so pAlbumName keeps its value.
+                ' With no [yyyy] either, pYear and pAlbumName keep the caller's values.
+                If MatchResults.Count = 0 Then Exit Sub
                 Try
                     pYear = GetString(MatchResults.Item(0)).Substring(1, 4)
                 Catch
