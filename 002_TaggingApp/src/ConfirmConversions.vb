@@ -65,7 +65,7 @@ Partial Public Class frmConvertMKVtoFLAC
                                 XtraMessageBox.Show("MMH cannot convert input files to same Output type", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 Exit Sub
                             End If
-                            If _InputFileExtension.ToLower.Contains(".mlp") And Not (_OutputMode.ToLower = "mkv" Or _OutputMode.ToLower = "mka" Or _OutputMode.ToLower = ".m4a" Or _OutputMode.ToLower = ".mp4") Then
+                            If _InputFileExtension.ToLower.Contains(".mlp") And Not (_OutputMode.ToLower = "mkv" Or _OutputMode.ToLower = "mka" Or _OutputMode.ToLower = "m4a" Or _OutputMode.ToLower = "mp4") Then
                                 XtraMessageBox.Show("MMH can only convert .mlp files to mkv, mka, m4a or mp4", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 Exit Sub
                             Else
@@ -98,7 +98,9 @@ Partial Public Class frmConvertMKVtoFLAC
 
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show("Error in gridControl1_DragDrop: " & ex.Message)
+            EnableDisableControls()
+            btnStop.Enabled = False
         End Try
     End Sub
 

@@ -45,7 +45,7 @@ Partial Public Class frmConvertMKVtoFLAC
                     XtraMessageBox.Show("MMH cannot convert .m4a files to mkv", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 End If
-                If (_InputFileExtension.ToLower.Contains(".mlp") And (_OutputMode.ToLower <> ".mkv" And _OutputMode.ToLower <> ".mka" And _OutputMode.ToLower <> ".m4a" And _OutputMode.ToLower <> ".mp4")) Then
+                If (_InputFileExtension.ToLower.Contains(".mlp") And (_OutputMode.ToLower <> "mkv" And _OutputMode.ToLower <> "mka" And _OutputMode.ToLower <> "m4a" And _OutputMode.ToLower <> "mp4")) Then
                     XtraMessageBox.Show("MMH can only convert .mlp files to mkv, mka, m4a or mp4", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 End If
@@ -72,7 +72,7 @@ Partial Public Class frmConvertMKVtoFLAC
                                 XtraMessageBox.Show("MMH cannot convert input files to same Output type", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 Exit Sub
                             End If
-                            If (_InputFileExtension.ToLower.Contains(".mlp") And (_OutputMode.ToLower <> ".mkv" And _OutputMode.ToLower <> ".mka" And _OutputMode.ToLower <> ".m4a" And _OutputMode.ToLower <> ".mp4")) Then
+                            If (_InputFileExtension.ToLower.Contains(".mlp") And (_OutputMode.ToLower <> "mkv" And _OutputMode.ToLower <> "mka" And _OutputMode.ToLower <> "m4a" And _OutputMode.ToLower <> "mp4")) Then
                                 XtraMessageBox.Show("MMH can only convert .mlp files to mkv, mka, m4a or mp4", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                 Exit Sub
                             End If
