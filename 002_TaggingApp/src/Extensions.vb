@@ -115,16 +115,6 @@ Module Extensions
                 Dim BytesRead As Long = 0
                 ' A zero-length source skips the loop, and the callback is never called.
                 Do While BytesRead < sourceLength
-                    ' For example, 512 KiB copied of 2 MiB gives 25. The callback receives the
-                    ' previously stored value, so the first call passes 0.
-                    percentage = (BytesRead / fileSize) * 100
-
-                    ' report progress if this is a new percent value
-                    If percentage <> lastPercentage Then
-                        progressCallback(lastPercentage)
-                        lastPercentage = percentage
-                    End If
-
                     totalRead = source.Read(If(BufferOneActive, Buffer1, Buffer2), 0, 1048576)
                     ' A source that ends earlier than its starting length stops the copy here.
                     If totalRead = 0 Then Exit Do
@@ -132,6 +122,16 @@ Module Extensions
                     writeTask = target.WriteAsync(If(BufferOneActive, Buffer1, Buffer2), 0, totalRead)
                     BufferOneActive = Not BufferOneActive
                     BytesRead += totalRead
+
+                    ' For example, 512 KiB copied of 2 MiB gives 25. The last chunk of a full
+                    ' copy gives 100.
+                    percentage = (BytesRead / fileSize) * 100
+
+                    ' report progress if this is a new percent value
+                    If percentage <> lastPercentage Then
+                        progressCallback(percentage)
+                        lastPercentage = percentage
+                    End If
                 Loop
 
                 ' The last write must finish before the streams are disposed.
