@@ -70,7 +70,7 @@ Public Class GridHelper
                 dr.ClearErrors()
             Else
                 Dim foundRow As Integer = CInt((dict.Item(pFieldValue).ToString))
-                _GridView.GetDataRow(foundRow).SetColumnError(1, "Duplicate")
+                CType(pRows(foundRow), DataRow).SetColumnError(1, "Duplicate")
                 pFoundErrors.Add(pFieldValue)
                 dr.SetColumnError(1, "Duplicate")
             End If
@@ -84,7 +84,7 @@ Public Class GridHelper
 
 
     Public Sub ShowTagEditDialog(ByVal pRow As DataRow, ByVal pFieldsToHide As List(Of String), ByVal pUseArtistInFileName As Boolean, ByVal pForm As Object)
-        Dim frmTagEdit = New frmTagMultiEdit
+        Using frmTagEdit = New frmTagMultiEdit
         'Hide readonly columns i.e. Original and NewName
         frmTagEdit.FieldsToHide = pFieldsToHide
         'Load edit controls from grid
@@ -116,6 +116,7 @@ Public Class GridHelper
                 End Try
             End If
         End If
+        End Using
     End Sub
 
 
@@ -148,7 +149,7 @@ Public Class GridHelper
                 If col.OptionsColumn.ReadOnly Then lHiddenFields.Add(col.FieldName)
             Next
 
-            Dim frmTagEdit = New frmTagMultiEdit
+            Using frmTagEdit = New frmTagMultiEdit
             frmTagEdit.FieldsToHide = lHiddenFields
             frmTagEdit.NumericFields = New List(Of String) From {
                 "Disc",
@@ -193,6 +194,7 @@ Public Class GridHelper
                     _GridView.EndUpdate()
                 End Try
             End If
+            End Using
         Catch ex As Exception
             ' Errors from loading the dialog or applying the edits both end here. The inner
             ' Finally has already ended the grid update.
@@ -327,7 +329,7 @@ Public Class GridHelper
             End If
 
         Catch exc As Exception
-            'Do Nothing 4 now
+            XtraMessageBox.Show("Error applying the selected release: " + Chr(13) + Chr(10) + exc.Message.ToString)
         End Try
     End Sub
 
