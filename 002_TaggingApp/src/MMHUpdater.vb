@@ -171,7 +171,7 @@ Public Class MMHUpdater
                 Await Task.Delay(100)
                 LatestBetaVersionNumber = _LatestVersionFromWeb
                 LatestBetaVersionNumber = LatestBetaVersionNumber.Replace("Version", String.Empty).Trim
-                LatestBetaVersionSingle = GetNumericVersionNo(LatestBetaVersionNumber, VersionNo)
+                If LatestBetaVersionNumber <> String.Empty Then LatestBetaVersionSingle = GetNumericVersionNo(LatestBetaVersionNumber, VersionNo)
                 FileNameBeta = "MMHUpdate-" & VersionNo & ".zip"
                 If LatestBetaVersionSingle > DisplayedVersionNo Then
                     UpdateAvailable = True

@@ -113,6 +113,9 @@ Public Class LauncherMenuTests
         ' Opted in to betas, "9.1.1 Beta 2" comes after 9.1.0 and before 9.1.1.
         Assert.Equal("Version: 9.1.0 (Update Available: 9.1.1 Beta 2)", Await CheckedLabel("9.1.0", True))
         Assert.Equal("Version: 9.1.1", Await CheckedLabel("9.1.1", True))
+        ' The beta list out of reach, the served release still counts.
+        gURLtoBetaVersionFiles = StoppedService & "mmh/MMHBetaVersions.txt"
+        Assert.Equal("Version: 9.0.0 (Update Available: 9.1.0)", Await CheckedLabel("9.0.0", True))
     End Function
 
     <Fact>
