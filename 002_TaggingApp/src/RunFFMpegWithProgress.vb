@@ -110,7 +110,6 @@ Public Class RunFFMpegWithProgress
         Try
             'When waiting for input the last line is missed and error events are not used 
             'so subsequent progress events will have the latest data starting those events that 'appear to be lagging behind.
-            sender.BeginOutputReadLine()
 
             ' Nothing marks the end of the stream.
             If Not e.Data Is Nothing Then
@@ -190,7 +189,7 @@ Public Class RunFFMpegWithProgress
                 iMins = ArrayTime(1)
                 dSecs = ArrayTime(2)
                 '00:99:81.28 
-                GetMilliSecondsFromHHMMSSmsm = CLng(iHours * 3600 + iMins * 60 + dSecs) * 1000
+                GetMilliSecondsFromHHMMSSmsm = CLng((iHours * 3600 + iMins * 60 + dSecs) * 1000)
             End If
         Catch ex As Exception
             ' Reached when a part cannot be converted to a number.
