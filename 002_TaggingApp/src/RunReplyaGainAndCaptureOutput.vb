@@ -98,6 +98,7 @@ Class RunReplyaGainAndCaptureOutput
                         If Not oReplayGainFileInfo Is Nothing Then  'Ignore LoudnessRange: and myFileTitle:
                             If bDataCollected Then
                                 aFiles.Add(oReplayGainFileInfo)
+                                bDataCollected = False
                             End If
                         End If
                     Catch ex As Exception
