@@ -21,6 +21,8 @@ Public Class SilentChannelChecker
     End Property
 
     Private Sub RunExeAndGetOutput(pFileName As String)
+        _sPeak = ""
+        _sRMS = ""
         Try
             Using mProcess As New System.Diagnostics.Process()
                 With mProcess
@@ -85,7 +87,7 @@ Public Class SilentChannelChecker
         Try
             sOutput = _sRMS.Replace("    ", "|").Replace("   ", "|")
             sa = sOutput.Split("|")
-            iChannels = sa.Count
+            iChannels = sa.Count - 2
 
             For ix = 1 To iChannels
                 ' Index ix + 1 skips the label and the column after it. "-inf" fails to convert

@@ -148,11 +148,11 @@ Public Class AudioJobs2BatchToolsTests
         Dim lChecker As New SilentChannelChecker
         Assert.True(lChecker.GetAudioFileStats(MakeAudio(Path.Combine(lFolder, "quad.flac"), "quad", 4, 2, pSilent:={0, 3})).Result)
         Assert.Equal("1 4", lChecker.SilentChannels.Trim)
-        Assert.True(lChecker.GetAudioFileStats(MakeAudio(Path.Combine(lFolder, "loud.flac"), "5.1", 6, 2)).Result)
-        Assert.Equal("", lChecker.SilentChannels)
-        ' A file sox cannot read reports no silent channel.
+        ' A file sox cannot read reports no silent channel, not those of the file before.
         File.WriteAllText(Path.Combine(lFolder, "broken.flac"), "not audio")
         Assert.True(lChecker.GetAudioFileStats(Path.Combine(lFolder, "broken.flac")).Result)
+        Assert.Equal("", lChecker.SilentChannels)
+        Assert.True(lChecker.GetAudioFileStats(MakeAudio(Path.Combine(lFolder, "loud.flac"), "5.1", 6, 2)).Result)
         Assert.Equal("", lChecker.SilentChannels)
     End Sub
 
