@@ -113,10 +113,11 @@ Public Class UpdateAvailableDialog
         Dim lListbox = TryCast(sender, ListBoxControl)
         If lListbox.SelectedValue.ToString.StartsWith("https://") Then
             Dim strURLString As String = lListbox.SelectedValue.ToString.Trim
-            Dim lProcess As New Process
-            lProcess.StartInfo.UseShellExecute = True
-            lProcess.StartInfo.FileName = strURLString
-            lProcess.Start()
+            Using lProcess As New Process
+                lProcess.StartInfo.UseShellExecute = True
+                lProcess.StartInfo.FileName = strURLString
+                lProcess.Start()
+            End Using
         End If
     End Sub
 
