@@ -23,6 +23,8 @@ Public Class XtraReporMusicVideos
         Try
             Dim Poster = modUtils.GetString(GetCurrentColumnValue("Poster"))
             Dim PosterSize = modUtils.GetString(GetCurrentColumnValue("PosterSize"))
+            XrPictureBox1.ImageUrl = ""
+            XrPictureBox1.Borders = DevExpress.XtraPrinting.BorderSide.None
             If Poster <> "" Then
                 ' The image path is set before the size is parsed, so a malformed PosterSize still
                 ' leaves the poster shown.
