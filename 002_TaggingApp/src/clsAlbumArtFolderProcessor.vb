@@ -65,24 +65,27 @@ Public Class clsAlbumArtFolderProcessor
                 ' Files are taken in name order, and the first file with a front cover supplies
                 ' folder.jpg. The embedded image is re-encoded as JPEG whatever its stored format.
                 For Each fi As System.IO.FileInfo In pDirectory.GetFiles("*.*").OrderBy(Function(x) x.Name)
-                    If Me.mSupportedsForTagging.Contains(fi.Extension.Trim.ToLower) Then
-                        Using tagFile As TagLib.File = TagLib.File.Create(fi.FullName)
-                            If tagFile.Tag.Pictures.Count > 0 Then
-                                For i As Integer = 0 To tagFile.Tag.Pictures.Count - 1
-                                    If tagFile.Tag.Pictures(i).Type = TagLib.PictureType.FrontCover Then
-                                        Using ms As New MemoryStream(tagFile.Tag.Pictures(i).Data.Data)
-                                            Using bmp As Image = Image.FromStream(ms)
-                                                bmp.Save(Path.Combine(_CurrentFolderPath, "folder.jpg"), System.Drawing.Imaging.ImageFormat.Jpeg)
+                    If fi.Extension.Trim <> "" AndAlso Me.mSupportedsForTagging.Contains(fi.Extension.Trim.ToLower) Then
+                        Try
+                            Using tagFile As TagLib.File = TagLib.File.Create(fi.FullName)
+                                If tagFile.Tag.Pictures.Count > 0 Then
+                                    For i As Integer = 0 To tagFile.Tag.Pictures.Count - 1
+                                        If tagFile.Tag.Pictures(i).Type = TagLib.PictureType.FrontCover Then
+                                            Using ms As New MemoryStream(tagFile.Tag.Pictures(i).Data.Data)
+                                                Using bmp As Image = Image.FromStream(ms)
+                                                    bmp.Save(Path.Combine(_CurrentFolderPath, "folder.jpg"), System.Drawing.Imaging.ImageFormat.Jpeg)
+                                                End Using
+                                                _AlbumArtCreated = True
+                                                ' This leaves only the picture loop; the check below
+                                                ' ends the file loop.
+                                                Exit For
                                             End Using
-                                            _AlbumArtCreated = True
-                                            ' This leaves only the picture loop; the check below
-                                            ' ends the file loop.
-                                            Exit For
-                                        End Using
-                                    End If
-                                Next
-                            End If
-                        End Using
+                                        End If
+                                    Next
+                                End If
+                            End Using
+                        Catch ex As Exception
+                        End Try
                     End If
                     ' This stops at the first file that produced folder.jpg.
                     If _AlbumArtCreated = True Then Exit For
@@ -146,7 +149,7 @@ Public Class clsAlbumArtFolderProcessor
         Dim ImageText As String = ""
 
         For Each fi As System.IO.FileInfo In pDirectory.GetFiles("*.*").OrderByNatural(Function(x) x.Name, Nothing)
-            If mSupportedsForTagging.Contains(fi.Extension.Trim.ToLower) = True Then
+            If fi.Extension.Trim <> "" AndAlso mSupportedsForTagging.Contains(fi.Extension.Trim.ToLower) = True Then
                 _FolderContainsMediaFiles = True
                 Dim _embeddedExists As Boolean = False
                 ImageText = ""

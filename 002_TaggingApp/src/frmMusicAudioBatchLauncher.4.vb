@@ -464,7 +464,7 @@ Partial Public Class frmMusicAudioBatchLauncher
         ' Files are tried in natural name order. The first supported file that opens ends the
         ' search, even if its tags are empty.
         For Each fi In di.GetFiles("*.*").OrderByNatural(Function(x) x.Name)
-            If mSupportedsForTagging.Contains(fi.Extension.ToLower) Then
+            If fi.Extension <> "" AndAlso mSupportedsForTagging.Contains(fi.Extension.ToLower) Then
                 Try
                     Using f = TagLib.File.Create(fi.FullName)
                         pAlbum = GetString(f.Tag.Album)
@@ -567,7 +567,7 @@ Partial Public Class frmMusicAudioBatchLauncher
     Private Function DoesFolderContainAudioFiles(ByVal pDirectory As DirectoryInfo) As Boolean
         ' EnumerateFiles is lazy, so the scan stops at the first supported extension.
         For Each fi In pDirectory.EnumerateFiles("*.*")
-            If mSupportedAudioFileTypesForProcessing.Contains(fi.Extension.ToLower) Then
+            If fi.Extension <> "" AndAlso mSupportedAudioFileTypesForProcessing.Contains(fi.Extension.ToLower) Then
                 Return True
             End If
         Next

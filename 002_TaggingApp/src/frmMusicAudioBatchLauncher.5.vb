@@ -30,7 +30,7 @@ Partial Public Class frmMusicAudioBatchLauncher
 
             ' The extension is lowercased and trimmed, then matched as a substring of the
             ' supported list, so the list's text decides which files count as audio.
-            If Not mSupportedsForTagging.Contains(fi.Extension.Trim.ToLower) Then
+            If fi.Extension.Trim = "" OrElse Not mSupportedsForTagging.Contains(fi.Extension.Trim.ToLower) Then
                 Continue For
             End If
             lContainsAudio = True
@@ -136,7 +136,7 @@ Partial Public Class frmMusicAudioBatchLauncher
         System.Windows.Forms.Application.DoEvents()
         Dim fs = pDirectory.GetFiles("*.*").OrderByNatural(Function(x) x.Name)
         For Each fi As FileInfo In fs
-            If Not mSupportedsForTagging.Contains(fi.Extension.Trim.ToLower) Then
+            If fi.Extension.Trim = "" OrElse Not mSupportedsForTagging.Contains(fi.Extension.Trim.ToLower) Then
                 Continue For
             End If
             lContainsAudio = True

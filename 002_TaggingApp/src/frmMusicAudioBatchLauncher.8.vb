@@ -205,7 +205,7 @@ Partial Public Class frmMusicAudioBatchLauncher
 
         For Each file As FileInfo In pDirectory.EnumerateFiles()
             ' Extension includes the leading dot and is lowercased before the lookup.
-            If mSupportedsForTagging.Contains(file.Extension.ToLower) Then
+            If file.Extension <> "" AndAlso mSupportedsForTagging.Contains(file.Extension.ToLower) Then
 
                 ' Only supported files take a slot. Other files never wait.
                 Await lSemaphore.WaitAsync()
