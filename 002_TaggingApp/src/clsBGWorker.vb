@@ -150,6 +150,7 @@ Public Class clsBGWorker
      End Using
    Catch ex As Exception
      DevExpress.XtraEditors.XtraMessageBox.Show("Error running external program:  " & pExePathAndName & " " & ex.Message)
+     e.Cancel = True
    End Try
  End Sub
 
@@ -166,7 +167,7 @@ Public Class clsBGWorker
 
    If e.Error IsNot Nothing Then    'Show any error on the worker thread that might have happened
      DevExpress.XtraEditors.XtraMessageBox.Show(e.Error.Message)
-   ElseIf e.Cancelled Then   'Check Cancel operation,  In my application, i don't use this
+   ElseIf e.Cancelled Then   'Check Cancel operation,  set when the external program could not be run
      RaiseEvent RunExeInBackGround_Complete(False)
    Else
      RaiseEvent RunExeInBackGround_Complete(True)
