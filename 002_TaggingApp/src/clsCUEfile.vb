@@ -122,13 +122,14 @@ Public Class clsCUEfile
                 tmpStartTime = TrackList(i).StartTime
                 Try
                     ' For the last track, i + 1 is out of range and the exception sends it to the
-                    ' Catch below.
+                    ' Catch below. The last track of each file is sent there as well.
+                    If TrackList(i + 1).FileName <> TrackList(i).FileName Then Throw New ArgumentOutOfRangeException("i")
                     tmpMillisecs = modUtils.GetMilliSecondsFromHHMMSSFF(TrackList(i + 1).StartTime) - modUtils.GetMilliSecondsFromHHMMSSFF(tmpStartTime)
                     ' Milliseconds to seconds, e.g. 2000 becomes 2.0.
                     TrackList(i).Duration = tmpMillisecs * 0.001
                 Catch ex As Exception
                     'last track, so calculate 
-                    tmpMillisecs = (Duration * 1000) - GetMilliSecondsFromHHMMSSFF(tmpStartTime)
+                    tmpMillisecs = (GetTrackFileDurationInSeconds(TrackList(i).FileName) * 1000) - GetMilliSecondsFromHHMMSSFF(tmpStartTime)
 
                     TrackList(i).Duration = tmpMillisecs * 0.001
                 End Try
@@ -145,6 +146,11 @@ Public Class clsCUEfile
 
     End Function
 
+
+    Private Function GetTrackFileDurationInSeconds(pTrackFileName As String) As Single
+        If pTrackFileName = mFile Then Return Duration
+        Return CSng(GetMediaFileDurationInSeconds(IO.Path.Combine(CurrentCueFolderName, pTrackFileName)))
+    End Function
 
     ''' <summary>
     ''' Gets the text within speech marks from a string var
