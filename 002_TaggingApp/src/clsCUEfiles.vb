@@ -139,7 +139,11 @@ Public Class clsCUEfiles
 
         For Each lSubdir As DirectoryInfo In lDir.GetDirectories.OrderBy(Function(x) x.Name)
             If mCancelProcessing = True Then Exit Sub
-            ProcessDirectoryTree(lSubdir)
+            Try
+                ProcessDirectoryTree(lSubdir)
+            Catch ex As Exception
+
+            End Try
         Next
     End Sub
     Private Sub ProcessDirectoryTree(pDirectory As DirectoryInfo)
@@ -155,7 +159,11 @@ Public Class clsCUEfiles
                 ' Hidden and system folders and the recycle bin are skipped from this level down.
                 ' Direct children of the start folder are not filtered this way.
                 If (lSubdir.Attributes And (FileAttributes.Hidden Or FileAttributes.System)) = 0 And lSubdir.Name <> "$RECYCLE.BIN" Then
-                    ProcessDirectoryTree(lSubdir)
+                    Try
+                        ProcessDirectoryTree(lSubdir)
+                    Catch ex As Exception
+
+                    End Try
                 End If
                 ' DoEvents lets the form set CancelProcessing while the scan runs. The flag is
                 ' checked only between folders, so a folder already started is finished.
@@ -218,7 +226,7 @@ Public Class clsCUEfiles
         ' this only after finding a media file.
         If GetNumberOfMediaFilesForCues(pDirectory) = 1 Then ' Only one multi-chaptered file in folder right now
             For Each lFile As FileInfo In pDirectory.GetFiles("*.*").OrderByNatural(Function(x) x.Name)
-                If mFileMediaTypesToProcessForCues.Contains(lFile.Extension, StringComparison.CurrentCultureIgnoreCase) Then
+                If lFile.Extension <> "" AndAlso mFileMediaTypesToProcessForCues.Contains(lFile.Extension, StringComparison.CurrentCultureIgnoreCase) Then
                     ProcessCUEFileCreation(lFile, pDirectory)
                     Application.DoEvents()
                     RaiseEvent FolderProcessed(Me, Nothing)
@@ -246,7 +254,7 @@ Public Class clsCUEfiles
     End Function
     Private Function DoesFolderContainMediaFilesForCues(pDirectory As DirectoryInfo) As Boolean
         For Each lFile As FileInfo In pDirectory.GetFiles("*.*").OrderBy(Function(x) x.Name)
-            If mFileMediaTypesToProcessForCues.Contains(lFile.Extension, StringComparison.CurrentCultureIgnoreCase) Then
+            If lFile.Extension <> "" AndAlso mFileMediaTypesToProcessForCues.Contains(lFile.Extension, StringComparison.CurrentCultureIgnoreCase) Then
                 Return True
             End If
         Next
@@ -264,7 +272,7 @@ Public Class clsCUEfiles
     Private Function GetNumberOfMediaFilesForCues(pDirectory As DirectoryInfo) As Integer
         Dim lCount As Integer = 0
         For Each lFile As FileInfo In pDirectory.GetFiles("*.*").OrderBy(Function(x) x.Name)
-            If mFileMediaTypesToProcessForCues.Contains(lFile.Extension, StringComparison.CurrentCultureIgnoreCase) Then
+            If lFile.Extension <> "" AndAlso mFileMediaTypesToProcessForCues.Contains(lFile.Extension, StringComparison.CurrentCultureIgnoreCase) Then
                 lCount += 1
             End If
         Next
@@ -363,7 +371,7 @@ Public Class clsCUEfiles
                             ' CUE frames run at 75 per second, so one frame is 1000 / 75 = 13.33
                             ' ms. A three-digit field such as 500 becomes 500 / 13.33 = 37.5,
                             ' rounded to 38 frames.
-                            Dim lMills As Integer = Math.Round(GetInt(lTimeParts(2)) / 13.3333333, 0, MidpointRounding.AwayFromZero)
+                            Dim lMills As Integer = Math.Min(74, Math.Round(GetInt(lTimeParts(2)) / 13.3333333, 0, MidpointRounding.AwayFromZero))
 
 
                             lFileWithoutReplacement = "     INDEX 01 " + lTimeParts(0) + ":" + lTimeParts(1) + ":" + lMills.ToString.PadLeft(2, "0") _
@@ -430,7 +438,7 @@ Public Class clsCUEfiles
             Using lMIaudio As New MediaInfo(pMusicFile.FullName)
                 Dim lStart As Integer = lMIaudio.Get_(StreamKind.Menu, 0, "Chapters_Pos_Begin", InfoKind.Text, InfoKind.Name)
                 Dim lEnd As Integer = lMIaudio.Get_(StreamKind.Menu, 0, "Chapters_Pos_End", InfoKind.Text, InfoKind.Name)
-                For lIndex As Integer = lStart To lEnd - 1 Step 2
+                For lIndex As Integer = lStart To lEnd - 1
                     Dim lTitle As String = lMIaudio.Get_(StreamKind.Menu, 0, lIndex, InfoKind.Text).ToString
                     lTitle = StripLanguagePrefix(lTitle).Trim
                     If lTitle.Length = 0 Then
@@ -467,7 +475,7 @@ Public Class clsCUEfiles
             For Each lFile As FileInfo In pDirectory.GetFiles("*.*").OrderByNatural(Function(x) x.Name)
                 ' This uses the list without .mka, so .mka files count toward the file total in
                 ' ProcessFolderMediaFiles but are never listed as tracks.
-                If mFileMediaTypesToProcess.Contains(lFile.Extension.Trim.ToLower, StringComparison.CurrentCultureIgnoreCase) Then
+                If lFile.Extension.Trim <> "" AndAlso mFileMediaTypesToProcess.Contains(lFile.Extension.Trim.ToLower, StringComparison.CurrentCultureIgnoreCase) Then
                     Application.DoEvents()
                     lTitle = RemoveLeadingNumbers(lFile.Name.Replace(lFile.Extension, ""))
                     lLeadPerformer = ""
@@ -551,7 +559,7 @@ Public Class clsCUEfiles
 
     ''' <summary>
     ''' Reloads folder data like ProcessMusicDirectory, then builds the CUE from chapters. Any error
-    ''' here is swallowed without a message.
+    ''' here is reported in a message.
     ''' </summary>
     Public Sub CreateCUEfromChaptersInMediaFile(pMediaFile As FileInfo)
         Try
@@ -567,7 +575,7 @@ Public Class clsCUEfiles
 
             CreateCUEfromChaptersInAFile(pMediaFile)
         Catch ex As Exception
-
+            XtraMessageBox.Show("Error in CreateCUEfromChaptersInMediaFile: " + ex.Message)
         End Try
 
     End Sub
@@ -613,6 +621,7 @@ Public Class clsCUEfiles
                     lChapterName = StripLanguagePrefix(lChapterName).Trim
                     If lChapterName.Length = 0 Then
                         lTitle = "Chapter" + pStartTime.ToString
+                        lArtist = mArtist
                     Else
                         lChapterName = RemoveLeadingNumbers(lChapterName)
                         lTitle = lChapterName
@@ -800,7 +809,7 @@ Public Class clsCUEfiles
         Dim lFrames As Integer
         ' At 75 frames per second, frames = milliseconds × 0.075, with microseconds adding the
         ' fraction. 500 ms gives 37.5, which rounds away from zero to 38.
-        lFrames = Math.Round((pStartTime.Milliseconds + (pStartTime.Microseconds * 0.001)) * 0.075, 0, MidpointRounding.AwayFromZero)
+        lFrames = Math.Min(74, Math.Round((pStartTime.Milliseconds + (pStartTime.Microseconds * 0.001)) * 0.075, 0, MidpointRounding.AwayFromZero))
         ' Under one hour the result is MM:SS:FF, with each field padded to two digits.
         If pStartTime.Hours < 1 Then
             Return (pStartTime.Minutes.ToString.PadLeft(2, "0") + ":" + pStartTime.Seconds.ToString.PadLeft(2, "0") + ":" _

@@ -540,7 +540,7 @@ Public Class clsJRiverXMLfiles
 
     Private Function DoesFolderContainMediaFiles(pDirectory As DirectoryInfo) As Boolean
         For Each lmediaFile As FileInfo In pDirectory.GetFiles("*.*").OrderBy(Function(x) x.Name)
-            If mFileMediaTypesToProcess.Contains(lmediaFile.Extension.Trim.ToLower) Then
+            If lmediaFile.Extension <> "" AndAlso mFileMediaTypesToProcess.Contains(lmediaFile.Extension.Trim.ToLower) Then
                 Return True
             End If
         Next
@@ -555,7 +555,7 @@ Public Class clsJRiverXMLfiles
         ' Track numbers start at 1 and follow this sort order. Only files with a listed extension
         ' are counted.
         For Each lmediaFile As FileInfo In pDirectory.GetFiles("*.*").OrderByNatural(Function(x) x.Name)
-            If mFileMediaTypesToProcess.Contains(lmediaFile.Extension.Trim.ToLower) Then
+            If lmediaFile.Extension <> "" AndAlso mFileMediaTypesToProcess.Contains(lmediaFile.Extension.Trim.ToLower) Then
                 Application.DoEvents()
                 ' The song title is the file name with its extension text removed.
                 pSongName = Replace(lmediaFile.Name, lmediaFile.Extension, "")

@@ -307,7 +307,7 @@ Public Class clsMusicVideoNFOs
         ' file-name order, so name prefixes such as "01." decide the order.
         If GetNumberOfMediaFiles(pDirectory) = 1 Then
             For Each fi As FileInfo In pDirectory.GetFiles("*.*").OrderBy(Function(x) x.Name)
-                If mFileMediaTypesToProcess.Contains(fi.Extension.Trim.ToLower) Then
+                If fi.Extension <> "" AndAlso mFileMediaTypesToProcess.Contains(fi.Extension.Trim.ToLower) Then
                     Application.DoEvents()
                     Dim name = Replace(fi.Name, fi.Extension, "")
                     CreateNfoFile2(pDirectory.FullName, fi, "NoTrackNumber")
@@ -325,7 +325,7 @@ Public Class clsMusicVideoNFOs
         Else
 
             For Each fi As FileInfo In pDirectory.GetFiles("*.*").OrderBy(Function(x) x.Name)
-                If mFileMediaTypesToProcess.Contains(fi.Extension.Trim.ToLower) Then
+                If fi.Extension <> "" AndAlso mFileMediaTypesToProcess.Contains(fi.Extension.Trim.ToLower) Then
                     Application.DoEvents()
                     Dim name = Replace(fi.Name, fi.Extension, "")
                     CreateNfoFile2(pDirectory.FullName, fi, trackcount.ToString)
@@ -642,7 +642,7 @@ Public Class clsMusicVideoNFOs
     ''' </summary>
     Private Function DoesFolderContainMediaFiles(pDirectory As DirectoryInfo) As Boolean
         For Each fi As FileInfo In pDirectory.GetFiles("*.*").OrderBy(Function(x) x.Name)
-            If mFileMediaTypesToProcess.Contains(fi.Extension.Trim.ToLower) Then
+            If fi.Extension <> "" AndAlso mFileMediaTypesToProcess.Contains(fi.Extension.Trim.ToLower) Then
                 Return True
             End If
         Next
@@ -652,7 +652,7 @@ Public Class clsMusicVideoNFOs
     Private Function GetNumberOfMediaFiles(pDirectory As DirectoryInfo) As Integer
         Dim rvalue As Integer = 0
         For Each fi As FileInfo In pDirectory.GetFiles("*.*").OrderBy(Function(x) x.Name)
-            If mFileMediaTypesToProcess.Contains(fi.Extension.Trim.ToLower) Then
+            If fi.Extension <> "" AndAlso mFileMediaTypesToProcess.Contains(fi.Extension.Trim.ToLower) Then
                 rvalue += 1
             End If
         Next
@@ -662,7 +662,7 @@ Public Class clsMusicVideoNFOs
         Dim trackcount As Integer = 1
         If GetNumberOfMediaFiles(pDirectory) = 1 Then
             For Each fi As FileInfo In pDirectory.GetFiles("*.*").OrderBy(Function(x) x.Name)
-                If mFileMediaTypesToProcess.Contains(fi.Extension.Trim.ToLower) Then
+                If fi.Extension <> "" AndAlso mFileMediaTypesToProcess.Contains(fi.Extension.Trim.ToLower) Then
                     Application.DoEvents()
                     Dim name = Replace(fi.Name, fi.Extension, "")
                     CreateNfoFile(pDirectory.FullName, fi, "NoTrackNumber", pArtistName, pAlbumName, pGenre, pYear, pTMDBID)
@@ -681,7 +681,7 @@ Public Class clsMusicVideoNFOs
         Else
 
             For Each fi As FileInfo In pDirectory.GetFiles("*.*").OrderBy(Function(x) x.Name)
-                If mFileMediaTypesToProcess.Contains(fi.Extension.Trim.ToLower) Then
+                If fi.Extension <> "" AndAlso mFileMediaTypesToProcess.Contains(fi.Extension.Trim.ToLower) Then
                     Application.DoEvents()
                     Dim name = Replace(fi.Name, fi.Extension, "")
                     CreateNfoFile(pDirectory.FullName, fi, trackcount.ToString, pArtistName, pAlbumName, pGenre, pYear, pTMDBID)

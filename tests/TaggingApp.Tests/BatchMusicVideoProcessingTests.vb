@@ -117,6 +117,11 @@ Public Class BatchMusicVideoProcessingTests
     End Sub
 
     <Fact>
+    Public Sub AChapterStartJustBeforeASecondKeepsACueFrameBelow75()
+        Assert.Equal("03:12:74", New clsCUEfiles().GetCUEformatedTime("00:03:12.996"))
+    End Sub
+
+    <Fact>
     Public Sub PlayTimesInMillisecondsBecomeWholeSecondsForM3u()
         Assert.Equal("24", VelsaVo.modUtils.ConvertPlayTimeInMilliSeconds("24005"))
         Assert.Equal("4", VelsaVo.modUtils.ConvertPlayTimeInMilliSeconds("3600"))
