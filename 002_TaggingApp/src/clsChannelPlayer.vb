@@ -94,12 +94,12 @@ Public Class clsChannelPlayer
 			Dim t As TimeSpan = TimeSpan.FromSeconds(pSeconds)
 
 			' process first if minutes > 60
-			Dim intHours = t.Hours
+			Dim intHours = CInt(Math.Floor(t.TotalHours))
 			If intHours > 0 Then
-				' Hours are folded into minutes because the format has no hour field. For example,
-				' 3725 s gives "62:05.000" and 125 s gives "02:05.000". Milliseconds are always
+				' Hours, including whole days, get their own field. For example,
+				' 3725 s gives "01:02:05.000" and 125 s gives "02:05.000". Milliseconds are always
 				' 000 because the input is whole seconds.
-				rtnTime = (intHours * 60 + t.Minutes).ToString.PadLeft(2, "0"c) & ":" & t.Seconds.ToString.PadLeft(2, "0"c) & "." & t.Milliseconds.ToString.PadLeft(3, "0"c)
+				rtnTime = intHours.ToString.PadLeft(2, "0"c) & ":" & t.Minutes.ToString.PadLeft(2, "0"c) & ":" & t.Seconds.ToString.PadLeft(2, "0"c) & "." & t.Milliseconds.ToString.PadLeft(3, "0"c)
 			Else
 				rtnTime = t.Minutes.ToString.PadLeft(2, "0"c) & ":" & t.Seconds.ToString.PadLeft(2, "0"c) & "." & t.Milliseconds.ToString.PadLeft(3, "0"c)
 			End If
@@ -317,7 +317,7 @@ Public Class clsChannelPlayer
 					myChannels = "c4=c3|c5=c4"
 					_ChannelsPlaying.add(4)
 					_ChannelsPlaying.add(5)
-				ElseIf _NoOfChannels = 6 Or _NoOfChannels = 8 Then
+				ElseIf _NoOfChannels = 6 Then
 					myChannels = "c4=c4|c5=c5"
 					_ChannelsPlaying.add(5)
 					_ChannelsPlaying.add(6)
