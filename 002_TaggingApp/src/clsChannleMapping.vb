@@ -94,6 +94,7 @@ Public Class clsChannleMapping
         Dim strTemp As String = ""
         Dim UserChannel As List(Of String) = New List(Of String)
         For Each entry In pInputChannelNames
+            strTemp = ""
             If entry.StartsWith("F") Then
                 strTemp = entry.Replace("F", "")
             ElseIf entry.StartsWith("S") Then
@@ -174,9 +175,13 @@ Public Class clsChannleMapping
             _ChannelMapName = _ChannelMapName.Replace(vbCrLf, "").Replace(vbLf, "").Replace(",", "")
         End If
 
-        ' A name that is not a key yields the zero-channel default, so the loops below then run no
-        ' times.
+        ' A name that is not a key yields the zero-channel default, and no command is built for
+        ' it.
         ChannelMapToUse = FindChannelMapFromName(_ChannelMapName)
+        If ChannelMapToUse.ChannelNames Is Nothing Then
+            XtraMessageBox.Show("Cannot get channel mapping for this file: " & pInputFileName)
+            Return ""
+        End If
 
 
         Dim strChannelMapName As String = _ChannelMapName
@@ -304,6 +309,10 @@ Public Class clsChannleMapping
         Dim FFMpegArguments As String
 
         Dim ChannelLayoutArgument As String = GetChannelLayoutArguments(pChannelLayoutName)
+        If ChannelLayoutArgument = "" Then
+            XtraMessageBox.Show("Cannot get channel layout for merging: " & pChannelLayoutName)
+            Return ""
+        End If
 
         Try
             Dim FileNumber As Integer = 0
@@ -358,7 +367,7 @@ Public Class clsChannleMapping
             Case "3.0"
                 Return ("channel_layout=3.0:map=0.0-FL|1.0-FR|2.0-FC[a]")
             Case "3.0(back)"
-                Return ("channel_layout=3.0:map=0.0-FL|1.0-FR|2.0-BC[a]")
+                Return ("channel_layout=3.0(back):map=0.0-FL|1.0-FR|2.0-BC[a]")
             Case "quad"
                 Return ("channel_layout=quad:map=0.0-FL|1.0-FR|2.0-BL|3.0-BR[a]")
             Case "quad(side)"
