@@ -181,6 +181,10 @@ Public Class clsConvertToHEVC
         REM Change the bitrate strings to decimal values
         Try
             lBitRate = GetVideoBitrateDec(lBitRateString)
+        Catch ex As Exception
+            REM Likely we could not find a bit rate and the "Get Leading Decimal Value" halted on a ""
+        End Try
+        Try
             lMaxBitRate = GetVideoBitrateDec(lMaxBitRateString)
         Catch ex As Exception
             REM Likely we could not find a bit rate and the "Get Leading Decimal Value" halted on a ""
@@ -486,6 +490,10 @@ Public Class clsConvertToHEVC
                         RunExe("mkvpropedit.exe", Chr(34) & IO.Path.Combine(TempFolder, lMKVOutputFileName) & Chr(34) & " --edit track:a1 --set flag-default=1 --edit info --set " & Chr(34) & "title=" & Chr(34) & " ")
 
                         Await Task.Delay(1500)
+
+                        RaiseEvent ProgreessMsg("Copying converted file to: " & lDirectory)
+                        My.Computer.FileSystem.MoveFile(IO.Path.Combine(TempFolder, lMKVOutputFileName), IO.Path.Combine(lDirectory, lMKVOutputFileName), True)
+                        Await Task.Delay(10)
 
                     End If
 
