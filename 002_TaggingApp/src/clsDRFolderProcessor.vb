@@ -246,7 +246,7 @@ Public Class clsDRFolderProcessor
         Dim tAlbumDR As String
 
         ' Forcing skips both report files, re-measures every track and rewrites mmh_dr.txt.
-        If pForceReadDRFromMedia Then
+        If pForceReadDRFromMedia AndAlso pDirectory.Exists Then
             oTask = GetDRFromFolderfiles(pDirectory)
             tFileDR = Await oTask
 
@@ -333,14 +333,15 @@ Public Class clsDRFolderProcessor
 
         ' The running DR sum lives in an object shared by all tasks.
         Dim DRAlbumWrapper As New With {
-            .AlbumDR = CSng(0)
+            .AlbumDR = CSng(0),
+            .TrackCount = 0
         }
         If pDirectory.Exists Then
             Try
                 For Each fi As FileInfo In pDirectory.GetFiles("*.*").OrderByNatural(Function(x) x.Name, Nothing)
-                    ' This is a substring test on the list text, so ".mka" matches even though it
-                    ' is written as "*.mka".
-                    If _FormatList.Contains(fi.Extension.ToLower) Then
+                    ' The list text is split into whole extensions with "*" removed, so ".mka"
+                    ' matches even though it is written as "*.mka".
+                    If _FormatList.Replace("*", "").Split(" "c).Contains(fi.Extension.ToLower) Then
                         tFileList.Add(fi.FullName)
                     End If
                 Next
@@ -385,6 +386,7 @@ Public Class clsDRFolderProcessor
                         ' in completion order, which is why the writers sort it.
                         SyncLock oDRLock
                             DRAlbumWrapper.AlbumDR += GetInt(tFileStat.DR)
+                            DRAlbumWrapper.TrackCount += 1
                             _FolderFileStats.Add(tFileStat)
                         End SyncLock
 
@@ -396,10 +398,12 @@ Public Class clsDRFolderProcessor
                 Next
                 Await Task.WhenAll(tasks)
 
-                ' Album DR is the sum of track DRs divided by the number of files found, rounded
+                ' Album DR is the sum of track DRs divided by the number of tracks measured, rounded
                 ' half away from zero. For example, tracks of DR11, DR12 and DR12 give 35 / 3 =
                 ' 11.67, which becomes "12".
-                _AlbumDR = Math.Round(DRAlbumWrapper.AlbumDR / tFileList.Count, MidpointRounding.AwayFromZero).ToString()
+                If DRAlbumWrapper.TrackCount > 0 Then
+                    _AlbumDR = Math.Round(DRAlbumWrapper.AlbumDR / DRAlbumWrapper.TrackCount, MidpointRounding.AwayFromZero).ToString()
+                End If
 
                 If _FolderFileStats.Count > 0 Then
                     CreateDRFileForAlbum()

@@ -107,6 +107,8 @@ Public Class AudioJobs2BatchToolsTests
         Dim lAlbum = Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns - Noise")).FullName
         ' drmeter needs music that changes; a steady sine gives no value.
         Run("ffmpeg", $"-v error -y -f lavfi -i anoisesrc=d=20:r=48000:a=0.3 -af ""volume='0.2+0.8*abs(sin(t))':eval=frame"" -metadata artist=Lanterns -metadata album=Noise ""{Path.Combine(lAlbum, "01 Noise.flac")}""")
+        ' A note without an extension beside the track is no track.
+        File.WriteAllText(Path.Combine(lAlbum, "README"), "ripped 2024")
         Using lForm = OpenBatchTools(lRoot, Function(f) f.rbtnGetDynamicRange)
             lForm.chkCreateNewDRFiles.Checked = True
             ClickAndWait(lForm, "btnStartProcessing_Click", "Completed getting Dynamic Range", 300)
