@@ -18,7 +18,7 @@ Public Class clsFfplayPlayer
 
         ' Blocks the caller until any earlier player process has been killed and has exited,
         ' so the old and new processes do not overlap.
-        Dim vTask = StopPlayer().Result
+        Dim vTask = Task.Run(Function() StopPlayer()).Result
         ' The suffix check is case-sensitive, so a script ending in ".BAT" is handed to ffplay
         ' as arguments.
         If pArguments.EndsWith(".bat") Then
