@@ -2,8 +2,9 @@ Public Class clsFileCompare
 
 
     ''' <summary>
-    ''' With recurse, files from all subfolders are compared by file name alone, so "a\x.mp3"
-    ''' matches "b\x.mp3". A missing destination means the whole source size is required.
+    ''' With recurse, files from all subfolders are compared by file name and length alone, so
+    ''' "a\x.mp3" matches "b\x.mp3" of the same length. A missing destination means the whole
+    ''' source size is required.
     ''' </summary>
     Public Function CompareFolderFilesAndGetSpaceRequired(pSource As String, pDestination As String, Optional recurse As Boolean = False) As Long
         ' returns the size in bytes of the source files that do not already exist in destination
@@ -26,9 +27,11 @@ Public Class clsFileCompare
             vSourceFiles = vSourceDirectory.GetFiles("*.*", IO.SearchOption.TopDirectoryOnly)
         End If
 
-        Dim fileEqualityComparer = New FileCompareByName
-        ' SequenceEqual is order-sensitive and uses only Equals, so this early exit applies
-        ' only when both listings share names in the same order.
+        ' A file counts as present when a destination file has its name and length, as the
+        ' hash-based Except and Intersect below have always matched them.
+        Dim fileEqualityComparer = New FileCompareByNameAndSize
+        ' SequenceEqual is order-sensitive, so this early exit applies only when both listings
+        ' hold the same files in the same order.
         If vSourceFiles.SequenceEqual(vDestinationFiles, fileEqualityComparer) Then
             Return 0
         End If
@@ -37,9 +40,9 @@ Public Class clsFileCompare
         End If
 
         Dim vTotalSize As Long = 0
-        ' Except yields distinct elements, so two source files with the same name and length
-        ' in different subfolders are counted once.
-        Dim notInArray As IEnumerable(Of IO.FileInfo) = vSourceFiles.Except(vDestinationFiles, fileEqualityComparer)
+        ' Every source file without a matching destination file is counted, including
+        ' same-named source files in different subfolders.
+        Dim notInArray As IEnumerable(Of IO.FileInfo) = vSourceFiles.Where(Function(s) Not vDestinationFiles.Contains(s, fileEqualityComparer))
         For Each vFileInfo In notInArray
             vTotalSize += vFileInfo.Length
         Next
@@ -92,12 +95,12 @@ Public Class FileCompareByName
         End If
     End Function
     ''' <summary>
-    ''' Equals compares names only, but this hash includes the length. In hash-based Except and
-    ''' Intersect, files therefore match only when both name and length agree.
+    ''' Equals compares names only, and so does this hash. In hash-based Except and
+    ''' Intersect, files therefore match when their names agree.
     ''' </summary>
     Public Overloads Function GetHashCode(ByVal fi As IO.FileInfo) _
         As Integer Implements IEqualityComparer(Of IO.FileInfo).GetHashCode
-        Return (fi.Name & fi.Length).GetHashCode
+        Return fi.Name.GetHashCode
     End Function
 End Class
 
