@@ -7,7 +7,7 @@ Public Class clsFileStats
     Dim _NoMoreChanneldata As Boolean = False
     ''' <summary>
     ''' Peak and RMS text is kept in channel order as astats prints it, so index i means the same
-    ''' channel in both lists and in DRList. Neither list is cleared between runs.
+    ''' channel in both lists and in DRList. Both lists are cleared at the start of each run.
     ''' </summary>
     Private _PeakList As New System.Collections.Generic.List(Of String)
     Private _RMSList As New System.Collections.Generic.List(Of String)
@@ -208,8 +208,10 @@ Public Class clsFileStats
     End Sub
 
     Public Sub RunFFmpegAndGetAudioStats(pFileName As String)
-        ' Only the flag is reset; PeakList and RMSList keep earlier entries.
+        ' The flag is reset and PeakList and RMSList are cleared of earlier entries.
         _NoMoreChanneldata = False
+        _PeakList.Clear()
+        _RMSList.Clear()
         _FileName = pFileName
         _FileNameOnlyNoPath = New System.IO.FileInfo(pFileName).Name  'strip the file path and get just the filename and ext
 
@@ -287,12 +289,12 @@ Public Class clsFileStats
                 ' Same 1-based InStr arithmetic as below: "+ 3" skips "dB:" and the following
                 ' space.
                 mValue = mMSDosString.Substring(InStr(mMSDosString, "dB:") + 3).Trim()
-                Me._OverallPeak = Convert.ToSingle(mValue, _cult)
+                If Single.TryParse(mValue, NumberStyles.Float, _cult, MValueAsSingleDelScrap) Then Me._OverallPeak = MValueAsSingleDelScrap
                 Exit Sub
             ElseIf mMSDosString.Contains("RMS level dB") Then  ' Then Continue on to the summary value
                 Dim _cult As New CultureInfo("en-US")
                 mValue = mMSDosString.Substring(InStr(mMSDosString, "dB:") + 3).Trim()
-                Me._OverallRMS = Convert.ToSingle(mValue, _cult)
+                If Single.TryParse(mValue, NumberStyles.Float, _cult, MValueAsSingleDelScrap) Then Me._OverallRMS = MValueAsSingleDelScrap
                 Exit Sub
             Else
                 Exit Sub
