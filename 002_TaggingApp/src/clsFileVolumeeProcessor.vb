@@ -93,9 +93,9 @@ Public Class clsFileVolumeeProcessor
             Using process As New Process()
                 process.StartInfo = psi
                 process.Start()
-                process.BeginErrorReadLine()
+                process.BeginOutputReadLine()
 
-                lOutput = process.StandardOutput.ReadToEnd()
+                lOutput = process.StandardError.ReadToEnd()
                 process.WaitForExit()
             End Using
         Catch ex As Exception
@@ -149,8 +149,10 @@ Public Class clsFileVolumeeProcessor
     End Function
 
     Public Async Sub ProcessFolderFilesPeakVolume()
-        For Each zFile In _FolderFiles
+        For i As Integer = 0 To _FolderFiles.Count - 1
+            Dim zFile As AlbumSongFile = _FolderFiles(i)
             zFile.PeakVolume = Await GetMaxPeakVolumeAsync(zFile.File.FullName)
+            _FolderFiles(i) = zFile
             _FolderFilesMaxPeakVolume = Math.Max(_FolderFilesMaxPeakVolume, zFile.PeakVolume)
         Next
 
