@@ -28,7 +28,7 @@ Public Class clsLoudnessNorm
         Try
             'Set up the paths
             If Not GetFileNamesForConversion(pFileName, pBackUpParentFolder, vWorkingFile, vOutputFileName, vOriginalFolder, vFileExtension) Then
-                Return False 'fail
+                Return "" 'fail
             End If
 
             ' MediaInfo failure leaves the sample rate and bit depth at 0.
@@ -57,10 +57,11 @@ Public Class clsLoudnessNorm
             Dim vFI As New FileInfo(vWorkingFile)
             Dim vExt As String = vFI.Extension
             ' Example: "song.flac" becomes "song-tempLN.flac".
-            Dim vTempLNName As String = vWorkingFile.Replace(vExt, "-tempLN" & vExt)
+            Dim vTempLNName As String = Path.Combine(vFI.DirectoryName, Path.GetFileNameWithoutExtension(vWorkingFile) & "-tempLN" & vExt)
             If File.Exists(vTempLNName) Then File.Delete(vTempLNName)
             'Apply the loud Norm filter to the tempLN file
-            RunExeAndApplyLoudNorm(vWorkingFile, vTempLNName, pIntegratedLoudnessTarget, pLoudnessRangeTarget, pPeakTarget, modUtils.GetSingle(measured_I), modUtils.GetSingle(measured_tp), modUtils.GetSingle(measured_LRA), modUtils.GetSingle(measured_thresh))
+            ' ffmpeg prints the measured values with a point, so Val reads them whatever the culture.
+            RunExeAndApplyLoudNorm(vWorkingFile, vTempLNName, pIntegratedLoudnessTarget, pLoudnessRangeTarget, pPeakTarget, Val(measured_I), Val(measured_tp), Val(measured_LRA), Val(measured_thresh))
             ' ffmpeg is given no -y, so the output file must not already exist before resampling.
             If File.Exists(vOutputFileName) Then File.Delete(vOutputFileName)
             'Sample rate convert with ffmpeg using the soxr resampler
@@ -172,11 +173,12 @@ Public Class clsLoudnessNorm
         'Example: Create 16 bit PCM - 
         '   ffmpeg -y -i "input.mp3" -c:a pcm_s16le "output.wav"
 
-        Dim vCommand As String = "-hide_banner -i """ & pFileName & """ [PCMSTRING] -filter:a loudnorm=linear=true:i=" & pIntegratedLoudnessTarget & ":lra=" & pLoudnessRangeTarget & ":tp=" & pTruePeakTarget & ":offset=0.0:"
+        Dim vInv As System.Globalization.CultureInfo = System.Globalization.CultureInfo.InvariantCulture
+        Dim vCommand As String = "-hide_banner -i """ & pFileName & """ [PCMSTRING] -filter:a loudnorm=linear=true:i=" & pIntegratedLoudnessTarget.ToString(vInv) & ":lra=" & pLoudnessRangeTarget.ToString(vInv) & ":tp=" & pTruePeakTarget.ToString(vInv) & ":offset=0.0:"
 
         ' offset is fixed at 0.0, and linear=true makes loudnorm use these measured values for a
         ' single gain change.
-        vCommand &= "measured_I=" & pMeasured_I & ":measured_tp=" & measured_tp & ":measured_LRA=" & measured_LRA & ":measured_thresh=" & measured_thresh & " """ & pOutputFileName & """"
+        vCommand &= "measured_I=" & pMeasured_I.ToString(vInv) & ":measured_tp=" & measured_tp.ToString(vInv) & ":measured_LRA=" & measured_LRA.ToString(vInv) & ":measured_thresh=" & measured_thresh.ToString(vInv) & " """ & pOutputFileName & """"
 
         ' A PCM codec matching the source bit depth is forced only for .wav input. Other formats
         ' use ffmpeg's default encoder for the extension.
