@@ -19,7 +19,7 @@ Public Class clsMKVtagging
         Dim pFolder As String = mKVFile.Directory.FullName
         Dim pExtension As String = mKVFile.Extension.ToLower
         ' Same folder and base name with .xml, e.g. Song.mka gives Song.xml.
-        Dim pXMLFileName As String = Path.Combine(pFolder, mKVFile.Name.Replace(pExtension, ".xml"))
+        Dim pXMLFileName As String = Path.Combine(pFolder, Path.GetFileNameWithoutExtension(mKVFile.Name) & ".xml")
 
         Try
 
@@ -42,15 +42,15 @@ Public Class clsMKVtagging
             WriteLine("   </Targets>")
             WriteLine("   <Simple>")
             WriteLine("     <Name>TITLE</Name>")
-            WriteLine("     <String>" & pTags.Album & "</String>")
+            WriteLine("     <String>" & EscapeXmlText(pTags.Album) & "</String>")
             WriteLine("   </Simple>")
             WriteLine("   <Simple>")
             WriteLine("     <Name>ALBUM</Name>")
-            WriteLine("     <String>" & pTags.Album & "</String>")
+            WriteLine("     <String>" & EscapeXmlText(pTags.Album) & "</String>")
             WriteLine("   </Simple>")
             WriteLine("   <Simple>")
             WriteLine("     <Name>ARTIST</Name>")
-            WriteLine("     <String>" & pTags.AlbumArtist & "</String>")
+            WriteLine("     <String>" & EscapeXmlText(pTags.AlbumArtist) & "</String>")
             WriteLine("   </Simple>")
             WriteLine("   <Simple>")
             WriteLine("     <Name>DATE_RECORDED</Name>")
@@ -75,11 +75,11 @@ Public Class clsMKVtagging
             WriteLine("   </Targets>")
             WriteLine("   <Simple>")
             WriteLine("     <Name>TITLE</Name>")
-            WriteLine("     <String>" & pTags.Title & "</String>")
+            WriteLine("     <String>" & EscapeXmlText(pTags.Title) & "</String>")
             WriteLine("   </Simple>")
             WriteLine("   <Simple>")
             WriteLine("     <Name>ARTIST</Name>")
-            WriteLine("     <String>" & pTags.Artist & "</String>")
+            WriteLine("     <String>" & EscapeXmlText(pTags.Artist) & "</String>")
             WriteLine("   </Simple>")
             WriteLine("   <Simple>")
             WriteLine("     <Name>PART_NUMBER</Name>")
@@ -88,11 +88,11 @@ Public Class clsMKVtagging
             WriteLine("   </Simple>")
             WriteLine("   <Simple>")
             WriteLine("     <Name>COMMENT</Name>")
-            WriteLine("     <String>" & pTags.Comment & "</String>")
+            WriteLine("     <String>" & EscapeXmlText(pTags.Comment) & "</String>")
             WriteLine("   </Simple>")
             WriteLine("   <Simple>")
             WriteLine("     <Name>GENRE</Name>")
-            WriteLine("     <String>" & pTags.Genre & "</String>")
+            WriteLine("     <String>" & EscapeXmlText(pTags.Genre) & "</String>")
             WriteLine("   </Simple>")
             WriteLine("   <Simple>")
             WriteLine("     <Name>MUSICBRAINZ_ARTISTID</Name>")
@@ -133,6 +133,10 @@ Public Class clsMKVtagging
     Private Sub WriteLine(pLine As String)
         objWriter.WriteLine(pLine)
     End Sub
+    Private Function EscapeXmlText(pValue As String) As String
+        If pValue Is Nothing Then Return ""
+        Return pValue.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;")
+    End Function
 
     ''' <summary>
     ''' An empty pXMLFileName ends the argument at Global: with no file, which is the clearing call;
@@ -166,7 +170,7 @@ Public Class clsMKVtagging
         Dim mKVFile As New FileInfo(pMediaFileFullName)
         Dim pFolder As String = mKVFile.Directory.FullName
         Dim pExtension As String = mKVFile.Extension.ToLower
-        Dim pXMLFileName As String = Path.Combine(pFolder, mKVFile.Name.Replace(pExtension, ".xml"))
+        Dim pXMLFileName As String = Path.Combine(pFolder, Path.GetFileNameWithoutExtension(mKVFile.Name) & ".xml")
 
         Try
 

@@ -52,6 +52,16 @@ Public Class TagAndRenameTests
     End Sub
 
     <Fact>
+    Public Sub T42_LoadsAMatroskaAudioFileWithAnUpperCaseExtension()
+        Dim lFile = Path.Combine(CVFolder("t42mka"), "03 - Harbour Song.MKA")
+        CVRun("ffmpeg", $"-v error -y -f lavfi -i sine=duration=2 -c:a flac -metadata TITLE=""Harbour Song"" -f matroska ""{lFile}""")
+        Using lForm = Open({lFile})
+            Assert.Single(Rows(lForm))
+        End Using
+        Assert.True(File.Exists(lFile))
+    End Sub
+
+    <Fact>
     Public Sub T44_WritesTheGridTagsToTheFile()
         Dim lFiles = MakeAlbum("t44")
         ' and an MP3 of the second song with the same tags: only its title is changed
