@@ -94,13 +94,14 @@ Public Class clsMPEGHFileDecoder
     Public Async Function GetMaxPeakVolumeAsync(ByVal pInputFile As String) As Task(Of Decimal)
         Dim cFile As New IO.FileInfo(pInputFile)
         ' The decoded copy is looked up in the temp folder, so "song.mp4" maps to "song.wav".
-        _DecodedOutputWavFileName = IO.Path.Combine(_TempFolder, cFile.Name.Replace(cFile.Extension, "") + ".wav")
+        _DecodedOutputWavFileName = IO.Path.Combine(_TempFolder, IO.Path.GetFileNameWithoutExtension(cFile.Name) + ".wav")
 
         ' The tool is not run when there is no decoded copy, and -100 is returned.
         If IO.File.Exists(_DecodedOutputWavFileName) = False Then
             Return -100
         End If
 
+        _CurrentFileMaxVolume = -100
         Await RunExeBGAndGetOutput("ffmpeg.exe", "-hide_banner -i """ + _DecodedOutputWavFileName + """ -af astats=measure_overall=Peak_level:measure_perchannel=0 -f null -")
 
         Return _CurrentFileMaxVolume

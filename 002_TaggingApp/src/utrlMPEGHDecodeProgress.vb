@@ -47,7 +47,7 @@ Public Class utrlMPEGHDecodeProgress
         Dim vInputFI As New IO.FileInfo(_InputFileName)
         ' Lowercased so ".M4A" also matches the ".m4a" check in RunDecoding.
         _InputFileType = vInputFI.Extension.ToLower
-        _FileNameNoExtension = vInputFI.Name.Replace(vInputFI.Extension, "")
+        _FileNameNoExtension = Path.GetFileNameWithoutExtension(vInputFI.Name)
         lblFileName.Text = "File: " & vInputFI.Name
 
         _InputStreamNo = pInputStreamNo
