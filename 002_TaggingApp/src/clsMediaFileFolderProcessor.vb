@@ -758,7 +758,7 @@ Public Class clsMediaFileFolderProcessor
         ' the VIDEO_TS test into the ordinary file scan below.
         If mDirectory = "AUDIO_TS" Then
             mDoNotProcessSubFolders = True
-            mMediaFolderSize = mFileCompare.GetDirectorySize(pDirectory.Parent.Name, True)
+            mMediaFolderSize = mFileCompare.GetDirectorySize(pDirectory.Parent.FullName, True)
             If mMediaFolderInfo IsNot Nothing Then
                 mMediaFolderInfo.MediaSize = ConvertFromBytesToGB(mMediaFolderSize)
             End If
@@ -915,7 +915,7 @@ Public Class clsMediaFileFolderProcessor
                 If mMovieProperties IsNot Nothing Then
                     mProperties = mMovieProperties
                 Else
-                    mProperties = New MovieProperties With {.Title = mTitle, .Year = mYear, .Runtime = GetInt(mMediaDuration)}
+                    mProperties = New MovieProperties With {.Title = pDirectory.Name, .Year = mYear, .Runtime = GetInt(mMediaDuration)}
                 End If
                 mMediaFolderInfo = AddMovieFolderInfo(mProperties, mBitRate, mCodecInfo, mMediaFileTypes, pDirectory.FullName, pSourceFolderName, mMediaFolderSize, mMediaLatestDate)
             ElseIf mMEDIATYPE_MODE = "TV Series" Then
@@ -983,6 +983,11 @@ Public Class clsMediaFileFolderProcessor
         Dim mTVEpisodesList As List(Of EpisodeProperties) = Nothing
         ' Reset for each folder so file entries from a previous call don't carry over.
         _MediaFolderFileList = New ConcurrentBag(Of clsMediaFileInfo)
+        SamplingRateList = New ConcurrentBag(Of String)
+        BitDepthList = New ConcurrentBag(Of String)
+        MediaFileTypeList = New ConcurrentBag(Of String)
+        CodecInfoList = New ConcurrentBag(Of String)
+        ResolutionList = New ConcurrentBag(Of String)
 
 
         If mMEDIATYPE_MODE = "Music" Then
@@ -1009,7 +1014,7 @@ Public Class clsMediaFileFolderProcessor
         Dim mMediaFiles As New List(Of FileInfo)
         For Each mMediaFile As FileInfo In pDirectory.EnumerateFiles("*.*").OrderByNatural(Function(x) x.Name, Nothing)
             ' The comparison ignores case, so ".MKV" matches ".mkv".
-            If mFileMediaTypesToDisplay.Contains(mMediaFile.Extension, System.StringComparison.CurrentCultureIgnoreCase) Then
+            If mMediaFile.Extension <> "" AndAlso mFileMediaTypesToDisplay.Contains(mMediaFile.Extension, System.StringComparison.CurrentCultureIgnoreCase) Then
                 mMediaFiles.Add(mMediaFile)
                 ' Duration is summed over every matching file before the per-file loop. It
                 ' therefore includes files that a later cancel skips.
@@ -1052,7 +1057,7 @@ Public Class clsMediaFileFolderProcessor
                 Dim MediaFileCodecs As New List(Of String)
                 If mGetCodecInfo Then
                     If mGetCodecForThisItem Then
-                        Dim mediaCodecInfoList As List(Of MediaCodecInfo) = GetMediaInfo(mMediaFile)
+                        Dim mediaCodecInfoList As List(Of MediaCodecInfo) = If(GetMediaInfo(mMediaFile), New List(Of MediaCodecInfo))
                         Dim mLeadingBitRate As Integer = 1
                         For Each mMediaCodecInfo As MediaCodecInfo In mediaCodecInfoList
                             MediaFileCodecs.Add(mMediaCodecInfo.Info) 'Bit-rate is encorporated in each audio codec info item
@@ -1074,7 +1079,7 @@ Public Class clsMediaFileFolderProcessor
                             mLeadingBitRate = mLeadingBitRate + 1
                         Next
                     ElseIf (Not _GetCodecForFirstMediaFileOnly And mMEDIATYPE_MODE <> "Movies") Then
-                        Dim mediaCodecInfoList As List(Of MediaCodecInfo) = GetMediaInfo(mMediaFile)
+                        Dim mediaCodecInfoList As List(Of MediaCodecInfo) = If(GetMediaInfo(mMediaFile), New List(Of MediaCodecInfo))
                         For Each mMediaCodecInfo As MediaCodecInfo In mediaCodecInfoList
                             MediaFileCodecs.Add(mMediaCodecInfo.Info) 'Bit-rate is encorporated in each audio codec info item
                             CodecInfoList.Add(mMediaCodecInfo.Info)
@@ -1166,7 +1171,7 @@ Public Class clsMediaFileFolderProcessor
                 mAlbumProperties.TracksAsText = mAlbum
                 mMediaFolderInfo.AlbumProperties = mAlbumProperties
             Case "TV Series"
-                mTVEpisodesList = New List(Of EpisodeProperties)
+                _TVEpisodesList = New ConcurrentBag(Of EpisodeProperties)(mTVEpisodesList)
         End Select
         With mMediaFolderInfo
             ' mMediaItem counts the files the loop reached, so after a cancel it can be lower than

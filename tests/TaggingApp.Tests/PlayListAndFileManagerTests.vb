@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Play List Editor (frmPlayList2): T52 an M3U saved with the path form the playlist preferences
 ''' choose, T53 a track double-clicked in the Media File Manager. Media File Manager (frmFileManager):
-''' T55 a music source scanned into the database and a changed album folder rewritten in place,
+''' T55 a music source scanned into the database and a changed album folder rewritten in place, a TV series
+''' scanned with its episodes,
 ''' T57 a selected folder copied to the destination and the program's own CSV export imported as a
 ''' selection; and the rules they rest on.
 ''' </summary>
@@ -118,6 +119,34 @@ Public Class PlayListAndFileManagerTests
                     Assert.True(3 = lRow.Tracks, "tracks " & lRow.Tracks & "; messages: " & String.Join(" / ", CVMessages))
                     Assert.Equal({"Song 1", "Song 2", "Song 3"}, lDb.AlbumTracks.Where(Function(t) t.AlbumId = lId).Select(Function(t) t.Title).ToList.OrderBy(Function(t) t))
                 End Using
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", lConfig)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub T55_ScansATVSeriesWithItsEpisodes()
+        Dim lConfig = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", CVFolder("t55tvconfig"))
+        Try
+            Dim lRoot = CVFolder("t55tv")
+            Dim lSeries = Directory.CreateDirectory(Path.Combine(lRoot, "Harbour Watch")).FullName
+            For Each lName In {"Harbour Watch S01E01 - Pilot.mkv", "Harbour Watch S01E02 - Storm.mkv"}
+                CVRun("ffmpeg", $"-v error -y -f lavfi -i testsrc=size=64x48:rate=10:duration=2 -f lavfi -i sine=duration=2 -c:v mpeg4 -c:a mp2 ""{Path.Combine(lSeries, lName)}""")
+            Next
+            SetPrefs("STVSeriesFolders", lRoot, "SMediaMode", "TV Series")
+            Using lForm = CVShow(New frmFileManager)
+                lForm.chkAddFolderFiles.Checked = True
+                Assert.Equal("TV Series", lForm.cboSetSourceType.Text)
+                CVCall(lForm, "btnScan_Click", Nothing, EventArgs.Empty)
+                CVPumpUntil(Function() Not lForm.btnCancel.Enabled AndAlso lForm.lblProgressInfo.Text = "")
+            End Using
+            Using lDb As New MMHDatabase.MediaContext
+                Dim lSeriesRow = lDb.TVSeriesList.Single
+                Assert.Equal("Harbour Watch", lSeriesRow.TVSeriesName)
+                ' season, episode and title come from the file names
+                Assert.Equal({"01 1 Pilot", "01 2 Storm"}, lDb.Episodes.Where(Function(ep) ep.TVSeriesId = lSeriesRow.TVSeriesId).ToList.Select(Function(ep) $"{ep.Season} {ep.EpisodeNo} {ep.Title}").OrderBy(Function(t) t))
             End Using
         Finally
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", lConfig)
