@@ -13,10 +13,11 @@ Public Class clsKodiMediaNFOFileProcessor
 
 	Public Function GetMoviePropertiesInFolder(pFolderInfo As DirectoryInfo) As MovieProperties
 		dim NFOFileName="" 
+		_NFOFileName = ""
 		for each fi As FileInfo In pFolderInfo.EnumerateFiles("*.*")
 			' The extension is matched as a case-sensitive substring of the list above, so ".MKV"
 			' is not included.
-			if mMovieediaTypesToDisplay.Contains(fi.Extension) Then
+			if fi.Extension <> "" AndAlso mMovieediaTypesToDisplay.Contains(fi.Extension) Then
 				NFOFileName = fi.FullName.Replace(fi.Extension, ".nfo")
 				if File.Exists(NFOFileName) Then
 					_NFOFileName = NFOFileName
@@ -87,9 +88,9 @@ Public Class clsKodiMediaNFOFileProcessor
 				Dim SeasonAndEpisode As (Season As String, Episode As String) = GetTVSeriesSeasonAndEpisodeFromFileName(FileWithoutExtension)
 				Dim SeasonEpisode As String = SeasonAndEpisode.Season & SeasonAndEpisode.Episode
 				If SeasonAndEpisode.Season <> "" Then EpisodeProp.Season = SeasonAndEpisode.Season.Substring(1)
-				If SeasonAndEpisode.Episode <> "" Then EpisodeProp.EpisodeNo = GetInt(SeasonAndEpisode.Season.Substring(1))
+				If SeasonAndEpisode.Episode <> "" Then EpisodeProp.EpisodeNo = GetInt(SeasonAndEpisode.Episode.Substring(1))
 				
-				Dim Parts As String() = FileWithoutExtension.Split("SeasonAndEpisode", StringSplitOptions.None)
+				Dim Parts As String() = FileWithoutExtension.Split(SeasonEpisode, StringSplitOptions.None)
 				If Parts.Length = 2 Then EpisodeProp.Title = RemoveLeadingCharacters(Parts(1))
             Catch ex As Exception
             End Try
@@ -116,7 +117,7 @@ Public Class clsKodiMediaNFOFileProcessor
 
 	Private Shared Function GetTVSeriesSeasonAndEpisodeFromFileName(pFileName) As (String, String)
 		' Use regular expressions to match and filter the relevant parts of the filename
-		Dim SeasonEpisodeRegex As Regex = New Regex("Ss(?<season>\d{1,2})Ee(?<episode>\d{1,2})")
+		Dim SeasonEpisodeRegex As Regex = New Regex("(?<season>[Ss]\d{1,2})(?<episode>[Ee]\d{1,2})")
 		Dim FileMatch As Match = SeasonEpisodeRegex.Match(pFileName)
 
 		' No match yields two empty strings, which callers test for before using either part.
@@ -186,7 +187,7 @@ Public Class clsKodiMediaNFOFileProcessor
 				actorCount += 1
 			Else If line.Contains("<director tmdbid=")
 				Dim value As String = line.Replace("</director>", "")
-				.Directed = $"{.Directed} {value.Substring(value.IndexOf(">") + 1)}"
+				.Directed = $"{.Directed}, {value.Substring(value.IndexOf(">") + 1)}"
 			Else If line.Contains("<director>")
 				.Directed = line.Trim.Replace("<director>", "").Replace("</director>", "")
 			End If
