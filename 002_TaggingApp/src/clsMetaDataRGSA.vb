@@ -80,6 +80,9 @@ Public Class clsChannelVolumes
                 lFrontRMSTarget = Math.Round(Math.Max(_Channels(0).RMS, _Channels(1).RMS) + lGain, 1)
             End If
         End If
+        If _UseIndividualChannelTargets = True Then
+            lFrontRMSTarget = (lFrontLeftRMSTarget + lFrontRightRMSTarget) * 0.5
+        End If
         ' Index layout assumed: 0 and 1 are front left and right, 2 is centre, and 3 is the LFE
         ' from six channels up. The remaining indices are surrounds, which start at 2 with four
         ' channels and at 3 with five. Any other count, plain stereo included, assigns no gains
