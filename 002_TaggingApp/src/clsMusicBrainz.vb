@@ -35,11 +35,11 @@ Public Class clsMusicBrainz
         '
         Dim lWaitNoLessthan As Long = 1000
         Try
-            _CurrentMBSeacrhTime = _Watch.Elapsed.Milliseconds
+            _CurrentMBSeacrhTime = _Watch.ElapsedMilliseconds
             If (_CurrentMBSeacrhTime - _LastMBSeacrhTime) < lWaitNoLessthan Then
-                System.Threading.Thread.Sleep(CInt(lWaitNoLessthan - _CurrentMBSeacrhTime))
+                System.Threading.Thread.Sleep(CInt(lWaitNoLessthan - (_CurrentMBSeacrhTime - _LastMBSeacrhTime)))
             End If
-            _LastMBSeacrhTime = _Watch.Elapsed.Milliseconds
+            _LastMBSeacrhTime = _Watch.ElapsedMilliseconds
         Catch ex As Exception
         End Try
     End Sub
@@ -136,7 +136,7 @@ Public Class clsMusicBrainz
         End If
         Try
             '  Read the first 30 artists.
-            _LastMBSeacrhTime = 500
+            _LastMBSeacrhTime = _Watch.ElapsedMilliseconds
             DoMBSearchThrottling()
             ' The watch is restarted and the last time zeroed only after the wait, so later calls
             ' measure from this search.
@@ -168,7 +168,7 @@ Public Class clsMusicBrainz
     End Function
 
     Public Async Function ShowAlbumTracksNew2(pArtistID As String, pArtistName As String, pAlbumName As String, pformat As String) As Task(Of clsMusicBrainzRelease)
-        Dim xSearchString = pAlbumName.ToLowerInvariant
+        Dim xSearchString = "\""" & pAlbumName.ToLowerInvariant.Replace(":", "\:").Replace("*", "\*") & "\"""
         If pArtistID = "" Then Return Nothing
 
         ' The set must exist before ProcessReleaseGroup runs, because it is read there without a
@@ -201,7 +201,7 @@ Public Class clsMusicBrainz
         xSearchString = xSearchString.Replace(":", "\:")
         xSearchString = xSearchString.Replace("*", "\*") ' needed to make the search work for *bop.
 
-        _LastMBSeacrhTime = 500
+        _LastMBSeacrhTime = _Watch.ElapsedMilliseconds
         DoMBSearchThrottling()
         _ListOfRelaseTypes = New Microsoft.VisualBasic.Collection ' This is used to check if a similar release alreay exists.
 
@@ -287,7 +287,7 @@ quit:
                             Else
                                 xDate = "    "
                             End If
-                            Await ProcessReleaseGroup(xReleaseGroupID, xAritstID, pArtistName, pFormat)
+                            Await ProcessReleaseGroup(xReleaseGroupID, xAritstID, pArtistName.Substring(2, pArtistName.Length - 4), pFormat)
                         Catch
                             xDate = "    "
                         End Try
@@ -379,10 +379,10 @@ quit:
         Try
             DoMBSearchThrottling()
             xRel = Await Client.Releases.GetAsync(pID, "recordings", "artist-credits", "release-groups", "genres")
-            ' When the earliest group year is set it replaces the year of this release.
+            ' When the release group's first release year is set it replaces the year of this release.
             If gUseFirstReleaseYear Then
-                If _FirstReleaseYear <> "" Then
-                    xRelease.Year = _FirstReleaseYear
+                If GetString(xRel.ReleaseGroup.FirstReleaseDate) <> "" Then
+                    xRelease.Year = (xRel.ReleaseGroup.FirstReleaseDate & "    ").Substring(0, 4)
                 Else
                     xRelease.Year = (xRel.Date & "    ").Substring(0, 4)
                 End If
@@ -420,7 +420,9 @@ quit:
                 xRelease.Discs.Add(xDisc)
                 x = x + 1
             Next
-        Catch
+        Catch ex As Exception
+            XtraMessageBox.Show("Error in GetAlbumInfo:  " & vbNewLine & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return Nothing
         End Try
         Return xRelease
     End Function
@@ -448,7 +450,7 @@ quit:
 
                 ' The format must equal "Cassette" or "Reel-to-reel" exactly to be dropped, so
                 ' "2xCassette" still passes.
-                If xTakeIt And Not mShowVinylReleases And (Not (xMediaList = "Cassette" Or xMediaList = "Reel-to-reel")) Then
+                If xTakeIt And (mShowVinylReleases Or (Not (xMediaList = "Cassette" Or xMediaList = "Reel-to-reel"))) Then
                     Try
                         xDate = (xr.Date & "    ").Substring(0, 4)
                         If xDate.Trim = "" Then
@@ -533,7 +535,9 @@ quit:
                 xRelease.Discs.Add(xDisc)
                 x = x + 1
             Next
-        Catch
+        Catch ex As Exception
+            XtraMessageBox.Show("Error in GetReleaseByMusicBrainzReleaseID:  " & vbNewLine & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return Nothing
         End Try
         Return xRelease
 
