@@ -20,7 +20,7 @@ Public Class clsRenameMovieFolder
     mRootFolderName = pStartFolder
     Dim myFolder = New DirectoryInfo(pStartFolder)
     For Each subDir In myFolder.GetDirectories()
-      If ((subDir.Attributes <> FileAttributes.Hidden) Or FileAttributes.System) And subDir.Name <> "$RECYCLE.BIN" Then
+      If (subDir.Attributes And (FileAttributes.Hidden Or FileAttributes.System)) = 0 And subDir.Name <> "$RECYCLE.BIN" Then
         ProcessMovieDirectory(subDir)
       End If
     Next
@@ -49,7 +49,7 @@ Public Class clsRenameMovieFolder
 
     'Check rename folder can be done
     Dim mNewFolderName As String = mLongName & " (" & mYear & ")"
-    Dim mNewPathAndFolderName As String = pDirectory.FullName.Replace(mLongName, mNewFolderName)
+    Dim mNewPathAndFolderName As String = Path.Combine(pDirectory.Parent.FullName, mNewFolderName)
     ' An existing target folder leaves both the folder and its files unchanged.
     If Directory.Exists(mNewPathAndFolderName) = True Then
       Exit Sub
@@ -69,8 +69,8 @@ Public Class clsRenameMovieFolder
     Dim mSongTitle As String = ""
     For Each mFile In pDirectory.GetFiles("*.*")
       Application.DoEvents()
-      If mSupportedMovieFileTypes.Contains(mFile.Extension) Then
-        mSongTitle = mFile.Name
+      If mFile.Extension <> "" AndAlso mSupportedMovieFileTypes.Contains(mFile.Extension) Then
+        mSongTitle = Path.GetFileNameWithoutExtension(mFile.Name)
         Dim mYear As String = GetYearFromEnddOfName(mSongTitle)
         If mYear = "" Then
           Dim mNewMovieNameAndPath As String = Path.Combine(mFile.DirectoryName, mFile.Name.Replace(mFile.Extension, "") & " (" & Year & ")")
