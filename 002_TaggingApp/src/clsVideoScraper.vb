@@ -110,6 +110,8 @@ Public Class clsVideoScraper
 
             _ReleaseList.Add(lvMovie)
 
+            Return True
+
         Catch ex As Exception
 
         End Try
@@ -132,9 +134,10 @@ Public Class clsVideoScraper
             ' as the last of them.
             For Each SearchItem In lvYearSearch.Results.Take(3)
 
-                Await GetConcertInfoByTMDBID(CStr(SearchItem.Id))
+                If Await GetConcertInfoByTMDBID(CStr(SearchItem.Id)) Then
 
-                lvFoundRelease = True
+                    lvFoundRelease = True
+                End If
 
             Next
 
