@@ -209,6 +209,10 @@ Public Class clsWavSamples
             Dim vBytesToRead As Integer = vNoOfSamples * vSampleFrameSize
             Dim vReadBuffer As Byte() = New Byte(vBytesToRead - 1) {}
             Dim samplesRead As Integer = WaveFile.Read(vReadBuffer, 0, vBytesToRead)
+            ' Float samples are flagged in the plain header and, for more than two channels, in the
+            ' extensible header's sub-format.
+            Dim vIsFloat As Boolean = WaveFile.WaveFormat.Encoding = WaveFormatEncoding.IeeeFloat OrElse
+                (TypeOf WaveFile.WaveFormat Is WaveFormatExtensible AndAlso CType(WaveFile.WaveFormat, WaveFormatExtensible).SubFormat = NAudio.Dmo.AudioMediaSubtypes.MEDIASUBTYPE_IEEE_FLOAT)
 
             _ChannelsSampleLists = New List(Of ChannelSampleList)
             Dim vMaxpoints As Integer = 20
@@ -247,7 +251,7 @@ Public Class clsWavSamples
                     ' Besides 4-byte samples, this branch also takes any other byte width.
                     Case Else
                         While vPointCount < vNoOfSamples AndAlso i < samplesRead
-                            csl.Add(New SeriesPoint(TimeSpan.FromSeconds(vPointCount * vOneSampleSec), BitConverter.ToInt32(vReadBuffer, i) * maxSampleValue))
+                            csl.Add(New SeriesPoint(TimeSpan.FromSeconds(vPointCount * vOneSampleSec), If(vIsFloat, CDbl(BitConverter.ToSingle(vReadBuffer, i)), BitConverter.ToInt32(vReadBuffer, i) * maxSampleValue)))
                             i += vSampleFrameSize * vMaxpoints
                             vPointCount += vMaxpoints
                         End While
