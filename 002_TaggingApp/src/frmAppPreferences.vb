@@ -241,7 +241,7 @@ Public Class frmAppPreferences
         Me.ConfigManager.Write("UsePropercaseTags", gUsePropercaseTags)
         gUseRestrictedWordProperCase = chkExlcudeRestrictedWords.Checked
         Me.ConfigManager.Write("UseRestrictedWordProperCase", gUseRestrictedWordProperCase)
-        gProperCaseWordExemptions = Me.meRestrictedWords.EditValue.trim
+        gProperCaseWordExemptions = Me.meRestrictedWords.Text.Trim
         MakeDictionaryOfPropercaseExemptions(gProperCaseWordExemptions)
         Me.ConfigManager.Write("ProperCaseWordExemptions", gProperCaseWordExemptions)
 
