@@ -323,7 +323,7 @@ Public Class clsJRiverXMLfiles
         mInBatchMode = True
         Dim lDirectoryInfo = New DirectoryInfo(pStartFolder)
         For Each lDirectory In lDirectoryInfo.GetDirectories().OrderBy(Function(x) x.Name)
-            If ((Not lDirectory.Attributes = FileAttributes.Hidden Or FileAttributes.System) And
+            If (((lDirectory.Attributes And (FileAttributes.Hidden Or FileAttributes.System)) = 0) And
                                     (Not lDirectory.Name = "$RECYCLE.BIN")) Then
                 If mCancelProcessing Then
                     Exit Sub
@@ -348,7 +348,7 @@ Public Class clsJRiverXMLfiles
         Try
 
             For Each sub_directory In pDirectory.GetDirectories().OrderBy(Function(x) x.Name)
-                If ((Not sub_directory.Attributes = FileAttributes.Hidden Or FileAttributes.System) And
+                If (((sub_directory.Attributes And (FileAttributes.Hidden Or FileAttributes.System)) = 0) And
                                     (Not sub_directory.Name = "$RECYCLE.BIN")) Then
 
                     ProcessDirectoryTree(sub_directory)

@@ -151,8 +151,7 @@ Public Class clsMusicVideoNFOs
         Try
             For Each currDirectory As DirectoryInfo In pDirectory.GetDirectories().OrderBy(Function(x) x.Name)
                 If mCancelProcessing Then Exit For
-                If ((currDirectory.Attributes = FileAttributes.Hidden = False) _
-                Or FileAttributes.System) _
+                If (currDirectory.Attributes And (FileAttributes.Hidden Or FileAttributes.System)) = 0 _
                 And currDirectory.Name <> "$RECYCLE.BIN" Then
                     ProcessDirectoryTree(currDirectory)
                 End If

@@ -112,7 +112,7 @@ Public Class clsMusicVideoProcessing
       ' Subfolders are visited in name order. If listing fails, the remaining subfolders of this
       ' directory are skipped after the message.
       For Each subDir In pDirectory.GetDirectories().OrderBy(Function(x) x.Name)
-        If ((subDir.Attributes <> FileAttributes.Hidden) Or FileAttributes.System) And subDir.Name <> "$RECYCLE.BIN" Then
+        If (subDir.Attributes And (FileAttributes.Hidden Or FileAttributes.System)) = 0 And subDir.Name <> "$RECYCLE.BIN" Then
           ProcessMusicVideoDirectoryTree(subDir)
         End If
       Next

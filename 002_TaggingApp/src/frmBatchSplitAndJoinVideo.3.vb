@@ -104,7 +104,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
             ' If listing or walking fails, the rest of this folder's subfolders are skipped
             ' without a message. Parent folders carry on.
             For Each mSubDir As IO.DirectoryInfo In pDirectory.GetDirectories
-                If (Not (mSubDir.Attributes = IO.FileAttributes.Hidden) Or IO.FileAttributes.System) And mSubDir.Name <> "$RECYCLE.BIN" Then
+                If (mSubDir.Attributes And (IO.FileAttributes.Hidden Or IO.FileAttributes.System)) = 0 And mSubDir.Name <> "$RECYCLE.BIN" Then
                     ProcessDirectoryTree(mSubDir)
                 End If
                 ' DoEvents lets a Stop click be handled between subfolders. The flag is then
@@ -251,9 +251,9 @@ Partial Public Class frmBatchSplitAndJoinVideo
                         AddJoinFilesToGridvieww(pDirectory.FullName, mFolderName, objListOFMediaFilesInFolder.Count, mWarning, mMediaFileInFolder.Name, mNoOfChapters, mAudio, mMedia)
                         Application.DoEvents()
 
-                        ' This relies on the row just added being the last data row of the view.
+                        ' This relies on the row just added being the last row of the table.
                         ' Column 8 gets the error icon.
-                        If mWarning <> "" Then GridView1.GetDataRow(GridView1.DataRowCount - 1).SetColumnError(8, "Error")
+                        If mWarning <> "" Then mdtFiles.Rows(mdtFiles.Rows.Count - 1).SetColumnError(8, "Error")
                         i += 1
                     Next
             End Select

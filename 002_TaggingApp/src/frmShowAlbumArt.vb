@@ -263,7 +263,7 @@ Public Class frmShowAlbumArt
         End If
         Try
             For Each pSubDirectory As IO.DirectoryInfo In pDirectory.GetDirectories().OrderBy(Function(x) x.Name)
-                If ((pSubDirectory.Attributes = FileAttributes.Hidden) <> True Or FileAttributes.System) And (pSubDirectory.Name <> "$RECYCLE.BIN") Then
+                If (pSubDirectory.Attributes And (FileAttributes.Hidden Or FileAttributes.System)) = 0 And (pSubDirectory.Name <> "$RECYCLE.BIN") Then
                     ProcessDirectoryTree(pSubDirectory)
                 End If
                 Application.DoEvents()
