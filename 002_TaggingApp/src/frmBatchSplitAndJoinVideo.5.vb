@@ -82,6 +82,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
                 For SelectedRowHandle As Integer = 0 To GridView1.RowCount - 1
 
                     Dim rowHandle = GridView1.GetRowHandle(SelectedRowHandle)
+                    If GridView1.IsGroupRow(rowHandle) Then Continue For
 
                     Dim parentRowHandle = GridView1.GetParentRowHandle(rowHandle)
 
@@ -96,14 +97,14 @@ Partial Public Class frmBatchSplitAndJoinVideo
 
                         ' Rows with a warning are left out, so a folder can end with fewer entries
                         ' than rows.
-                        If GridView1.GetRowCellValue(SelectedRowHandle, "Warning") = "" Then
-                            MediaPath = GridView1.GetRowCellValue(SelectedRowHandle, "SourceFolder")
-                            MediaPath = IO.Path.Combine(MediaPath, GridView1.GetRowCellValue(SelectedRowHandle, "MediaFileName"))
+                        If GridView1.GetRowCellValue(rowHandle, "Warning") = "" Then
+                            MediaPath = GridView1.GetRowCellValue(rowHandle, "SourceFolder")
+                            MediaPath = IO.Path.Combine(MediaPath, GridView1.GetRowCellValue(rowHandle, "MediaFileName"))
 
-                            If GridView1.GetRowCellValue(SelectedRowHandle, "Audio").contains("FLAC") Then
-                                MediaPath = "FLAC|" & MediaPath & "|" & GridView1.GetRowCellValue(SelectedRowHandle, "NoOfChapters")
+                            If GridView1.GetRowCellValue(rowHandle, "Audio").contains("FLAC") Then
+                                MediaPath = "FLAC|" & MediaPath & "|" & GridView1.GetRowCellValue(rowHandle, "NoOfChapters")
                             Else
-                                MediaPath &= "|" & GridView1.GetRowCellValue(SelectedRowHandle, "NoOfChapters")
+                                MediaPath &= "|" & GridView1.GetRowCellValue(rowHandle, "NoOfChapters")
                             End If
 
                             subFolder.Add(MediaPath)
@@ -111,14 +112,14 @@ Partial Public Class frmBatchSplitAndJoinVideo
 
                     Else
 
-                        If GridView1.GetRowCellValue(SelectedRowHandle, "Warning") = "" Then
-                            MediaPath = GridView1.GetRowCellValue(SelectedRowHandle, "SourceFolder")
-                            MediaPath = IO.Path.Combine(MediaPath, GridView1.GetRowCellValue(SelectedRowHandle, "MediaFileName"))
+                        If GridView1.GetRowCellValue(rowHandle, "Warning") = "" Then
+                            MediaPath = GridView1.GetRowCellValue(rowHandle, "SourceFolder")
+                            MediaPath = IO.Path.Combine(MediaPath, GridView1.GetRowCellValue(rowHandle, "MediaFileName"))
 
-                            If GridView1.GetRowCellValue(SelectedRowHandle, "Audio").contains("FLAC") Then
-                                MediaPath = "FLAC|" & MediaPath & "|" & GridView1.GetRowCellValue(SelectedRowHandle, "NoOfChapters")
+                            If GridView1.GetRowCellValue(rowHandle, "Audio").contains("FLAC") Then
+                                MediaPath = "FLAC|" & MediaPath & "|" & GridView1.GetRowCellValue(rowHandle, "NoOfChapters")
                             Else
-                                MediaPath &= "|" & GridView1.GetRowCellValue(SelectedRowHandle, "NoOfChapters")
+                                MediaPath &= "|" & GridView1.GetRowCellValue(rowHandle, "NoOfChapters")
                             End If
 
                             subFolder.Add(MediaPath)
@@ -135,7 +136,9 @@ Partial Public Class frmBatchSplitAndJoinVideo
 
 
             Catch ex As Exception
-
+                btnStop.Enabled = False
+                XtraMessageBox.Show($"Error reading files to join: {ex.Message}", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return False
             End Try
 
             If folders.Count > 0 Then
@@ -163,6 +166,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
             For Each FolderFilesToProcess In folders
 
                 Application.DoEvents()
+                If FolderFilesToProcess.Count = 0 Then Continue For
 
                 ' Free space is checked before each folder. A shortfall ends the whole batch, not
                 ' just this folder.
@@ -226,6 +230,11 @@ Partial Public Class frmBatchSplitAndJoinVideo
 
         Catch ex As Exception
 
+            btnStop.Enabled = False
+            ProgressBarMKVMerge.Visible = False
+            ProgressBar1.Visible = False
+            MarqueeProgressBarControl1.Visible = False
+            XtraMessageBox.Show($"Error in ProcessJoins: {ex.Message}", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
 
         End Try
@@ -281,9 +290,9 @@ Partial Public Class frmBatchSplitAndJoinVideo
                         ' Ensure there are at least two parts and the last contains a valid integer
 
                         If parts.Length >= 2 Then
-                            FilePath = parts(0)
+                            FilePath = parts(parts.Length - 2)
                             ' Remove the last '|part' to isolate the actual file path
-                            ChapterCount = modUtils.GetInt(parts(1))
+                            ChapterCount = modUtils.GetInt(parts(parts.Length - 1))
                             ' Convert the last part to an integer
 
                             MaxNoOfChapters = Math.Max(MaxNoOfChapters, ChapterCount)
@@ -333,7 +342,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
                         Dim FileString As String = FilePath
                         ' Check if the string contains '|'
                         If FileString.Contains("|") Then
-                            FilePath = FileString.Split("|")(0)
+                            FilePath = FileString.Replace("FLAC|", "").Split("|")(0)
                         End If
 
                         If strInputFiles = "" Then

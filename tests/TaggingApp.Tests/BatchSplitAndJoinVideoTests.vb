@@ -63,10 +63,11 @@ Public Class BatchSplitAndJoinVideoTests
     <Fact>
     Public Sub T40_JoinsEachFolderIntoOneChapteredFileWithACue()
         Dim lRoot = CVFolder("t40")
-        For Each lConcert In {"ConcertA", "ConcertB"}
+        ' Aria, imported last, sorts first among the folder groups.
+        For Each lConcert In {"ConcertA", "ConcertB", "Aria"}
             Dim lFolder = Directory.CreateDirectory(Path.Combine(lRoot, lConcert)).FullName
-            For i = 1 To 3
-                Dim lPart = Path.Combine(lFolder, $"0{i} Song {i}" & If(lConcert = "ConcertA", ".mkv", ".mp4"))
+            For i = 1 To If(lConcert = "Aria", 2, 3)
+                Dim lPart = Path.Combine(lFolder, $"0{i} Song {i}" & If(lConcert = "ConcertB", ".mp4", ".mkv"))
                 CVRun("ffmpeg", $"-v error -y -f lavfi -i testsrc=size=160x120:rate=25:duration=4 -f lavfi -i sine=duration=4:sample_rate=48000 -c:v libx264 -preset ultrafast -c:a aac -shortest ""{lPart}""")
             Next
         Next
@@ -74,8 +75,10 @@ Public Class BatchSplitAndJoinVideoTests
             lForm.rbtnJoinMKVfilesIntoOne.Checked = True
             CVCall(lForm, "ImportJoinFolderFiles", New DirectoryInfo(Path.Combine(lRoot, "ConcertA")), True)
             CVCall(lForm, "ImportJoinFolderFiles", New DirectoryInfo(Path.Combine(lRoot, "ConcertB")), True)
-            CVClickAndWait(lForm, "btnConvert_Click", "Completed merging and created: 2 file(s)")
+            CVCall(lForm, "ImportJoinFolderFiles", New DirectoryInfo(Path.Combine(lRoot, "Aria")), True)
+            CVClickAndWait(lForm, "btnConvert_Click", "Completed merging and created: 3 file(s)")
         End Using
+        Assert.Equal("01 Song 1|02 Song 2", MkvChapterNames(Path.Combine(lRoot, "Aria", "Aria.mkv")))
         Dim lMkv = Path.Combine(lRoot, "ConcertA", "ConcertA.mkv")
         Assert.Equal("01 Song 1|02 Song 2|03 Song 3", MkvChapterNames(lMkv))
         Assert.Equal(12, Duration(lMkv))
