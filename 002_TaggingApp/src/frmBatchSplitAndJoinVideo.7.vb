@@ -24,7 +24,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
 
         If Me._CopySourceToTemp Then
 
-            Await Me.CopyFile(pFileName, Path.Combine(Me._TemporaryFolder, lFileInfo.Name))
+            If (Await Me.CopyFile(pFileName, Path.Combine(Me._TemporaryFolder, lFileInfo.Name))) = 0 Then Return False
 
             Application.DoEvents()
 
@@ -79,6 +79,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
         Catch ex As Exception
 
             XtraMessageBox.Show("Error copying flle - " & ex.Message)
+            Return 0
 
         End Try
 
