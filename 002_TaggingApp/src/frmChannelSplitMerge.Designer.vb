@@ -209,7 +209,7 @@ Partial Class frmChannelSplitMerge
         '
         Me.ProgressBarMerge.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.ProgressBarMerge.Location = New System.Drawing.Point(0, 570)
+        Me.ProgressBarMerge.Location = New System.Drawing.Point(0, 505)
         Me.ProgressBarMerge.Name = "ProgressBarMerge"
         Me.ProgressBarMerge.Properties.ProgressViewStyle = DevExpress.XtraEditors.Controls.ProgressViewStyle.Solid
         Me.ProgressBarMerge.Properties.ShowTitle = True
