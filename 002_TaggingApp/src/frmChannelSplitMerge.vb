@@ -195,7 +195,7 @@ Public Class frmChannelSplitMerge
 
             LastFolderSelected = GetInitialDirectory(LastFolderSelected)
 
-            If Not _LastSplitFolderSelected = "" Then
+            If Not LastFolderSelected = "" Then
                 Me.XtraFolderBrowserDialog1.SelectedPath = LastFolderSelected
             End If
 
@@ -386,7 +386,8 @@ Public Class frmChannelSplitMerge
             Try
                 For Each lctrl As Control In mMergeOutputFiles
                     lctrl.Visible = False
-                    Me.Controls.Remove(lctrl)
+                    Me.XtraScrollableControl1.Controls.Remove(lctrl)
+                    lctrl.Dispose()
                 Next
             Catch ex As Exception
 
@@ -594,9 +595,9 @@ Public Class frmChannelSplitMerge
     Private Sub RenameSideChannelsToRears()
 
         Try
-            ' This holds the output text box value written when the split started, not necessarily
-            ' the source folder.
-            Dim lFolder = New IO.DirectoryInfo(_LastSplitOutputFolder)
+            ' This holds the folder the split wrote its files to, set by the caller before each
+            ' call.
+            Dim lFolder = New IO.DirectoryInfo(_OutputFileLocation)
 
             For Each lFileInfo In lFolder.GetFiles("*.wav").OrderBy(Function(x) x.Name)
                 Application.DoEvents()
@@ -664,6 +665,14 @@ Public Class frmChannelSplitMerge
                         lNewOutputFIle.SetError("No. of input files Not same as first output file." & vbCrLf & "All New Merged files must have same number on input files")
                     End If
                 Next
+            End If
+
+            If _MergeFileErrorList.Count > 0 Then
+                Try
+                    XtraDialog.Show(New ErrorListDialog(_MergeFileErrorList), "Errors & Warnings")
+                Catch ex As Exception
+                    XtraMessageBox.Show("Error in Displaying Error List: " & vbCrLf & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Try
             End If
 
             EnableDisableControls()
@@ -1044,6 +1053,7 @@ Public Class frmChannelSplitMerge
 
     Private Async Sub btnProcess_Click(sender As Object, e As EventArgs) Handles btnProcess.Click
         Dim lOutputFolder As String = ""
+        Me.btnProcess.Enabled = False
 
         If _SplitOrMergeMode = "Split" Then
             Dim lChannelsToCreate As String = Me.UctrlChannelsSplit.ChannelsToConvert
@@ -1054,6 +1064,7 @@ Public Class frmChannelSplitMerge
             Else
                 If Me.txtSplitOutputFolder.Text.Trim = "" Then
                     XtraMessageBox.Show("You have selected not to save output files to the Source" & vbCrLf & "folder, but you have not yet selected an Output folder", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    EnableDisableControls()
                     Return
                 End If
                 lOutputFolder = Me.txtSplitOutputFolder.Text.Trim
@@ -1067,6 +1078,7 @@ Public Class frmChannelSplitMerge
                 Await MergeFiles()
             End If
         End If
+        EnableDisableControls()
     End Sub
 
     Private Async Function SplitFilesToMonoWavs(pOutputfolder As String, pChannelsToCreate As String) As Task(Of Boolean)
@@ -1088,7 +1100,7 @@ Public Class frmChannelSplitMerge
         Application.DoEvents()
 
         _LastSplitOutputUseSource = Me.chkSplitUseSourceFolder.Checked
-        ' RenameSideChannelsToRears works on the folder stored here.
+        ' The output folder settings are remembered for the next session.
         _LastSplitOutputFolder = Me.txtSplitOutputFolder.Text
         ConfigManager.Write("LastSplitOutputUseSource", _LastSplitOutputUseSource)
         ConfigManager.Write("LastSplitOutFolder", _LastSplitOutputFolder)
@@ -1136,7 +1148,10 @@ Public Class frmChannelSplitMerge
             ' includes 5|6 but not 7|8.
             If pChannelsToCreate.Contains("5|6") And Not pChannelsToCreate.Contains("7|8") Then
                 If XtraMessageBox.Show("Completed: Split " & CStr(RowCount) & " multichannel files To mono wavs" & vbCrLf & vbCrLf & "Do you want to Rename the Side channel files as Rear Channel files?", "Rename Side wav files?", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
-                    RenameSideChannelsToRears()
+                    For Each lRenameFolder In lList.Cast(Of DataRow)().Select(Function(r) If(pOutputfolder = "", CStr(r("FolderName")), pOutputfolder)).Distinct()
+                        _OutputFileLocation = lRenameFolder
+                        RenameSideChannelsToRears()
+                    Next
                 End If
             Else
                 XtraMessageBox.Show("Completed: Split " & CStr(RowCount) & " multichannel files to mono wavs")
@@ -1216,11 +1231,13 @@ Public Class frmChannelSplitMerge
                     Dim lArguments As String = mChannelMapping.GetFFmpegMergeArguments(lOutputFile.InputFileNames, lOutputFile.FileName, lLayoutName)
                     Application.DoEvents()
 
-                    Await RunFFmpegAndCreateMergedFile(lOutputFile.FileName, lOutputFile.FolderName, lArguments)
+                    Dim lCreated As Boolean = Await RunFFmpegAndCreateMergedFile(lOutputFile.FileName, lOutputFile.FolderName, lArguments)
 
                     Me.ProgressBarMerge.Increment(1)
                     Application.DoEvents()
-                    lCreatedCount = lCreatedCount + 1
+                    If lCreated Then
+                        lCreatedCount = lCreatedCount + 1
+                    End If
                 Else
                     lErrorCount = lErrorCount + 1
                 End If
@@ -1258,6 +1275,7 @@ Public Class frmChannelSplitMerge
 
         If pArguments = "" Then
             XtraMessageBox.Show("Error in RunFFmpegAndCreateMergedFile: Could not get FileArguments for file split for: " & pFileName, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Directory.SetCurrentDirectory(lCurrentDirectory)
             Return False
         End If
 

@@ -21,6 +21,27 @@ Public Class ChannelSplitMergeTests
     End Sub
 
     <Fact>
+    Public Sub SideChannelsSplitIntoTheSourceFolderAreRenamedAsRearsWhenAsked()
+        ' The screen asks whether to rename the side files: answered Yes, as a user would.
+        AudioJobs2Media.Answer = DialogResult.Yes
+        OnUiThread(Sub()
+            Dim lFile = MakeTone("Live.flac", 2, "-ar 48000 -af aformat=channel_layouts=5.1(side) -sample_fmt s16")
+            Using lForm As New frmChannelSplitMerge
+                lForm.Show()
+                SetMember(lForm, "_SplitFileErrorList", New List(Of String))
+                CallMember(lForm, "LoadSplitFileIntoGrid", New FileInfo(lFile))
+                lForm.chkSplitUseSourceFolder.Checked = True
+                lForm.txtSplitOutputFolder.Text = ""
+                ' Fronts, centre, LFE and sides, written beside the source.
+                Assert.True(Done(CType(CallMember(lForm, "SplitFilesToMonoWavs", "", "|1|2|3|4|5|6|"), Task(Of Boolean))))
+            End Using
+
+            Assert.Equal({"Live.C.wav", "Live.L.wav", "Live.LFE.wav", "Live.Lsr.wav", "Live.R.wav", "Live.Rsr.wav"},
+                         Directory.GetFiles(Folder, "*.wav").Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f, StringComparer.Ordinal))
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub MergeJoinsTheMonoFilesOfEachNameIntoOneFlac()
         OnUiThread(Sub()
             For Each lSong In {"Song01", "Song02"}
