@@ -412,7 +412,12 @@ Partial Public Class frmChannelVolume
                 Me.chkLimiterOptionUseMin.Enabled = True
                 Me.chkLimiterOptionUseAve.Enabled = True
                 Me.chkLimiterOptionUseUserDefined.Enabled = True
-                If chkLimiterOptionUseUserDefined.Checked Then Me.spinLimiterTarget.Enabled = True
+                Me.spinLimiterTarget.Enabled = chkLimiterOptionUseUserDefined.Checked
+            Else
+                Me.chkLimiterOptionUseMin.Enabled = False
+                Me.chkLimiterOptionUseAve.Enabled = False
+                Me.chkLimiterOptionUseUserDefined.Enabled = False
+                Me.spinLimiterTarget.Enabled = False
             End If
         End If
         If mVolumeControls.Count > 0 Then
