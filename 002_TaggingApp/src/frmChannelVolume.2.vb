@@ -77,8 +77,12 @@ Partial Public Class frmChannelVolume
         Try
             Dim bProcesses = Process.GetProcessesByName(gLastChannelPlayProcessName)
             For Each bProcess In bProcesses
-                bProcess.Kill()
-                bProcess.WaitForExit()
+                Try
+                    bProcess.Kill()
+                    bProcess.WaitForExit()
+                Catch exKill As Exception
+
+                End Try
             Next
         Catch ex As Exception
 

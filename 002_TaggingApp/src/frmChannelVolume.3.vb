@@ -239,8 +239,12 @@ Partial Public Class frmChannelVolume
             ' Any failure, such as a process that already ended, is ignored.
             Dim channelPlay() As Process = Process.GetProcessesByName(gLastChannelPlayProcessName)
             For Each fproc As Process In channelPlay
-                fproc.Kill()
-                fproc.WaitForExit()
+                Try
+                    fproc.Kill()
+                    fproc.WaitForExit()
+                Catch exKill As Exception
+
+                End Try
             Next
         Catch ex As Exception
 

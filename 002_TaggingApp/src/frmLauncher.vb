@@ -411,8 +411,11 @@ Public Class frmLauncher
             Dim PrevProcesses() As Process = Process.GetProcessesByName(gLastChannelPlayProcessName)
             Dim lproc As Process
             For Each lproc In PrevProcesses
-                lproc.Kill()
-                lproc.WaitForExit()
+                Try
+                    lproc.Kill()
+                    lproc.WaitForExit()
+                Catch
+                End Try
             Next
         Catch
         End Try

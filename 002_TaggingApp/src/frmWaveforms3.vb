@@ -151,8 +151,11 @@ Public Class frmWaveforms3
             ' waits for each to exit. Failures, such as a process that has already exited, are
             ' ignored.
             For Each p As Process In Process.GetProcessesByName(gLastChannelPlayProcessName)
-                p.Kill()
-                p.WaitForExit()
+                Try
+                    p.Kill()
+                    p.WaitForExit()
+                Catch exKill As Exception
+                End Try
             Next
         Catch ex As Exception
             'do nothing

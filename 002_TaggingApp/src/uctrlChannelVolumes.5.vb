@@ -242,8 +242,11 @@ Partial Public Class uctrlChannelVolumes
 		Try
 			' This kills every process with that name, not only ones started by this control.
 			For Each lProcess As Process In Process.GetProcessesByName(gLastChannelPlayProcessName)
-				lProcess.Kill()
-				lProcess.WaitForExit()
+				Try
+					lProcess.Kill()
+					lProcess.WaitForExit()
+				Catch exKill As Exception
+				End Try
 			Next
 		Catch ex As Exception
 
