@@ -73,6 +73,7 @@ Partial Public Class frmChannelVolume
         Dim lFile As System.IO.FileInfo
         Dim lFileVolume As uctrlChannelVolumes
         Dim lExtension As String
+        Dim lResult As Boolean = True
 
         Try
 
@@ -104,7 +105,7 @@ Partial Public Class frmChannelVolume
             Me.LayoutControls()
             With Me.ProgressBarControl1
                 .Properties.Minimum = 0
-                .Properties.Maximum = Me.mVolumeControls.Count
+                .Properties.Maximum = Me.mVolumeControls.Count - lCount
                 .EditValue = 0
                 .Visible = True
             End With
@@ -155,7 +156,7 @@ Partial Public Class frmChannelVolume
             Next
 
             ' If any load throws, WhenAll rethrows. The DR calculation below is then skipped, and
-            ' the empty Catch swallows the error.
+            ' the Catch shows the message.
             Await Task.WhenAll(loadTasks)
 
             Me.ProgressBarControl1.Visible = False
@@ -164,15 +165,18 @@ Partial Public Class frmChannelVolume
 
         Catch ex As Exception
 
+            XtraMessageBox.Show("Error: " & ex.Message)
+            lResult = False
+
         End Try
 
-        ' This is reached after any exception past the folder check, so the bar is hidden and True
-        ' is returned. Only a missing folder returns False.
+        ' This is reached after any exception past the folder check, so the bar is hidden. False
+        ' is returned when the folder is missing or an exception was caught.
         Me.ProgressBarControl1.Visible = False
 
         Me.EnableDisableControls()
 
-        Return True
+        Return lResult
 
     End Function
 
@@ -272,7 +276,7 @@ Partial Public Class frmChannelVolume
                     Me.LayoutControls()
                     With Me.ProgressBarControl1
                         .Properties.Minimum = 0
-                        .Properties.Maximum = Me.mVolumeControls.Count
+                        .Properties.Maximum = Me.mVolumeControls.Count - lLastFileCount
                         .EditValue = 0
                         .Visible = True
                     End With
