@@ -55,7 +55,7 @@ Public Class frmChannelVolumePreferences
         End If
         gDisplayWavProcessingTime = chkDisplayProcessingTime.Checked
 
-        ConfigManager.Write("SaveLevelsToDRFile", gSaveChannelLevelsToDRFile)
+        ConfigManager.Write("ChannelVolAutoSaveDRfile", gSaveChannelLevelsToDRFile)
         ConfigManager.Write("ChannelVolUseWindowsTemp", gUseWindowsDefaultTempFolder)
         ConfigManager.Write("ChannelVolTempFolder", gTempFolderName)
         ConfigManager.Write("ChannelVolWavformReadFLAC", gReadFlacFile)
