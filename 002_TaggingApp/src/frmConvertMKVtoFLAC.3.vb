@@ -188,14 +188,14 @@ Partial Public Class frmConvertMKVtoFLAC
 
         Dim oGrid As DevExpress.XtraGrid.Views.Grid.GridView
         oGrid = CType(sender, DevExpress.XtraGrid.Views.Grid.GridView)
-        ' The Year column accepts only digits and spaces. Handled = True discards any other key.
+        ' The Year column accepts only digits, spaces and Backspace. Handled = True discards any other key.
         Dim AllowableTextCharacters As String = " 0123456789"
 
         Dim fieldName As String = oGrid.FocusedColumn.FieldName
 
         Select Case fieldName
             Case "Year"
-                If AllowableTextCharacters.IndexOf(e.KeyChar) < 0 Then
+                If AllowableTextCharacters.IndexOf(e.KeyChar) < 0 AndAlso e.KeyChar <> ControlChars.Back Then
                     e.Handled = True
                     Exit Select
                 End If
@@ -314,6 +314,7 @@ Partial Public Class frmConvertMKVtoFLAC
             oForm.MemoEdit1.DeselectAll()
         End If
         oForm.ShowDialog(Me)
+        oForm.Dispose()
 
 
         Dim i As Integer = 0

@@ -60,9 +60,9 @@ Partial Public Class frmRenameMusicVideos
         ' Only the Year column is restricted; every other column accepts any key.
         Select Case lGridView.FocusedColumn.FieldName
             Case "Year"
-                ' Any character other than a digit or a space is dropped before it reaches the
-                ' cell.
-                If Not lAcceptedKeys.Contains(e.KeyChar) Then e.Handled = True
+                ' Any character other than a digit, a space or Backspace is dropped before it
+                ' reaches the cell.
+                If Not lAcceptedKeys.Contains(e.KeyChar) AndAlso e.KeyChar <> ControlChars.Back Then e.Handled = True
         End Select
     End Sub
 
