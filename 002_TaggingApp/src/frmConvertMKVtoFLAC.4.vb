@@ -44,7 +44,7 @@ Partial Public Class frmConvertMKVtoFLAC
                     .Item("DiscSubTitle") = pMatroskaFile.Tags("DiscSubTitle")
                     .Item("Remixed") = pMatroskaFile.Tags("Remixed_By")
                     .Item("MUSICBRAINZ_ARTISTID") = pMatroskaFile.Tags("MUSICBRAINZ_ARTISTID")
-                    .Item("MUSICBRAINZ_ALBUMARTISTID") = pMatroskaFile.Tags("MUSICBRAINZ_ARTISTID")
+                    .Item("MUSICBRAINZ_ALBUMARTISTID") = pMatroskaFile.Tags("MUSICBRAINZ_ALBUMARTISTID")
                     .Item("MUSICBRAINZ_ALBUMID") = pMatroskaFile.Tags("MUSICBRAINZ_ALBUMID")
                     .Item("MUSICBRAINZ_RELEASEGROUPID") = pMatroskaFile.Tags("MUSICBRAINZ_RELEASEGROUPID")
                     .Item("Cover") = Nothing
@@ -281,6 +281,7 @@ Partial Public Class frmConvertMKVtoFLAC
 
         Try
             Dim oFileInfo As FileInfo
+            bolFound = False
             For Each PRow As DataRow In mdtFiles.Rows
 
                 'File Rename Part
@@ -303,17 +304,20 @@ Partial Public Class frmConvertMKVtoFLAC
                                 ' File.Move without overwrite throws when the destination exists,
                                 ' so an existing file with the target name is deleted first and
                                 ' its content is lost.
-                                If IO.File.Exists(pFolder) Then
+                                If IO.File.Exists(pFolder) AndAlso Not String.Equals(strFileName, pFolder, StringComparison.OrdinalIgnoreCase) Then
                                     IO.File.Delete(pFolder)
                                 End If
                                 IO.File.Move(strFileName, pFolder)
                                 ' Tagging below builds each file path from Folder plus Original,
                                 ' so Original must name the file as it is on disk after the move.
-                                PRow("Original") = PRow("NewName").ToString
+                                PRow("Original") = IO.Path.GetFileName(pFolder)
+                                bolFound = True
                             Catch ex As Exception
                                 XtraMessageBox.Show("File Rename failed for: " & vbCrLf &
                                                     strFileName & " to " & pFolder & vbCrLf & "Error: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             End Try
+                        Else
+                            bolFound = True
                         End If
                     Catch ex As Exception
                         XtraMessageBox.Show("Rename failed for: " & strFileName & " to " & pFolder & vbCrLf & " Error: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -322,7 +326,6 @@ Partial Public Class frmConvertMKVtoFLAC
                     ' DoEvents keeps the form repainting between file moves during a long rename
                     ' run.
                     Application.DoEvents()
-                    bolFound = True
                 Else
                     ' Rows without a new name are skipped for renaming and counted for the final
                     ' message. They are still tagged below.
@@ -362,7 +365,8 @@ Partial Public Class frmConvertMKVtoFLAC
 
         Catch ex As Exception
             Dim exMsg = ex.Message
-
+            XtraMessageBox.Show("Renaming and Tagging stopped: " & exMsg, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
         End Try
 
         btnSaveCue.Enabled = True
@@ -445,13 +449,13 @@ Partial Public Class frmConvertMKVtoFLAC
                     .Item("DiscSubTitle") = GetString(dr.Item("DiscSubTitle"))
                     .Item("Remixed_By") = GetString(dr.Item("Remixed"))
                     .Item("MUSICBRAINZ_ARTISTID") = GetString(dr.Item("MUSICBRAINZ_ARTISTID"))
-                    .Item("MUSICBRAINZ_ALBUMARTISTID") = GetString(dr.Item("MUSICBRAINZ_ARTISTID"))
+                    .Item("MUSICBRAINZ_ALBUMARTISTID") = GetString(dr.Item("MUSICBRAINZ_ALBUMARTISTID"))
                     .Item("MUSICBRAINZ_ALBUMID") = GetString(dr.Item("MUSICBRAINZ_ALBUMID"))
                 End With
 
                 Dim iCounter As Integer = 0
                 For Each mChapter As MatroskaChapter In pMatroskaFile.Chapters
-                    dr = GetChapterRowForMatroskaFile(MatroskaFileID)
+                    dr = mdtFiles.AsEnumerable().FirstOrDefault(Function(row) GetInt(row("MatroskaFileID")) = MatroskaFileID AndAlso GetInt(row("ChapterIndex")) = iCounter)
                     If dr IsNot Nothing Then
                         mChapter.Title = GetString(dr.Item("Title"))
                         With mChapter.ChapterTags
@@ -477,9 +481,9 @@ Partial Public Class frmConvertMKVtoFLAC
     End Function
 
     Private Function GetChapterRowForMatroskaFile(pMatroskaFileID As Integer) As DataRow
-        ' SingleOrDefault returns Nothing when no row has this ID and throws when more than one
-        ' does. Field(Of Integer) cannot read a null, so every row must hold a MatroskaFileID.
-        Return mdtFiles.AsEnumerable().SingleOrDefault(Function(row) row.Field(Of Integer)("MatroskaFileID") = pMatroskaFileID)
+        ' FirstOrDefault returns Nothing when no row has this ID and the first matching row when
+        ' several do. GetInt reads a null ID as 0.
+        Return mdtFiles.AsEnumerable().FirstOrDefault(Function(row) GetInt(row("MatroskaFileID")) = pMatroskaFileID)
     End Function
 
     Private Sub btnGetArtwork_Click(sender As Object, e As EventArgs) Handles btnGetArtwork.Click
@@ -493,10 +497,11 @@ Partial Public Class frmConvertMKVtoFLAC
         ' With no folder loaded there is nowhere to save art, so nothing happens and no message is
         ' shown.
         If Not mLastFolder = "" Then
-            Dim frm As New frmShowAlbumArt(_SelectedReleaseID)
-            frm.Artist = mArtist
-            frm.AlbumFolder = mLastFolder
-            frm.ShowDialog()
+            Using frm As New frmShowAlbumArt(_SelectedReleaseID)
+                frm.Artist = mArtist
+                frm.AlbumFolder = mLastFolder
+                frm.ShowDialog()
+            End Using
         End If
     End Sub
 

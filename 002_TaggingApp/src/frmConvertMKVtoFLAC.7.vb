@@ -251,8 +251,7 @@ Exit_Function:
                     GridView1.SetRowCellValue(row, "TrackCount", mTrackCount)
                     'Set the Artist and Album MUSICBRAINZ ID Tags
                     GridView1.SetRowCellValue(row, "MUSICBRAINZ_ArtistID", mMKVMeta.Tags("MUSICBRAINZ_ARTISTID"))
-                    ' The album artist ID is filled from the same ARTISTID tag as the artist ID.
-                    GridView1.SetRowCellValue(row, "MUSICBRAINZ_AlbumArtistID", mMKVMeta.Tags("MUSICBRAINZ_ARTISTID"))
+                    GridView1.SetRowCellValue(row, "MUSICBRAINZ_AlbumArtistID", mMKVMeta.Tags("MUSICBRAINZ_ALBUMARTISTID"))
                     GridView1.SetRowCellValue(row, "MUSICBRAINZ_AlbumID", mMKVMeta.Tags("MUSICBRAINZ_ALBUMID"))
                     GridView1.SetRowCellValue(row, "MUSICBRAINZ_ReleaseGroupID", mMKVMeta.Tags("MUSICBRAINZ_RELEASEGROUPID"))
                 Next

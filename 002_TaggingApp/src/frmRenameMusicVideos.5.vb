@@ -42,7 +42,7 @@ Partial Public Class frmRenameMusicVideos
                     .Item("DiscSubTitle") = pMatroskaFile.Tags("DiscSubTitle")
                     .Item("Remixed") = pMatroskaFile.Tags("Remixed_By")
                     .Item("MUSICBRAINZ_ARTISTID") = pMatroskaFile.Tags("MUSICBRAINZ_ARTISTID")
-                    .Item("MUSICBRAINZ_ALBUMARTISTID") = pMatroskaFile.Tags("MUSICBRAINZ_ARTISTID")
+                    .Item("MUSICBRAINZ_ALBUMARTISTID") = pMatroskaFile.Tags("MUSICBRAINZ_ALBUMARTISTID")
                     .Item("MUSICBRAINZ_ALBUMID") = pMatroskaFile.Tags("MUSICBRAINZ_ALBUMID")
                     .Item("MUSICBRAINZ_RELEASEGROUPID") = pMatroskaFile.Tags("MUSICBRAINZ_RELEASEGROUPID")
                     .Item("Cover") = Nothing
@@ -94,7 +94,7 @@ Partial Public Class frmRenameMusicVideos
                         .Item("DiscSubTitle") = pMatroskaFile.Tags("DiscSubTitle")
                         .Item("Remixed") = pMatroskaFile.Tags("Remixed_By")
                         .Item("MUSICBRAINZ_ARTISTID") = pMatroskaFile.Tags("MUSICBRAINZ_ARTISTID")
-                        .Item("MUSICBRAINZ_ALBUMARTISTID") = pMatroskaFile.Tags("MUSICBRAINZ_ARTISTID")
+                        .Item("MUSICBRAINZ_ALBUMARTISTID") = pMatroskaFile.Tags("MUSICBRAINZ_ALBUMARTISTID")
                         .Item("MUSICBRAINZ_ALBUMID") = pMatroskaFile.Tags("MUSICBRAINZ_ALBUMID")
                         .Item("MUSICBRAINZ_RELEASEGROUPID") = pMatroskaFile.Tags("MUSICBRAINZ_RELEASEGROUPID")
                         .Item("Cover") = Nothing

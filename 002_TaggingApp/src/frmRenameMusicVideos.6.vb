@@ -68,6 +68,7 @@ Partial Public Class frmRenameMusicVideos
         End If
         '---------- Rename files in each row ----------------------------- '
         Try
+            lRenameSuccessful = False
             For Each rowSelected As DataRow In lGridRowsAL
                 If Not String.IsNullOrEmpty(rowSelected("NewName").ToString) Then
                     lFileType = rowSelected("Type").ToString
@@ -83,7 +84,7 @@ Partial Public Class frmRenameMusicVideos
                             ' File.Move without an overwrite flag throws when the target exists,
                             ' so an existing file with the new name is deleted first and gets
                             ' replaced by the renamed file.
-                            If File.Exists(lNewFilePath) Then
+                            If File.Exists(lNewFilePath) AndAlso Not String.Equals(lOriginalFilePath, lNewFilePath, StringComparison.OrdinalIgnoreCase) Then
                                 File.Delete(lNewFilePath)
                             End If
                             File.Move(lOriginalFilePath, lNewFilePath)
@@ -91,11 +92,13 @@ Partial Public Class frmRenameMusicVideos
                             ' that is actually on disk and a second rename starts from the new
                             ' name.
                             rowSelected("Original") = rowSelected("NewName").ToString
+                            lRenameSuccessful = True
                         Catch ex As Exception
                             XtraMessageBox.Show("File Rename failed for: " & vbNewLine & lOriginalFilePath & " to " & lNewFilePath _
                                                 & vbNewLine & "Error: " & ex.Message,
                                 "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                         End Try
+                    Else
                         lRenameSuccessful = True
                     End If
                 Else

@@ -302,7 +302,7 @@ Partial Public Class frmRenameMusicVideos
                 .Item("DiscSubTitle") = GetString(pRow("DiscSubTitle"))
                 .Item("Remixed_By") = GetString(pRow("Remixed"))
                 .Item("MUSICBRAINZ_ARTISTID") = GetString(pRow("MUSICBRAINZ_ARTISTID"))
-                .Item("MUSICBRAINZ_ALBUMARTISTID") = GetString(pRow("MUSICBRAINZ_ARTISTID"))
+                .Item("MUSICBRAINZ_ALBUMARTISTID") = GetString(pRow("MUSICBRAINZ_ALBUMARTISTID"))
                 .Item("MUSICBRAINZ_ALBUMID") = GetString(pRow("MUSICBRAINZ_ALBUMID"))
                 .Item("MUSICBRAINZ_RELEASEGROUPID") = GetString(pRow("MUSICBRAINZ_RELEASEGROUPID"))
             End With

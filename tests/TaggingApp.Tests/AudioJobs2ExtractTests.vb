@@ -37,7 +37,9 @@ Public Class AudioJobs2ExtractTests
             Assert.Equal({"01. Intro.flac", "02. Lamplight.flac", "03. Harbour Song.flac"}, lRows.Select(Function(r) CStr(r("NewName"))).ToArray)
             Assert.Equal("48000 6 5.1 3", Probe(Path.Combine(lFolder, "Output-02.flac")))
 
-            ' T26: the tracks are tagged from the grid and renamed.
+            ' T26: the tracks are tagged from the grid and renamed; a new name typed without its
+            ' extension keeps the file's own.
+            lRows(1)("NewName") = "02. Lamplight"
             ClickAndWait(lForm, "btnRename_Click", "Renaming and Tagging Completed")
             ' T26: a CUE sheet for the renamed tracks.
             ClickAndWait(lForm, "btnSaveCue_Click_1", "Cue file Saved")
