@@ -90,7 +90,7 @@ Partial Public Class frmConvertMKVtoFLAC
             ' From one hour on, hours are folded into the minutes field, so 1 h 05 min is written
             ' as minutes "65".
             Dim x As Integer = (pStartTime.Hours * 60) + pStartTime.Minutes
-            s = x.ToString & ":" & pStartTime.Seconds.ToString.PadLeft(2, "0") & ":" & pStartTime.Milliseconds.ToString.PadLeft(3, "0").Substring(0, 3)
+            s = x.ToString & ":" & pStartTime.Seconds.ToString.PadLeft(2, "0") & ":" & ConvertToFrames(pStartTime.Milliseconds).ToString.PadLeft(2, "0").Substring(0, 2)
 
         End If
 
@@ -168,6 +168,7 @@ Partial Public Class frmConvertMKVtoFLAC
 
         Catch ex As Exception
             XtraMessageBox.Show("Error writing cue file: " & pCUEFileName & vbNewLine & ex.Message.ToString)
+            Throw
         End Try
     End Sub
 
@@ -193,6 +194,7 @@ Partial Public Class frmConvertMKVtoFLAC
             ' that follows is swallowed.
             If e.KeyCode = Keys.A And e.Modifiers = Keys.Control Then
                 GridView1.SelectAll()
+                e.Handled = True
             End If
             IsShortCut = e.Handled
         End If

@@ -90,6 +90,7 @@ Partial Public Class frmRenameMusicVideos
             If e.KeyCode = Keys.A And e.Modifiers = (Keys.Control Or Keys.None) Then
                 GridView1.SelectAll()
                 UcntrlTagEditor1.LoadTagFromGrid("All")
+                e.Handled = True
             End If
             ' Stores whether the Ctrl combination was handled so the KeyPress that follows it can
             ' be swallowed.
