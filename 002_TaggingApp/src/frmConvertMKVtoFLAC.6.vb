@@ -96,14 +96,17 @@ Partial Public Class frmConvertMKVtoFLAC
                         ' not the loop counted them.
                         mNoOfChaptersInMKV = FilesSelected
                         btnStop.Enabled = True
-                        Await ProcessMultipleFileConversions(XtraOpenMKVFile.FileNames)
-                        If mCancelProcessing = True Then
-                            ShowAutoCloseMessageBox("Cancelled by User", 5000)
-                        ElseIf (_SourceIsMPEGH = False) Then
-                            ShowAutoCloseMessageBox("Completed Conversion", 5000)
-                        End If
-                        EnableDisableControls()
-                        btnStop.Enabled = False
+                        Try
+                            Await ProcessMultipleFileConversions(XtraOpenMKVFile.FileNames)
+                            If mCancelProcessing = True Then
+                                ShowAutoCloseMessageBox("Cancelled by User", 5000)
+                            ElseIf (_SourceIsMPEGH = False) Then
+                                ShowAutoCloseMessageBox("Completed Conversion", 5000)
+                            End If
+                        Finally
+                            EnableDisableControls()
+                            btnStop.Enabled = False
+                        End Try
                     ElseIf _InputFileExtension = ".mkv" Then
                         XtraMessageBox.Show("Cannot process multiple MKVs unless you do so without spliting into chapters. To Split please do only 1 at a time", "Important", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     End If
