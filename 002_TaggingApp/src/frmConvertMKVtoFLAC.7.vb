@@ -263,9 +263,9 @@ EndProcessing:
 
         Me.lblStatus.Text = ""
         btnStop.Enabled = False
-        ' Only the minutes, seconds and milliseconds parts are shown, and milliseconds are not
-        ' padded. For example, 75.045 s shows as "1:   15.45", and hours are dropped.
-        Dim mTotalTime As String = $"{mStopWatch.Elapsed.Minutes.ToString}:   {mStopWatch.Elapsed.Seconds.ToString}.{mStopWatch.Elapsed.Milliseconds.ToString}"
+        ' Shown as whole minutes, seconds and zero-padded milliseconds. For example, 75.045 s
+        ' shows as "1:   15.045".
+        Dim mTotalTime As String = $"{CInt(Math.Floor(mStopWatch.Elapsed.TotalMinutes)).ToString}:   {mStopWatch.Elapsed.Seconds.ToString}.{mStopWatch.Elapsed.Milliseconds.ToString("D3")}"
 
         If mCancelProcessing Then
             ShowAutoCloseMessageBox($"Split And Conversion Cancelled by User after: {mTotalTime}", 5000)
