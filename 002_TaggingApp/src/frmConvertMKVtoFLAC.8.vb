@@ -95,6 +95,7 @@ Partial Public Class frmConvertMKVtoFLAC
                     Catch ex As Exception
                         ' Handle the error (e.g., log it, notify the user, etc.)
                         XtraMessageBox.Show("Error deleting existing file: " & outputFile & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        Return False
                     End Try
 
                 Else
@@ -134,7 +135,7 @@ Partial Public Class frmConvertMKVtoFLAC
                             ' row.
                             Try
                                 .Item("MUSICBRAINZ_ARTISTID") = oMKVFile.Tags("MUSICBRAINZ_ARTISTID")
-                                .Item("MUSICBRAINZ_ALBUMARTISTID") = oMKVFile.Tags("MUSICBRAINZ_ARTISTID")
+                                .Item("MUSICBRAINZ_ALBUMARTISTID") = oMKVFile.Tags("MUSICBRAINZ_ALBUMARTISTID")
                                 .Item("MUSICBRAINZ_ALBUMID") = oMKVFile.Tags("MUSICBRAINZ_ALBUMID")
                                 .Item("MUSICBRAINZ_RELEASEGROUPID") = oMKVFile.Tags("MUSICBRAINZ_RELEASEGROUPID")
                             Catch ex1 As Exception
@@ -204,20 +205,10 @@ Partial Public Class frmConvertMKVtoFLAC
                 SelectedStreamNo = AudioStreams(0).StreamNo
                 BitDepth = AudioStreams(0).BitDepth
                 oStreamInfo = AudioStreams(0).StreamInfo
-            End If
-
-
-            If oStreamInfo.Contains("MPEG-H") Then
-
-                ' MPEG-H uses a decoder
-                _SourceIsMPEGH = True
-
-                ' Check if MPD Decoder is in the Program Folder
-                If Not File.Exists(Path.Combine(AppContext.BaseDirectory, "MPD.exe")) Then
-                    XtraMessageBox.Show("MMH cannot decode MPEG-H 3D codec without a decoder", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                    Return False
-                End If
-
+                StreamSource = ""
+            ElseIf AudioStreams.Count = 0 Then
+                SelectedStreamNo = -1
+                StreamSource = ""
             End If
 
             ' Check Just in case we read a file that plays no audio at all
@@ -256,6 +247,19 @@ Partial Public Class frmConvertMKVtoFLAC
                     SelectedStreamNo = SelectedStreamNo ' Quick and Dirty fix, not required if variable is not asssigned above
                 End If
 
+
+            End If
+
+            If oStreamInfo.Contains("MPEG-H") Then
+
+                ' MPEG-H uses a decoder
+                _SourceIsMPEGH = True
+
+                ' Check if MPD Decoder is in the Program Folder
+                If Not File.Exists(Path.Combine(AppContext.BaseDirectory, "MPD.exe")) Then
+                    XtraMessageBox.Show("MMH cannot decode MPEG-H 3D codec without a decoder", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Return False
+                End If
 
             End If
 

@@ -84,6 +84,27 @@ Public Class AudioJobs2ExtractTests
     End Sub
 
     <Fact>
+    Public Sub T25_MlpFilesDroppedOnTheGridConvertToM4A()
+        Dim lFolder = NewFolder("t25mlp")
+        Dim lDropped = {"Side A.mlp", "Side B.mlp"}.Select(Function(n) Path.Combine(lFolder, n)).ToList
+        For Each lMlp In lDropped
+            Run("ffmpeg", $"-v error -y -f lavfi -i sine=frequency=440:duration=2:sample_rate=48000 -ac 2 -c:a truehd -strict -2 ""{lMlp}""")
+        Next
+        ' and a stray text file
+        lDropped.Add(Path.Combine(lFolder, "notes.txt"))
+        File.WriteAllText(lDropped.Last, "")
+        Using lForm = ShowForm(New frmConvertMKVtoFLAC)
+            lForm.cboOutputFormat.Text = "M4A"
+            Dim lCount = Messages.Count
+            CallPrivate(lForm, "gridControl1_DragDrop", Ctl(lForm, "GridControl1"), New DragEventArgs(New DataObject(DataFormats.FileDrop, lDropped.ToArray), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy))
+            PumpUntil(Function() Messages.Skip(lCount).Any(Function(m) m.Contains("Completed Conversion") OrElse m.Contains("MMH can only convert")))
+            Assert.Equal({"Side A.m4a", "Side B.m4a"}, DirectCast(GetPrivate(lForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow).Select(Function(r) CStr(r("Original"))).OrderBy(Function(n) n).ToArray)
+            lForm.Close()
+        End Using
+        Assert.Equal("48000 2 stereo 2", Probe(Path.Combine(lFolder, "Side B.m4a")))
+    End Sub
+
+    <Fact>
     Public Sub T25_MpegHFilesGoThroughTheMpegHDecoder()
         Dim lFolder = NewFolder("t25mpegh")
         Dim lFiles = {"Track one", "Track two"}.Select(Function(n) MakeAudio(Path.Combine(lFolder, n & ".m4a"), "5.1", 6, 2)).ToArray
