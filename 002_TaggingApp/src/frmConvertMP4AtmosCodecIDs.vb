@@ -165,7 +165,7 @@ Public Class frmConvertMP4AtmosCodecIDs
                     For Each fi In dirInfo.GetFiles("*.*").OrderByNatural(Function(x) x.Name, Nothing)
                         ' Extension includes the dot and is lowercased, so "Track.M4A" yields
                         ' ".m4a", which is found inside the type list string.
-                        If mSupportedFileTypesForProcessing.Contains(fi.Extension.ToLower) Then
+                        If mSupportedFileTypesForProcessing.Contains("*" & fi.Extension.ToLower & ";") Then
                             ProcessInputFile(fi.FullName)
                         End If
                     Next
@@ -350,10 +350,13 @@ Public Class frmConvertMP4AtmosCodecIDs
             ProgressBar1.Visible = True
             Dim i As Integer = 0
             ProgressBar1.Visible = True
+            mCancelProcessing = False
             For Each dr As DataRow In drArray
+                If mCancelProcessing Then Exit For
                 ' Files are converted one at a time; the Boolean result is not checked, so a
                 ' failed file does not stop the rest.
                 Await ProcessFileAsync(i, dr, iMax)
+                If mCancelProcessing OrElse Me.IsDisposed Then Exit For
                 i += 1
                 ProgressBar1.Increment(1)
             Next
@@ -362,7 +365,7 @@ Public Class frmConvertMP4AtmosCodecIDs
         Catch ex As Exception
             XtraMessageBox.Show("Error:  " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
-        ProgressBar1.Visible = False
+        If Not Me.IsDisposed Then ProgressBar1.Visible = False
     End Sub
     Private Async Function ProcessFileAsync(i As Integer, pRow As System.Data.DataRow, pOfTotal As Integer) As Task(Of Boolean)
         Dim inputFile As String = ""
