@@ -96,5 +96,9 @@ Public Class frmCopyPenteoTagsPreferences
     End Sub
 
     Private Sub chkRemixQuadSilentCandLFE_CheckedChanged_1(sender As Object, e As EventArgs) Handles chkRemixQuadSilentCandLFE.CheckedChanged
+        ' Checking the centre-and-LFE remix clears the silent centre remix.
+        If chkRemixQuadSilentCandLFE.Checked Then
+            chkRemixQuadSilentC.Checked = False
+        End If
     End Sub
 End Class
