@@ -120,15 +120,15 @@ Public Class frmExtractAudioPrefs
 
     Private Sub chkUseArtistNameInFileNames_CheckedChanged(sender As Object, e As EventArgs) Handles chkUseArtistNameInFolderName.CheckedChanged
         If chkUseArtistNameInFolderName.Checked = True Then
-            Me.txtSubFolderDefinition.Text = UpdateSubFolderDefinition("{ARTIST NAME}")
+            If Not txtSubFolderDefinition.Text.Contains("{ARTIST NAME}") Then Me.txtSubFolderDefinition.Text = UpdateSubFolderDefinition("{ARTIST NAME}")
         Else
-            Me.txtSubFolderDefinition.Text = txtSubFolderDefinition.Text.Replace("{ARTIST NAME}", "").Trim
+            Me.txtSubFolderDefinition.Text = txtSubFolderDefinition.Text.Replace("{ARTIST NAME} - ", "").Replace("{ARTIST NAME}", "").Trim
         End If
     End Sub
 
     Private Sub chkUseAlbumtNameInFolderName_CheckedChanged(sender As Object, e As EventArgs) Handles chkUseAlbumtNameInFolderName.CheckedChanged
         If chkUseAlbumtNameInFolderName.Checked = True Then
-            Me.txtSubFolderDefinition.Text = UpdateSubFolderDefinition("{ALBUM NAME}")
+            If Not txtSubFolderDefinition.Text.Contains("{ALBUM NAME}") Then Me.txtSubFolderDefinition.Text = UpdateSubFolderDefinition("{ALBUM NAME}")
         Else
             Me.txtSubFolderDefinition.Text = txtSubFolderDefinition.Text.Replace("{ALBUM NAME}", "").Trim
         End If
@@ -136,7 +136,7 @@ Public Class frmExtractAudioPrefs
 
     Private Sub chkUseYearNameInFolderName_CheckedChanged(sender As Object, e As EventArgs) Handles chkUseYearNameInFolderName.CheckedChanged
         If chkUseYearNameInFolderName.Checked = True Then
-            Me.txtSubFolderDefinition.Text = UpdateSubFolderDefinition("{YEAR}")
+            If Not txtSubFolderDefinition.Text.Contains("{YEAR}") Then Me.txtSubFolderDefinition.Text = UpdateSubFolderDefinition("{YEAR}")
         Else
             Me.txtSubFolderDefinition.Text = txtSubFolderDefinition.Text.Replace("{YEAR}", "").Trim
         End If
