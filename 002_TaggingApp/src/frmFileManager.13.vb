@@ -94,7 +94,7 @@ Partial Public Class frmFileManager
                     Case "Movies"
                         ' remove all movies that are in FoldersDeleted from the Database
                         ' make sure the cache is empty
-                        If mDB.Movies.Any = True Then
+                        If mDB.Movies.Any = False Then
                             Return False
                         Else
                             For Each fld As clsFolderInDatabase In FoldersDeleted
@@ -109,7 +109,7 @@ Partial Public Class frmFileManager
 
                     Case "TV Series"
                         ' remove all TV series that are in FoldersDeleted from the Database
-                        If mDB.TVSeriesList.Any = True Then
+                        If mDB.TVSeriesList.Any = False Then
                             Return False
                         Else
                             For Each fld As clsFolderInDatabase In FoldersDeleted
@@ -124,7 +124,7 @@ Partial Public Class frmFileManager
 
                     Case "Music Videos"
                         ' remove all music videos that are in FoldersDeleted from the Database
-                        If mDB.MusicVideos.Any = True Then
+                        If mDB.MusicVideos.Any = False Then
                             Return False
                         Else
                             For Each fld As clsFolderInDatabase In FoldersDeleted
@@ -139,7 +139,7 @@ Partial Public Class frmFileManager
                     Case "Music"
                         ' remove all albums that are in FoldersDeleted from the Database
                         Dim album As MMHDatabase.Album
-                        If mDB.Albums.Any = True Then
+                        If mDB.Albums.Any = False Then
                             Return False
                         Else
                             For Each fld As clsFolderInDatabase In FoldersDeleted
@@ -210,17 +210,17 @@ Partial Public Class frmFileManager
                         ' New folders are numbered from one past the highest existing key. For
                         ' example, a highest AlbumId of 41 gives mFolderCount 42. Music uses
                         ' AlbumId, while Music Videos and TV Series use FolderKey.
-                        Dim MaxID As Integer = GetInt(mDB.Albums.Max(Function(album) album.AlbumId))
+                        Dim MaxID As Integer = GetInt(If(mDB.Albums.Any, mDB.Albums.Max(Function(album) album.AlbumId), 0))
                         ' set the Mfoldercount to the current max folder record count
                         mFolderCount = MaxID + 1
                     Case "Music Videos"
-                        Dim MaxID As Integer = GetInt(mDB.MusicVideos.Max(Function(mv) mv.FolderKey))
+                        Dim MaxID As Integer = GetInt(If(mDB.MusicVideos.Any, mDB.MusicVideos.Max(Function(mv) mv.FolderKey), 0))
                         ' set the Mfoldercount to the current max folder record count
                         mFolderCount = MaxID + 1
                     ' Movies has no case here, so for movies mFolderCount keeps whatever value it
                     ' already had.
                     Case "TV Series"
-                        Dim MaxID As Integer = GetInt(mDB.TVSeriesList.Max(Function(mv) mv.FolderKey))
+                        Dim MaxID As Integer = GetInt(If(mDB.TVSeriesList.Any, mDB.TVSeriesList.Max(Function(mv) mv.FolderKey), 0))
                         ' set the Mfoldercount to the current max folder record count
                         mFolderCount = MaxID + 1
                 End Select
@@ -313,7 +313,7 @@ Partial Public Class frmFileManager
             ' find all the folders that have different code
             Dim FoldersChanged = From dbFolder In _ListOfMediaDirectoriesInDatabase
                                  Join FolderToProcess In FoldersAdded
-                                 On dbFolder.Folder Equals FolderToProcess.Folder
+                                 On dbFolder.Folder.ToUpperInvariant() Equals FolderToProcess.Folder.ToUpperInvariant()
                                  Where dbFolder.HashCode <> FolderToProcess.HashCode
                                  Select dbFolder.Folder, dbFolder.ID, dbFolder.SoureFolder, FolderToProcess.HashCode
 

@@ -1,8 +1,8 @@
 ''' <summary>
 ''' Play List Editor (frmPlayList2): T52 an M3U saved with the path form the playlist preferences
 ''' choose, T53 a track double-clicked in the Media File Manager. Media File Manager (frmFileManager):
-''' T55 a music source scanned into the database and a changed album folder rewritten in place, a TV series
-''' scanned with its episodes,
+''' T55 a music source scanned into the database, a changed album folder rewritten in place and a renamed one
+''' stored under its new name, a TV series scanned with its episodes,
 ''' T57 a selected folder copied to the destination and the program's own CSV export imported as a
 ''' selection; and the rules they rest on.
 ''' </summary>
@@ -118,6 +118,15 @@ Public Class PlayListAndFileManagerTests
                     Assert.Equal(lId, lRow.AlbumId)
                     Assert.True(3 = lRow.Tracks, "tracks " & lRow.Tracks & "; messages: " & String.Join(" / ", CVMessages))
                     Assert.Equal({"Song 1", "Song 2", "Song 3"}, lDb.AlbumTracks.Where(Function(t) t.AlbumId = lId).Select(Function(t) t.Title).ToList.OrderBy(Function(t) t))
+                End Using
+
+                ' the only album folder renamed: Refresh drops the old record and stores the album under its new folder
+                Dim lRenamed = Path.Combine(lRoot, "Lanterns", "Harbour Lights (Remastered)")
+                Directory.Move(lAlbum, lRenamed)
+                CVAwait(lForm, "RefreshMediFolders")
+                Using lDb As New MMHDatabase.MediaContext
+                    Assert.True({lRenamed}.SequenceEqual(lDb.Albums.Select(Function(a) a.Folder).ToList), "albums: " & String.Join(" / ", lDb.Albums.Select(Function(a) a.Folder).ToList) & "; messages: " & String.Join(" / ", CVMessages))
+                    Assert.Equal(3, lDb.AlbumTracks.Count)
                 End Using
             End Using
         Finally
