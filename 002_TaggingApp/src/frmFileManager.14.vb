@@ -141,7 +141,16 @@ Partial Public Class frmFileManager
 BYPASS_PROCESSING_FOLDERS:
 
         If _ListOfDirectoriesToProcess.Count = 0 Then
-            XtraMessageBox.Show("No Folders were found with Media Files.", "Information", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ' Close the CSV Writer (if used)
+            If mCSVWriter IsNot Nothing Then
+                mCSVWriter.Close()
+                mCSVWriter = Nothing
+            End If
+            If mCancelProcessing Then
+                XtraMessageBox.Show("Cancelled By User", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Else
+                XtraMessageBox.Show("No Folders were found with Media Files.", "Information", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            End If
         Else
             ' Sort the files - There are columns which are 'hidden' which needs to be included to sort correctly. So sort prior to diplaying the data and hidding the appropriate columns
             SetSortOrder(mMEDIATYPE_MODE)
@@ -261,7 +270,7 @@ BYPASS_PROCESSING_FOLDERS:
             ' in a stable order. Any exception silently stops the rest of this folder's
             ' subfolders; the folder itself is already queued.
             For Each subfolder In pDirectory.EnumerateDirectories().OrderBy(Function(x) x.Name)
-                If subfolder.Attributes <> FileAttributes.Hidden And subfolder.Attributes <> FileAttributes.System And subfolder.Name <> "$RECYCLE.BIN" Then
+                If Not subfolder.Attributes.HasFlag(FileAttributes.Hidden) And Not subfolder.Attributes.HasFlag(FileAttributes.System) And subfolder.Name <> "$RECYCLE.BIN" Then
                     Await GetFoldersToProcessAsync(subfolder, pSourceFolder)
                 End If
             Next subfolder
