@@ -83,15 +83,20 @@ Partial Public Class frmFileManager
             ' This lets the grid and labels repaint and lets a Cancel click set mCancelProcessing.
             Application.DoEvents()
 
-            Await CopyFolders(Me.mCurrentCopyFolder, Me.txtDestination.Text.Trim,
+            Dim pResult As Integer = Await CopyFolders(Me.mCurrentCopyFolder, Me.txtDestination.Text.Trim,
                               "*.*", itmRow("Source").ToString())
 
-            ' CopyFolders reports errors in message boxes and always returns 1, so each folder it
-            ' finishes is marked Copied and counted.
-            itmRow("Copied") = "Copied"
-            itmRow.AcceptChanges()
+            ' CopyFolders reports errors in message boxes and returns 0 when a folder fails, so only
+            ' folders it finishes are marked Copied and counted.
+            If pResult = 1 Then
+                itmRow("Copied") = "Copied"
+                itmRow.AcceptChanges()
 
-            pSuccessCount = pSuccessCount + 1
+                pSuccessCount = pSuccessCount + 1
+            Else
+                itmRow("Copied") = "Failed"
+                itmRow.AcceptChanges()
+            End If
             Me.ProgressBar1.Properties.Maximum = Me.mNoOfSelectedFolders
             ' This check comes after the await, so a cancel during this folder stops the loop
             ' before the next one.
@@ -176,6 +181,7 @@ Partial Public Class frmFileManager
             End If
         Catch ex As Exception
             DevExpress.XtraEditors.XtraMessageBox.Show("Error C:\Windows\System32\robocopy.exe - " & ex.Message)
+            Return 0
         End Try
 
         Return 1
@@ -242,11 +248,11 @@ Partial Public Class frmFileManager
                             Dim pCopyFile As FileInfo = New FileInfo(pFilePath)
                             Dim pDestinationModDate As Date = pCopyFile.LastWriteTime
 
-                            ' An existing file is recopied only when its destination write time is
-                            ' more than 30 minutes after the source's. For example, source 10:00
-                            ' and destination 10:45 gives 45 and it copies; destination 10:20
+                            ' An existing file is recopied only when its source write time is
+                            ' more than 30 minutes after the destination's. For example, destination
+                            ' 10:00 and source 10:45 gives 45 and it copies; source 10:20
                             ' gives 20 and it is skipped.
-                            If DateDiff(DateInterval.Minute, pFile.LastWriteTime, pDestinationModDate) > 30 Then
+                            If DateDiff(DateInterval.Minute, pDestinationModDate, pFile.LastWriteTime) > 30 Then
                                 Await Me.CopyFile(pFile.FullName, pFilePath)
                                 If Me.mCancelProcessing = True Then Exit For
                             End If

@@ -3,8 +3,8 @@
 ''' choose, T53 a track double-clicked in the Media File Manager. Media File Manager (frmFileManager):
 ''' T55 a music source scanned into the database, a changed album folder rewritten in place and a renamed one
 ''' stored under its new name, a TV series scanned with its episodes,
-''' T57 a selected folder copied to the destination and the program's own CSV export imported as a
-''' selection; and the rules they rest on.
+''' T57 a selected folder copied to the destination, a changed file copied again by the file-by-file copy and the
+''' program's own CSV export imported as a selection; and the rules they rest on.
 ''' </summary>
 <Collection("ConcertVideo")>
 Public Class PlayListAndFileManagerTests
@@ -175,6 +175,19 @@ Public Class PlayListAndFileManagerTests
         Dim lCopied = Path.Combine(lDest, "Lanterns", "Harbour Lights (2019)")
         Assert.True(File.Exists(Path.Combine(lCopied, "01 Song 1.flac")), String.Join(", ", Directory.GetFiles(lDest, "*", SearchOption.AllDirectories)))
         Assert.Equal("liner notes", File.ReadAllText(Path.Combine(lCopied, "notes.txt")))
+    End Sub
+
+    <Fact>
+    Public Sub T57_AFileCopyRecopiesAFileChangedSinceTheLastCopy()
+        ' the file-by-file copy used for FAT drives: the source edited an hour after the copy was made
+        Dim lSource = CVFolder("t57src"), lDest = CVFolder("t57fat")
+        File.WriteAllText(Path.Combine(lSource, "notes.txt"), "new notes")
+        File.WriteAllText(Path.Combine(lDest, "notes.txt"), "old notes")
+        File.SetLastWriteTime(Path.Combine(lDest, "notes.txt"), Date.Now.AddHours(-1))
+        Using lForm = CVShow(New frmFileManager)
+            Done(lForm.CopyDirectory(lSource, lDest))
+        End Using
+        Assert.Equal("new notes", File.ReadAllText(Path.Combine(lDest, "notes.txt")))
     End Sub
 
     <Fact>
