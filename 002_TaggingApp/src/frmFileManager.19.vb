@@ -79,10 +79,11 @@ Class clsRunRoboCopyWithProgress
             p.StartInfo = psi
             ' start the process before reading the output stream
             p.Start()
+            p.BeginErrorReadLine()
             '  Get the output stream of the application
             ' You can read this stream directly via p.StandardOutput.BaseStream to capture the binary data to a memory stream
             ' For displaying text you can obtain a nice StreamReader by reading p.StandardOutput 
-            While Not p.HasExited
+            While Not p.HasExited OrElse Not p.StandardOutput.EndOfStream
 
                 ' ReadLine blocks until the tool writes a full line and returns Nothing once the
                 ' output stream ends.
