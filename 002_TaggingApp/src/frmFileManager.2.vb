@@ -217,11 +217,11 @@ Partial Public Class frmFileManager
                 ' 135 give "2h 15m", and a song at 245 gives "4m 05s".
                 Dim videoTimeSpan As TimeSpan = If(mMEDIATYPE_MODE = "Movies", TimeSpan.FromMinutes(GetSingle(e.Value)), TimeSpan.FromSeconds(GetSingle(e.Value)))
 
-                If videoTimeSpan.Hours = 0 Then
+                If videoTimeSpan.TotalHours < 1 Then
                     e.DisplayText = String.Format("{0:d}m {1:d2}s", GetInt(Math.Truncate(videoTimeSpan.TotalMinutes)), videoTimeSpan.Seconds)
                 Else
                     If (mMEDIATYPE_MODE = "Movies") Or (mMEDIATYPE_MODE = "TV Series") Then
-                        e.DisplayText = String.Format("{0:d}h {1:d2}m", videoTimeSpan.Hours, videoTimeSpan.Minutes)
+                        e.DisplayText = String.Format("{0:d}h {1:d2}m", CInt(Math.Truncate(videoTimeSpan.TotalHours)), videoTimeSpan.Minutes)
                     Else
                         ' Music keeps minutes and seconds past an hour, so 3725 seconds shows as
                         ' "62m 05s".
@@ -244,7 +244,7 @@ Partial Public Class frmFileManager
             Else
                 Dim videoTimeSpan As TimeSpan = TimeSpan.FromSeconds(GetSingle(e.Value))
                 ' The milliseconds are scaled to the range 0 to 75, so 999 ms shows as 75.
-                e.DisplayText = String.Format("{0:d2}:{1:d2}:{2:d2}", CInt(videoTimeSpan.Minutes), videoTimeSpan.Seconds, GetInt(videoTimeSpan.Milliseconds / 13.3333))
+                e.DisplayText = String.Format("{0:d2}:{1:d2}:{2:d2}", CInt(Math.Truncate(videoTimeSpan.TotalMinutes)), videoTimeSpan.Seconds, GetInt(videoTimeSpan.Milliseconds / 13.3333))
             End If
         End If
     End Sub
@@ -256,7 +256,7 @@ Partial Public Class frmFileManager
             Else
                 Dim videoTimeSpan As TimeSpan = TimeSpan.FromSeconds(GetSingle(e.Value))
                 ' Milliseconds are shown as three digits, for example 07:12:045.
-                e.DisplayText = String.Format("{0:d2}:{1:d2}:{2:d3}", CInt(videoTimeSpan.Minutes), videoTimeSpan.Seconds, CInt(videoTimeSpan.Milliseconds))
+                e.DisplayText = String.Format("{0:d2}:{1:d2}:{2:d3}", CInt(Math.Truncate(videoTimeSpan.TotalMinutes)), videoTimeSpan.Seconds, CInt(videoTimeSpan.Milliseconds))
             End If
         End If
     End Sub
