@@ -220,7 +220,7 @@ Partial Public Class frmFileManager
             SetSortOrder(mMEDIATYPE_MODE)
 
             ' if there is no where to copy data, then dont let the user copy
-            If txtDestination.Text.Trim = "" Then
+            If txtDestination.Text.Trim <> "" Then
 
                 If mShowAlbumsInDestinationFolder And Directory.Exists(txtDestination.Text.Trim) Then
 
