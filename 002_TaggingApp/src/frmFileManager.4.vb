@@ -26,7 +26,7 @@ Partial Public Class frmFileManager
     ''' <summary>
     ''' This refills the grid's tables from the database for one media type. It requires _mdtFolders
     ''' to exist, and for Music, Music Videos and TV Series it also needs that type's file table.
-    ''' All exceptions during reading are swallowed.
+    ''' Exceptions during reading end the load and are shown in a message.
     ''' </summary>
     Private Sub LoadDataFromDatabase(ByVal pMediaType As String)
 
@@ -48,8 +48,8 @@ Partial Public Class frmFileManager
         Select Case pMediaType
             Case "Music"
 
-                ' When the database holds no albums, nothing is cleared, so rows from an earlier
-                ' load stay in the grid.
+                ' When the database holds no albums, the Else branch below clears the rows from an
+                ' earlier load.
                 If mDB.Albums.Any Then
 
                     GridView1.BeginUpdate()
@@ -114,8 +114,8 @@ Partial Public Class frmFileManager
                                 With dtbTrack
                                     ' Each AlbumFKey must match an AlbumKey already added above,
                                     ' or the relation's constraint rejects the row. That exception
-                                    ' lands in the empty Catch, which ends the load and keeps only
-                                    ' the rows added so far.
+                                    ' lands in the Catch, which shows it and ends the load, keeping
+                                    ' only the rows added so far.
                                     dataRow("AlbumFKey") = .AlbumId
                                     dataRow("FileName") = .FileName
                                     dataRow("Title") = .Title
@@ -133,13 +133,16 @@ Partial Public Class frmFileManager
                         End If
 
                     Catch ex As Exception
-
+                        XtraMessageBox.Show(ex.Message)
                     Finally
-                        ' EndUpdate runs in Finally, so the grid is redrawn even after a swallowed
+                        ' EndUpdate runs in Finally, so the grid is redrawn even after an
                         ' exception. It pairs with the BeginUpdate above.
                         GridView1.EndUpdate()
 
                     End Try
+                Else
+                    _mdtFiles.Rows.Clear()
+                    _mdtFolders.Rows.Clear()
                 End If
 
             Case "Music Videos"
@@ -213,11 +216,14 @@ Partial Public Class frmFileManager
                         End If
 
                     Catch ex As Exception
-
+                        XtraMessageBox.Show(ex.Message)
                     Finally
                         GridView1.EndUpdate()
 
                     End Try
+                Else
+                    _mdtVideoFiles.Rows.Clear()
+                    _mdtFolders.Rows.Clear()
                 End If
 
             Case "Movies"
@@ -273,10 +279,13 @@ Partial Public Class frmFileManager
                         Next
 
                     Catch ex As Exception
+                        XtraMessageBox.Show(ex.Message)
                     Finally
                         GridView1.EndUpdate()
 
                     End Try
+                Else
+                    _mdtFolders.Rows.Clear()
                 End If
 
                 ' Auto column width is set for Movies even when no movies were loaded.
@@ -365,10 +374,14 @@ Partial Public Class frmFileManager
                         End If
 
                     Catch ex As Exception
+                        XtraMessageBox.Show(ex.Message)
                     Finally
                         GridView1.EndUpdate()
 
                     End Try
+                Else
+                    _mdtEpisodeFiles.Rows.Clear()
+                    _mdtFolders.Rows.Clear()
                 End If
         End Select
 
