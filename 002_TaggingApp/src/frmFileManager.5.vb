@@ -376,6 +376,7 @@ Partial Public Class frmFileManager
         End With
 
         GridControl1.DataSource = _mdtFolders
+        GridControl1.ForceInitialize()
 
         With GridView1
 
