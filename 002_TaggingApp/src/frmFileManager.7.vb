@@ -21,9 +21,10 @@ Partial Public Class frmFileManager
             End Using
 
         Catch ex As Exception
-            ' Clearing and inserting sit in separate Try blocks, so the insert still runs after a
-            ' clearing error.
+            ' A clearing error stops here, so the movies are not inserted again beside the old
+            ' rows.
             XtraMessageBox.Show("Error adding in SaveMoviesToDatabase (table refresh) " & ex.Message.ToString)
+            Exit Sub
         End Try
 
         Dim m As MMHDatabase.Movie
@@ -97,6 +98,7 @@ Partial Public Class frmFileManager
 
         Catch ex As Exception
             XtraMessageBox.Show("Error adding in SaveTVSeriesToDatabase (table refresh) " & ex.Message.ToString)
+            Exit Sub
         End Try
 
         Try
@@ -212,6 +214,7 @@ Partial Public Class frmFileManager
                             ' An error here shows a message and moves on to the next series, so
                             ' one series does not stop the rebuild.
                             XtraMessageBox.Show("Error adding in SaveTVSeriesToDatabase " & ex.Message.ToString)
+                            db.ChangeTracker.Entries().ToList().ForEach(Sub(entry) entry.State = EntityState.Detached)
                         End Try
                     End If
 
