@@ -294,7 +294,7 @@ BYPASS_PROCESSING_FOLDERS:
             ' Get a list of the music files
             For Each FI As FileInfo In pDirectory.EnumerateFiles("*.*").OrderBy(Function(x) x.Name)
                 With FI
-                    If mFileMediaTypesToDisplay.Contains(.Extension, StringComparison.CurrentCultureIgnoreCase) Then
+                    If .Extension <> "" AndAlso mFileMediaTypesToDisplay.Contains(.Extension, StringComparison.CurrentCultureIgnoreCase) Then
                         iFileCount += 1
                         ' Each media entry is name, write time and size, so renaming, touching or
                         ' resizing any file changes the fingerprint; a size of 1234567 formats as

@@ -49,6 +49,7 @@ Partial Public Class frmFileManager
             End Using
         Catch ex As Exception
             DevExpress.XtraEditors.XtraMessageBox.Show("Error adding in SaveAlbumsToDatabase (table refresh) " & ex.Message.ToString())
+            Exit Sub
         End Try
 
 
@@ -92,6 +93,10 @@ Partial Public Class frmFileManager
                     myAlbumFKey = myAlbum.AlbumId
                 Catch ex As Exception
                     DevExpress.XtraEditors.XtraMessageBox.Show("Error adding in SaveAlbumsToDatabase " & ex.Message.ToString())
+                    _dbcmd.ChangeTracker.Entries().ToList().ForEach(Sub(entry) entry.State = Microsoft.EntityFrameworkCore.EntityState.Detached)
+                    ProgressBar1.Increment(1)
+                    Application.DoEvents()
+                    Continue For
                 End Try
 
                 Dim intTracks As Integer = 0
@@ -181,6 +186,7 @@ Partial Public Class frmFileManager
             End Using
         Catch ex As Exception
             DevExpress.XtraEditors.XtraMessageBox.Show("Error adding in SaveMusicVideosToDatabase (table refresh) " & ex.Message.ToString())
+            Exit Sub
         End Try
 
 
@@ -289,7 +295,7 @@ Partial Public Class frmFileManager
     Private Function DoesFolderContainMediaFiles(pDirectory As DirectoryInfo) As Boolean
 
         For Each myFile In pDirectory.EnumerateFiles("*.*")
-            If mFileMediaTypesToDisplay.Contains(myFile.Extension, StringComparison.CurrentCultureIgnoreCase) Then
+            If myFile.Extension <> "" AndAlso mFileMediaTypesToDisplay.Contains(myFile.Extension, StringComparison.CurrentCultureIgnoreCase) Then
                 Return True
             End If
         Next
