@@ -37,6 +37,7 @@ Partial Public Class frmFileManager
             Return
         End Try
         mImportingCSVFile = False
+        Dim vExportFileName As String = mCSVFileName
         Select Case mMEDIATYPE_MODE
             Case "Music"
                 'there are 2 sort of albums that need to be exported 
@@ -62,6 +63,7 @@ Partial Public Class frmFileManager
                     If File.Exists(Path.Combine(_CSVExportFolder, "MusicTracklog.csv")) Then
                         File.Delete(Path.Combine(_CSVExportFolder, "MusicTracklog.csv"))
                     End If
+                    vExportFileName = "MusicTracklog.csv"
                     mCSVWriter = New CSVWriter
                     If mCSVWriter.CreateNewCSVFile(_CSVExportFolder, "MusicTracklog.csv") Then
                         ' Nine columns, the last one empty.
@@ -85,7 +87,7 @@ Partial Public Class frmFileManager
                             Next
                             mCSVWriter.Close()
                         Catch ex As Exception
-                            XtraMessageBox.Show("Error writing: " & Path.Combine(_CSVExportFolder, mCSVFileName) & " file - " &
+                            XtraMessageBox.Show("Error writing: " & Path.Combine(_CSVExportFolder, vExportFileName) & " file - " &
                                                 ex.Message.ToString)
                         End Try
                     End If
@@ -148,7 +150,7 @@ Partial Public Class frmFileManager
                 End With
         End Select
         Dim vAL As AlertInfo
-        vAL = New AlertInfo("INFORMATION", "Completed Export. File saved to: " & Path.Combine(_CSVExportFolder, mCSVFileName))
+        vAL = New AlertInfo("INFORMATION", "Completed Export. File saved to: " & Path.Combine(_CSVExportFolder, vExportFileName))
         AlertControl1.Show(Me, vAL)
     End Sub
     ''' <summary>
@@ -403,10 +405,10 @@ Partial Public Class frmFileManager
         If vInfo = "Music" Then vInfo = "Albums"
         ' DoEvents between rows lets a Cancel click set mCancelProcessing. The check in progress
         ' always finishes first.
-        For iRow = 0 To GridView1.RowCount - 1
+        For iRow = 0 To GridView1.DataRowCount - 1
             If mCancelProcessing Then Exit For
             iRowActual = iRow + 1
-            lblProgressInfo.Text = String.Format("Checking: {0} of {1} {2}", iRowActual, GridView1.RowCount, vInfo)
+            lblProgressInfo.Text = String.Format("Checking: {0} of {1} {2}", iRowActual, GridView1.DataRowCount, vInfo)
             vSrcnFolder = GridView1.GetRowCellValue(iRow, "Folder").ToString
             vSource = GridView1.GetRowCellValue(iRow, "Source").ToString
             vResult = DoesSourceFolderExistOnDestination(vSrcnFolder, txtDestination.Text.Trim, vSource, "*.*")
@@ -514,6 +516,7 @@ Partial Public Class frmFileManager
         Catch ex As Exception
             XtraMessageBox.Show("Import Error. Opening file: " & ex.Message)
         End Try
+        If vFileName = "" Then Exit Sub
         If vFileName <> "" Then
             ' The format is checked before mImportingCSVFile is raised.
             If Not CheckIfValidCSVImportFile(vFileName) Then
