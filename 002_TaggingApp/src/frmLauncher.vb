@@ -236,7 +236,7 @@ Public Class frmLauncher
                 Dim diParentFolder As DirectoryInfo = New DirectoryInfo(XtraFolderBrowserDialog1.SelectedPath)
 
                 If DoesFolderContainVideoFiles(diParentFolder) Then
-                    mLastScrapedParentFolder = diParentFolder.Parent.FullName
+                    mLastScrapedParentFolder = If(diParentFolder.Parent IsNot Nothing, diParentFolder.Parent.FullName, diParentFolder.FullName)
                     Try
                         ConfigManager.Write("MVLastScrapedParentFolder", mLastScrapedParentFolder)
                         ConfigManager.Persist()
@@ -259,7 +259,7 @@ Public Class frmLauncher
         Dim lstSupportedExtensionsStr As String = ".mkv .mp4 .vob .m2ts .avi"
         Try
             For Each lFile As FileInfo In pDirectory.GetFiles("*.*")
-                If lstSupportedExtensionsStr.Contains(lFile.Extension.ToLower) Then
+                If Array.IndexOf(lstSupportedExtensionsStr.Split(" "c), lFile.Extension.ToLower) >= 0 Then
                     Return True
                 End If
             Next
