@@ -140,8 +140,8 @@ Public Class frmConvertMP4AtmosCodecIDs
 
     Private Sub btnOpenFolders_Click(sender As Object, e As EventArgs) Handles btnOpenFolders.Click
         _NotAllSelectedFilesHaveMLPACodec = False
-        Me.XtraFolderBrowserDialog1.RootFolder = System.Environment.SpecialFolder.MyComputer
         Me.XtraFolderBrowserDialog1.Reset()
+        Me.XtraFolderBrowserDialog1.RootFolder = System.Environment.SpecialFolder.MyComputer
         ' Unlike _LastFolderSelected, this is never saved, so each new form starts it from an
         ' empty string.
         mLastFolderSelected = GetInitialDirectory(mLastFolderSelected)

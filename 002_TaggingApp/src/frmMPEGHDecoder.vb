@@ -15,7 +15,7 @@ Partial Public Class frmMPEGHDecoder
     Private _TempFolder As String = ""
     Private _ChannelLayout As String = ""
     ''' <summary>
-    ''' Stays at the last value used by Decode, and FormClosing saves that. A loudness chosen but
+    ''' Starts at the saved value, then stays at the last value used by Decode, and FormClosing saves that. A loudness chosen but
     ''' never decoded is therefore not kept.
     ''' </summary>
     Private _TargetLoudness As Integer = -31
@@ -65,7 +65,8 @@ Partial Public Class frmMPEGHDecoder
         cboChannelLayout.Text = _LastChannelLayout.Trim
         cboOutputFiles.Text = ConfigManager.Read("LastDecodeOutFolder", "")
         ' With nothing saved, the loudness defaults to -31.
-        cboTargetLoudness.Text = GetInt(ConfigManager.Read("TargetLoudness", "-31"))
+        _TargetLoudness = GetInt(ConfigManager.Read("TargetLoudness", "-31"))
+        cboTargetLoudness.Text = _TargetLoudness
         chkConvertToFLAC.Checked = ConfigManager.ReadBoolean("DecodeConvertToFLAC", False)
         ' The grid has no data source yet, so this disables Clear List at startup.
         EnableDisableControls()
@@ -123,6 +124,7 @@ Partial Public Class frmMPEGHDecoder
         mCancelProcessing = True
         ConfigManager.WriteFormSettings(Me)
         ConfigManager.Write("LastDecodeChannelLayout", _LastChannelLayout)
+        ConfigManager.Write("LastDecodeFolder", _LastFolderSelected)
         ConfigManager.Write("TargetLoudness", _TargetLoudness.ToString)
         ConfigManager.Write("DecodeConvertToFLAC", chkConvertToFLAC.Checked)
         ConfigManager.Write("LastDecodeOutFolder", cboOutputFiles.Text)
@@ -167,6 +169,7 @@ Partial Public Class frmMPEGHDecoder
             XtraOpenMPEGFile.Title = "Please select your file(s) with MPEG-H 3D streams to Decode to WAV"
             XtraOpenMPEGFile.Filter = "MPEG Audio Files (MP4*;M4A;|*.mp4;*.m4a;"
             If XtraOpenMPEGFile.ShowDialog() = DialogResult.OK Then
+                _LastFolderSelected = Path.GetDirectoryName(XtraOpenMPEGFile.FileName)
                 If XtraOpenMPEGFile.FileNames.Count > 1 Then
                     For i As Integer = 0 To XtraOpenMPEGFile.FileNames.Count - 1
                         ProcessInputFile(XtraOpenMPEGFile.FileNames(i))
@@ -196,9 +199,9 @@ Partial Public Class frmMPEGHDecoder
         Dim nFileInfo As FileInfo
         Dim nFolders() As String
 
-        XtraFolderBrowserDialog1.RootFolder = Environment.SpecialFolder.MyComputer
         ' Reset restores the dialog defaults, so properties meant to stick are set after it.
         XtraFolderBrowserDialog1.Reset()
+        XtraFolderBrowserDialog1.RootFolder = Environment.SpecialFolder.MyComputer
 
         mLastFolderSelected = GetInitialDirectory(mLastFolderSelected)
 
@@ -229,7 +232,7 @@ Partial Public Class frmMPEGHDecoder
                         ' A substring test against the "*.ext;" list, so new types must keep that
                         ' form. Only the top level of each folder is scanned, in natural name
                         ' order.
-                        If mSupportedFileTypesForProcessing.Contains(nFileInfo.Extension.ToLower) Then
+                        If mSupportedFileTypesForProcessing.Contains("*" & nFileInfo.Extension.ToLower & ";") Then
                             ProcessInputFile(nFileInfo.FullName)
                         End If
                     Next
@@ -362,7 +365,7 @@ Partial Public Class frmMPEGHDecoder
             Next
             Return True
         Catch ex As Exception
-            XtraMessageBox.Show("Error Deleting temp file: " & nFileInfo.FullName & vbCrLf & vbCrLf &
+            XtraMessageBox.Show("Error Deleting temp file: " & If(nFileInfo Is Nothing, pFolder, nFileInfo.FullName) & vbCrLf & vbCrLf &
                                 ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         Return False

@@ -130,8 +130,8 @@ Public Class frmShowAlbumArtPreferences
     ''' <remarks></remarks>
     Private Sub btnAddMusic_Click(sender As Object, e As EventArgs) Handles btnAddMusic.Click
 
-        XtraFolderBrowserDialog1.RootFolder = System.Environment.SpecialFolder.MyComputer
         XtraFolderBrowserDialog1.Reset()
+        XtraFolderBrowserDialog1.RootFolder = System.Environment.SpecialFolder.MyComputer
         If Not mLastFolderSelected.Trim() = "" Then
             XtraFolderBrowserDialog1.SelectedPath = mLastFolderSelected
             If IO.Directory.Exists(mLastFolderSelected.Trim()) Then

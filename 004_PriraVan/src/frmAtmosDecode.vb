@@ -450,8 +450,8 @@ Public Class frmAtmosDecode
         End If
         'make sure we have a DRP location before trying to process files
         If mMustDo Then
-            XtraFolderBrowserDialog1.RootFolder = Environment.SpecialFolder.MyComputer
             XtraFolderBrowserDialog1.Reset()
+            XtraFolderBrowserDialog1.RootFolder = Environment.SpecialFolder.MyComputer
             _LastFolderSelected = modUtils.GetInitialDirectory(_LastFolderSelected)
             If _LastFolderSelected <> "" Then
                 If System.IO.Directory.Exists(_LastFolderSelected) Then
