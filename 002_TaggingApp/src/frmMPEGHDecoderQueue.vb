@@ -48,11 +48,14 @@ Public Class frmMPEGHDecoderQueue
 
       errString = vcJob.DecoderSettings(pFilename, pInputStreamNo, pOutputFolder, pTargetLoudness, pTempFolder, pChannelLayout, pConvertToFLAC)
 
-      ' A settings error is shown but the control stays in the queue and the function still
-      ' returns True.
+      ' A settings error is shown, the control is taken out of the queue and the function
+      ' returns False.
       If errString <> "" Then
         XtraMessageBox.Show("Error: " & errString,
                             "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        ReDim Preserve mFileControls(mFileControls.Length - 2)
+        vcJob.Dispose()
+        Return False
       End If
 
       vcJob.Anchor = AnchorStyles.Left Or AnchorStyles.Top Or AnchorStyles.Right
@@ -192,6 +195,8 @@ Public Class frmMPEGHDecoderQueue
     ' Yields once so the enabled states and label repaint before decoding begins.
     Await Task.Delay(100)
 
+    Dim queueFailed As Boolean = False
+
     Try
 
       'Start processing the job files
@@ -253,14 +258,17 @@ Public Class frmMPEGHDecoderQueue
       ProgressBarControl1.EditValue = 100
 
     Catch ex As Exception
-
+      queueFailed = True
+      XtraMessageBox.Show("Error in btnStart_Click: " & vbCrLf & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Try
 
     btnStopProcessing.Enabled = False
     btnClose.Enabled = True
     btnStart.Enabled = True
 
-    If _StopProcessing Then
+    If queueFailed Then
+      Label1.Text = "Queue Failed"
+    ElseIf _StopProcessing Then
       Label1.Text = "Queue Stopped"
     Else
       Label1.Text = "Queue Completed"
