@@ -82,7 +82,9 @@ Partial Public Class frmMediaFileChapterEditor
             frm.MemoEdit1.Text = RemoveLeadingNumbersIfAllTextStartWithANumber(strText)
             frm.MemoEdit1.DeselectAll()
         End If
-        If frm.ShowDialog(Me) = DialogResult.Cancel Then
+        Dim blnCancelled As Boolean = (frm.ShowDialog(Me) = DialogResult.Cancel)
+        frm.Dispose()
+        If blnCancelled Then
             Return
         End If
 
@@ -257,6 +259,7 @@ Partial Public Class frmMediaFileChapterEditor
                     blnError = True
                     Exit For
                 End If
+                dec = GetDecimal(row("StartTimeDec"))
             Next
         Catch ex As Exception
             Exit Try
@@ -273,7 +276,7 @@ Partial Public Class frmMediaFileChapterEditor
 
     ''' <summary>
     ''' All chapters on oMatroskaFile are replaced with the grid's chapters. Track, Title and Artist
-    ''' tags are then set by matching position against table rows. This returns True only when
+    ''' tags are then set by matching position against grid rows. This returns True only when
     ''' oMatroskaFile exists and tagging finished without error.
     ''' </summary>
     Private Function UpdateMatrokaChaptersfromGridData()
@@ -290,9 +293,9 @@ Partial Public Class frmMediaFileChapterEditor
                 Dim dtRow As DataRow
                 Dim lIdx As Integer = 0
                 For Each ch In oMatroskaFile.Chapters
-                    ' When there are fewer table rows than chapters, this is Nothing and the extra
+                    ' When there are fewer grid rows than chapters, this is Nothing and the extra
                     ' chapters keep no tags.
-                    dtRow = mdtFiles.AsEnumerable().ElementAtOrDefault(lIdx)
+                    dtRow = If(lIdx < GridView1.RowCount, GridView1.GetDataRow(lIdx), Nothing)
 
                     If Not dtRow Is Nothing Then
                         With ch.ChapterTags
@@ -541,7 +544,7 @@ Partial Public Class frmMediaFileChapterEditor
                     If mSupportedFileMediaTypesForProcessing.Contains(_FileType) Then
 
                         _LastFolderSelected = fiMusicFile.Directory.FullName
-                        strFileNameNoExtension = fiMusicFile.Name.Replace(_FileType, "")
+                        strFileNameNoExtension = System.IO.Path.GetFileNameWithoutExtension(fiMusicFile.Name)
                         Me.Text = "Create/Edit Chapters (" + fiMusicFile.FullName + ")"
 
                         ProcessInputFile(mWorkingFile, strFileNameNoExtension)

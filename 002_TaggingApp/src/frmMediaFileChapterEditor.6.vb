@@ -25,7 +25,7 @@ Partial Public Class frmMediaFileChapterEditor
       ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
 
       Dim lOutputFileName As String
-      Dim lFileName As String = pMatroskaFileInfo.Name.Replace(pMatroskaFileInfo.Extension, "")
+      Dim lFileName As String = Path.GetFileNameWithoutExtension(pMatroskaFileInfo.Name)
       Dim lSourceFolder As String = pMatroskaFileInfo.Directory.FullName
       Dim lOutputformat As String
       Dim lCUEfilename As String = ""
