@@ -121,6 +121,7 @@ Partial Public Class frmMediaFileChapterEditor
                ' that cannot be used.
                If CheckIsEnoughDriveSpace(pMatroskaFileInfo.Length, lSourceFolder, False) = False Then
                   XtraMessageBox.Show("Not enough disc space")
+                  .Dispose()
                   Return False
                End If
             End If
@@ -128,6 +129,7 @@ Partial Public Class frmMediaFileChapterEditor
 
          lfrmG.ShowDialog()
          If lfrmG.DialogResult = DialogResult.Cancel Then
+            lfrmG.Dispose()
             Return False
          End If
 
@@ -162,6 +164,7 @@ Partial Public Class frmMediaFileChapterEditor
                ConfigManager.Persist()
             End If
          End With
+         lfrmG.Dispose()
 
       Else ' no CUE file saved
          lIncludeVideoStream = True
@@ -188,6 +191,10 @@ Partial Public Class frmMediaFileChapterEditor
          Else
             lOutputFileName = Path.Combine(lSourceFolder, lFileName & ".mka")
          End If
+
+         If String.Equals(lOutputFileName, pMatroskaFileInfo.FullName, StringComparison.OrdinalIgnoreCase) Then
+            lOutputFileName = Path.Combine(lSourceFolder, lFileName & " (copy)" & Path.GetExtension(lOutputFileName))
+         End If
       End If
 
       Dim lAudioParameters As String = ""
@@ -201,8 +208,8 @@ Partial Public Class frmMediaFileChapterEditor
          lAudioParameters = lAudioParameters & " --no-video "
 
          lNewFileName = RemoveIllegalCharacters(lFileName, False) & " (no video)" & ".mkv"
-         If lNewFileName.ToLower = lOutputFileName.ToLower Then
-            lNewFileName = RemoveIllegalCharacters(lFileName, False) & " (no video)" & ".mkv"
+         If Path.Combine(lSourceFolder, lNewFileName).ToLower = lOutputFileName.ToLower Then
+            lNewFileName = RemoveIllegalCharacters(lFileName, False) & " (no video) (copy)" & ".mkv"
          End If
 
          lCUEfilename = Path.Combine(lSourceFolder, lNewFileName.Replace(".mkv", ".cue"))
