@@ -121,10 +121,11 @@ Partial Public Class frmMediaFileChapterEditor
             lAudioStreamSelector.OutputFormat = "MKV"
 
             Dim lResult = lAudioStreamSelector.ShowDialog(Me)
+            lSelectedStreams = lAudioStreamSelector.SelectedStreams
+            lAudioStreamSelector.Dispose()
             If lResult = Windows.Forms.DialogResult.Cancel Then
                 Return
             End If
-            lSelectedStreams = lAudioStreamSelector.SelectedStreams
 
             If lSelectedStreams.Count = 0 Then
                 Await MatroskaSaveAsAndCUECreation(lWorkingFile, Nothing, True, False)

@@ -352,11 +352,13 @@ Partial Public Class frmMediaFileChapterEditor
          End With
 
          If lFrmStream.ShowDialog(Me) = DialogResult.Cancel Then
+            lFrmStream.Dispose()
             Exit Sub
          End If
          lCreateACUEFile = lFrmStream.CreateACUEFile
          lIncludeVideoStream = lFrmStream.IncludeVideo
          lSelectedstreams = lFrmStream.SelectedStreams
+         lFrmStream.Dispose()
          ' No stream chosen means the whole file is saved with no --audio-tracks filter, keeping
          ' every audio track.
          If lSelectedstreams.Count = 0 Then
@@ -402,9 +404,11 @@ Partial Public Class frmMediaFileChapterEditor
          lFrmStream.AudioStreams = _AudioStreams
          lFrmStream.OutputFormat = "MKV"
          If lFrmStream.ShowDialog(Me) = DialogResult.Cancel Then
+            lFrmStream.Dispose()
             Exit Sub
          End If
          Dim lSelectedstreams As List(Of clsAudioStream) = lFrmStream.SelectedStreams
+         lFrmStream.Dispose()
          If lSelectedstreams.Count <= 0 Then
             Exit Sub
          End If

@@ -106,17 +106,19 @@ Partial Public Class frmMediaFileChapterEditor
                         ' confirmation is shown.
                         _CurrentFefaultAudioStream = -1
 
-                        For Each mStream In _AudioStreams
-                            Application.DoEvents()
+                        If _AudioStreams IsNot Nothing Then
+                            For Each mStream In _AudioStreams
+                                Application.DoEvents()
 
-                            If mStream.StreamInfo.Contains("(Default)") Then
+                                If mStream.StreamInfo.Contains("(Default)") Then
 
-                                lblAudioStream.Enabled = True
-                                _CurrentFefaultAudioStream = mStream.StreamNo
-                                lblAudioStream.Text = "Default Audio Stream: " & mStream.StreamInfo.Replace("(Default)", "")
+                                    lblAudioStream.Enabled = True
+                                    _CurrentFefaultAudioStream = mStream.StreamNo
+                                    lblAudioStream.Text = "Default Audio Stream: " & mStream.StreamInfo.Replace("(Default)", "")
 
-                            End If
-                        Next
+                                End If
+                            Next
+                        End If
 
                         ' Success is only reported when the re-read default matches the selection.
                         If _CurrentFefaultAudioStream = result Then
@@ -129,6 +131,8 @@ Partial Public Class frmMediaFileChapterEditor
                 End If
 
             End If
+
+            frm.Dispose()
 
         Else
             XtraMessageBox.Show("There is only One Audio stream in the current file", "Information", MessageBoxButtons.OK, MessageBoxIcon.Information)
