@@ -155,6 +155,7 @@ Public Class frmMediaSources
 
         If pOrder > 0 Then
             newRow(OrderFieldName) = pOrder
+            _LastIndex = Math.Max(_LastIndex, pOrder)
         Else
             newRow(OrderFieldName) = _LastIndex
         End If
@@ -356,13 +357,17 @@ Public Class frmMediaSources
 
         ' The header's first field "Folder Name" is exactly what CheckIfValidCSVImportFile looks
         ' for when importing.
-        UpdateCSVSourceFile(filename, "Folder Name", "Media Type")
+        Try
+            UpdateCSVSourceFile(filename, "Folder Name", "Media Type")
 
-        For idx = 0 To Me.GridView1.DataRowCount - 1
-            sourceFolderName = Me.GridView1.GetRowCellValue(idx, "SourceFolder").ToString
-            mediatype = Me.GridView1.GetRowCellValue(idx, "SourceType").ToString
-            UpdateCSVSourceFile(filename, sourceFolderName, mediatype)
-        Next
+            For idx = 0 To Me.GridView1.DataRowCount - 1
+                sourceFolderName = Me.GridView1.GetRowCellValue(idx, "SourceFolder").ToString
+                mediatype = Me.GridView1.GetRowCellValue(idx, "SourceType").ToString
+                UpdateCSVSourceFile(filename, sourceFolderName, mediatype)
+            Next
+        Catch ex As Exception
+            Exit Sub
+        End Try
 
         DevExpress.XtraEditors.XtraMessageBox.Show("Done. File saved to: " & filename)
     End Sub
@@ -389,21 +394,12 @@ Public Class frmMediaSources
             sw.Close()
         Catch ex As Exception
             XtraMessageBox.Show("Error writing: " & pFileName & " file - " & ex.Message.ToString)
+            Throw
         End Try
     End Sub
     Private Sub ImportFromFromCSVFile()
         Dim fileName As String = ""
         Dim lCount As Integer = 0
-
-        Try
-            GridView1.BeginUpdate()
-            mdtSources.Clear()
-            GridView1.ClearColumnsFilter()
-            _LastIndex = 0
-        Catch ex As Exception
-        Finally
-            GridView1.EndUpdate()
-        End Try
 
         Try
             Me.XtraOpenCSVFileDialog.Multiselect = False
@@ -424,6 +420,16 @@ Public Class frmMediaSources
                 DevExpress.XtraEditors.XtraMessageBox.Show("CSV File is not in the expected format (this program's Source file format)", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
+
+            Try
+                GridView1.BeginUpdate()
+                mdtSources.Clear()
+                GridView1.ClearColumnsFilter()
+                _LastIndex = 0
+            Catch ex As Exception
+            Finally
+                GridView1.EndUpdate()
+            End Try
 
             Try
                 Using parser As New Microsoft.VisualBasic.FileIO.TextFieldParser(fileName)
@@ -707,6 +713,10 @@ Public Class frmMediaSources
         Dim view As DevExpress.XtraGrid.Views.Grid.GridView = TryCast(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView)
         Dim sourceHitInfo As GridHitInfo = TryCast(e.Data.GetData(GetType(GridHitInfo)), GridHitInfo)
         Dim targetHitInfo As GridHitInfo = view.CalcHitInfo(grid.PointToClient(New Point(e.X, e.Y)))
+
+        If sourceHitInfo Is Nothing Then
+            Exit Sub
+        End If
 
         MoveRow(sourceHitInfo.RowHandle, targetHitInfo.RowHandle)
 
