@@ -213,7 +213,7 @@ Public Class clsMusicVideoProcessing
   Private Function GetNumberOfMediaFiles(pDirectory As DirectoryInfo) As Integer
     Dim mFileCount As Integer = 0
     For Each mFile In pDirectory.GetFiles("*.*").OrderBy(Function(x) x.Name)
-      If mSupportedMusicVideoFileTypes.Contains(mFile.Extension.Trim.ToLower) = True Then
+      If mFile.Extension <> "" AndAlso mSupportedMusicVideoFileTypes.Contains(mFile.Extension.Trim.ToLower) = True Then
         mFileCount = mFileCount + 1
       End If
     Next

@@ -116,6 +116,7 @@ Public Class frmMergeMKVandAudio
         Dim NewFrm As frmMergeMKVandAudio
         NewFrm = New frmMergeMKVandAudio(True)
         NewFrm.ShowDialog(Me)
+        NewFrm.Dispose()
     End Sub
 
     ''' <summary>
@@ -209,7 +210,7 @@ Public Class frmMergeMKVandAudio
 
                 NewRow = view.GetDataRow(id)
                 Dim gridSelectedFullPath As String = NewRow("FolderName")
-                Select Case info.Column.Name
+                Select Case If(info.Column Is Nothing, "", info.Column.Name)
                     Case "colCover", "colDiscart"
                         mCurrentGridrow = NewRow
                         frmAlbumArt = New frmShowAlbumArt("")
@@ -326,7 +327,7 @@ Public Class frmMergeMKVandAudio
         For Each CurrentFile In (From y In pDirectory.GetFiles("*.*")
                                         Order By y.Name)
             FileExtension = CurrentFile.Extension.ToLower
-            Select Case mSupportedVideoFileTypesForProcessing.Contains(FileExtension)
+            Select Case FileExtension <> "" AndAlso mSupportedVideoFileTypesForProcessing.Contains(FileExtension)
                 Case True
                     VideoCount += 1
             End Select
@@ -335,7 +336,7 @@ Public Class frmMergeMKVandAudio
         For Each CurrentFile In (From y In pDirectory.GetFiles("*.*")
                                                                     Order By y.Name)
             FileExtension = CurrentFile.Extension.ToLower
-            Select Case mSupportedAudioFileTypesForProcessing.Contains(FileExtension)
+            Select Case FileExtension <> "" AndAlso mSupportedAudioFileTypesForProcessing.Contains(FileExtension)
                 Case True
                     AudioCount += 1
             End Select
@@ -348,7 +349,8 @@ Public Class frmMergeMKVandAudio
 
         If AudioCount = 0 And VideoCount > 0 Then
             ErrorStr = (ErrorStr & " No output Audio files exist (There are " & VideoCount & " Videos)").Trim
-            ProcessInputFolderMediaFiles = VideoCount
+            XtraMessageBox.Show("Cannot process files in this folder:" & vbCrLf & ErrorStr, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            ProcessInputFolderMediaFiles = 0
         Else
             ' A folder is only paired when it has at least one video and exactly as many audio
             ' files as videos; otherwise nothing from it is added.
@@ -520,7 +522,7 @@ Public Class frmMergeMKVandAudio
             Try
                 For Each CurrentFile In (From y In pDirectory.GetFiles("*.*")
                                         Order By y.Name)
-                    If mSupportedAudioFileTypesForProcessing.Contains(CurrentFile.Extension.ToLower) Then
+                    If CurrentFile.Extension <> "" AndAlso mSupportedAudioFileTypesForProcessing.Contains(CurrentFile.Extension.ToLower) Then
                         If MatchCounter = pFileNumber Then
                             GetFileByNameSortOrder = CurrentFile
                             Exit Function
@@ -537,7 +539,7 @@ Public Class frmMergeMKVandAudio
             Try
                 For Each CurrentFile In (From y In pDirectory.GetFiles("*.*")
                                         Order By y.Name)
-                    If mSupportedVideoFileTypesForProcessing.Contains(CurrentFile.Extension.ToLower) Then
+                    If CurrentFile.Extension <> "" AndAlso mSupportedVideoFileTypesForProcessing.Contains(CurrentFile.Extension.ToLower) Then
                         If MatchCounter = pFileNumber Then
                             GetFileByNameSortOrder = CurrentFile
                             Exit Function

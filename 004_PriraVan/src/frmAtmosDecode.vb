@@ -471,7 +471,7 @@ Public Class frmAtmosDecode
                         ' The extension is lower-cased and looked up in the supported list. The
                         ' last chosen folder is remembered.
                         For Each fi As IO.FileInfo In dir.GetFiles("*.*").OrderBy(Function(x) x.Name)
-                            If mSupportedFileTypesForProcessing.Contains(fi.Extension.ToLower) Then
+                            If fi.Extension <> "" AndAlso mSupportedFileTypesForProcessing.Contains(fi.Extension.ToLower) Then
                                 ProcessInputFile(fi.FullName)
                             End If
                         Next
@@ -685,7 +685,7 @@ Public Class frmAtmosDecode
 
                 For i = 0 To paths.Count - 1
                     Dim mFI As New IO.FileInfo(paths(i))
-                    If mSupportedFileTypesForProcessing.Contains(mFI.Extension.ToLower) Then
+                    If mFI.Extension <> "" AndAlso mSupportedFileTypesForProcessing.Contains(mFI.Extension.ToLower) Then
                         ' Only the first path, when its type is supported, sets the remembered
                         ' folder.
                         If i = 0 Then
