@@ -22,7 +22,7 @@ Public Class frmJoinSplitAudioPrefs
 
         ' If the stored text does not convert, the Catch falls back to the default passed to Read.
         Try
-            _SilenceDuration = CSng(ConfigManager.Read("sSilenceDuration", "1.2"))
+            _SilenceDuration = CSng(ConfigManager.Read("sSilenceDuration", CStr(1.2)))
         Catch ex As Exception
             _SilenceDuration = 1.2
         End Try

@@ -1,4 +1,5 @@
 Imports System.ComponentModel
+Imports System.Globalization
 Imports System.IO
 Imports System.IO.Compression
 Imports System.Runtime.CompilerServices
@@ -134,7 +135,7 @@ Public Class frmMergeSplitAudio
         ' Each setting is read in its own Try, so a bad value falls back to its own default
         ' without affecting the others.
         Try
-            _SilenceDuration = ConfigManager.Read("sSilenceDuration", "1.2")  'default 1.2 seconds
+            _SilenceDuration = ConfigManager.Read("sSilenceDuration", CStr(1.2))  'default 1.2 seconds, written as the culture writes it
         Catch ex As Exception
             _SilenceDuration = 1.2
         End Try
@@ -305,6 +306,7 @@ Public Class frmMergeSplitAudio
             Dim lNewRow As DataRow = mdtFileData.NewRow
             If pOrder > 0 Then
                 lNewRow("Order") = pOrder
+                _LastIndex = Math.Max(_LastIndex, pOrder)
             Else
                 lNewRow("Order") = _LastIndex
             End If
@@ -562,7 +564,7 @@ Public Class frmMergeSplitAudio
         ' CUE sheets count 75 frames per second, so the sub-second part in milliseconds times
         ' 0.075 gives frames. For example, 1:02:03.500 gives 500 × 0.075 = 37.5, which rounds away
         ' from zero to 38. The result is "62:03:38".
-        Dim tFrames As Integer = CInt(Math.Round((pStartTime.Milliseconds + (pStartTime.Microseconds * 0.001)) * 0.075, 0, MidpointRounding.AwayFromZero))
+        Dim tFrames As Integer = Math.Min(74, CInt(Math.Round((pStartTime.Milliseconds + (pStartTime.Microseconds * 0.001)) * 0.075, 0, MidpointRounding.AwayFromZero)))
 
         If pStartTime.Hours < 1 Then
             Return pStartTime.Minutes.ToString.PadLeft(2, "0") & ":" & pStartTime.Seconds.ToString.PadLeft(2, "0") & ":" & tFrames.ToString.PadLeft(2, "0").Substring(0, 2)
@@ -881,6 +883,7 @@ Public Class frmMergeSplitAudio
                         ' stay in the grid.
                         _SplitiingCUEfile = True  'CUE file selected by user
                     Catch ex As Exception
+                        XtraMessageBox.Show("Error: " & ex.Message)
                         Exit Sub
                     End Try
 
@@ -902,9 +905,9 @@ Public Class frmMergeSplitAudio
         If lbitDepth = "24" Then
             ' The threshold is written as minus the absolute level, so a stored level of −42 or 42
             ' gives "noise=-42dB". "-f null -" decodes without writing any output.
-            lArgs = " -i " & Chr(34) & pInpuFilePath & Chr(34) & " -acodec pcm_s24le -af silencedetect=noise=-" & Math.Abs(_SilenceLeveldB) & "dB:d=" & _SilenceDuration & " -f null -"
+            lArgs = " -i " & Chr(34) & pInpuFilePath & Chr(34) & " -acodec pcm_s24le -af silencedetect=noise=-" & Math.Abs(_SilenceLeveldB) & "dB:d=" & _SilenceDuration.ToString(CultureInfo.InvariantCulture) & " -f null -"
         Else
-            lArgs = " -i " & Chr(34) & pInpuFilePath & Chr(34) & " -af silencedetect=noise=-" & Math.Abs(_SilenceLeveldB) & "dB:d=" & _SilenceDuration & " -f null -"
+            lArgs = " -i " & Chr(34) & pInpuFilePath & Chr(34) & " -af silencedetect=noise=-" & Math.Abs(_SilenceLeveldB) & "dB:d=" & _SilenceDuration.ToString(CultureInfo.InvariantCulture) & " -f null -"
         End If
 
         Try
@@ -1034,15 +1037,15 @@ Public Class frmMergeSplitAudio
                     If lNewOrder > 0 Then
                         lNewOrder = lNewOrder + 0.01
                     End If
-                    AddFileInfoToGrid(Path.GetFileNameWithoutExtension(ltrack), lfileinfo.DirectoryName, lTitle, lArtist, lTimeSpan, lAlbum, lAlbumArtist, lYear, lGenre, ltype, lNewSongTime, lNewOrder)
+                    AddFileInfoToGrid(lfileinfo.Name, lfileinfo.DirectoryName, lTitle, lArtist, lTimeSpan, lAlbum, lAlbumArtist, lYear, lGenre, ltype, lNewSongTime, lNewOrder)
                     If GridView1.RowCount = 1 Then
                         GetMergedFileName(lArtist, lAlbumArtist, lAlbum, lfileinfo.Directory.Name)
                     End If
                     lTotalSongPlayTime += lNewSongTime
                 End If
             Next
-            ' The start times set in this loop are recalculated by ResetRowOrder from each row's
-            ' Duration.
+            ' Unless the rows come from a CUE or detected silences, the start times set in this
+            ' loop are recalculated by ResetRowOrder from each row's Duration.
             GridControl1.Refresh()
             ResetRowOrder()
             GridControl1.Focus()
@@ -1054,6 +1057,7 @@ Public Class frmMergeSplitAudio
         Dim gridView2 As GridView = TryCast(grid2.MainView, GridView)
 
         Dim hitInfo1 As GridHitInfo = TryCast(e.Data.GetData(GetType(GridHitInfo)), GridHitInfo)
+        If hitInfo1 Is Nothing Then Return
         Dim ptDown = grid2.PointToClient(New Point(e.X, e.Y))
         Dim hitInfo2 As GridHitInfo = gridView2.CalcHitInfo(ptDown)
         ' Moving a row within the grid works through Order values only. The table's row order is
@@ -1100,8 +1104,9 @@ Public Class frmMergeSplitAudio
     End Sub
 
     ''' <summary>
-    ''' Renumbers Order to 0..n−1 in the grid's display order. It rebuilds every StartTime as the
-    ''' sum of the earlier rows' Duration. For example, durations of 215000 and 184500 ms give
+    ''' Renumbers Order to 0..n−1 in the grid's display order. Unless rows come from a CUE or
+    ''' detected silences, it rebuilds every StartTime as the sum of the earlier rows' Duration.
+    ''' For example, durations of 215000 and 184500 ms give
     ''' starts of 0, 215.0 and 399.5 s. Rows with a Duration of 0 add no time.
     ''' </summary>
     Private Sub ResetRowOrder()
@@ -1109,8 +1114,10 @@ Public Class frmMergeSplitAudio
         For i As Integer = 0 To GridView1.DataRowCount - 1
             Dim lrow = GridView1.GetDataRow(i)
             lrow("Order") = i
-            Dim lTimeSpan As TimeSpan = TimeSpan.FromSeconds(Math.Round((lTotalSongPlayTime * 0.001), 2, MidpointRounding.AwayFromZero))
-            lrow("StartTime") = lTimeSpan
+            If Not _SplitiingCUEfile Then
+                Dim lTimeSpan As TimeSpan = TimeSpan.FromSeconds(Math.Round((lTotalSongPlayTime * 0.001), 2, MidpointRounding.AwayFromZero))
+                lrow("StartTime") = lTimeSpan
+            End If
             lTotalSongPlayTime += GetInt(lrow("Duration"))
         Next
     End Sub
@@ -1232,7 +1239,7 @@ Public Class frmMergeSplitAudio
                         End If
                     End If
 
-                    If lNoOfRowsStataingWithNumber Then
+                    If Not lNoOfRowsStataingWithNumber Then
                         mdtFileData.Rows(lRowNo)("Title") = lTitle
                     Else
                         mdtFileData.Rows(lRowNo)("Title") = RemoveLeadingNumbers(lTitle)
@@ -1313,7 +1320,7 @@ Public Class frmMergeSplitAudio
                 End If
             End If
         Catch ex As Exception
-
+            XtraMessageBox.Show("Error: " & ex.Message)
         End Try
 
     End Sub
@@ -1412,11 +1419,11 @@ Public Class frmMergeSplitAudio
             For I = 0 To _ListOfSilences.Count - 1
                 Dim lSilenceTimes() As String = _ListOfSilences(I).Split("|")
                 Dim lEndTimeOfTrack = lSilenceTimes(0).Trim
-                Dim lSilenceDuration = CSng(lSilenceTimes(1).Trim) * 1000
+                Dim lSilenceDuration = Single.Parse(lSilenceTimes(1).Trim, CultureInfo.InvariantCulture) * 1000
                 ' The boundary is the silence end minus half the silence duration, in
                 ' milliseconds. For example, an end of 15.577393 with a duration of 3.003811 gives
                 ' 15577.393 − 1501.906 = 14075.487, which is stored as 14075.49 ms.
-                Dim lStartNewTrack As Single = CSng(lEndTimeOfTrack) * 1000 - (lSilenceDuration * 0.5)  'Move halfway into the silence before the track
+                Dim lStartNewTrack As Single = Single.Parse(lEndTimeOfTrack, CultureInfo.InvariantCulture) * 1000 - (lSilenceDuration * 0.5)  'Move halfway into the silence before the track
 
                 If (lStartNewTrack - lEndTime.TotalMilliseconds) > (_TimeBetweenSilence * 1000) Then
                     ' A run of close silences ends here. The last kept boundary is replaced by the
@@ -1545,6 +1552,7 @@ Public Class frmMergeSplitAudio
 
         ProgressBar1.Visible = True 'Initialize progress bar
         ProgressBar1.Position = -1
+        mdtFileData.AcceptChanges()
         ProgressBar1.Properties.Maximum = mdtFileData.Rows.Count
 
         Dim lItemNumber As Integer = 0
@@ -1566,7 +1574,7 @@ Public Class frmMergeSplitAudio
             ' True, each row names its own source file.
             If _SplitiingCUEfile = False Then
                 lInputFile = txtInputFileToSplit.Text.Trim  'file name in form field
-                lTrackFulleName = Path.Combine(lrow("Folder").ToString, RemoveIllegalCharacters(lrow("FileName").ToString & "(new)." & lType, False))
+                lTrackFulleName = Path.Combine(lrow("Folder").ToString, RemoveIllegalCharacters(Path.GetFileNameWithoutExtension(lrow("FileName").ToString) & "(new)" & lType, False))
             Else
                 lInputFile = Path.Combine(lrow("Folder").ToString, lrow("FileName").ToString)
             End If

@@ -55,6 +55,56 @@ Public Class JoinSplitAudioTests
     End Sub
 
     <Fact>
+    Public Sub FilesDroppedOnTheGridAreListedUnderTheirOwnFileNames()
+        OnUiThread(Sub()
+            Dim lFirst = MakeTone("01 first.flac", 2)
+            Dim lSecond = MakeTone("02 second.flac", 3)
+            Dim lNotes = Path.Combine(Folder, "notes.txt")
+            File.WriteAllText(lNotes, "not audio")
+            Using lForm As New frmMergeSplitAudio
+                lForm.Show()
+                Application.DoEvents()
+                CallMember(lForm, "gridControl1_DragDrop", lForm.GridControl1, New DragEventArgs(New DataObject(DataFormats.FileDrop, {lFirst, lSecond, lNotes}), 0, 0, 0, DragDropEffects.All, DragDropEffects.All))
+
+                ' Merge joins each row's Folder and FileName into the files it reads.
+                Dim lRows = CType(GetMember(lForm, "mdtFileData"), DataTable)
+                Assert.Equal({lFirst, lSecond}, lRows.Rows.Cast(Of DataRow).OrderBy(Function(r) CDec(r("Order"))).Select(Function(r) Path.Combine(CStr(r("Folder")), CStr(r("FileName")))))
+                lForm.Close()
+            End Using
+                   End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SilencesAreFoundWhereTheDecimalSeparatorIsAComma()
+        OnUiThread(Sub()
+            Dim lAlbum = Path.Combine(Folder, "album.flac")
+            Run("ffmpeg", "-v error -y -f lavfi -i sine=f=440:d=8 -f lavfi -i anullsrc=r=44100:cl=mono:d=2 -f lavfi -i sine=f=660:d=8 " &
+                "-filter_complex ""[0][1][2]concat=n=3:v=0:a=1"" -ar 44100 -ac 2 -sample_fmt s16 """ & lAlbum & """")
+            ' The user's culture, on this thread and on the threads the screen starts.
+            Dim lCulture = Threading.Thread.CurrentThread.CurrentCulture
+            Globalization.CultureInfo.DefaultThreadCurrentCulture = New Globalization.CultureInfo("de-DE")
+            Threading.Thread.CurrentThread.CurrentCulture = Globalization.CultureInfo.DefaultThreadCurrentCulture
+            Try
+                Using lForm As New frmMergeSplitAudio
+                    lForm.Show()
+                    Application.DoEvents()
+                    CallMember(lForm, "LoadFileAndFindSilence", lAlbum)
+                    Dim lRows = CType(GetMember(lForm, "mdtFileData"), DataTable)
+                    PumpUntil(Function() lRows.Rows.Count > 1, 20)
+
+                    Dim lStarts = lRows.Rows.Cast(Of DataRow).Select(Function(r) CType(r("StartTime"), TimeSpan).TotalSeconds).ToList
+                    Assert.Equal(2, lStarts.Count)
+                    Assert.InRange(lStarts(1), 8.9, 9.1)
+                    lForm.Close()
+                End Using
+            Finally
+                Globalization.CultureInfo.DefaultThreadCurrentCulture = Nothing
+                Threading.Thread.CurrentThread.CurrentCulture = lCulture
+            End Try
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CueSheetThatCannotBeReadGivesFalse()
         Assert.False(New clsCUEfile().ProcessCUEtoGetTracks(Path.Combine(Folder, "missing.cue")))
     End Sub
@@ -98,6 +148,15 @@ Public Class JoinSplitAudioTests
                 Dim lTrack = Path.Combine(Folder, "02. Second.flac")
                 Assert.True(Done(CType(CallMember(lForm, "SplitAudioIntoTracks", lAlbum, lTrack, CSng(lStarts(1)), CSng(lStarts(2) - lStarts(1))), Task(Of Boolean))))
                 Assert.InRange(DecodedSeconds(lTrack), 9.8, 10.1)
+
+                ' Removing the first track keeps the other tracks' start times in the file.
+                lForm.GridView1.ClearSelection()
+                lForm.GridView1.SelectRow(0)
+                CallMember(lForm, "btnRemove_Click", Nothing, EventArgs.Empty)
+                lStarts = lRows.Rows.Cast(Of DataRow).Select(Function(r) CType(r("StartTime"), TimeSpan).TotalSeconds).ToList
+                Assert.Equal(2, lStarts.Count)
+                Assert.InRange(lStarts(0), 8.9, 9.1)
+                Assert.InRange(lStarts(1), 18.9, 19.1)
                 lForm.Close()
             End Using
                    End Sub)
