@@ -157,8 +157,8 @@ Public Class frmMpegH
     ''' <summary>
     ''' pOutputFileName is the decoded WAV that feeds ffmpeg. pRemixToQuad = 0 converts as is. 1
     ''' keeps channels 0-3 as quad. 4 keeps channels 0, 1, 4 and 5 as quad. 6 writes a 5.1 file with
-    ''' inputs 2 and 3 moved to outputs 4 and 5, leaving outputs 2 and 3 silent. Any other value
-    ''' runs nothing.
+    ''' inputs 2 and 3 moved to outputs 4 and 5, leaving outputs 2 and 3 silent. 7 writes the same
+    ''' 5.1 file from inputs 0, 1, 4 and 5. Any other value runs nothing.
     ''' </summary>
     Public Function ConvertToFLACandCopyTags(pSourceM4A As String, pOutputFileName As String, Optional pRemixToQuad As Integer = 0) As Boolean
         Dim mOutPutFLACFileName = ""
@@ -200,6 +200,8 @@ Public Class frmMpegH
                     Else
                         If pRemixToQuad = "6" Then
                             RunExe("ffmpeg.exe", "-i """ & pOutputFileName & """ -af ""pan=5.1|c0=c0|c1=c1|c4=c2|c5=c3"" """ & mOutPutFLACFileName & """")
+                        ElseIf pRemixToQuad = 7 Then
+                            RunExe("ffmpeg.exe", "-i """ & pOutputFileName & """ -af ""pan=5.1|c0=c0|c1=c1|c4=c4|c5=c5"" """ & mOutPutFLACFileName & """")
                         End If
                     End If
                 End If
@@ -317,6 +319,7 @@ Public Class frmMpegH
         Dim mNumberOfObjects As Integer
         Dim mInputChannels As Integer
         Dim mChannels As String = ""
+        btnConvert.Enabled = False
         _OutputFileType = "*.wav"
         Dim mSampleSize As String
 
@@ -365,6 +368,7 @@ Public Class frmMpegH
                 Catch ex As Exception
                     XtraMessageBox.Show("Error Creating Conversion folder:  " & _RemixedFolder & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     ' If the folder cannot be created, the whole batch is abandoned.
+                    btnConvert.Enabled = True
                     Exit Sub
                 End Try
                 If mCancelProcessing Then Exit For
@@ -373,11 +377,14 @@ Public Class frmMpegH
 
                 mNumberOfObjects = GetMediaObjects(mSourceFileName)
 
-                Dim mOutputFileName As String = System.IO.Path.Combine(_RemixedFolder, mFileInfo.Name.Replace(mFileInfo.Extension, ".wav"))
+                Dim mOutputFileName As String = System.IO.Path.Combine(_RemixedFolder, Path.ChangeExtension(mFileInfo.Name, ".wav"))
                 If mOutputFileName.Length > MAX_PATH Then
                     XtraMessageBox.Show("Warning: File path length exceeds Windows Max_Path:" & vbCrLf &
                                     mOutputFileName & vbCrLf &
                                     "MMH cannot create the output file", "Error", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    ProgressBar1.Increment(1)
+                    mCount = mCount + 1
+                    Continue For
                 End If
                 ' Removing any old WAV before decoding prevents a stale file from passing the
                 ' File.Exists checks that follow.
@@ -429,7 +436,7 @@ Public Class frmMpegH
                             Try
                                 If mInputChannels = 12 And mNumberOfObjects = 4 Then
                                     Await RunExeBGAndGetOutput("MPD.exe", "-ifile:""" & mSourceFileName & """ -ofile:""" & mOutputFileName & """ -pcmsz:" & mSampleSize)
-                                    ConvertToFLACandCopyTags(mSourceFileName, mOutputFileName, 6)
+                                    ConvertToFLACandCopyTags(mSourceFileName, mOutputFileName, 7)
                                 Else
                                     Await RunExeBGAndGetOutput("MPD.exe", "-ifile:""" & mSourceFileName & """ -ofile:""" & mOutputFileName & """ -cicp:10 -pcmsz:" & mSampleSize)
                                     ConvertToFLACandCopyTags(mSourceFileName, mOutputFileName, 6)
@@ -471,7 +478,7 @@ Public Class frmMpegH
                             End If
                             ' If the original cannot be deleted, the temp file is left in place
                             ' and no tags are copied.
-                            If DeleteFile(mOutputFileName) Then
+                            If File.Exists(mTempWAVFileName) AndAlso DeleteFile(mOutputFileName) Then
                                 File.Move(mTempWAVFileName, mOutputFileName)
                                 CopyTags(mSourceFileName, mOutputFileName, False)
                             End If
@@ -485,7 +492,7 @@ Public Class frmMpegH
                             Else
                                 RunExe("ffmpeg.exe", "-i """ & mOutputFileName & """ -acodec pcm_s24le -af ""pan=7.1.4|FL=c0|FR=c1|FC=c2|LFE=c3|SL=c4|SR=c5|BL=c6|BR=c7|TFL=c8|TFR=c9|TBL=c10|TBR=c11"" """ & mTempWAVFileName & """")
                             End If
-                            If DeleteFile(mOutputFileName) Then
+                            If File.Exists(mTempWAVFileName) AndAlso DeleteFile(mOutputFileName) Then
                                 File.Move(mTempWAVFileName, mOutputFileName)
                                 CopyTags(mSourceFileName, mOutputFileName, False)
                             End If
@@ -505,7 +512,7 @@ Public Class frmMpegH
                                     Else
                                         RunExe("ffmpeg.exe", "-i """ & mOutputFileName & """ -acodec pcm_s24le -af ""pan=5.1.4|FL=c0|FR=c1|FC=c2|LFE=c3|BL=c4|BR=c5|TFL=c8|TFR=c9|TBL=c10|TBR=c11"" """ & mTempWAVFileName & """")
                                     End If
-                                    If DeleteFile(mOutputFileName) Then
+                                    If File.Exists(mTempWAVFileName) AndAlso DeleteFile(mOutputFileName) Then
                                         File.Move(mTempWAVFileName, mOutputFileName)
                                         CopyTags(mSourceFileName, mOutputFileName, False)
                                     End If
@@ -545,6 +552,7 @@ Public Class frmMpegH
             XtraMessageBox.Show("Error:  " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
         ProgressBar1.Visible = False
+        btnConvert.Enabled = True
     End Sub
 
     ''' <summary>
