@@ -266,7 +266,7 @@ Partial Public Class frmMusicAudioBatchLauncher
         End If
 
 
-        If rbtnCheckSilentChannels.Checked Then
+        If rbtnAnalyzeDiscArt.Checked OrElse rbtnGetDynamicRange.Checked OrElse rbtnMusicBrainzIDs.Checked OrElse rbtnCheckSilentChannels.Checked Then
             btnUpdate.Visible = False
         Else
             btnUpdate.Visible = True
@@ -309,18 +309,22 @@ Partial Public Class frmMusicAudioBatchLauncher
         colAlbumGain.Visible = True
 
         Dim colCalculatedBy = GridView1.Columns.Item(mdtSources.Columns(4).ColumnName)
+        colCalculatedBy.Caption = "Analyzed " & vbNewLine & "Algorithm"
         colCalculatedBy.Width = CInt(80 * TextScaleFactor)
         colCalculatedBy.Visible = True
 
         Dim colExTrackGain = GridView1.Columns.Item(mdtSources.Columns(5).ColumnName)
+        colExTrackGain.Caption = "Existing " & vbNewLine & "Track Gain"
         colExTrackGain.Width = 75
         colExTrackGain.Visible = True
 
         Dim colExAlbumGain = GridView1.Columns.Item(mdtSources.Columns(6).ColumnName)
+        colExAlbumGain.Caption = "Existing " & vbNewLine & "Album Gain"
         colExAlbumGain.Width = 75
         colExAlbumGain.Visible = True
 
         Dim colExCalculatedBy = GridView1.Columns.Item(mdtSources.Columns(7).ColumnName)
+        colExCalculatedBy.Caption = "Existing " & vbNewLine & "Algorithm"
         colExCalculatedBy.Width = 85
         colExCalculatedBy.Visible = True
 
