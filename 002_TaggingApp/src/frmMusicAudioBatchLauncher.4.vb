@@ -33,6 +33,7 @@ Partial Public Class frmMusicAudioBatchLauncher
 
         fPreferences = New frmPlaylistPreferences
         fPreferences.ShowDialog()
+        fPreferences.Dispose()
         Application.DoEvents()
         ' The configuration is reloaded after the dialog closes, so changed preferences apply
         ' without restarting.
@@ -152,11 +153,12 @@ Partial Public Class frmMusicAudioBatchLauncher
             Else
                 ' With all values empty, UpdateVorbisCommentTag removes each of the four tags and
                 ' adds none back.
-                UpdateReplayGainInfo(lsListOfFiles, "", "", "", "")
-                ldrow("ExTrackGain") = ""
-                ldrow("ExAlbumGain") = ""
-                ldrow("ExReference") = ""
-                ldrow.AcceptChanges()
+                If UpdateReplayGainInfo(lsListOfFiles, "", "", "", "") Then
+                    ldrow("ExTrackGain") = ""
+                    ldrow("ExAlbumGain") = ""
+                    ldrow("ExReference") = ""
+                    ldrow.AcceptChanges()
+                End If
 
             End If
 
@@ -315,23 +317,24 @@ Partial Public Class frmMusicAudioBatchLauncher
 
             ' FlacFile only opens FLAC files. Any other file throws, which shows the message and
             ' returns False.
-            Dim lFlacFile As New FlacFile(pFileName)
-            Dim lVorbisComments As VorbisComment = lFlacFile.VorbisComment
+            Using lFlacFile As New FlacFile(pFileName)
+                Dim lVorbisComments As VorbisComment = lFlacFile.VorbisComment
 
-            ' A FLAC file without a Vorbis comment block gets a new one, so the tags have
-            ' somewhere to go.
-            If lVorbisComments Is Nothing Then
-                lFlacFile.Metadata.Add(New VorbisComment())
-                lVorbisComments = lFlacFile.VorbisComment
-            End If
+                ' A FLAC file without a Vorbis comment block gets a new one, so the tags have
+                ' somewhere to go.
+                If lVorbisComments Is Nothing Then
+                    lFlacFile.Metadata.Add(New VorbisComment())
+                    lVorbisComments = lFlacFile.VorbisComment
+                End If
 
-            UpdateVorbisCommentTag(lVorbisComments, "REPLAYGAIN_TRACK_GAIN", pTrackGain)
-            UpdateVorbisCommentTag(lVorbisComments, "REPLAYGAIN_ALBUM_GAIN", pAlbumGain)
-            UpdateVorbisCommentTag(lVorbisComments, "REPLAYGAIN_REFERENCE_LOUDNESS", pRGReference)
-            UpdateVorbisCommentTag(lVorbisComments, "REPLAYGAIN_ALGORITHM", pAlgorithm)
+                UpdateVorbisCommentTag(lVorbisComments, "REPLAYGAIN_TRACK_GAIN", pTrackGain)
+                UpdateVorbisCommentTag(lVorbisComments, "REPLAYGAIN_ALBUM_GAIN", pAlbumGain)
+                UpdateVorbisCommentTag(lVorbisComments, "REPLAYGAIN_REFERENCE_LOUDNESS", pRGReference)
+                UpdateVorbisCommentTag(lVorbisComments, "REPLAYGAIN_ALGORITHM", pAlgorithm)
 
-            lFlacFile.Save()
-            lFlacFile.Dispose()
+                lFlacFile.Save()
+                lFlacFile.Dispose()
+            End Using
             Return True
 
         Catch ex As Exception
@@ -505,7 +508,7 @@ Partial Public Class frmMusicAudioBatchLauncher
             If GridView1.GetSelectedRows(i) >= 0 Then
                 If GridView1.IsGroupRow(i) = False Then
                     lDrList.Add(GridView1.GetDataRow(GridView1.GetSelectedRows(i)))
-                    Dim s As DataRow = lDrList(i)
+                    Dim s As DataRow = lDrList(lDrList.Count - 1)
                 End If
             End If
         Next
