@@ -45,9 +45,9 @@ Partial Public Class frmMusicAudioBatchLauncher
                 Try
                     mLocalTagFile = TagLib.File.Create(New TagLib.File.LocalFileAbstraction(fi.FullName))
                 Catch ex As Exception
-                    ' A file TagLib cannot open ends the whole folder here, so later files in it
-                    ' are not listed and the folder adds no progress step.
-                    Exit Sub
+                    ' A file TagLib cannot open is skipped, and the later files in the folder are
+                    ' still listed.
+                    Continue For
                 End Try
 
                 ' Artist falls back to the first album artist when no performer is tagged.
@@ -248,7 +248,7 @@ Partial Public Class frmMusicAudioBatchLauncher
                     ' The output sits beside the input with an X before the extension, e.g.
                     ' C:\v\clip.mkv gives C:\v\clipX.mkv; the extension test is case-sensitive, so
                     ' .MKV is skipped.
-                    GetStartOfMedaiFile(lFile.FullName, String.Format("{0}X{1}", lFile.FullName.Replace(lFile.Extension, ""), lFile.Extension), 0, 30)
+                    GetStartOfMedaiFile(lFile.FullName, String.Format("{0}X{1}", lFile.FullName.Substring(0, lFile.FullName.Length - lFile.Extension.Length), lFile.Extension), 0, 30)
 
                 End If
 

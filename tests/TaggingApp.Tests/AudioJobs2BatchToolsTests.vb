@@ -122,6 +122,8 @@ Public Class AudioJobs2BatchToolsTests
     <Fact>
     Public Sub T20_ReportsMusicBrainzIds()
         Dim lRoot = MakeMusicTree("t20")
+        ' A damaged file before the album's tracks leaves them listed.
+        File.WriteAllText(Path.Combine(lRoot, "Lanterns - Harbour Lights", "00 Damaged.flac"), "not audio")
         Using lForm = OpenBatchTools(lRoot, Function(f) f.rbtnMusicBrainzIDs)
             ClickAndWait(lForm, "btnStartProcessing_Click", "Completed check for Musicbrainz IDs")
             Assert.Equal(3, Rows(lForm).Count)
