@@ -306,7 +306,7 @@ Partial Public Class frmMusicAudioBatchLauncher
             ' so the remaining subfolders of this folder are not counted.
             For Each oFolder As DirectoryInfo In pDirectory.GetDirectories().OrderBy(Function(x) x.Name)
                 ' The recycle bin folder is skipped by name.
-                If (Not oFolder.Attributes = FileAttributes.Hidden Or FileAttributes.System) And oFolder.Name <> "$RECYCLE.BIN" Then
+                If (Not oFolder.Attributes.HasFlag(FileAttributes.Hidden) And Not oFolder.Attributes.HasFlag(FileAttributes.System)) And oFolder.Name <> "$RECYCLE.BIN" Then
                     Await Me.CountNumberOfFoldersToProcessAsync(oFolder)
                 End If
             Next
