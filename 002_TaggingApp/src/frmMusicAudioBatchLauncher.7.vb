@@ -43,19 +43,28 @@ Partial Public Class frmMusicAudioBatchLauncher
         End If
         ' Each folder is processed before its subfolders, which are taken in name order.
         Await ProcessReplayGainMediaFiles(pDirectory)
+        Dim tResult As Boolean = True
         Try
             For Each diChild In pDirectory.GetDirectories().OrderBy(Function(x) x.Name)
                 If ((diChild.Attributes And (FileAttributes.Hidden Or FileAttributes.System)) <> 0) Or (diChild.Name = "$RECYCLE.BIN") Then
                     ' this folder should be skipped so do nothing here
                 Else
-                    Await ProcessReplyGainDirectoryTree(diChild, pUpdateFiles)
+                    Try
+                        If Not Await ProcessReplyGainDirectoryTree(diChild, pUpdateFiles) Then
+                            tResult = False
+                        End If
+                    Catch ex As Exception
+                        tResult = False
+                        XtraMessageBox.Show("Error processing folder: " & diChild.FullName & " - " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Hand)
+                    End Try
                     Application.DoEvents()
                 End If
             Next
         Catch ex As Exception
-            XtraMessageBox.Show("error")
+            XtraMessageBox.Show("Error processing folder: " & pDirectory.FullName & " - " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Hand)
+            Return False
         End Try
-        Return True
+        Return tResult
     End Function
 
     Private Async Function ProcessReplayGainMediaFiles(pDirectory As DirectoryInfo) As Task(Of Boolean)
