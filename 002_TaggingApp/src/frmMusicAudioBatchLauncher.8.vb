@@ -11,6 +11,7 @@ Partial Public Class frmMusicAudioBatchLauncher
     Private Async Function ProcessAlbumArtDirectoriesAsync(pExtractEmbeddedArtIfFileMissing As Boolean) As Task(Of Boolean)
         ' this subroutine is invoked from ProcessAlbumFoldersTree
         Dim lligulProcessingReports = Enumerable.Empty(Of LiguleProcessingInfo)()
+        Dim lReportsLock As New Object()
 
         ' create cover art on disk from embedded
         Dim lSemaphore As New System.Threading.SemaphoreSlim(2) ' Allow up to 2 concurrent tasks
@@ -37,9 +38,11 @@ Partial Public Class frmMusicAudioBatchLauncher
                         Await lBatchProcessor.ProcessArt(pProcessFresh:=True, pExtractEmbeddedArtIfFileMissing).ConfigureAwait(True)
 
                         Dim lLiguleProcessingReports = lBatchProcessor.CreateLiguleProcessingInfo()
-                        For Each lLiguleProcessingReport In lLiguleProcessingReports
-                            lligulProcessingReports = lligulProcessingReports.Concat({lLiguleProcessingReport})
-                        Next
+                        SyncLock lReportsLock
+                            For Each lLiguleProcessingReport In lLiguleProcessingReports
+                                lligulProcessingReports = lligulProcessingReports.Concat({lLiguleProcessingReport})
+                            Next
+                        End SyncLock
 
                     Finally
                         ' Released in Finally so a folder that throws still frees its slot;
