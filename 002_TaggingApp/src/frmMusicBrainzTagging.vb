@@ -488,10 +488,13 @@ Public Class frmMusicBrainzTagging
     End Sub
 
     Private Sub btnGenre_Click(sender As Object, e As EventArgs) Handles btnGenre.Click
-        Dim frm As New frmSelectGenre
-        frm.ShowDialog(Me)
-        ' txtGenre takes frm.SelectedGenre however the dialog was closed.
-        Me.txtGenre.Text = frm.SelectedGenre
+        Using frm As New frmSelectGenre
+            frm.ShowDialog(Me)
+            ' Cancel or the close box leave no genre, and then txtGenre keeps its text.
+            If frm.SelectedGenre <> "" Then
+                Me.txtGenre.Text = frm.SelectedGenre
+            End If
+        End Using
     End Sub
 
     Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click

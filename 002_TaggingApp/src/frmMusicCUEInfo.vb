@@ -133,11 +133,14 @@ Public Class frmMusicCUEInfo
 
 
     Private Sub btnGenre_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnGenre.Click
-        Dim f As New frmSelectGenre
-        f.ShowDialog(Me)
-
-        ' The genre box is overwritten however the picker was closed.
-        txtGenre.Text = f.SelectedGenre
+        Using f As New frmSelectGenre
+            f.ShowDialog(Me)
+            ' The picker closes without a DialogResult; Cancel or the close box leave no genre, and
+            ' then the genre box keeps its text.
+            If f.SelectedGenre <> "" Then
+                txtGenre.Text = f.SelectedGenre
+            End If
+        End Using
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
