@@ -10,8 +10,8 @@ Public Class frmMusicFolderRename
     Private mdtFiles As DataTable
     Private mRootFolderName As String
     ''' <summary>
-    ''' A file's lowercased extension is looked up as a substring of this text, so entries stay
-    ''' lowercase with a leading dot and are separated by spaces.
+    ''' A file's lowercased extension is looked up among the space-separated entries of this text,
+    ''' so entries stay lowercase with a leading dot and are separated by spaces.
     ''' </summary>
     Private mFileMediaTypesToProcess As String = ".flac .m4a .mka .wav .dsf  .dff .dts .mp3 .aac .ape .wavpack .wma .ogg .aiff .m2ts .mkv .vob .mp4 .avi"
 
@@ -138,6 +138,8 @@ Public Class frmMusicFolderRename
         End With
 
         GridControl1.DataSource = mdtFiles
+        ' Columns of a scan in the other mode are replaced by this table's.
+        GridView1.PopulateColumns()
 
         With GridView1
             ' Columns are created from the DataTable in the order they were added. On a 770-pixel
@@ -165,6 +167,14 @@ Public Class frmMusicFolderRename
 
         mRootFolderName = tbSource.Text.Trim
 
+        If _Mode <> "SPLIT" AndAlso (mdtFiles Is Nothing OrElse Not mdtFiles.Columns.Contains("Folder")) Then
+            XtraMessageBox.Show("Scan the Source Directory in this mode before renaming", "Error", MessageBoxButtons.OK)
+            Exit Sub
+        End If
+
+        btnRename.Enabled = False
+        btnScan.Enabled = False
+
         ' Split moves each "Artist - Album" folder to Artist\Album under the source folder itself.
         ' The destination box is only enabled in the other mode.
         If _Mode = "SPLIT" Then
@@ -178,6 +188,7 @@ Public Class frmMusicFolderRename
             ProcessAlbumFolders()
         End If
 
+        SetFormUIControls()
         XtraMessageBox.Show("Completed")
     End Sub
 
@@ -272,8 +283,12 @@ Public Class frmMusicFolderRename
                 newAlbumFolder = IO.Path.Combine(newArtistFolder, AlbumName)
 
                 ' DirectoryInfo.MoveTo throws if the album folder already exists under the artist
-                ' folder. Nothing here catches it, so it ends the loop in btnRename_Click.
-                pDirectory.MoveTo(newAlbumFolder)
+                ' folder, so such a folder is reported and left in place.
+                If Directory.Exists(newAlbumFolder) Then
+                    XtraMessageBox.Show("Folder name: " & pDirectory.Name & " cannot be moved as " & newAlbumFolder & " already exists and will be ignored")
+                Else
+                    pDirectory.MoveTo(newAlbumFolder)
+                End If
             End If
         Else
             ' One message box appears for every folder without a separator.
@@ -292,6 +307,8 @@ Public Class frmMusicFolderRename
         End With
 
         GridControl1.DataSource = mdtFiles
+        ' Columns of a scan in the other mode are replaced by this table's.
+        GridView1.PopulateColumns()
 
         With GridView1
             ' The hidden Folder column holds the parent's full path, which the move step needs.
@@ -355,7 +372,7 @@ Public Class frmMusicFolderRename
   
     Private Function DoesFolderContainMediaFiles(pDirectory As DirectoryInfo) As Boolean
         For Each iFile As IO.FileInfo In pDirectory.GetFiles("*.*").OrderBy(Function(x) x.Name)
-            If mFileMediaTypesToProcess.Contains(iFile.Extension.Trim.ToLower) Then
+            If mFileMediaTypesToProcess.Split(New Char() {" "c}, StringSplitOptions.RemoveEmptyEntries).Contains(iFile.Extension.Trim.ToLower) Then
                 Return True
             End If
         Next

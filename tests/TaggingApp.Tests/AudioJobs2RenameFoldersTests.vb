@@ -22,6 +22,9 @@ Public Class AudioJobs2RenameFoldersTests
             Assert.Equal(3, lRows.Count)
             Assert.Equal(Path.Combine("Lanterns", "Harbour Lights"), lRows("Lanterns - Harbour Lights (2001)")("NewFolder"))
             Assert.Contains("Unable to Split", CStr(lRows("NoSeparatorHere")("Error")))
+            ' An album whose Artist\Album folder is already there stays where it is.
+            MakeAudio(Path.Combine(Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns - Old Pier")).FullName, "01.flac"), "stereo", 2, 1)
+            Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns", "Old Pier"))
 
             ClickAndWait(lForm, "btnRename_Click", "Completed")
         End Using
@@ -29,6 +32,8 @@ Public Class AudioJobs2RenameFoldersTests
         Assert.True(File.Exists(Path.Combine(lRoot, "Lanterns", "Second Tide", "01.flac")))
         Assert.Contains(Messages, Function(m) m.Contains("NoSeparatorHere") AndAlso m.Contains("will be ignored"))
         Assert.True(Directory.Exists(Path.Combine(lRoot, "NoSeparatorHere")))
+        Assert.True(File.Exists(Path.Combine(lRoot, "Lanterns - Old Pier", "01.flac")))
+        Assert.Contains(Messages, Function(m) m.Contains("Lanterns - Old Pier") AndAlso m.Contains("already exists"))
     End Sub
 
     <Fact>
@@ -38,8 +43,12 @@ Public Class AudioJobs2RenameFoldersTests
         MakeAudio(Path.Combine(Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns", "Second Tide")).FullName, "01.flac"), "stereo", 2, 1)
         Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns", "Scans"))
         Using lForm = ShowForm(New frmMusicFolderRename)
-            lForm.rbtnRenameAlbumFolderWithArtist.Checked = True
+            ' The rows of a scan in the other mode are not renamed: the user is asked to scan again.
+            lForm.rbtnSplitFolderToArtistAlbum.Checked = True
             Ctl(lForm, "tbSource").Text = lRoot
+            CallPrivate(lForm, "btnScan_Click", Nothing, EventArgs.Empty)
+            lForm.rbtnRenameAlbumFolderWithArtist.Checked = True
+            ClickAndWait(lForm, "btnRename_Click", "Scan the Source Directory")
             CallPrivate(lForm, "btnScan_Click", Nothing, EventArgs.Empty)
             Assert.Equal(2, lForm.GridView1.DataRowCount)
             ClickAndWait(lForm, "btnRename_Click", "Completed")
