@@ -93,8 +93,9 @@ Public Class frmMusicVideoInfo
         Dim genre As New frmSelectGenre
         genre.ShowDialog(Me)
 
-        ' SelectedGenre replaces the genre text however the genre dialog was closed.
-        txtGenre.Text = genre.SelectedGenre
+        ' Cancel or the close box leave no genre, and then the genre text is kept.
+        If genre.SelectedGenre <> "" Then txtGenre.Text = genre.SelectedGenre
+        genre.Dispose()
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
@@ -139,12 +140,14 @@ Public Class frmMusicVideoInfo
 
     Private Async Sub btnScrape_Click(sender As Object, e As EventArgs) Handles btnScrape.Click
         Dim clsScraper As New clsVideoScraper
-        ' The query uses the stored fields, not text typed since they were last set.
-        Await clsScraper.GetConcertInfo(mArtist & ": " & mConcertName)
+        ' The query uses the text currently in the boxes; the stored fields are left untouched.
+        Dim searchArtist As String = txtArtist.Text.Trim
+        Dim searchConcert As String = txtConcertName.Text.Trim
+        Await clsScraper.GetConcertInfo(searchArtist & ": " & searchConcert)
 
         'Check to see if there were no results
         If clsScraper.ReleaseList.Count = 0 Then
-            XtraMessageBox.Show("Could not find a match for: " & mArtist & ": " & mConcertName)
+            XtraMessageBox.Show("Could not find a match for: " & searchArtist & ": " & searchConcert)
         End If
     End Sub
 End Class
