@@ -33,9 +33,9 @@ Partial Public Class frmMusicVideoScraper2
                 End If
 
             Next
-            ' The value returned is that of the last item written. If no item needed writing, it
-            ' is False.
-            Return lvr
+            ' The value returned is True only if every item written succeeded. If no item needed
+            ' writing, it is False.
+            Return lvResults.Count > 0 AndAlso Not lvResults.Contains(False)
         Catch ex As Exception
             XtraMessageBox.Show("Error in Saving Concert Art to file: " & ex.Message.ToString)
             Return False
@@ -59,7 +59,7 @@ Partial Public Class frmMusicVideoScraper2
             Next
         Catch ex As Exception
             XtraMessageBox.Show("Error in GetImageURLForPerformer: " & ex.Message.ToString)
-            Return False
+            Return ""
         End Try
         Return ""
     End Function
@@ -83,14 +83,14 @@ Partial Public Class frmMusicVideoScraper2
 
             lvFileName = Path.Combine(pDirectory.FullName, "folder.jpg")
             If File.Exists(lvFileName) Then
-                ' The bitmap is cloned and the loaded image disposed, which releases the file
+                ' The bitmap is copied and the loaded image disposed, which releases the file
                 ' handle. SaveGalleryImagerToFile can then delete and overwrite the same
                 ' folder.jpg.
                 Using lvMS As Image = Image.FromFile(lvFileName)
                     ' The caption is the file name, so CheckIfArtTypeAndRemoveIfAlreadySelected
                     ' treats this item as the poster slot, and SaveArtImagesToFile skips re-saving
                     ' it.
-                    Dim lvAlbumArtImage As New GalleryItem(lvMS.Clone, "folder.jpg", "File (" & lvMS.Width & "x" & lvMS.Height & ")")
+                    Dim lvAlbumArtImage As New GalleryItem(New Bitmap(lvMS), "folder.jpg", "File (" & lvMS.Width & "x" & lvMS.Height & ")")
                     lvAlbumArtImage.Tag = lvFileName
                     GalleryControl2.Gallery.Groups(0).Items.Add(lvAlbumArtImage)
 
@@ -106,7 +106,7 @@ Partial Public Class frmMusicVideoScraper2
             lvFileName = Path.Combine(pDirectory.FullName, "fanart.jpg")
             If File.Exists(lvFileName) Then
                 Using lvMS As Image = Image.FromFile(lvFileName)
-                    Dim lvAlbumArtImage As New GalleryItem(lvMS.Clone, "fanart.jpg", "File (" & lvMS.Width & "x" & lvMS.Height & ")")
+                    Dim lvAlbumArtImage As New GalleryItem(New Bitmap(lvMS), "fanart.jpg", "File (" & lvMS.Width & "x" & lvMS.Height & ")")
                     lvAlbumArtImage.Tag = lvFileName
                     GalleryControl2.Gallery.Groups(0).Items.Add(lvAlbumArtImage)
                 End Using
@@ -134,10 +134,12 @@ Partial Public Class frmMusicVideoScraper2
         lvNewTagData.TagValue = pSelectedRelease.Id
         _MusicVideoDataList.Add(lvNewTagData)
 
-        lvNewTagData = New clsListBoxTMDBdata
-        lvNewTagData.TagName = "runtime"
-        lvNewTagData.TagValue = pSelectedRelease.Runtime.Value
-        _MusicVideoDataList.Add(lvNewTagData)
+        If pSelectedRelease.Runtime.HasValue Then
+            lvNewTagData = New clsListBoxTMDBdata
+            lvNewTagData.TagName = "runtime"
+            lvNewTagData.TagValue = pSelectedRelease.Runtime.Value
+            _MusicVideoDataList.Add(lvNewTagData)
+        End If
 
         lvNewTagData = New clsListBoxTMDBdata
         lvNewTagData.TagName = "rating"
