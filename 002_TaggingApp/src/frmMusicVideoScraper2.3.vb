@@ -108,7 +108,9 @@ Partial Public Class frmMusicVideoScraper2
         lbxTags.DataSource = _MusicVideoDataList
         lbxTags.DisplayMember = "TagName"
 
+        _IsLoading = True
         lbxReleases.Items.Clear()
+        _IsLoading = False
         GroupBox1.Text = "Concert Tags:"
 
         MarqueeProgressBarControl1.Visible = True
@@ -189,13 +191,15 @@ Partial Public Class frmMusicVideoScraper2
 
         MarqueeProgressBarControl1.Visible = True
 
-        Await _VideoSCraper.GetConcertInfo(txtConcertName.Text)
+        Await _VideoSCraper.GetConcertInfo(pConcertName)
 
         Dim prd As TMDbLib.Objects.Movies.Movie
         _ReleaseList = _VideoSCraper.ReleaseList
         If _ReleaseList.Count = 0 Then
             MarqueeProgressBarControl1.Visible = False
-            XtraMessageBox.Show("Could not find a match for: " & pConcertName)
+            If mScrapingInBatchMode = False Then
+                XtraMessageBox.Show("Could not find a match for: " & pConcertName)
+            End If
             Return False
 
         Else
