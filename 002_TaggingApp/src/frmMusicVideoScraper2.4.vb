@@ -25,6 +25,8 @@ Imports DevExpress.XtraLayout.Customization.Templates
 Partial Public Class frmMusicVideoScraper2
     Inherits DevExpress.XtraEditors.XtraForm
 
+    Private Shared ReadOnly _ImageHttpClient As New HttpClient()
+
 
     Private Async Sub lbxReleases_SelectedIndexChanged(sender As Object, e As EventArgs) Handles lbxReleases.SelectedIndexChanged
 
@@ -49,7 +51,7 @@ Partial Public Class frmMusicVideoScraper2
 
 
         For Each release As Movie In _ReleaseList
-            If release.Id = tmdbid Then
+            If release.Id.ToString() = tmdbid Then
                 mMovie = release
                 Exit For
             End If
@@ -66,6 +68,9 @@ Partial Public Class frmMusicVideoScraper2
         _MusicVideoDataList = New List(Of clsListBoxTMDBdata)
         Me.lbxTags.DataSource = _MusicVideoDataList
         Me.lbxTags.DisplayMember = "TagName"
+        GalleryControl1.Gallery.Groups(0).Items.Clear()
+        GalleryControl3.Gallery.Groups(0).Items.Clear()
+        GalleryControl4.Gallery.Groups(0).Items.Clear()
 
 
         mTMDBID = tmdbid
@@ -293,14 +298,15 @@ Partial Public Class frmMusicVideoScraper2
         ' returns Nothing, so callers must test for Nothing.
         If uri = "" Then Return Nothing
         Try
-            Dim httpClient As HttpClient = New HttpClient()
+            Dim httpClient As HttpClient = _ImageHttpClient
 
-            Dim response As HttpResponseMessage = Await httpClient.GetAsync(uri)
-            Dim imageBytes As Byte() = Await response.Content.ReadAsByteArrayAsync()
+            Using response As HttpResponseMessage = Await httpClient.GetAsync(uri)
+                Dim imageBytes As Byte() = Await response.Content.ReadAsByteArrayAsync()
 
-            ' The stream is left open because an image created by FromStream reads from it for the
-            ' image's lifetime. Callers clone the image before disposing it.
-            Return Image.FromStream(New MemoryStream(imageBytes))
+                ' The stream is left open because an image created by FromStream reads from it for the
+                ' image's lifetime. Callers clone the image before disposing it.
+                Return Image.FromStream(New MemoryStream(imageBytes))
+            End Using
 
         Catch ex As Exception
             Return Nothing
