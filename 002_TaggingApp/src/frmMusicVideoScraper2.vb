@@ -166,7 +166,7 @@ Partial Public Class frmMusicVideoScraper2
             txtUserYear.Text = strYear.Trim
             txtUserGenre.Text = strGenre.Trim
 
-            If (strArtistName.Trim & ": " & strAlbumName.Trim) <> ":" Then
+            If (strArtistName.Trim & ": " & strAlbumName.Trim) <> ": " Then
                 txtConcertName.Text = strArtistName.Trim & ": " & strAlbumName.Trim
             End If
 
@@ -243,7 +243,7 @@ Partial Public Class frmMusicVideoScraper2
             Dim ext As String = Filei.Extension
 
             If mSupportedMusicVideoFileTypes.Contains(ext.ToLower) Then
-                Dim strNewFFOFilename As String = Filei.FullName.Replace(Filei.Extension, ".nfo")
+                Dim strNewFFOFilename As String = Path.ChangeExtension(Filei.FullName, ".nfo")
 
                 If System.IO.File.Exists(strNewFFOFilename) Then
                     Return strNewFFOFilename
@@ -485,7 +485,7 @@ Partial Public Class frmMusicVideoScraper2
                 Else
                     If XtraMessageBox.Show("Concert NFO files Not saved." & vbCrLf & "Do you want to exit this dialog?", "Exit Dialog?", MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
                         Me.Close()
-                        Me.DialogResult = DialogResult.None
+                        Me.DialogResult = DialogResult.Cancel
 
                     End If
                 End If
