@@ -61,7 +61,7 @@ Public Class frmMusicbrainzTagEdit
             txtYear.Text = .Tags("DATE_RECORDED")
             txtGenre.Text = .Tags("Genre")
             txtDiscSubTitle.Text = .Tags("DiscSubTitle")
-            txtMBAlbumArtistID.Text = .Tags("MUSICBRAINZ_ARTISTID")
+            txtMBAlbumArtistID.Text = .Tags("MUSICBRAINZ_ALBUMARTISTID")
             txtMBReleaseID.Text = .Tags("MUSICBRAINZ_ALBUMID")
             txtMBRealeaseGroupID.Text = .Tags("MUSICBRAINZ_RELEASEGROUPID")
         End With
@@ -126,7 +126,7 @@ Public Class frmMusicbrainzTagEdit
     Private Sub txtArtist_ButtonClick(sender As Object, e As DevExpress.XtraEditors.Controls.ButtonPressedEventArgs) Handles txtArtist.ButtonClick
         Dim aSearchText As String = txtArtist.Text.Trim
         ' Spaces become "+" for the query string, so "Pink Floyd" is sent as "Pink+Floyd".
-        aSearchText = aSearchText.Replace(" ", "+")
+        aSearchText = System.Net.WebUtility.UrlEncode(aSearchText)
 
         ' An empty or blank artist opens the plain search page instead of an artist query.
         If txtArtist.Text.Trim = "" Then
