@@ -459,10 +459,9 @@ Public Class frmChannelSplitMerge
 
             For Each lFileInfo In pFolder.GetFiles("*.*").OrderByNatural(Function(x) x.Name)
                 Application.DoEvents()
-                ' The extension is matched by substring against the space-separated pattern
-                ' string, so ".wav" matches "*.wav". An empty extension is checked out first
-                ' because Contains("") is always True.
-                If lFileInfo.Extension <> "" AndAlso mSupportedFileMediaTypesForProcessing.Contains(lFileInfo.Extension.ToLower()) Then
+                ' The extension is matched as a whole "*.ext " entry of the space-separated
+                ' pattern string, so ".wav" matches "*.wav" while "" or ".wa" match nothing.
+                If (mSupportedFileMediaTypesForProcessing & " ").Contains("*" & lFileInfo.Extension.ToLower() & " ") Then
                     LoadSplitFileIntoGrid(lFileInfo)
                 End If
             Next

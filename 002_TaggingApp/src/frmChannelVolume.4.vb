@@ -86,7 +86,7 @@ Partial Public Class frmChannelVolume
                 lExtension = lFile.Extension
 
                 ' Create control and add to UI thread
-                If Me.mSupportedFileMediaTypesForProcessing.Contains(lExtension.ToLower) = True Then
+                If (Me.mSupportedFileMediaTypesForProcessing & " ").Contains("*" & lExtension.ToLower & " ") = True Then
 
                     System.Windows.Forms.Application.DoEvents()
 

@@ -215,7 +215,7 @@ Public Class frmReSample
             Try
                 ' Process all sub directories
                 For Each subDirectory As DirectoryInfo In pDirectory.GetDirectories
-                    If (subDirectory.Attributes <> FileAttributes.Hidden Or FileAttributes.System) And subDirectory.Name <> "$RECYCLE.BIN" Then
+                    If (subDirectory.Attributes And (FileAttributes.Hidden Or FileAttributes.System)) = 0 And subDirectory.Name <> "$RECYCLE.BIN" Then
                         ProcessDirectoryTree(subDirectory)
                     End If
                 Next
@@ -295,7 +295,7 @@ Public Class frmReSample
                 Application.DoEvents()
                 lMediaFileType = lFile.Extension
                 ' The extension is lowercased so ".FLAC" matches the lowercase list.
-                If (mSupportedFileMediaTypesForProcessing.Contains(lMediaFileType.ToLower())) Then
+                If ((mSupportedFileMediaTypesForProcessing & " ").Contains("*" & lMediaFileType.ToLower() & " ")) Then
                     GetMediaInfo(lFile, lBitDepth, lSamplingRate, lChannels, lDuration)
                     lArtistOrAlbum = GetArtistName(lFile.FullName, strAlbumName, strTitle)
                     AddRecordToGridView(Path.GetFileNameWithoutExtension(lFile.Name), lMediaFileType, lFile.DirectoryName, lArtistOrAlbum, strAlbumName, strTitle, lSamplingRate, lBitDepth, lChannels)
@@ -330,7 +330,7 @@ Public Class frmReSample
         Dim lAlbum As String = ""
         Dim lTitle As String = ""
 
-        If (mSupportedTaggingFileMediaTypes.Contains(lMediaFileType.ToLower())) Then
+        If ((mSupportedTaggingFileMediaTypes & " ").Contains("*" & lMediaFileType.ToLower() & " ")) Then
             Dim tagFile As TagLib.File
             Try
                 ' Get the metadata from the file now..

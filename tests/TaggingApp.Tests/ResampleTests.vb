@@ -33,6 +33,23 @@ Public Class ResampleTests
     End Sub
 
     <Fact>
+    Public Sub AFolderTreeAddsItsAudioFilesButNotStrayOrHiddenOnes()
+        AudioJobs2Media.Answer = DialogResult.OK
+        MakeTone("song.flac", 1)
+        File.WriteAllText(Path.Combine(Folder, "README"), "notes")
+        Directory.CreateDirectory(Path.Combine(Folder, ".trash"))
+        MakeTone(Path.Combine(".trash", "old.flac"), 1)
+        OnUiThread(Sub()
+            Using lForm As New frmReSample
+                lForm.Show()
+                CallMember(lForm, "ProcessDirectoryTree", New DirectoryInfo(Folder))
+                Assert.Equal(1, lForm.GridView1.DataRowCount)
+                Assert.Equal("song", lForm.GridView1.GetDataRow(0)("MediaFileName"))
+            End Using
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ResampleOfAMissingFileFails()
         Assert.False(New clsConversion().DoReSampling(Path.Combine(Folder, "gone.flac"), "96", "24", "#REMIXED#"))
         Assert.False(Directory.Exists(Path.Combine(Folder, "Remixed")))
