@@ -1025,7 +1025,7 @@ Public Class frmMergeSplitAudio
             End If
 
             For Each ltrack In lFiles
-                If mSupportedFileMediaTypesForProcessing.Contains(Path.GetExtension(ltrack).ToLower) Then
+                If Path.GetExtension(ltrack) <> "" AndAlso mSupportedFileMediaTypesForProcessing.Contains(Path.GetExtension(ltrack).ToLower) Then
 
                     Dim lfileinfo As New FileInfo(ltrack)
                     ltype = lfileinfo.Extension

@@ -234,7 +234,7 @@ Partial Public Class frmRemixAudio
                 ' Keeps the form responsive and lets btnStop set mStopProcessing between files.
                 Application.DoEvents()
                 lExt = lFile.Extension
-                If lMusicFilesTypes.Contains(lExt.ToLower) Then
+                If lExt <> "" AndAlso lMusicFilesTypes.Contains(lExt.ToLower) Then
                     ' On an early exit or failure the count may still be set while layout, bit
                     ' depth and rate are empty. On failure the count is also empty, so no channel
                     ' condition below matches.
