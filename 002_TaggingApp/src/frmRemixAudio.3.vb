@@ -119,9 +119,9 @@ Partial Public Class frmRemixAudio
     End Sub
     Private Sub DoInvertPhase(pFileName As String, ByRef OutputFileName As String)
         Dim lclConversion As New clsConversion
-        ' The test is on the whole lowercased path. A folder name containing ".dsf" therefore also
-        ' selects the DSF routine.
-        If pFileName.ToLower.Contains(".dsf") = False Then
+        ' The test is on the lowercased file extension only, so a folder name does not select the
+        ' DSF routine.
+        If Path.GetExtension(pFileName).ToLower <> ".dsf" Then
             lclConversion.InvertChannelPhase(pFileName, _BackUpParentFolder, OutputFileName, _ChannelsSelectedToInvert)
         Else
             lclConversion.InvertChannelPhaseForDSF(pFileName, _BackUpParentFolder, OutputFileName, _ChannelsSelectedToInvert)
@@ -141,6 +141,7 @@ Partial Public Class frmRemixAudio
     Private Sub btnRemixDefs_Click(sender As System.Object, e As System.EventArgs)
         Dim frmRemix As New frmRemixDef
         frmRemix.ShowDialog()
+        frmRemix.Dispose()
     End Sub
     Private Sub TagMediaFile(pMediaFileFullName As String, pTrack As Integer, pAlbumArtist As String, pAlbumName As String, pArtistName As String, pSongTitle As String, pYear As String, Optional pComment As String = "", Optional pGenre As String = "", Optional pTagAlbumArt As Boolean = False)
 #Disable Warning BC42016 ' Conversion from ulong to uint may cause numeric truncation.
@@ -190,6 +191,7 @@ Partial Public Class frmRemixAudio
                 ' With the default empty pGenre this becomes a one-element list holding an empty
                 ' string.
                 tFile.Tag.Genres = {pGenre}
+                tFile.Save()
             End If
         End Using
 #Enable Warning BC42016 ' Conversion from ulong to uint may cause numeric truncation.
@@ -291,6 +293,7 @@ Partial Public Class frmRemixAudio
             _UserDefinedRemixNoOfOututChannels = frmRemix.RemixNoOfOutputChannels
 
             _UserDefinedInputChannelsList = frmRemix.RemixInputChannelsList
+            frmRemix.Dispose()
 
             ' Zero input channels is taken as no layout defined. The caption shows "[Not set]",
             ' but the box stays checked.
@@ -410,6 +413,7 @@ Partial Public Class frmRemixAudio
 
     Private Sub chkUseEAC3_CheckedChanged(sender As Object, e As EventArgs) Handles chkUseEAC3.CheckedChanged
         ' Compression level is not offered while E-AC3 is chosen.
+        _UsesEAC3 = chkUseEAC3.Checked
         If chkUseEAC3.Checked = True Then
             lblCompression.Enabled = False
             cboCompression.Enabled = False
@@ -425,8 +429,8 @@ Partial Public Class frmRemixAudio
         cboCompression.Enabled = pEnable
         chkUseEAC3.Enabled = pEnable
         ' _UsesEAC3 overrides pEnable. Compression stays disabled and the E-AC3 box stays enabled
-        ' even when the special remix is turned off. The field is separate from
-        ' chkUseEAC3.Checked, and ticking the box does not change it.
+        ' even when the special remix is turned off. The field follows chkUseEAC3.Checked and is
+        ' updated whenever the box is ticked or unticked.
         If _UsesEAC3 = True Then
             lblCompression.Enabled = False
             cboCompression.Enabled = False
