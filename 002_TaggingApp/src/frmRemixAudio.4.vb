@@ -104,11 +104,20 @@ Partial Public Class frmRemixAudio
 
         ' When the special option is checked, files run one at a time; otherwise several run at
         ' once.
-        If chkRemixSpecial.Checked = True Then
-            Await DoNoParallelConversions()
-        Else
-            Await DoConversionsInParallel()
-        End If
+        Try
+            If chkRemixSpecial.Checked = True Then
+                Await DoNoParallelConversions()
+            Else
+                Await DoConversionsInParallel()
+            End If
+        Catch ex As Exception
+            _ConversionListBeingProcessed = False
+            MarqueeProgressBarControl1.Visible = False
+            btnConvert.Enabled = True
+            btnStop.Enabled = False
+            Me.Label1.Text = "Ready"
+            XtraMessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
 
     End Sub
 
@@ -203,7 +212,10 @@ Partial Public Class frmRemixAudio
             Application.DoEvents()
 
             'For user cancel
-            If mStopProcessing = True Then Exit For
+            If mStopProcessing = True Then
+                x += 1
+                Exit For
+            End If
         Next
 
         If GridView1.DataRowCount > 0 Then
