@@ -126,7 +126,7 @@ Partial Public Class frmRemixAudio
             RemixTask.Start()
             Await RemixTask
 
-        ElseIf _RemixMCHtoStereo And (Channels = 4 Or Channels = 5 Or Channels = 6 Or Channels = 8) Then
+        ElseIf _RemixMCHtoStereo AndAlso (Channels = "4" Or Channels = "5" Or Channels = "6" Or Channels = "8") Then
 
             'remix with GUI selected options
             If mStopProcessing Then RaiseEvent UpdateLabel1("Cancel Pending Finishing Current file - " & Label1.Text)
@@ -150,8 +150,8 @@ Partial Public Class frmRemixAudio
                     ResampleRate = "88200"
                 Case "96"
                     ResampleRate = "96000"
-                Case "174.4"
-                    ResampleRate = "174400"
+                Case "176.4"
+                    ResampleRate = "176400"
                 Case "192"
                     ResampleRate = "192000"
             End Select
@@ -261,7 +261,7 @@ Partial Public Class frmRemixAudio
             RemixTask.Start()
             Await RemixTask
 
-        ElseIf _RefreshSilentChannels And (Channels = 5 Or Channels = 6) Then
+        ElseIf _RefreshSilentChannels AndAlso (Channels = 5 Or Channels = 6) Then
 
             ' In this branch Channels is compared with numbers rather than text.
             If _RefreshSilentChannels And Channels = 5 Then
