@@ -50,13 +50,18 @@ Partial Public Class frmRemixAudio
                 End If
 
                 If lList.Length > 0 Then
-                    ' Only the first dropped item is expanded as a folder. If that expansion finds
-                    ' matching files, they replace the whole drop list. Otherwise the dropped
-                    ' paths are used as they are.
-                    lFileLocs = GetFilesIfDraggedObjectIsFolder(lList(0), lValidExtensions)
-                    If lFileLocs.Count > 0 Then
-                        lList = lFileLocs.ToArray
-                    End If
+                    ' Each dropped item is expanded as a folder. If that expansion finds matching
+                    ' files, they take the item's place. Otherwise the dropped path is used as it is.
+                    Dim lExpandedList As New List(Of String)
+                    For Each lDroppedItem In lList
+                        lFileLocs = GetFilesIfDraggedObjectIsFolder(lDroppedItem, lValidExtensions)
+                        If lFileLocs.Count > 0 Then
+                            lExpandedList.AddRange(lFileLocs)
+                        Else
+                            lExpandedList.Add(lDroppedItem)
+                        End If
+                    Next
+                    lList = lExpandedList.ToArray
                 End If
 
                 ' This returns before any file is read, so nothing is added and the label stays
