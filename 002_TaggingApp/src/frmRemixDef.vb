@@ -509,6 +509,17 @@ Public Class frmRemixDef
 
     Private Sub DiagramControl1_ConnectionChanged(sender As Object, e As DevExpress.XtraDiagram.DiagramConnectionChangedEventArgs) Handles DiagramControl1.ConnectionChanged
         Dim connect As DiagramConnector = e.Connector
+        Dim oItem As DiagramItem = e.OldItem
+        If oItem IsNot Nothing Then
+            If oItem.IncomingConnectors.Count = 1 Then
+                oItem.IncomingConnectors(0).Content = ""
+            ElseIf oItem.IncomingConnectors.Count > 1 Then
+                For X As Integer = 0 To (oItem.IncomingConnectors.Count - 1)
+                    oItem.IncomingConnectors(X).Content = GetRoot(oItem.IncomingConnectors.Count)
+                Next X
+            End If
+        End If
+
         Dim bItem As DiagramItem = connect.BeginItem
         If bItem IsNot Nothing Then
             'Multiple connectors support
@@ -528,6 +539,7 @@ Public Class frmRemixDef
 
             If eItem.IncomingConnectors.Count = 1 Then
                 eItem.IncomingConnectors(0).Content = ""
+                GetFFMpegFilter()
                 Exit Sub
             ElseIf eItem.IncomingConnectors.Count > 1 Then
                 For X As Integer = 0 To (eItem.IncomingConnectors.Count - 1)
@@ -535,6 +547,8 @@ Public Class frmRemixDef
                 Next X
             End If
         End If
+
+        GetFFMpegFilter()
 
     End Sub
 
@@ -635,7 +649,7 @@ Public Class frmRemixDef
             Case 4
                 Return "0.5"
             Case 5
-                Return "0.354"
+                Return "0.447"
             Case Else
                 Return ""
         End Select
@@ -805,6 +819,7 @@ Public Class frmRemixDef
 
     Private Sub btnClear_Click(sender As Object, e As EventArgs) Handles btnClear.Click
         DiagramControl1.Items.Clear()
+        txtFFmpegFilter.Text = ""
     End Sub
 
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
@@ -813,6 +828,9 @@ Public Class frmRemixDef
         ' hand edits carry into RemixChannelsList and the clipboard.
         If txtFFmpegFilter.Text = "" Then
             GetFFMpegFilter()
+            If txtFFmpegFilter.Text = "" Then
+                Exit Sub
+            End If
         Else
             Dim mInputNoOfChannels As Integer = 0
             Dim mInputChannelLayout As String = ""
@@ -1198,7 +1216,7 @@ Public Class frmRemixDef
 
             Dim mappings As New List(Of clsUserMappingFile)
 
-            ' Errors raised inside this block end it without a message.
+            ' Errors raised inside this block are passed on to the outer handler.
             Try
                 Dim dirAppPath As IO.DirectoryInfo = New IO.DirectoryInfo(gAppDataPath)
 
@@ -1233,7 +1251,7 @@ Public Class frmRemixDef
                     End If
                 End If
             Catch ex As Exception
-
+                Throw
             End Try
 
 

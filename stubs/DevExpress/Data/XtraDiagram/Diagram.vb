@@ -299,6 +299,8 @@ Namespace DevExpress.XtraDiagram
             Me.Connector = connector
         End Sub
         Public ReadOnly Property Connector As DiagramConnector
+        ' The item the changed end was attached to before; this stand-in only draws new connectors, so none.
+        Public ReadOnly Property OldItem As DiagramItem
     End Class
     Public Delegate Sub DiagramConnectionChangedEventHandler(sender As Object, e As DiagramConnectionChangedEventArgs)
 
