@@ -117,7 +117,7 @@ Partial Public Class frmRenameMusicVideos
                                 If i = 0 Then
                                     mLastFolder = lFileInfo.DirectoryName
                                     _LastFolderSelected = mLastFolder
-                                    ConfigManager.Write("MVRenameListFolder", XtraFolderBrowserDialog1.SelectedPath)
+                                    ConfigManager.Write("MVRenameListFolder", mLastFolder)
                                     ConfigManager.Persist()
 
                                 End If
@@ -135,38 +135,41 @@ Partial Public Class frmRenameMusicVideos
                         ' Every BeginUpdate must be matched by the EndUpdate below, or the grid
                         ' stops repainting.
                         Me.GridView1.BeginUpdate()
-                        Dim lReverseList = lFiles.Reverse
-                        For i = 0 To lFiles.Count() - 1
-                            Dim file As New FileInfo(lReverseList(i))
-                            If i = 0 Then
-                                mLastFolder = file.DirectoryName
-                                _LastFolderSelected = mLastFolder
-                                ConfigManager.Write("MVRenameListFolder", XtraFolderBrowserDialog1.SelectedPath)
-                                ConfigManager.Persist()
-                            End If
-                            Dim lDataRow As DataRow = LoadFileIntoGrid(file)
-                            If lDataRow IsNot Nothing Then
-                                lImportedFiles.Add(lDataRow)
-                            End If
-                            ' The release ID is cleared after each file so the next file does not
-                            ' inherit it.
-                            _MusicBrainzRealeaseID = ""
-                        Next
-                        ' Files without track numbers get 1..n in import order. For example, three
-                        ' files get Track 1, 2, 3, and TrackCount 3 wherever it was 0.
-                        If Not _ImportedFilesHaveTrackNumbers And lImportedFiles.Count > 0 Then
-                            Dim lTrackNo As Integer = 1
-                            For Each lDataRow In lImportedFiles
-                                lDataRow.Item("Track") = lTrackNo
-                                If GetInt(lDataRow.Item("TrackCount")) = 0 Then
-                                    lDataRow.Item("TrackCount") = lImportedFiles.Count
+                        Try
+                            Dim lReverseList = lFiles.Reverse
+                            For i = 0 To lFiles.Count() - 1
+                                Dim file As New FileInfo(lReverseList(i))
+                                If i = 0 Then
+                                    mLastFolder = file.DirectoryName
+                                    _LastFolderSelected = mLastFolder
+                                    ConfigManager.Write("MVRenameListFolder", mLastFolder)
+                                    ConfigManager.Persist()
                                 End If
-                                UpdateTrackNewName(lDataRow, _UseArtistInFileName, "")
-                                lTrackNo += 1
+                                Dim lDataRow As DataRow = LoadFileIntoGrid(file)
+                                If lDataRow IsNot Nothing Then
+                                    lImportedFiles.Add(lDataRow)
+                                End If
+                                ' The release ID is cleared after each file so the next file does not
+                                ' inherit it.
+                                _MusicBrainzRealeaseID = ""
                             Next
-                        End If
+                            ' Files without track numbers get 1..n in import order. For example, three
+                            ' files get Track 1, 2, 3, and TrackCount 3 wherever it was 0.
+                            If Not _ImportedFilesHaveTrackNumbers And lImportedFiles.Count > 0 Then
+                                Dim lTrackNo As Integer = 1
+                                For Each lDataRow In lImportedFiles
+                                    lDataRow.Item("Track") = lTrackNo
+                                    If GetInt(lDataRow.Item("TrackCount")) = 0 Then
+                                        lDataRow.Item("TrackCount") = lImportedFiles.Count
+                                    End If
+                                    UpdateTrackNewName(lDataRow, _UseArtistInFileName, "")
+                                    lTrackNo += 1
+                                Next
+                            End If
 
-                        Me.GridView1.EndUpdate()
+                        Finally
+                            Me.GridView1.EndUpdate()
+                        End Try
                         With Me.GridView1
                             .BestFitColumns()
                             .ExpandAllGroups()
@@ -191,6 +194,7 @@ Partial Public Class frmRenameMusicVideos
                 End If
             End If
         Catch ex As Exception
+            XtraMessageBox.Show("Error:  " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -220,8 +224,8 @@ Partial Public Class frmRenameMusicVideos
                 lInputFileNameShort = lInputFileName
             End If
             Dim lAudioStreams As List(Of clsAudioStream) = GetMediaAudioStreamInfo(lInputFileName)
-            ' A file with no audio streams matches neither branch and keeps the previous file's
-            ' stream number, bit depth and info. For the first file the number starts at 0.
+            ' A file with no audio streams matches neither branch and is not queued below.
+            ' For the first file the number starts at 0.
             If lAudioStreams.Count = 1 Then
                 lAudioStreamNo = lAudioStreams(0).StreamNo
                 lStreamBitDepth = lAudioStreams(0).BitDepth
@@ -259,7 +263,7 @@ Partial Public Class frmRenameMusicVideos
                     lAudioStreamNo = lAudioStreamNo
                 End If
             End If
-            If lAudioStreamNo < 0 Then
+            If lAudioStreamNo < 0 OrElse lAudioStreams.Count = 0 Then
             Else
                 Dim lFileToProcess As New FileToProcess
                 lFileToProcess.FullFileName = lInputFileName
