@@ -298,7 +298,7 @@ Partial Public Class frmChannelVolume
 
 					' The extension is lowercased before the lookup, so the set must hold
 					' lowercase entries that include the dot.
-					If mSupportedFileMediaTypesForProcessing.Contains(infoReader.Extension.ToLower) = True Then
+					If infoReader.Extension <> "" AndAlso mSupportedFileMediaTypesForProcessing.Contains(infoReader.Extension.ToLower) = True Then
 
 						Application.DoEvents()
 
