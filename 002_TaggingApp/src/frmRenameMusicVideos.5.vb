@@ -326,7 +326,7 @@ Partial Public Class frmRenameMusicVideos
 
                 ' This is a substring test on the whole extension list, lower-cased first. A
                 ' file that fails it is skipped without a message and returns Nothing.
-                If mSupportedFileMediaTypesForProcessing.Contains(vExtension.ToLower) Then
+                If vExtension <> "" AndAlso mSupportedFileMediaTypesForProcessing.Contains(vExtension.ToLower) Then
                     FilesAdded += 1
 
                     vTrackTime = GetMediaFileDurationInMMSS(MusicFile.FullName)

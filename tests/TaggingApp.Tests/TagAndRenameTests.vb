@@ -62,6 +62,16 @@ Public Class TagAndRenameTests
     End Sub
 
     <Fact>
+    Public Sub T42_AFolderImportLeavesOutAFileWithoutExtension()
+        Dim lFiles = MakeAlbum("t42folder")
+        File.WriteAllText(Path.Combine(Path.GetDirectoryName(lFiles(0)), "README"), "notes")
+        Using lForm = CVShow(New frmRenameMusicVideos With {.NoSpltMKVOption = True})
+            CVAwait(lForm, "ImportFolderFiles", New DirectoryInfo(Path.GetDirectoryName(lFiles(0))))
+            Assert.Equal({"Song 1", "Song 2"}, Rows(lForm).Select(Function(r) CStr(r("Title"))))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub T44_WritesTheGridTagsToTheFile()
         Dim lFiles = MakeAlbum("t44")
         ' and an MP3 of the second song with the same tags: only its title is changed
