@@ -159,7 +159,7 @@ Partial Public Class frmMediaFileChapterEditor
         If lFiles Is Nothing OrElse lFiles.Length = 0 OrElse Not File.Exists(lFiles(0)) Then Return
         Dim lFile As New FileInfo(lFiles(0))
         _FileType = lFile.Extension.ToLower
-        If Not mSupportedFileMediaTypesForProcessing.Contains(_FileType) Then Return
+        If _FileType = "" OrElse Not mSupportedFileMediaTypesForProcessing.Contains(_FileType) Then Return
         _LastFolderSelected = lFile.Directory.FullName
         Me.Text = "Create/Edit Chapters (" + lFile.FullName + ")"
         ProcessInputFile(lFile.FullName, Path.GetFileNameWithoutExtension(lFile.Name))
