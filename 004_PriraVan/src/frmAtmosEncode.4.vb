@@ -190,7 +190,7 @@ Partial Public Class frmAtmosEncode
             ' folder.
             For Each fi In pDirectory.GetFiles("*.*").OrderBy(Function(x) x.Name)
                 lFileExtensionRequired = fi.Extension
-                If mSupportedFileMediaTypesForProcessing.Contains(lFileExtensionRequired.ToLower) Then LoadFileIntoGrid(fi)
+                If lFileExtensionRequired <> "" AndAlso mSupportedFileMediaTypesForProcessing.Contains(lFileExtensionRequired.ToLower) Then LoadFileIntoGrid(fi)
             Next
         Else
             For Each oMLPFile As System.IO.FileInfo In pDirectory.GetFiles("*.mlp").OrderBy(Function(x) x.Name)
