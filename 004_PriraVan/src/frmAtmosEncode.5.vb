@@ -334,7 +334,7 @@ Partial Public Class frmAtmosEncode
                     Dim pFileInfo As New FileInfo(files(iItem))
                     ' Extensions are compared in lower case with their leading dot, so the
                     ' supported list must hold entries like ".mlp".
-                    If mSupportedFileMediaTypesForProcessing.Contains(pFileInfo.Extension.ToLower) Then
+                    If pFileInfo.Extension <> "" AndAlso mSupportedFileMediaTypesForProcessing.Contains(pFileInfo.Extension.ToLower) Then
                         iFiles += 1
                         _LastFolderSelected = pFileInfo.DirectoryName
                         LoadFileIntoGrid(pFileInfo, False)
