@@ -201,7 +201,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
                 mExtension = mfileInfoIn.Extension
                 ' The lower-cased extension, including its leading dot, is matched as a substring
                 ' of the supported-types string.
-                If mSupportedVideoFileTypesForProcessing.Contains(mExtension.ToLower) Then
+                If mExtension <> "" AndAlso mSupportedVideoFileTypesForProcessing.Contains(mExtension.ToLower) Then
                     objListOFMediaFilesInFolder.Add(mfileInfoIn)
                 End If
             Next
