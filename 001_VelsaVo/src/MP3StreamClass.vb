@@ -313,9 +313,7 @@ Public Class clsMKVtagging
 
 
             Dim objRunMKVMergeWithProgress As New VelsaVo.RunMKVMergeWithProgress
-            Task.Run(Async Function()
-                         Await objRunMKVMergeWithProgress.RunExeAndGetOutputAsync("mkvpropedit.exe", strParam)
-                     End Function).GetAwaiter().GetResult()
+            Task.Run(Function() objRunMKVMergeWithProgress.RunExeAndGetOutputAsync("mkvpropedit.exe", strParam)).GetAwaiter().GetResult()
 
         Catch ex As Exception
             ' Errors are reported through ErrorEvent and are not thrown to the caller.
@@ -337,9 +335,7 @@ Public Class clsMKVtagging
 
         Try
             Dim objRunMKVMergeWithProgress As New VelsaVo.RunMKVMergeWithProgress
-            Task.Run(Async Function()
-                         Await objRunMKVMergeWithProgress.RunExeAndGetOutputAsync("mkvextract.exe", strParam)
-                     End Function).GetAwaiter().GetResult()
+            Task.Run(Function() objRunMKVMergeWithProgress.RunExeAndGetOutputAsync("mkvextract.exe", strParam)).GetAwaiter().GetResult()
         Catch ex As Exception
             RaiseEvent ErrorEvent("Error in RunMKVExtract: " & ex.Message)
         End Try

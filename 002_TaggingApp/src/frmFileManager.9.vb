@@ -516,7 +516,6 @@ Partial Public Class frmFileManager
         Catch ex As Exception
             XtraMessageBox.Show("Import Error. Opening file: " & ex.Message)
         End Try
-        If vFileName = "" Then Exit Sub
         If vFileName <> "" Then
             ' The format is checked before mImportingCSVFile is raised.
             If Not CheckIfValidCSVImportFile(vFileName) Then
@@ -562,6 +561,8 @@ Partial Public Class frmFileManager
                 XtraMessageBox.Show("Import Error:  " & ex.Message)
                 Exit Sub
             End Try
+        Else
+            Exit Sub
         End If
 
         XtraMessageBox.Show("Import Completed. Found: " & vCount & " folders in: " & (iCount - 1) & " in the CSV")

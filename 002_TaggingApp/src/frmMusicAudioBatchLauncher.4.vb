@@ -333,7 +333,6 @@ Partial Public Class frmMusicAudioBatchLauncher
                 UpdateVorbisCommentTag(lVorbisComments, "REPLAYGAIN_ALGORITHM", pAlgorithm)
 
                 lFlacFile.Save()
-                lFlacFile.Dispose()
             End Using
             Return True
 
