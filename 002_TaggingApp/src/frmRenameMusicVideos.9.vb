@@ -140,7 +140,7 @@ Partial Public Class frmRenameMusicVideos
         Dim mImportFileInfo As New FileInfo(pInputFile)
 
         ' Returns before any setting is written or the grid is cleared.
-        If CheckIsEnoughDriveSpace(mImportFileInfo.Length, mImportFileInfo.Directory.Name, False) = False Then Return False
+        If CheckIsEnoughDriveSpace(mImportFileInfo.Length, mImportFileInfo.Directory.FullName, False) = False Then Return False
 
         Dim mOutputFolder As String = mImportFileInfo.Directory.FullName
 
@@ -227,13 +227,18 @@ Partial Public Class frmRenameMusicVideos
 
                 Dim mDuration As String
                 Try
-                    ' If reading the duration throws, no row is added and the grid is not rebound.
+                    ' A failed conversion leaves no .mp4 or an empty one (ffmpeg's own errors still
+                    ' return True); it is shown, no row is added and False is returned.
+                    Dim mMp4File As New FileInfo(Path.ChangeExtension(pInputFile, ".mp4"))
+                    If Not mResult OrElse Not mMp4File.Exists OrElse mMp4File.Length = 0 Then Throw New IOException("The file could not be converted to .mp4")
                     mDuration = GetMediaFileDurationInMMSS(Path.ChangeExtension(pInputFile, ".mp4"))
                     mdtFiles.Rows.Add(mImportFileInfo.Name, Nothing, ".mp4", mOutputFolder, "", "", "", "", "", "", "", mDuration)
                     GridControl1.DataSource = mdtFiles
                     GridView1.RefreshData()
                     chkJRiverXMLFiles.Visible = True
                 Catch ex As Exception
+                    mResult = False
+                    XtraMessageBox.Show("Conversion error: " & ex.Message)
                 End Try
 
                 btnCancelProcessing.Visible = False
@@ -243,7 +248,7 @@ Partial Public Class frmRenameMusicVideos
 
                 ' Returns here so the single converted file is not followed by the chapter-folder
                 ' scan below.
-                Return True
+                Return mResult
             End If
         End If
 

@@ -35,6 +35,21 @@ Public Class RenameMusicVideosSplitTests
     End Sub
 
     <Fact>
+    Public Sub T38_AFileWithoutChaptersThatCannotBecomeAnMp4IsReportedAndNotListed()
+        ' VP8 video, which the MP4 container does not take
+        Dim lFile = Path.Combine(CVFolder("t38vp8"), "Harbour Hall.mkv")
+        CVRun("ffmpeg", $"-v error -y -f lavfi -i testsrc=size=160x120:rate=25:duration=4 -f lavfi -i sine=duration=4 -c:v libvpx -c:a ac3 ""{lFile}""")
+        Dim lCount = CVMessages.Count
+        CVPickStream = 0
+        Using lForm = CVShow(New frmRenameMusicVideos With {.NoSpltMKVOption = False})
+            lForm.cboOutputFormat.Text = "MP4"
+            Assert.False(CBool(CVAwait(lForm, "ProcessSplitMKV", lFile)))
+            Assert.Empty(DirectCast(CVGet(lForm, "mdtFiles"), DataTable).Rows)
+        End Using
+        Assert.Contains(CVMessages.Skip(lCount), Function(m) m.Contains("could not be converted to .mp4"))
+    End Sub
+
+    <Fact>
     Public Sub AFileWithAFlacStreamIsNotSplit()
         Dim lCount = CVMessages.Count
         Dim lFolder = Split("flac", "MKV", "flac", 0)
