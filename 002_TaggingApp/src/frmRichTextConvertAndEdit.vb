@@ -47,7 +47,8 @@ Public Class frmRichTextConvertAndEdit
             Clipboard.SetText(MemoEdit1.Text)
             Me.DialogResult = System.Windows.Forms.DialogResult.OK
         Catch ex As Exception
-            Clipboard.Clear()
+            DevExpress.XtraEditors.XtraMessageBox.Show("The text could not be copied to the clipboard: " & ex.Message, "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Exit Sub
         End Try
 
         Me.Close()
