@@ -296,13 +296,13 @@ Public Class frmSelectAudioStream
                     ' detached from the table.
                     newRow.ItemArray = row.ItemArray
                     table.Rows.Remove(row)
-                    table.Rows.InsertAt(newRow, insertIndex)
+                    table.Rows.InsertAt(newRow, If(targetIndex < selection(0), insertIndex + i, insertIndex))
                 Next i
             Case DevExpress.Utils.DragDrop.InsertType.Before
                 ' Dragging a row down past the target works the same way: removing the dragged
-                ' rows above the target shifts it up by one.
+                ' rows above the target shifts it up by one for each of them.
                 If targetIndex > selection(selection.Length - 1) Then
-                    insertIndex = targetIndex - 1
+                    insertIndex = targetIndex - selection.Length
                 Else
                     insertIndex = targetIndex
                 End If
@@ -311,7 +311,7 @@ Public Class frmSelectAudioStream
                     Dim newRow As DataRow = table.NewRow()
                     newRow.ItemArray = row.ItemArray
                     table.Rows.Remove(row)
-                    table.Rows.InsertAt(newRow, insertIndex)
+                    table.Rows.InsertAt(newRow, If(targetIndex > selection(selection.Length - 1), insertIndex + i, insertIndex))
                 Next i
             Case Else
                 insertIndex = -1
@@ -406,10 +406,9 @@ Public Class frmSelectAudioStream
                 For x As Integer = 0 To RowHandles.Length - 1
                     Dim handle As Integer = RowHandles(x)
                     If handle >= 0 Then
-                        ' The row handle is used directly as the index into mAudioStreamList, so
-                        ' grid rows must stay in the same order and count as the list given to
-                        ' AudioStreams.
-                        Dim stream As clsAudioStream = mAudioStreamList.Item(handle)
+                        ' The stream is found by the hidden Stream column, so sorting or
+                        ' reordering the grid rows does not change which stream is returned.
+                        Dim stream As clsAudioStream = GetSelectedStreamFromStreamNo(GetInt(GridView1.GetRowCellValue(handle, "Stream")))
                         If mInSelectAudioExtractMode Then
                             ' The extraction type chosen in the grid is copied onto the stream
                             ' object passed back to the caller.

@@ -86,6 +86,21 @@ Public Class MediaFileChapterEditorTests
     End Sub
 
     <Fact>
+    Public Sub T49_TheStreamTickedInTheSortedStreamListIsTheOneReturned()
+        Dim lStreams As New List(Of clsAudioStream) From {New clsAudioStream With {.StreamNo = 0, .StreamInfo = "AC-3 2Ch", .Channels = "2"},
+                                                          New clsAudioStream With {.StreamNo = 1, .StreamInfo = "AAC 1Ch", .Channels = "1"}}
+        Using lForm As New frmSelectAudioStream("MultiSelect+SelectAudioExtractType")
+            lForm.AudioStreams = lStreams
+            ' sorted by the Audio Stream header, "AAC 1Ch" comes first; it alone is ticked
+            lForm.GridView1.Columns("StreamInfo").SortOrder = DevExpress.Data.ColumnSortOrder.Ascending
+            lForm.GridView1.ClearSelection()
+            lForm.GridView1.SelectRow(0)
+            CVCall(lForm, "btnSelect_Click", Nothing, EventArgs.Empty)
+            Assert.Equal({1}, lForm.SelectedStreams.Select(Function(s) s.StreamNo))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub T50_ChangesTheDefaultAudioStream()
         Using lForm = OpenConcert("t50")
             CVPickStream = 1
