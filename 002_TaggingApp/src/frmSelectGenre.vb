@@ -39,7 +39,7 @@ Public Class frmSelectGenre
     End Sub
 
     Private Sub btnSelect_Click(sender As Object, e As EventArgs) Handles btnSelect.Click
-        If Me.TreeList1.Selection Is Nothing Then
+        If Me.TreeList1.Selection Is Nothing OrElse Me.TreeList1.Selection.Count = 0 Then
             XtraMessageBox.Show("Nothing Selected")
             Exit Sub
         End If
