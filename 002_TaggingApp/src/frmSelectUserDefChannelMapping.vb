@@ -92,6 +92,10 @@ Public Class frmSelectUserDefChannelMapping
                 ' the catch leaves the entry listed and selectable.
                 File.Delete(Path.Combine(gAppDataPath, Selected.FileName))
                 _MappingsList.RemoveAt(lbxArtists.SelectedIndex)
+                _SelectedMapping = Nothing
+                lbxArtists.DataSource = Nothing
+                lbxArtists.DataSource = _MappingsList
+                lbxArtists.DisplayMember = "MappingName"
                 If _MappingsList.Count = 0 Then
                     btnDelete.Enabled = False
                     btnSelect.Enabled = False
