@@ -76,8 +76,8 @@ Module modChannelPlayer
                 Using lProcess As New Process()
                     lProcess.StartInfo.CreateNoWindow = True
                     lProcess.StartInfo.UseShellExecute = False
-                    lProcess.StartInfo.RedirectStandardOutput = True
-                    lProcess.StartInfo.RedirectStandardError = True
+                    lProcess.StartInfo.RedirectStandardOutput = False
+                    lProcess.StartInfo.RedirectStandardError = False
                     lProcess.StartInfo.FileName = FFPlayPath
                     lProcess.StartInfo.Arguments = lFFPlayArgs
                     lProcess.Start()
