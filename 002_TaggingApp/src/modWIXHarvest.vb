@@ -57,6 +57,7 @@ Module modWIXHarvest
             _objWriter.Close()
             _objWriter.Dispose()
         Catch ex As Exception
+            If _objWriter IsNot Nothing Then _objWriter.Close()
             XtraMessageBox.Show("Error in HarvestFileForFolder: " & _OutputFileName & " file - " & ex.Message.ToString)
         End Try
     End Sub
