@@ -285,7 +285,7 @@ Public Class ucntrlTagEditor
 
             Else
                 LoadTag(pFieldName)
-                _MultipleAlbumsLoaded = False
+                _MultipleAlbumsLoaded = _FolderList.Count > 1
                 peCover.Properties.NullText = "No Album Cover"
             End If
 
@@ -296,7 +296,7 @@ Public Class ucntrlTagEditor
         _SelectedGridRows.Clear()
         ' Row handles of the current selection. These are the rows SaveTagToGrid and
         ' SaveCoverToGrid write to.
-        _SelectedGridRows = _GridView.GetSelectedRows.ToList
+        _SelectedGridRows = _GridView.GetSelectedRows.Where(Function(x) Not _GridView.IsGroupRow(x)).ToList
         _SelectedRowList = Enumerable.Select(_SelectedGridRows, Function(x) _GridView.GetDataRow(x)).ToList()
         ' Distinct folder values of the selection, e.g. 5 rows from 2 folders give 2 entries.
         _FolderList = New List(Of String)(_SelectedRowList.Select(Function(x) x("Folder").ToString).Distinct)
@@ -382,7 +382,7 @@ Public Class ucntrlTagEditor
                     End If
                 End If
                 'Clean Up All Numeric fields that are 0
-                If Pfn.StartsWith("Track") Or Pfn.StartsWith("Disc") Or Pfn = "Year" AndAlso Pfn <> "DiscSubTitle" Then
+                If (Pfn.StartsWith("Track") Or Pfn.StartsWith("Disc") Or Pfn = "Year") AndAlso Pfn <> "DiscSubTitle" Then
                     IsNumeric = True
                     ' A stored 0 is shown as empty.
                     If ddtb.Value = "0" Then
