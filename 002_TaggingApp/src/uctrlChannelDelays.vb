@@ -30,7 +30,7 @@ Public Class uctrlChannelDelays
                     SetupControl()
                     Me.Refresh()
                 Catch ex As Exception
-
+                    XtraMessageBox.Show("Error reading channel data for file: " & ControlChars.NewLine & _FileName & ControlChars.NewLine & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
                 Application.DoEvents()
             End If
@@ -213,13 +213,13 @@ Public Class uctrlChannelDelays
                 Return False
             End If
             'When needed (when using SOX) then, 'trim' needed for dsf files where only 1 track and no delay
-            If Not mUsingFFmpeg And (sOriginalExt.Contains("dsf")) Then
+            If Not mUsingFFmpeg And (sOriginalExt.ToLowerInvariant().Contains("dsf")) Then
                 ' The trim writes to a second "-temp" file beside the delayed output. For example,
                 ' "song-temp.dsf" becomes "song-temp-temp.dsf".
                 Dim pWorkingTrimFile = pOutputFileName.Replace(sOriginalExt, "") & "-temp" & sOriginalExt
                 ' Trims the largest delay plus 2 ms, in seconds. For example, a largest delay of
                 ' 250 ms gives 252 * 0.001 = 0.252, so "trim 0.252".
-                Dim ptimeForTrim As String = Me.ConvertTomSecs(_maxDelayForTrim + 2).ToString
+                Dim ptimeForTrim As String = Me.ConvertTomSecs(_maxDelayForTrim + 2).ToString(System.Globalization.CultureInfo.InvariantCulture)
 
                 ' RunChannelDelayCommand runs inside a Task, so the progress bar is reset through
                 ' BeginInvoke.
@@ -436,7 +436,7 @@ Public Class uctrlChannelDelays
             If xout.Data.StartsWith("In:") Then
                 Try
                     Application.DoEvents()
-                    RaiseEvent UpdateProgressBar(xout.Data.Substring(3, 4))
+                    RaiseEvent UpdateProgressBar(xout.Data.Substring(3, 4).TrimEnd("%"c))
                 Catch ex As Exception
                     ' A line shorter than 7 characters, or text that does not convert to Integer,
                     ' ends here and reports 100.
@@ -471,8 +471,7 @@ Public Class uctrlChannelDelays
             XtraMessageBox.Show("No channel Delay values entered. You must enter at least one none 0 value", "Warning", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Exit Sub
         End If
-        Await ApplyDelayToFile()
-        XtraMessageBox.Show("Done")
+        If Await ApplyDelayToFile() Then XtraMessageBox.Show("Done")
         Exit Sub
     End Sub
     Async Function ApplyDelayToFile() As Task(Of Boolean)
@@ -540,15 +539,16 @@ Public Class uctrlChannelDelays
         Me.Invalidate()
         ' The conversion runs off the UI thread, and LongRunning asks for a dedicated thread.
         ' Await returns to the UI thread before the marquee is hidden.
+        Dim mResult As Boolean = False
         Dim mTask = New Task(
             Sub()
-                Me.RunChannelDelayCommand(_FileName, pChannelVolArguments)
+                mResult = Me.RunChannelDelayCommand(_FileName, pChannelVolArguments)
             End Sub, TaskCreationOptions.PreferFairness Or TaskCreationOptions.LongRunning)
         mTask.Start()
         Await mTask
         MarqueeProgressBarControl1.Visible = False
 
-        Return True
+        Return mResult
     End Function
     ''' <summary>
     ''' Returns True in every case. Failures show only through the message box.

@@ -114,7 +114,7 @@ Partial Public Class uctrlChannelVolumes
                 Try
                     ' Takes the four characters after "In:" as the percentage. If the line is
                     ' shorter or the text does not convert to an integer, 100 is reported instead.
-                    RaiseEvent UpdateProgressBar(CInt(xout.Data.Substring(3, 4)))
+                    RaiseEvent UpdateProgressBar(CInt(xout.Data.Substring(3, 4).TrimEnd("%"c)))
                 Catch ex As Exception
                     RaiseEvent UpdateProgressBar(100)
                 End Try
