@@ -258,8 +258,8 @@ Partial Public Class uctrlChannelVolumes
     ''' </summary>
     Public Sub SetValues(pChannelNo As Integer, pPeak As Double, pRMS As Double)
 
-        _ChannelControls(pChannelNo + 1).Peak = pPeak
-        _ChannelControls(pChannelNo + 1).RMS = pRMS
+        _ChannelControls(pChannelNo - 1).Peak = pPeak
+        _ChannelControls(pChannelNo - 1).RMS = pRMS
         Application.DoEvents()
     End Sub
     ''' <summary>Display target gain on screen.
@@ -269,7 +269,7 @@ Partial Public Class uctrlChannelVolumes
         Dim mChannelVolumes As New clsChannelVolumes()
         Dim mCount = 0
         For Each aChannel In _ChannelControls
-            mChannelVolumes.Channels.Add(New ChannelVolume() With {.ChannelName = "C" & mCount - 1,
+            mChannelVolumes.Channels.Add(New ChannelVolume() With {.ChannelName = "C" & (mCount + 1),
                                                   .Peak = _ChannelControls(mCount).Peak,
                                                   .RMS = _ChannelControls(mCount).RMS,
                                                   .Gain = _ChannelControls(mCount).Gain})
@@ -474,6 +474,7 @@ Partial Public Class uctrlChannelVolumes
         ' Once the "Overall" line has been seen, later Peak and RMS lines describe the whole file,
         ' not a single channel.
         If _NoMoreChanneldata Then
+            Try
             If mData.Contains("Peak level dB") Then
                 'Overall values are also printed = get them as FInal peak level for whole file.
                 Dim mCult As New CultureInfo("en-US")   'Use US decimal point  Sec:0.008504) setting decimal point to "," in resources/settings/translate... will cause a full stop to be used and interpreted as decimal place.
@@ -487,6 +488,9 @@ Partial Public Class uctrlChannelVolumes
                 mValue = mData.Substring(InStr(mData, "dB:") + 3).Trim
                 _OverallRMS = Convert.ToSingle(mValue, mCult)
             End If
+            Catch ex As Exception
+
+            End Try
 
         Else
             Try

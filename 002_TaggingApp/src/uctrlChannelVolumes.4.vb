@@ -391,7 +391,7 @@ Partial Public Class uctrlChannelVolumes
         For Each lCont In _ChannelControls
             ' Each control's current Peak, RMS and Gain are copied so CalculateGainTargets works
             ' on a snapshot rather than on the controls themselves.
-            lChVols.Channels.Add(New ChannelVolume() With {.ChannelName = "C" & CStr(i - 1),
+            lChVols.Channels.Add(New ChannelVolume() With {.ChannelName = "C" & CStr(i + 1),
                                                            .Peak = _ChannelControls(i).Peak,
                                                            .RMS = _ChannelControls(i).RMS,
                                                            .Gain = _ChannelControls(i).Gain})
