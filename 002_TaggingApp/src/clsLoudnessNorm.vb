@@ -245,6 +245,7 @@ Public Class clsLoudnessNorm
             If pBackUpOriginalToFolder <> "" Then
                 pWorkingFile = pFileName
                 pOutputFileName = MakeOutputPaths(pFileName, pBackUpOriginalToFolder)
+                If pOutputFileName = "" Then Return False
             Else
                 'just add -temp to the original file name for the conversion
                 pWorkingFile = pFileName
@@ -328,8 +329,7 @@ Public Class clsLoudnessNorm
             Return Path.Combine(vNewSubFolder, vOriginalFileName)
         Catch ex As Exception
             DevExpress.XtraEditors.XtraMessageBox.Show("Error in MakeOutputPaths: " & pBackupParentFolder & vbLf & vbCr & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            ' An empty path here later fails the MAX_PATH check only if it is too long; otherwise
-            ' the caller carries on with "".
+            ' An empty path makes GetFileNamesForConversion return False.
             Return ""
         End Try
 

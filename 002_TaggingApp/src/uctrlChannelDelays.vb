@@ -321,6 +321,7 @@ Public Class uctrlChannelDelays
             pFileExtension = pOriginalExt
             If pBackUpOriginalToFolder <> "" Then
                 pWorkingFile = MakeBackupOfOriginal(pFileName, pBackUpOriginalToFolder)
+                If pWorkingFile = "" Then Return False
                 ' With a backup, the output sits beside the backup copy. For example, "01.flac"
                 ' gives "01-temp.flac".
                 pOutputFileName = pWorkingFile.Replace(pOriginalExt, "") & "-temp" & pOriginalExt

@@ -244,6 +244,9 @@ Partial Public Class uctrlChannelVolumes
                 'Working file will be the new name of original file within Original's folder
                 pWorkingFile = pFileName
                 pOutputFileName = MakeOutputPaths(pFileName, pBackUpOriginalToFolder)
+                If pOutputFileName = "" Then
+                    Return False
+                End If
 
             Else
                 ' Both branches leave pWorkingFile equal to pFileName. Only the output name
