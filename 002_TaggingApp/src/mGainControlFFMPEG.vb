@@ -81,9 +81,10 @@ Public Module mGainControlFFMPEG
         End If
         Dim lTemp As String = Path.Combine(Path.GetDirectoryName(pFileName), Path.GetFileNameWithoutExtension(pFileName) & "-gain" & lExt)
         Dim lErrorText As New System.Text.StringBuilder
-        RunTool(pFFmpegPath, "-hide_banner -y -i """ & pFileName & """ -map 0:a:0 -map_metadata 0 -af """ & lFilter & """ " & lCodec & " """ & lTemp & """", lErrorText)
+        Dim lExitCode As Integer = -1
+        RunTool(pFFmpegPath, "-hide_banner -y -i """ & pFileName & """ -map 0:a:0 -map_metadata 0 -af """ & lFilter & """ " & lCodec & " """ & lTemp & """", lErrorText, lExitCode)
 
-        If Not File.Exists(lTemp) OrElse New FileInfo(lTemp).Length = 0 Then
+        If lExitCode <> 0 OrElse Not File.Exists(lTemp) OrElse New FileInfo(lTemp).Length = 0 Then
             pErrors.Add("ffmpeg failed on " & pFileName & ": " & lErrorText.ToString.Trim)
             Return False
         End If
@@ -97,7 +98,7 @@ Public Module mGainControlFFMPEG
         Return True
     End Function
 
-    Private Function RunTool(pExe As String, pArguments As String, pErrorText As System.Text.StringBuilder) As String
+    Private Function RunTool(pExe As String, pArguments As String, pErrorText As System.Text.StringBuilder, Optional ByRef pExitCode As Integer = 0) As String
         Try
             Using lProcess As New Process()
                 lProcess.StartInfo.FileName = pExe
@@ -117,6 +118,7 @@ Public Module mGainControlFFMPEG
                 lProcess.BeginErrorReadLine()
                 Dim lOutput As String = lProcess.StandardOutput.ReadToEnd()
                 lProcess.WaitForExit()
+                pExitCode = lProcess.ExitCode
                 Return lOutput
             End Using
         Catch ex As Exception

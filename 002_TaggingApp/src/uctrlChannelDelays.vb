@@ -8,6 +8,7 @@ Public Class uctrlChannelDelays
     Dim mUsingFFmpeg As Boolean = False
     Dim _SoxErrorText As String = ""
     Dim _SoxDataText As String = ""
+    Dim _SoxExitCode As Integer = 0
     Dim _maxDelayForTrim As Integer = 0
     Private Event UpdateProgressBar(pValue As Integer)
     Private mSupportedTaggingFileMediaTypes As String = "*.flac *.wav *.dsf"
@@ -199,6 +200,7 @@ Public Class uctrlChannelDelays
             'the conversion
             RunExeAndSetChannelDelays(pWorkingFile, pOutputFileName, pRemixChannels)
             Application.DoEvents()
+            If _SoxExitCode <> 0 AndAlso IO.File.Exists(pOutputFileName) Then IO.File.Delete(pOutputFileName)
             If Not IO.File.Exists(pOutputFileName) Then
                 ' Only a working copy made for the "#REMIXED#" backup setting is removed here.
                 ' With no backup folder, the working file is the original itself, so it is left in
@@ -230,6 +232,7 @@ Public Class uctrlChannelDelays
                 If _SoxErrorText <> "" Then
                     XtraMessageBox.Show("Error running external program: Sox.exe " & ControlChars.NewLine & _SoxErrorText, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
+                If _SoxExitCode <> 0 AndAlso IO.File.Exists(pWorkingTrimFile) Then IO.File.Delete(pWorkingTrimFile)
                 If Not IO.File.Exists(pWorkingTrimFile) Then
                     If IO.File.Exists(pOutputFileName) Then
                         IO.File.Delete(pOutputFileName)
@@ -402,6 +405,7 @@ Public Class uctrlChannelDelays
     Private Sub RunSoxExeAndGetOutput(pCommandLineArgs As String)
         _SoxErrorText = ""
         _SoxDataText = ""
+        _SoxExitCode = -1
         Try
             Using oProcess As New Process
                 With oProcess.StartInfo
@@ -421,6 +425,7 @@ Public Class uctrlChannelDelays
                     oProcess.BeginErrorReadLine()
                     oProcess.StandardOutput.ReadToEnd()
                     oProcess.WaitForExit()
+                    _SoxExitCode = oProcess.ExitCode
                     RemoveHandler oProcess.ErrorDataReceived, AddressOf OnErrorReceived
                 End With
             End Using

@@ -191,6 +191,7 @@ Partial Public Class uctrlChannelVolumes
 			lArguments += " " & Chr(34) & lFullTempFileName & Chr(34)
 		End If
 
+		Dim lExitOk As Boolean = False
 		Try
 			Using p As New Process
 
@@ -207,13 +208,14 @@ Partial Public Class uctrlChannelVolumes
 				p.BeginOutputReadLine()
 				p.BeginErrorReadLine()
 				p.WaitForExit()
+				lExitOk = (p.ExitCode = 0)
 			End Using
 		Catch ex As Exception
 			XtraMessageBox.Show("Error running external program:  " & "ffmpeg.exe " & ex.Message, "Error",
 								MessageBoxButtons.OK, MessageBoxIcon.Error)
 		End Try
 		Try
-			If File.Exists(lFullTempFileName) Then
+			If lExitOk AndAlso File.Exists(lFullTempFileName) Then
 				' File.Move does not overwrite, so the original is deleted first. Between the two
 				' calls only the temp copy exists.
 				If File.Exists(pFileName) Then
