@@ -82,9 +82,8 @@ Partial Public Class uctrlDropdownTextboxWithLabel
             'Validate the new value, cancel event if invalid
 
             If Not mNumericicOnly Then
-                ' And evaluates both sides, so an unset FieldName throws here and the Catch
-                ' cancels the edit.
-                If (gUsePropercaseTags = True) And Not FieldName.StartsWith("MUSICBRAINZ") Then
+                ' An unset FieldName is treated as a field without the MUSICBRAINZ prefix.
+                If (gUsePropercaseTags = True) AndAlso (FieldName Is Nothing OrElse Not FieldName.StartsWith("MUSICBRAINZ")) Then
                     e.NewValue = GetString(e.NewValue).ToProper
                 End If
             Else
