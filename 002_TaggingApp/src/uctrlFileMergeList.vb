@@ -78,10 +78,10 @@ Public Class uctrlFileMergeList
                 ' Row pitch is the first row's height: with 18 px rows the second sits at 28 + 18
                 ' = 46.
                 .Top = mFileControls(i - 1).Top + mFileControls(0).Height
-                ' Newest row's bottom plus 4 px, e.g. 46 + 18 + 4 = 68.
-                _Height = mFileControls(i).Top + mFileControls(i).Height + 4
-                GroupControl1.Height = _Height
             End If
+            ' Newest row's bottom plus 4 px, e.g. 46 + 18 + 4 = 68.
+            _Height = mFileControls(i).Top + mFileControls(i).Height + 4
+            GroupControl1.Height = _Height
             .Tag = i
             .Visible = True
         End With
@@ -109,8 +109,8 @@ Public Class uctrlFileMergeList
 
         ' No input files leaves the sizes unchanged.
         If vChannelControl IsNot Nothing Then
-            GroupControl1.Height = _Height
             Me.Height = GroupControl1.Top + _Height + 4
+            GroupControl1.Height = _Height
         End If
 
 
