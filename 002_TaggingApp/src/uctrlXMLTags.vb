@@ -22,6 +22,7 @@ Public Class uctrlXMLTags
         ReDim Preserve mFileControls(i)
 
         mFileControls(i) = New uctrlXMLtag
+        Me.Controls.Add(mFileControls(i))
 
         ' set the position and name of the channel info control
         With mFileControls(i)
