@@ -55,9 +55,10 @@ Public Class DolbyDecodeBatchController
         If DecoderJobQueueUI Is Nothing Then
             DecoderJobQueueUI = New frmProcessQueue("Atmos Decoding Queue")
         End If
-        ' Jobs follow the bag's enumeration order, which need not match the order files were
-        ' added.
-        For Each Settings As FileDecodeSettings In _ListOfFilesToDecode
+        ' Jobs follow the order the bag hands files out, which need not match the order files
+        ' were added. Each file is taken from the bag so it gets only one job.
+        Dim Settings As FileDecodeSettings = Nothing
+        While _ListOfFilesToDecode.TryTake(Settings)
             Dim ConvertFileProcess As New DolbyDecodeFileProcess
             With ConvertFileProcess
                 .SetDecoderSettings(Settings)
@@ -68,7 +69,7 @@ Public Class DolbyDecodeBatchController
                 AddHandler ConvertFileProcess.ProcessCompleted, AddressOf AProcessHaseCompleted
             End With
             _ProcessJobList.Add(ConvertFileProcess)
-        Next
+        End While
         DecoderJobQueueUI.Show()
     End Sub
 
