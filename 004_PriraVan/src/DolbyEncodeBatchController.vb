@@ -201,8 +201,8 @@ Public Class DolbyEncodeBatchController
     Friend Sub StartJobQueue()
 
 
-        ' Does nothing until a batch has created the queue window.
-        If EncoderJobQueueUI Is Nothing Then
+        ' Does nothing until a batch has created the queue window, or while a listener already runs.
+        If EncoderJobQueueUI Is Nothing OrElse _ProcessQueueIsListening Then
             Exit Sub
         End If
 
@@ -362,7 +362,14 @@ Public Class DolbyEncodeBatchController
 
                 Catch ex As Exception
                     ' Reset the CancellationTokenSource.
-                    cancellationTokenSource.TryReset()
+                    If Not cancellationTokenSource.TryReset() Then
+                        cancellationTokenSource = New CancellationTokenSource()
+                    End If
+                    cancellationToken = cancellationTokenSource.Token
+                    For Each lFaultedTask In runningTasks.Where(Function(t) t.IsFaulted)
+                        RaiseEvent ProcessError(lFaultedTask.Exception.GetBaseException().Message)
+                    Next
+                    runningTasks.RemoveAll(Function(t) t.IsCompleted)
                     If Not _ProcessJobList.IsEmpty Then
                         RaiseEvent ProcessQueueIsRunning(False)
                     Else
