@@ -52,8 +52,8 @@ Public Class DolbyDecodeFileProcess
             _ProcessProgressControl.UpdateProgress(pValue)
             _ProgressCount += 1
             ' The progress control gets every update, but Progress and the ProcessProgress event
-            ' change only on every third call, which limits event traffic to the queue.
-            If _ProgressCount > 2 Then
+            ' change only on every third call and on 100, which limits event traffic to the queue.
+            If _ProgressCount > 2 Or pValue = 100 Then
                 _ProgressCount = 0
                 _Progress = pValue
                 RaiseEvent ProcessProgress(pValue)
@@ -113,6 +113,7 @@ Public Class DolbyDecodeFileProcess
                 AddHandler process.ErrorDataReceived, AddressOf onGstlaunchErrorReceived
                 process.Start()
                 process.BeginErrorReadLine()
+                process.BeginOutputReadLine()
                 process.WaitForExit()
                 RemoveHandler process.OutputDataReceived, AddressOf onGstlaunchDataReceived
                 RemoveHandler process.ErrorDataReceived, AddressOf onGstlaunchErrorReceived

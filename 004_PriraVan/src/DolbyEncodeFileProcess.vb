@@ -50,10 +50,10 @@ Public Class DolbyEncodeFileProcess
             _ProcessProgressControl.BeginInvoke(Sub() _ProcessProgressControl.UpdateProgress(pValue))
 
             _ProgressCount += 1
-            ' Only every third update reaches ProcessProgress and _Progress; the progress control
-            ' gets every value. With calls of 10, 20, 30, 40, only 30 is forwarded, and the
-            ' counter restarts.
-            If _ProgressCount > 2 Then
+            ' Only every third update, and any value of 100, reaches ProcessProgress and _Progress;
+            ' the progress control gets every value. With calls of 10, 20, 30, 40, only 30 is
+            ' forwarded, and the counter restarts.
+            If _ProgressCount > 2 Or pValue = 100 Then
                 _ProgressCount = 0
                 _Progress = pValue
                 RaiseEvent ProcessProgress(pValue)
@@ -96,8 +96,8 @@ Public Class DolbyEncodeFileProcess
             ' the outputs later.
             Dim fileInfo As New FileInfo(_InputFileName)
             If fileInfo.Extension.ToLower = ".wav" Then
-                If File.Exists(_InputFileName.Replace(".wav", ".m4a")) Then
-                    _OriginalInputFileWithTags = _InputFileName.Replace(".wav", ".m4a")
+                If File.Exists(_InputFileName.Replace(".wav", ".m4a", StringComparison.OrdinalIgnoreCase)) Then
+                    _OriginalInputFileWithTags = _InputFileName.Replace(".wav", ".m4a", StringComparison.OrdinalIgnoreCase)
                 End If
             End If
 
@@ -166,6 +166,7 @@ Public Class DolbyEncodeFileProcess
                 lvProcess.Start()
 
                 lvProcess.BeginOutputReadLine()
+                lvProcess.BeginErrorReadLine()
                 lvProcess.WaitForExit()
 
                 ' Handlers are removed before the process is disposed.
@@ -290,9 +291,9 @@ Public Class DolbyEncodeFileProcess
                     Do While vReader.Peek >= 0
                         Dim vLine As String = vReader.ReadLine
                         If vLine.Contains("[INPUTFILENAME]") Then
-                            vLine = vLine.Replace("[INPUTFILENAME]", pDDEProperrties.INPUTFILENAME)
+                            vLine = vLine.Replace("[INPUTFILENAME]", XmlText(pDDEProperrties.INPUTFILENAME))
                         ElseIf vLine.Contains("[INPUTPATH]") Then
-                            vLine = vLine.Replace("[INPUTPATH]", pDDEProperrties.INPUTPATH)
+                            vLine = vLine.Replace("[INPUTPATH]", XmlText(pDDEProperrties.INPUTPATH))
                         ElseIf vLine.Contains("[FRAMERATE]") Then
                             vLine = vLine.Replace("[FRAMERATE]", pDDEProperrties.FRAMERATE)
                         ElseIf vLine.Contains("<optimize_data_rate>") Then
@@ -316,11 +317,11 @@ Public Class DolbyEncodeFileProcess
                         ElseIf vLine.Contains("[DIALNORM]") Then
                             vLine = vLine.Replace("[DIALNORM]", pDDEProperrties.DIALNORM)
                         ElseIf vLine.Contains("[OUTPUTFILENAME]") Then
-                            vLine = vLine.Replace("[OUTPUTFILENAME]", pDDEProperrties.OUTPUTFILENAME)
+                            vLine = vLine.Replace("[OUTPUTFILENAME]", XmlText(pDDEProperrties.OUTPUTFILENAME))
                         ElseIf vLine.Contains("[OUTPUTPATH]") Then
-                            vLine = vLine.Replace("[OUTPUTPATH]", pDDEProperrties.OUTPUTPATH)
+                            vLine = vLine.Replace("[OUTPUTPATH]", XmlText(pDDEProperrties.OUTPUTPATH))
                         ElseIf vLine.Contains("[TEMPPATH]") Then
-                            vLine = vLine.Replace("[TEMPPATH]", pDDEProperrties.TEMPPATH)
+                            vLine = vLine.Replace("[TEMPPATH]", XmlText(pDDEProperrties.TEMPPATH))
                         End If
                         vWriter.WriteLine(vLine)
                     Loop
@@ -394,7 +395,7 @@ Public Class DolbyEncodeFileProcess
                     Return False
                 End If
 
-                Dim lvArguments As String = "--progress-interval 500 --progress -x " & lvDEEConfigXMLFile
+                Dim lvArguments As String = "--progress-interval 500 --progress -x """ & lvDEEConfigXMLFile & """"
 
                 ' LongRunning gives the blocking WaitForExit inside RunDEE its own thread rather
                 ' than holding a thread-pool thread.
@@ -462,7 +463,7 @@ Public Class DolbyEncodeFileProcess
         Dim lvEncodedFileEncondeInfo As String = " (" & pOutputFileNameEncodeInfo.Replace("_", " ") & ")"
 
         If pBatcheEncodeSettings.OutputMKV Then
-            Dim lvMKVFilename As String = System.IO.Path.Combine(pEncodedOutputFolder, lvInputFile.Name.Replace(lvFileExtention, lvEncodedFileEncondeInfo & ".mkv"))
+            Dim lvMKVFilename As String = System.IO.Path.Combine(pEncodedOutputFolder, lvInputFile.Name.Replace(lvFileExtention, lvEncodedFileEncondeInfo & ".mkv", StringComparison.OrdinalIgnoreCase))
 
             Try
                 ' A stale target is removed first so the existence check in ConvertToMKVAsync
@@ -477,7 +478,7 @@ Public Class DolbyEncodeFileProcess
             End Try
         End If
 
-        Dim lvOutputFilename As String = System.IO.Path.Combine(pEncodedOutputFolder, lvInputFile.Name.Replace(lvFileExtention, lvEncodedFileEncondeInfo & ".mp4"))
+        Dim lvOutputFilename As String = System.IO.Path.Combine(pEncodedOutputFolder, lvInputFile.Name.Replace(lvFileExtention, lvEncodedFileEncondeInfo & ".mp4", StringComparison.OrdinalIgnoreCase))
 
         If pBatcheEncodeSettings.OutputMP4 Then
             Try
@@ -509,7 +510,7 @@ Public Class DolbyEncodeFileProcess
         End If
 
         If pBatcheEncodeSettings.OutputM4A Then
-            Dim lvM4AOutputFilename As String = System.IO.Path.Combine(pEncodedOutputFolder, lvInputFile.Name.Replace(lvFileExtention, lvEncodedFileEncondeInfo & ".m4a"))
+            Dim lvM4AOutputFilename As String = System.IO.Path.Combine(pEncodedOutputFolder, lvInputFile.Name.Replace(lvFileExtention, lvEncodedFileEncondeInfo & ".m4a", StringComparison.OrdinalIgnoreCase))
             Try
                 If IO.File.Exists(lvM4AOutputFilename) Then
                     System.IO.File.Delete(lvM4AOutputFilename)
@@ -549,7 +550,7 @@ Public Class DolbyEncodeFileProcess
             ' encoder's .mp4. The raw stream is extracted to .eac3 first and only then is the .mp4
             ' deleted.
             If lvEncodedFile.Extension = ".mp4" Then
-                Await ConvertToEAC3Async(lvEncodedFile.FullName, System.IO.Path.Combine(pEncodedOutputFolder, lvInputFile.Name.Replace(lvFileExtention, lvEncodedFileEncondeInfo & ".eac3")))
+                Await ConvertToEAC3Async(lvEncodedFile.FullName, System.IO.Path.Combine(pEncodedOutputFolder, lvInputFile.Name.Replace(lvFileExtention, lvEncodedFileEncondeInfo & ".eac3", StringComparison.OrdinalIgnoreCase)))
                 If IO.File.Exists(lvEncodedFile.FullName) Then
                     System.IO.File.Delete(lvEncodedFile.FullName)
                 End If
@@ -622,7 +623,7 @@ Public Class DolbyEncodeFileProcess
 
     Private Async Function ConvertToEAC3Async(pInputFile As String, pOutputEAC3filename As String) As Task(Of Boolean)
 
-        Dim lvDewnThread1 As New Task(Sub() RunFFmpeg("-i """ & pInputFile & """ -map 0:a:0 -acodec copy -vn """ & pOutputEAC3filename & """"), TaskCreationOptions.LongRunning)
+        Dim lvDewnThread1 As New Task(Sub() RunFFmpeg("-y -i """ & pInputFile & """ -map 0:a:0 -acodec copy -vn """ & pOutputEAC3filename & """"), TaskCreationOptions.LongRunning)
         lvDewnThread1.Start()
         Await lvDewnThread1
         Return True

@@ -38,9 +38,9 @@ Module modEncoding
                     While lTemplateFileReader.Peek() >= 0
                         Dim lLine As String = lTemplateFileReader.ReadLine
                         If lLine.Contains("[INPUTFILENAME]") Then
-                            lLine = lLine.Replace("[INPUTFILENAME]", pDDEProperrties.INPUTFILENAME)
+                            lLine = lLine.Replace("[INPUTFILENAME]", XmlText(pDDEProperrties.INPUTFILENAME))
                         ElseIf lLine.Contains("[INPUTPATH]") Then
-                            lLine = lLine.Replace("[INPUTPATH]", pDDEProperrties.INPUTPATH)
+                            lLine = lLine.Replace("[INPUTPATH]", XmlText(pDDEProperrties.INPUTPATH))
                         ElseIf lLine.Contains("[FRAMERATE]") Then
                             lLine = lLine.Replace("[FRAMERATE]", pDDEProperrties.FRAMERATE)
                         ElseIf lLine.Contains("<optimize_data_rate>") Then
@@ -64,11 +64,11 @@ Module modEncoding
                         ElseIf lLine.Contains("[DIALNORM]") Then
                             lLine = lLine.Replace("[DIALNORM]", pDDEProperrties.DIALNORM)
                         ElseIf lLine.Contains("[OUTPUTFILENAME]") Then
-                            lLine = lLine.Replace("[OUTPUTFILENAME]", pDDEProperrties.OUTPUTFILENAME)
+                            lLine = lLine.Replace("[OUTPUTFILENAME]", XmlText(pDDEProperrties.OUTPUTFILENAME))
                         ElseIf lLine.Contains("[OUTPUTPATH]") Then
-                            lLine = lLine.Replace("[OUTPUTPATH]", pDDEProperrties.OUTPUTPATH)
+                            lLine = lLine.Replace("[OUTPUTPATH]", XmlText(pDDEProperrties.OUTPUTPATH))
                         ElseIf lLine.Contains("[TEMPPATH]") Then
-                            lLine = lLine.Replace("[TEMPPATH]", pDDEProperrties.TEMPPATH)
+                            lLine = lLine.Replace("[TEMPPATH]", XmlText(pDDEProperrties.TEMPPATH))
                         End If
                         lDeeXMLStream.WriteLine(lLine)
                     End While
@@ -82,6 +82,14 @@ Module modEncoding
 
         Return ""
 
+    End Function
+
+    ''' <summary>
+    ''' The text with &amp;, &lt; and &gt; written as XML entities, for a file name or quoted folder
+    ''' inside a job element.
+    ''' </summary>
+    Friend Function XmlText(pText As String) As String
+        Return pText.Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;")
     End Function
 
     ''' <summary>
