@@ -47,6 +47,7 @@ Public Class RunDDEWithProgress
                 ' runs on a thread-pool thread, so ProgressChanged handlers that touch controls
                 ' must marshal back to the UI thread.
                 oExtProcess.BeginOutputReadLine()
+                oExtProcess.BeginErrorReadLine()
 
                 RaiseEvent ProcessID(oExtProcess.Id)
                 ' The parameterless WaitForExit also waits for the redirected output to finish
@@ -81,7 +82,10 @@ Public Class RunDDEWithProgress
             'e.g. where it is busy demuxing the the audiofile, it is dumped to the console window, not sent via this event 
             'this code forces the entire file to always be dumped/sent after every line 
             'but ONLY when the Dolby Encoder is run via diagnostics.process
-            sender.BeginOutputReadLine()
+            Try
+                sender.BeginOutputReadLine()
+            Catch
+            End Try
             If e.Data IsNot Nothing Then
                 Dim OutLine As String = e.Data
                 ' InStr is 1-based, hence the -1. Four characters are taken after the label, so
@@ -109,7 +113,10 @@ Public Class RunDDEWithProgress
             'e.g. where it is busy demuxing the the audiofile, it is dumped to the console window, not sent via this event 
             'this code forces the entire file to always be dumped/sent after every line 
             'but ONLY when the Dolby Encoder is run via diagnostics.process
-            sender.BeginOutputReadLine()
+            Try
+                sender.BeginOutputReadLine()
+            Catch
+            End Try
             If e.Data IsNot Nothing Then
                 Dim OutLine As String = e.Data
                 If OutLine.Contains("Overall progress:") Then
