@@ -350,7 +350,7 @@ Public Class clsWavConverter
         Dim InputFileNameNoExtension = New FileInfo(pInputFile)
         FileExtension = InputFileNameNoExtension.Extension
         FileName = InputFileNameNoExtension.Name
-        Dim FileNameNoExtension = FileName.Replace(FileExtension, "")
+        Dim FileNameNoExtension = If(FileExtension = "", FileName, FileName.Replace(FileExtension, ""))
 
         'Make a valid windows filename from the filename passed in
         Dim ModifiedFileName = RemoveIllegalFileNameCharacters(FileNameNoExtension)
@@ -388,7 +388,7 @@ Public Class clsWavConverter
 
             gLogList.Add("Creating Final 24bit wav: " & _TempFolder)
 
-            If pCreateMCHInterleavedOutput Then
+            If pCreateMCHInterleavedOutput OrElse Not IO.File.Exists(Path.Combine(pFinalOutputFolder, Temp24bitFileName)) Then
                 Return (Temp24bitFileName)
             End If
         Catch ex As Exception
@@ -433,7 +433,8 @@ Public Class clsWavConverter
             ExtractAudioInputFile = OutputFileNameNoExtension.Name.Replace(".wav", ".w64")
         End If
 
-        ' Use the gain supplied by the user or the auto calculated gain
+        ' Use the gain supplied by the user or the auto calculated gain. AutolGainTarget already
+        ' holds that gain (the caller's target minus the folder's loudest peak), not the target.
         If _ApplyAutoGain Then
             _ChannelGain = _AutolGainTarget
         Else
@@ -454,8 +455,8 @@ Public Class clsWavConverter
         ChannelMap = "channelmap="
         NumberOfChannels = 0
         Select Case pChannelLayout
-            ' These layouts are converted without a channel map. Their chapter split runs whenever
-            ' there are more than two chapters, without checking SplitMKVIntoChapterFiles.
+            ' These layouts are converted without a channel map. Their chapter split runs when
+            ' there are more than two chapters and SplitMKVIntoChapterFiles is set.
             Case "Stereo", "5.1", "7.1"
                 If _ChannelGain <> 0 Then
                     ' -ignore_length true makes ffmpeg ignore the data length in the WAV header
@@ -465,7 +466,7 @@ Public Class clsWavConverter
                     Await RunExeBGAndGetOutput("ffmpeg.exe", "-ignore_length true -i """ & pInputFile & """ -c:a pcm_s24le """ & FinalTempWavFileName & """")
                 End If
 
-                If Channel_Count > 2 Then ' File has chapters - split it
+                If Channel_Count > 2 And _SplitMKVIntoChapterFiles Then ' File has chapters - split it
                     Await LoadChaptersFromMKVandSliptWaveFile(pMKVFileNameForChapters, FinalTempWavFileName)
                 End If
 
@@ -509,7 +510,7 @@ Public Class clsWavConverter
             For i As Integer = 0 To NumberOfChannels - 1
                 ChannelMap = ChannelMap & "|" & i
             Next
-            If _RearChannelsBeforeRears Then
+            If _RearChannelsBeforeRears AndAlso Not pChannelLayout.StartsWith("5.1") Then
                 ChannelMap = ChannelMap.Replace("4|5|6|7", "6|7|4|5")
             End If
             ' The loop adds a leading "|", so "channelmap=|0|1" is turned into "channelmap=0|1".
@@ -546,8 +547,9 @@ Public Class clsWavConverter
     End Function
 
     ''' <summary>
-    ''' Writes one file per chapter, named Output-01.wav, Output-02.wav and so on, into the folder
-    ''' of the Matroska file. Returns 0 only when no chapters are found, and 1 otherwise, including
+    ''' Writes one file per chapter, named after the Matroska file followed by -Output-01.wav,
+    ''' -Output-02.wav and so on, into the folder of the Matroska file. Returns 0 only when no
+    ''' chapters are found, and 1 otherwise, including
     ''' after a caught error.
     ''' </summary>
     Private Async Function LoadChaptersFromMKVandSliptWaveFile(pMKVFilePath As String, pWaveFilePath As String) As Task(Of Integer)
@@ -611,7 +613,7 @@ Public Class clsWavConverter
                             ChapterDuration = nextChapterCue - StartingSeconds
                         End If
 
-                        Await SplitMKVIntoChaptersAndConvertToAudioFileUsingStream(pWaveFilePath, Path.Combine(ParentFolder, $"Output-{ChapterCounter.ToString.PadLeft(2, "0"c)}.wav"),
+                        Await SplitMKVIntoChaptersAndConvertToAudioFileUsingStream(pWaveFilePath, Path.Combine(ParentFolder, $"{Path.GetFileNameWithoutExtension(pMKVFilePath)}-Output-{ChapterCounter.ToString.PadLeft(2, "0"c)}.wav"),
                                                                                 StartingSeconds.ToString, ChapterDuration.ToString)
 
                         Application.DoEvents()
