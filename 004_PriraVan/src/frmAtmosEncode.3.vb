@@ -340,7 +340,7 @@ Partial Public Class frmAtmosEncode
 				Else 'Need to get the folder
 					' When a folder is chosen, GetChannelLayoutsFolder calls GetChannelLayouts
 					' again and that nested call fills the list.
-					GetChannelLayoutsFolder(False)
+					pChanneLayoutFolderExists = GetChannelLayoutsFolder(False)
 				End If
 			End If
 		Catch ex As Exception
@@ -366,7 +366,7 @@ Partial Public Class frmAtmosEncode
 						End If
 					Next
 				Catch ex As Exception
-
+					XtraMessageBox.Show("Error in GetChannelLayouts: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 				End Try
 
 			Else
