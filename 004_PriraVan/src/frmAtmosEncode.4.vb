@@ -111,7 +111,7 @@ Partial Public Class frmAtmosEncode
         End If
 
         Try
-            XtraAddFilesDialog.Multiselect = True
+            XtraFolderBrowserDialog1.Multiselect = True
 
             Dim result As DialogResult = XtraFolderBrowserDialog1.ShowDialog(Me)
 
@@ -145,6 +145,7 @@ Partial Public Class frmAtmosEncode
         If _LastFolderSelected <> "" Then XtraAddFilesDialog.InitialDirectory = _LastFolderSelected
 
         XtraAddFilesDialog.Filter = "Audio Files (*.WAV,*.w64,*.wv,*.wavpack)|*.WAV;*.W64;*.WV;*.WAVPACK"
+        XtraAddFilesDialog.Multiselect = True
         Dim lResult As DialogResult = XtraAddFilesDialog.ShowDialog
         If lResult = DialogResult.OK Then
             If XtraAddFilesDialog.FileNames.Count > 0 Then
@@ -328,7 +329,7 @@ Partial Public Class frmAtmosEncode
             If lhours > 0 Then
                 'get hours
 
-                pDuration = (lhours * 60 + oTimeSpan.Minutes).ToString.PadLeft(2, "0"c) & ": " &
+                pDuration = (lhours * 60 + oTimeSpan.Minutes).ToString.PadLeft(2, "0"c) & ":" &
                             oTimeSpan.Seconds.ToString.PadLeft(2, "0"c) & "." &
                             oTimeSpan.Milliseconds.ToString.PadLeft(3, "0"c)
             Else
