@@ -211,6 +211,8 @@ Partial Public Class frmAtmosEncode
                     .Arguments = pArguments
                 End With
                 pProcess.Start()
+                pProcess.BeginOutputReadLine()
+                pProcess.BeginErrorReadLine()
                 pProcess.WaitForExit()
             End Using
 
@@ -319,11 +321,17 @@ Partial Public Class frmAtmosEncode
                 'a subfolder if the parent folder is dragged on (only one folder can be hit with the pointer)
                 'Get the files from the parent and children folders
                 If files.Count > 0 Then
-                    Dim FilesInSubFolders As List(Of String) = GetFilesIfDraggedObjectIsFolder(files(0), mSupportedFileMediaTypesForProcessing)
-                    If FilesInSubFolders.Count > 0 Then
-                        'We have subfolders to be also processed
-                        files = FilesInSubFolders.ToArray
-                    End If
+                    Dim AllDroppedFiles As New List(Of String)
+                    For Each sDropped As String In files
+                        Dim FilesInSubFolders As List(Of String) = GetFilesIfDraggedObjectIsFolder(sDropped, mSupportedFileMediaTypesForProcessing)
+                        If FilesInSubFolders.Count > 0 Then
+                            'We have subfolders to be also processed
+                            AllDroppedFiles.AddRange(FilesInSubFolders)
+                        Else
+                            AllDroppedFiles.Add(sDropped)
+                        End If
+                    Next
+                    files = AllDroppedFiles.ToArray
                 End If
 
 
@@ -362,6 +370,7 @@ Partial Public Class frmAtmosEncode
             End If
             Await Task.Delay(20)
         Catch ex As Exception
+            XtraMessageBox.Show("Error: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
