@@ -181,19 +181,24 @@ Partial Public Class frmAtmosEncode
             Dim lStartLabel = Me.Label1.Text
             Try
                 ' A 24-channel source is remixed first, and the remixed file becomes the encoder
-                ' input. If the remix throws, the exception is ignored and the original file is
-                ' encoded instead.
+                ' input. If the remix fails, an error is shown and this file is not encoded.
                 If pNoOfChannels = 24 Then
                     Me.Label1.Text = lStartLabel & " - Remixing to Dolby layout..."
                     Application.DoEvents()
                     Dim toppedWavPath As String = Await Remix24ChannelWav(lFullFilename, pBitDepth)
+                    If String.IsNullOrEmpty(toppedWavPath) Then
+                        Throw New IOException("Remix did not return an output file.")
+                    End If
                     lFullFilename = toppedWavPath.ToString
                     Await Task.Delay(100)
                     Me.Label1.Text = lStartLabel
                     Application.DoEvents()
                 End If
             Catch ex As Exception
-
+                Me.Label1.Text = lStartLabel
+                DevExpress.XtraEditors.XtraMessageBox.Show("Error remixing 24 channel file: " & lFullFilename & vbCrLf & ex.Message, "Error",
+                                                           MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return False
             End Try
 
 
