@@ -5,7 +5,7 @@ Partial Public Class frmAtmosEncode
 
 #Region "Remix for 24-channel WAV"
     Private Async Function Remix24ChannelWav(ByVal pInputFileName As String, ByVal pBitDepth As Integer) As Task(Of String)
-        Dim outputFile As String = pInputFileName.Replace(".wav", ".temp.wav")
+        Dim outputFile As String = Path.ChangeExtension(pInputFileName, ".temp.wav")
 
         ' A leftover temp file must go first; if it cannot be deleted, an empty string reports
         ' failure.
