@@ -217,6 +217,8 @@ Public Class frmEncoderQueue
         'Allow the gui to update
         Await Task.Delay(100)
 
+        Dim lQueueError As String = ""
+
         Try
 
 
@@ -256,15 +258,15 @@ Public Class frmEncoderQueue
                     'When a slot is available, run a thread
                     Await lSemaphoreSlim.WaitAsync
 
-                    'Flag as running
-                    _NoOfConversionRunning += 1
-
                     'Start a new thread (if we are current running the set number on threads, then this will wait until the thread that's been running longest completes)
                     If _StopProcessing = True Then
                         ' The stop flag is checked only once a slot is free, so files already
                         ' running finish and files not yet started are skipped.
                         Exit For
                     End If
+
+                    'Flag as running
+                    Interlocked.Increment(_NoOfConversionRunning)
 
                     ' Task.Run is not awaited here, so the loop goes straight on to wait for the
                     ' next free slot.
@@ -277,13 +279,13 @@ Public Class frmEncoderQueue
                                 'Process the file
                                 Dim lCreationResult = Await vc.RunEncoding
                             Finally
+                                'Flag as no longer running
+                                Interlocked.Decrement(_NoOfConversionRunning)
                                 'Release to slot
                                 lSemaphoreSlim.Release()
                             End Try
 
                         End Function))
-
-                    _NoOfConversionRunning -= 1
 
                 End If
 
@@ -295,11 +297,16 @@ Public Class frmEncoderQueue
             Await Task.WhenAll(lTaskList)
 
             'Force the progress update to display 100%
-            ProgressBarControl1.EditValue = 100
+            If Not _StopProcessing Then
+                ProgressBarControl1.EditValue = 100
+            End If
 
             'End of procesing file
 
         Catch ex As Exception
+
+            lQueueError = ex.Message
+            MakeLog("Error: " & ex.Message)
 
         End Try
 
@@ -308,7 +315,9 @@ Public Class frmEncoderQueue
         btnStart.Enabled = True
 
         ' Shows "Queue Stopped" whenever stop was pressed, even if every file had already started.
-        If _StopProcessing Then
+        If lQueueError <> "" Then
+            Label1.Text = "Queue Failed: " & lQueueError
+        ElseIf _StopProcessing Then
             Label1.Text = "Queue Stopped"
         Else
             Label1.Text = "Queue Completed"
