@@ -14,6 +14,8 @@ Public Class frmProcessQueue
     Public Event StartProcessing()
     Public Event QueueFormClosed()
     Dim _AddingNewControls As Boolean = False
+    Private ReadOnly _ProgressLock As New Object
+    Private ReadOnly _ListenCts As New CancellationTokenSource
     ''' <summary>
     ''' This Height shadows the form's Height and holds the vertical step between rows.
     ''' </summary>
@@ -89,9 +91,11 @@ Public Class frmProcessQueue
         _AddingNewControls = True
         Dim Index As Integer = _QueueProgressControls.Length
         ' Index equals the old length, so ReDim Preserve adds exactly one slot at the end.
-        ReDim Preserve _QueueProgressControls(Index)
+        SyncLock _ProgressLock
+            ReDim Preserve _QueueProgressControls(Index)
 
-        _QueueProgressControls(Index) = New utrlProcessProgress
+            _QueueProgressControls(Index) = New utrlProcessProgress
+        End SyncLock
 
         With _QueueProgressControls(Index)
             .Name = "process" & Index
@@ -123,11 +127,11 @@ Public Class frmProcessQueue
     Private _CalculateTotalAnUpdateProgressCount As Integer = 0
     Private Sub CalculateTotalAnUpdateProgress(pvalue As Integer)
 
-        _CalculateTotalAnUpdateProgressCount += 1
+        Dim CallCount As Integer = Interlocked.Increment(_CalculateTotalAnUpdateProgressCount)
 
         ' The counter gates updates: a call that brings it to 1 returns without resetting it, so
         ' only every second progress event recomputes the bar, and the next one resets it to 0.
-        If _CalculateTotalAnUpdateProgressCount <= 1 Then Exit Sub
+        If CallCount <= 1 Then Exit Sub
 
         Try
             Dim Totpercent As Integer = 0
@@ -136,16 +140,22 @@ Public Class frmProcessQueue
                 ' reads it half-built.
                 SpinWait.SpinUntil(Function() _AddingNewControls = False)
             End If
-            For Each _By As utrlProcessProgress In _QueueProgressControls
-                Totpercent += GetInt(_By.Progress)
-            Next
+            Dim RowCount As Integer
+            SyncLock _ProgressLock
+                For Each _By As utrlProcessProgress In _QueueProgressControls
+                    Totpercent += GetInt(_By.Progress)
+                Next
+                RowCount = _QueueProgressControls.Length
+            End SyncLock
 
             ' The bar shows the average of all rows; rows at 100, 50 and 0 give 150 / 3 = 50.
-            QueueProgressBarControl1.BeginInvokeSafe(Sub() QueueProgressBarControl1.EditValue = Totpercent / _QueueProgressControls.Length)
+            If RowCount > 0 Then
+                QueueProgressBarControl1.BeginInvokeSafe(Sub() QueueProgressBarControl1.EditValue = Totpercent / RowCount)
+            End If
         Catch ex As Exception
 
         End Try
-        _CalculateTotalAnUpdateProgressCount = 0
+        Interlocked.Exchange(_CalculateTotalAnUpdateProgressCount, 0)
     End Sub
     Private Sub btnStopProcessing_Click(sender As System.Object, e As System.EventArgs) Handles btnStopProcessing.Click
         RaiseEvent StopProcessong()
@@ -168,21 +178,32 @@ Public Class frmProcessQueue
         e.Cancel = False
     End Sub
 
+    Private Sub frmProcessQueue_Disposed(sender As Object, e As EventArgs) Handles MyBase.Disposed
+        _ListenCts.Cancel()
+        For Each _By As utrlProcessProgress In _QueueProgressControls
+            RemoveHandler _By.ProgressChanged, AddressOf CalculateTotalAnUpdateProgress
+        Next
+    End Sub
+
     Public Async Function ListenForQueueMseaggesAsync() As Task
 
-        ' Runs until the channel is completed; the inner loop drains every message already queued.
-        While Await ProcessQueueChannel.Instance.Reader.WaitToReadAsync
-            Dim message As New ChannelMessage(Nothing)
-            While ProcessQueueChannel.Instance.Reader.TryRead(message)
-                Select Case message.ProcessMessage.MessageType
-                    Case "StopProcessing"
-                        _StopProcessing = CBool(message.ProcessMessage.Messagedata)
-                    Case "ProcessQueueIsRunning"
-                        _ProcessQueIsRunning = CBool(message.ProcessMessage.Messagedata)
-                        ProcessQueIsRunningNew(_ProcessQueIsRunning)
-                End Select
+        ' Runs until the channel is completed or the form is disposed; the inner loop drains every message already queued.
+        Try
+            While Await ProcessQueueChannel.Instance.Reader.WaitToReadAsync(_ListenCts.Token)
+                Dim message As New ChannelMessage(Nothing)
+                While Not _ListenCts.IsCancellationRequested AndAlso ProcessQueueChannel.Instance.Reader.TryRead(message)
+                    Select Case message.ProcessMessage.MessageType
+                        Case "StopProcessing"
+                            _StopProcessing = CBool(message.ProcessMessage.Messagedata)
+                        Case "ProcessQueueIsRunning"
+                            _ProcessQueIsRunning = CBool(message.ProcessMessage.Messagedata)
+                            ProcessQueIsRunningNew(_ProcessQueIsRunning)
+                    End Select
+                End While
             End While
-        End While
+        Catch ex As OperationCanceledException
+
+        End Try
     End Function
 
     Private Async Sub btnStart_Click(sender As Object, e As EventArgs) Handles btnStart.Click
