@@ -11,7 +11,7 @@ Module modEncoding
     ''' </summary>
     Public Function CreateDEEXMLfile(ppTemplateFile As String, pDDEProperrties As clsDEEPproperties) As String
         Dim lInputFileInfo As FileInfo = New FileInfo(pDDEProperrties.INPUTFILENAME)
-        Dim lDEEXMLFileName As String = lInputFileInfo.Name.Replace(lInputFileInfo.Extension, ".xml")
+        Dim lDEEXMLFileName As String = If(lInputFileInfo.Extension = "", lInputFileInfo.Name & ".xml", lInputFileInfo.Name.Replace(lInputFileInfo.Extension, ".xml"))
         Dim lDeeXMLFile As String = Path.Combine(FileIO.SpecialDirectories.Temp, "EVDETRA", lDEEXMLFileName)
 
         Try
