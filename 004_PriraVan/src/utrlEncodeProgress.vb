@@ -94,6 +94,7 @@ Public Class utrlEncodeProgress
                 process.StartInfo = psi
                 process.Start()
                 process.BeginOutputReadLine()
+                process.BeginErrorReadLine()
                 ' The parameterless WaitForExit also waits for the asynchronous output reads to
                 ' finish, so every progress line is handled before the handlers are removed.
                 process.WaitForExit()
@@ -275,7 +276,7 @@ Public Class utrlEncodeProgress
         End If
 
         ' Run Dolby Encoder
-        Dim Arguments As String = "--progress -x " & DEEXmlFilename
+        Dim Arguments As String = "--progress -x " & Chr(34) & DEEXmlFilename & Chr(34)
         ' WaitForExit blocks, so dee runs on a dedicated long-running task rather than the UI
         ' thread.
         Dim lTask As New Task(Sub() Me.RunDEE(Arguments), TaskCreationOptions.LongRunning)
