@@ -165,6 +165,7 @@ Partial Public Class frmRenameMusicVideos
                         ' BeginUpdate holds back repaints while rows are added and must be
                         ' paired with the EndUpdate below.
                         .BeginUpdate()
+                        Try
 
                         Dim vFilesCount As Integer = XtraAddFilesDialog.FileNames.Length
 
@@ -210,14 +211,15 @@ Partial Public Class frmRenameMusicVideos
 
                         End If
 
-                        .EndUpdate()
+                        Finally
+                            .EndUpdate()
+                            ProgressBarControl2.Visible = False
+                        End Try
 
                         .BestFitColumns()
                         .ExpandAllGroups()
 
                         .Invalidate()
-
-                        ProgressBarControl2.Visible = False
 
                         Try
                             'set row focus
@@ -494,10 +496,11 @@ Partial Public Class frmRenameMusicVideos
                             While MyStringToRead.Peek <> -1
                                 Try
                                     ' Substring(14) skips a 14-character prefix such as
-                                    ' "CHAPTER01NAME=". Every clipboard line, time lines
-                                    ' included, becomes the Title of the row with the same
-                                    ' index. A line shorter than 14 characters throws and ends
-                                    ' the paste.
+                                    ' "CHAPTER01NAME=". Each chapter time line is skipped and
+                                    ' the name line after it becomes the Title of the row for
+                                    ' that chapter. A line shorter than 14 characters throws and
+                                    ' ends the paste.
+                                    MyStringToRead.ReadLine()
                                     vTextLine = MyStringToRead.ReadLine.ToString.Substring(14).Trim
                                     mdtFiles.Rows(vLineCount).Item("Title") = vTextLine
 
@@ -640,7 +643,7 @@ Partial Public Class frmRenameMusicVideos
 
             ' "Tagging" is a flag read by btnRename_Click. While it is set, the rename result
             ' text is stored here instead of shown, so one combined message appears below. It
-            ' is cleared after display so a later rename shows its own box.
+            ' is cleared at the end so a later rename shows its own box.
             _TagAndRenameMessage = "Tagging"
 
             Dim vTaggingRowsCount As Integer = SaveAllGridTagsToFiles() '  call tagging method - have this method display any error messages
@@ -660,8 +663,8 @@ Partial Public Class frmRenameMusicVideos
                 ' If the rename stopped early, the stored text still reads "Tagging".
                 ShowAutoCloseMessageBox(vMsg & vbCrLf & vbCrLf & _TagAndRenameMessage, 5000)
 
-                _TagAndRenameMessage = ""
             End If
+            _TagAndRenameMessage = ""
         End If
     End Sub
 

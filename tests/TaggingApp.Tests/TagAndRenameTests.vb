@@ -72,6 +72,21 @@ Public Class TagAndRenameTests
     End Sub
 
     <Fact>
+    Public Sub T42_PastedChapterTextTitlesEachRowFromItsChapterName()
+        Using lForm = Open(MakeAlbum("t42paste"))
+            Clipboard.SetText("CHAPTER01=00:00:00.000" & vbLf & "CHAPTER01NAME=Intro" & vbLf & "CHAPTER02=00:03:10.000" & vbLf & "CHAPTER02NAME=Encore")
+            ' the text editor that opens first is left with Copy
+            AudioJobs2Media.Dialogs("frmRichTextConvertAndEdit") = Sub(f) CVCall(f, "btnCopyTracks_Click", Nothing, EventArgs.Empty)
+            Try
+                CVCall(lForm, "btnPaste_Click", Nothing, EventArgs.Empty)
+            Finally
+                AudioJobs2Media.Dialogs.TryRemove("frmRichTextConvertAndEdit", Nothing)
+            End Try
+            Assert.Equal({"Intro", "Encore"}, Rows(lForm).Select(Function(r) CStr(r("Title"))))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub T44_WritesTheGridTagsToTheFile()
         Dim lFiles = MakeAlbum("t44")
         ' and an MP3 of the second song with the same tags: only its title is changed
