@@ -94,6 +94,7 @@ Partial Public Class frmRenameMusicVideos
                             rowSelected("Original") = rowSelected("NewName").ToString
                             lRenameSuccessful = True
                         Catch ex As Exception
+                            lNoOfNotRenamed += 1
                             XtraMessageBox.Show("File Rename failed for: " & vbNewLine & lOriginalFilePath & " to " & lNewFilePath _
                                                 & vbNewLine & "Error: " & ex.Message,
                                 "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -121,8 +122,8 @@ Partial Public Class frmRenameMusicVideos
         End If
 
         If lRenameSuccessful Then
-            ' The sidecar prompt appears only when every row had a new name; rows left blank are
-            ' counted and suppress it.
+            ' The sidecar prompt appears only when every row had a new name and was moved; rows
+            ' left blank or whose move failed are counted and suppress it.
             If lNoOfNotRenamed = 0 Then
                 If lIsMkvFile Then
 
@@ -530,13 +531,14 @@ Partial Public Class frmRenameMusicVideos
         End If
 
         If _AudioStreams.Count > 0 Then
-            Dim lfrm As New frmSelectAudioStream("")
+            Using lfrm As New frmSelectAudioStream("")
             lfrm.FileName = ""
             lfrm.AudioStreams = _AudioStreams
             lfrm.OutputFormat = "MKV"
             lfrm.ShowDialog(Me)
             _SelectedAudioStream = lfrm.SelectedStreamNo
             _SelectedAudioStreamType = lfrm.SelectedStreamInfo
+            End Using
         End If
     End Sub
 
