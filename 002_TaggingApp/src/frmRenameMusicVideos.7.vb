@@ -81,7 +81,7 @@ Partial Public Class frmRenameMusicVideos
             End If
 
         Catch ex As Exception
-
+            XtraMessageBox.Show("Error in RenumberAllTitles: " + ex.Message)
         End Try
 
         ' This runs even when renumbering stops early or there were no selected rows to renumber.
