@@ -248,6 +248,7 @@ Partial Public Class frmRenameMusicVideos
                     lFormSelectAudioStream.ShowDialog(Me)
                     lAudioStreamNo = lFormSelectAudioStream.SelectedStreamNo
                     lStreamInfo = lFormSelectAudioStream.SelectedStreamInfo
+                    lFormSelectAudioStream.Dispose()
                     ' lLastStreamInfo is already updated at this point, so after a declined
                     ' selection every following file with the same layout also keeps the negative
                     ' number and is skipped without asking again.
