@@ -100,9 +100,10 @@ Partial Public Class frmConvertMKVtoFLAC
             mStreamNo = mfrmSelectAudioStream.SelectedStreamNo
             mAudioType = mfrmSelectAudioStream.SelectedStreamInfo
             mSelectedAudioStream = mfrmSelectAudioStream.SelectedStream
+            mfrmSelectAudioStream.Dispose()
             ' A number of -1 or less means the dialog closed without a stream being chosen.
             If mStreamNo > -1 Then
-                Me.lblAudioStream.Text = "Using: " & mfrmSelectAudioStream.SelectedStreamInfo.Trim
+                Me.lblAudioStream.Text = "Using: " & mAudioType.Trim
             Else
                 XtraMessageBox.Show("You must select an Audio Stream",
                                     "Information",
