@@ -233,6 +233,7 @@ Partial Public Class frmConvertMKVtoFLAC
 
                     SelectedStreamNo = oForm.SelectedStreamNo
                     oStreamInfo = oForm.SelectedStreamInfo
+                    oForm.Dispose()
 
                     ' A negative number means no stream was chosen, and the check below leaves the
                     ' file out.
