@@ -154,6 +154,7 @@ Module modTagging
                 Dim lByteArray As Byte() = pPict.Data.Data
                 Using strm As MemoryStream = New MemoryStream()
                     strm.Write(lByteArray, 0, Convert.ToInt32(lByteArray.Length))
+                    strm.Position = 0
                     Using lImage As System.Drawing.Image = System.Drawing.Image.FromStream(strm)
                         lAlbumArt = New System.Drawing.Bitmap(lImage)
                     End Using
@@ -348,7 +349,7 @@ Module modTagging
                     XtraMessageBox.Show("Error: Saving Tags to file failed" & vbNewLine & "File: " & pMediaFileFullName & vbNewLine & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
-            If GetByteArray(pTags.CoverArt) IsNot Nothing Then
+            If GetByteArray(pTags.CoverArt) Is Nothing Then
                 If pAutoTagAlbumArt And lAlbumArtExists = True And lTagHasCoverArt = False Then
                     'get coverart from album folder
                     Try
@@ -587,8 +588,8 @@ Module modTagging
                         .Disc = If(lInt > 0, CType(lInt, UInt32), Nothing)
                         lInt = GetInt(lSourceTags.DiscCount)
                         .DiscCount = If(lInt > 0, CType(lInt, UInt32), Nothing)
-                        ' lExtension is the source file's extension.
-                        If lExtension <> ".wav" And lExtension <> ".w64" Then
+                        ' The wav and w64 rule is checked on the destination file's extension.
+                        If Path.GetExtension(pDestinationFile).ToLower <> ".wav" And Path.GetExtension(pDestinationFile).ToLower <> ".w64" Then
                             .SetDiscSubtitle(GetString(lSourceTags.DiscSubtitle))
                         End If
                     End With
@@ -601,10 +602,10 @@ Module modTagging
                 If pRemoveReplayGain Then
                     Try
                         With lDestinationTagFile.Tag
-                            .ReplayGainAlbumGain = 0
-                            .ReplayGainAlbumPeak = 0
-                            .ReplayGainTrackGain = 0
-                            .ReplayGainTrackPeak = 0
+                            .ReplayGainAlbumGain = Double.NaN
+                            .ReplayGainAlbumPeak = Double.NaN
+                            .ReplayGainTrackGain = Double.NaN
+                            .ReplayGainTrackPeak = Double.NaN
                         End With
                     Catch ex As Exception
                     Finally
@@ -626,6 +627,7 @@ Module modTagging
             End Using
 
         Catch ex As Exception
+            XtraMessageBox.Show("Error in CopyTags: " & pDestinationFile & ": " & ex.Message.ToString)
         End Try
     End Sub
 
