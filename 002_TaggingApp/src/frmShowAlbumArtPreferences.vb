@@ -100,7 +100,7 @@ Public Class frmShowAlbumArtPreferences
                 Exit Sub
             End If
         Next
-        If lDiscRetVal = "" Then lDiscRetVal = "discart.jpg"
+        If lDiscRetVal = "" Then lDiscRetVal = "discart.png"
 
         For Each lItem In Me.MemoEditSearchFolders.Lines
             If lItem.Trim() = "" Then Continue For
@@ -161,7 +161,7 @@ Public Class frmShowAlbumArtPreferences
         ' Four characters or fewer fails, so ".jpg" alone is rejected while "a.jpg" (5) passes.
         If lCleanFileName.Length <= 4 Then
             lReturnValue = lCleanFileName & " - file name Invalid"
-        ElseIf Not pFileName.EndsWith(".jpg") And Not pFileName.EndsWith(".png") Then
+        ElseIf Not pFileName.EndsWith(".jpg", StringComparison.OrdinalIgnoreCase) And Not pFileName.EndsWith(".png", StringComparison.OrdinalIgnoreCase) Then
             lReturnValue = lCleanFileName & " - file Extension must be .jpg or .png"
         Else
             lReturnValue = lCleanFileName
