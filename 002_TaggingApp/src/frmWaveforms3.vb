@@ -488,7 +488,11 @@ Public Class frmWaveforms3
                                ' This needs a constant line to exist. The play handlers add one
                                ' before playback starts and Stop clears them, so any exception
                                ' lands in the Catch and is ignored.
-                               _Diagram.AxisX.ConstantLines.Item(0).AxisValue = ln
+                               Try
+                                   _Diagram.AxisX.ConstantLines.Item(0).AxisValue = ln
+                               Catch ex As Exception
+
+                               End Try
                            End Sub)
 
             Await System.Threading.Tasks.Task.Delay(5)
