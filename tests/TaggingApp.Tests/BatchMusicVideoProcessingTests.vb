@@ -107,6 +107,21 @@ Public Class BatchMusicVideoProcessingTests
         Assert.Contains("<tmdbid>90002</tmdbid>", File.ReadAllText(Path.Combine(lRoot, Solvang, "concert.nfo")))
     End Sub
 
+    <Fact>
+    Public Sub TheGenrePickerOfTheFolderDataDialogAsksAgainWhenNoGenreIsSelected()
+        Using lPicker = CVShow(New frmSelectGenre)
+            lPicker.TreeList1.FocusedNode = Nothing
+            Dim lCount = CVMessages.Count
+            CVCall(lPicker, "btnSelect_Click", Nothing, EventArgs.Empty)
+            Assert.Contains(CVMessages.Skip(lCount), Function(m) m.Contains("Nothing Selected"))
+            Assert.True(lPicker.Visible)
+            Assert.Equal("", If(lPicker.SelectedGenre, ""))
+            lPicker.TreeList1.FocusedNode = CType(lPicker.TreeList1.Nodes(0).Nodes(0), DevExpress.XtraTreeList.Nodes.TreeListNode)
+            CVCall(lPicker, "btnSelect_Click", Nothing, EventArgs.Empty)
+            Assert.Equal(lPicker.TreeList1.Nodes(0).Nodes(0).Text, lPicker.SelectedGenre)
+        End Using
+    End Sub
+
     <Theory>
     <InlineData("The Paper Lanterns - Live at Harbour Hall (2015)", "The Paper Lanterns|Live at Harbour Hall|2015")>
     <InlineData("Mira Solvang - Northern Lights Tour", "Mira Solvang|Northern Lights Tour|")>

@@ -80,6 +80,22 @@ Public Class ChannelSplitMergeTests
     End Sub
 
     <Fact>
+    Public Sub MergeListShowsTheRowOfAnOutputWithOneInputFile()
+        OnUiThread(Sub()
+            MakeTone("Solo.L.wav", 1, "-ar 48000 -ac 1")
+            Using lForm As New frmChannelSplitMerge
+                lForm.Show()
+                SetMember(lForm, "_MergeFileErrorList", New List(Of String))
+                Assert.Equal(1, CallMember(lForm, "GetMergeFolderFiles", New DirectoryInfo(Folder)))
+                Dim lOutput = CType(GetMember(lForm, "mMergeOutputFiles"), uctrlFileMergeList()).Single()
+                Dim lRow = CType(GetMember(lOutput, "mFileControls"), uctrlMergeFileInfo()).Single()
+                Assert.True(lOutput.GroupControl1.Height >= lRow.Bottom, "group box height " & lOutput.GroupControl1.Height & " hides the row ending at " & lRow.Bottom)
+                Assert.True(lOutput.Height >= lOutput.GroupControl1.Bottom)
+            End Using
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ChannelSuffixesGiveTheOutputNameAndChannelNumber()
         OnUiThread(Sub()
             Using lForm As New frmChannelSplitMerge

@@ -116,6 +116,18 @@ Public Class ChannelVolumeTests
     End Sub
 
     <Fact>
+    Public Sub TagsCopiedToAGainedFileLeaveOutItsReplayGain()
+        ' The gained file carries the source's tags as ffmpeg wrote them, ReplayGain included.
+        Dim lTags = "-ar 44100 -sample_fmt s16 -metadata TITLE=Kept -metadata REPLAYGAIN_TRACK_GAIN=""-7.00 dB"" -metadata REPLAYGAIN_ALBUM_GAIN=""-6.50 dB"""
+        Dim lSource = MakeNoise("rg.flac", 2, 1, lTags)
+        Dim lGained = MakeNoise("rg-gained.flac", 2, 1, lTags)
+        CopyTags(lSource, lGained, True)
+        Dim lResult = Run("ffprobe", $"-v error -show_entries format_tags -of default=nw=1 ""{lGained}""")
+        Assert.Contains("TITLE=Kept", lResult)
+        Assert.DoesNotContain("REPLAYGAIN", lResult.ToUpperInvariant)
+    End Sub
+
+    <Fact>
     Public Sub ApplyGainWithNoGainSetLeavesTheFile()
         OnUiThread(Sub()
             Dim lFile = MakeNoise("nogain.wav", 2, 3, "-ar 44100 -c:a pcm_s16le")

@@ -87,6 +87,17 @@ Public Class TagAndRenameTests
     End Sub
 
     <Fact>
+    Public Sub T42_TheTagEditorTakesTextForTheDiscSubtitleAndNumbersForTheDisc()
+        Using lForm = Open(MakeAlbum("t42sub"))
+            lForm.UcntrlTagEditor1.LoadTagFromGrid("All")
+            Assert.True(lForm.UcntrlTagEditor1.ddtbDisc.NumericOnly)
+            Assert.False(lForm.UcntrlTagEditor1.ddtbDiscSubTitle.NumericOnly)
+            lForm.UcntrlTagEditor1.ddtbDiscSubTitle.Value = "Acoustic Set"
+            Assert.Equal("Acoustic Set", lForm.UcntrlTagEditor1.ddtbDiscSubTitle.Value)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub T44_WritesTheGridTagsToTheFile()
         Dim lFiles = MakeAlbum("t44")
         ' and an MP3 of the second song with the same tags: only its title is changed
