@@ -86,6 +86,22 @@ Public Class ChannelVolumeTests
     End Sub
 
     <Fact>
+    Public Sub SilentOverallLevelsDoNotStopTheReader()
+        OnUiThread(Sub()
+            ' A silent file's astats block reads "-inf"; the reader runs on ffmpeg's output thread, where a throw ends the program.
+            Using lPanel As New uctrlChannelVolumes
+                SetMember(lPanel, "_PeakList", New List(Of String))
+                SetMember(lPanel, "_RMSList", New List(Of String))
+                For Each lLine In {"[Parsed_astats_0 @ 0x5581] Channel: 1", "[Parsed_astats_0 @ 0x5581] Peak level dB: -inf", "[Parsed_astats_0 @ 0x5581] RMS level dB: -inf",
+                                   "[Parsed_astats_0 @ 0x5581] Overall", "[Parsed_astats_0 @ 0x5581] Peak level dB: -inf", "[Parsed_astats_0 @ 0x5581] RMS level dB: -inf"}
+                    CallMember(lPanel, "OnFFmegErrorReceived", Nothing, StdErrLine(lLine))
+                Next
+                Assert.Equal({"-inf"}, CType(GetMember(lPanel, "_PeakList"), List(Of String)))
+            End Using
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ApplyGainLowersOnlyTheChosenChannel()
         OnUiThread(Sub()
             Dim lFile = MakeNoise("gain.flac", 2, 5, "-ar 44100 -sample_fmt s16 -metadata TITLE=Kept")
