@@ -12,7 +12,7 @@ Public Class frmAtmosDecode
     Private ConfigManager As IsolatedStorage.ConfigurationManager
     Private mdtFiles As DataTable
     ''' <summary>
-    ''' Extensions are looked up in this string with Contains after lower-casing.
+    ''' A lower-cased extension must match one of these entries exactly.
     ''' </summary>
     Private mSupportedFileTypesForProcessing As String = "*.mkv;*.mka;*.mp4;*.m4a;*.mlp;*.thd;*.truehd;*.eac3"
     Private WithEvents _AtmosFileDecoder As clsAtmosFileDecoder
@@ -53,6 +53,7 @@ Public Class frmAtmosDecode
     ''' </summary>
     Private _CurrentDecodeSessionMaxVolume As Single = -100
     Private _ObjectExtractionMode As Boolean = False
+    Private _IsDecoding As Boolean = False
 
 
     Private Sub btnCancel_Click(sender As Object, e As EventArgs) Handles btnClose.Click
@@ -67,6 +68,7 @@ Public Class frmAtmosDecode
     ''' </summary>
     Private Sub btnClearList_Click(sender As Object, e As EventArgs) Handles btnClearList.Click
         If GridView1.DataRowCount = 0 Then Exit Sub
+        If _IsDecoding Then Exit Sub
         Try
             mdtFiles.Clear()
             GridView1.RefreshData()
@@ -471,7 +473,7 @@ Public Class frmAtmosDecode
                         ' The extension is lower-cased and looked up in the supported list. The
                         ' last chosen folder is remembered.
                         For Each fi As IO.FileInfo In dir.GetFiles("*.*").OrderBy(Function(x) x.Name)
-                            If fi.Extension <> "" AndAlso mSupportedFileTypesForProcessing.Contains(fi.Extension.ToLower) Then
+                            If mSupportedFileTypesForProcessing.Split(";"c).Contains("*" & fi.Extension.ToLower) Then
                                 ProcessInputFile(fi.FullName)
                             End If
                         Next
@@ -685,7 +687,7 @@ Public Class frmAtmosDecode
 
                 For i = 0 To paths.Count - 1
                     Dim mFI As New IO.FileInfo(paths(i))
-                    If mFI.Extension <> "" AndAlso mSupportedFileTypesForProcessing.Contains(mFI.Extension.ToLower) Then
+                    If mSupportedFileTypesForProcessing.Split(";"c).Contains("*" & mFI.Extension.ToLower) Then
                         ' Only the first path, when its type is supported, sets the remembered
                         ' folder.
                         If i = 0 Then
@@ -860,6 +862,7 @@ Public Class frmAtmosDecode
     End Sub
     Private Async Sub btnConvert_Click(sender As Object, e As EventArgs) Handles btnConvert.Click
 
+        If _IsDecoding Then Exit Sub
         Dim mChLayout = ""
         ' The temp folder is looked up once and reused for later runs.
         If _TempFolder = "" Then
@@ -944,6 +947,7 @@ Public Class frmAtmosDecode
         End If
         ' Every file in the temp folder is removed before the batch. A delete error is shown to
         ' the user but does not stop the run.
+        _IsDecoding = True
         gLogList.Add("Deleting Temp Folder: " & _TempFolder)
         DeleteAllFilesInFolder(_TempFolder, "*.*")
 
@@ -1017,7 +1021,7 @@ Public Class frmAtmosDecode
                 Else
                     ProgressBar1.Properties.Minimum = 0
                     ProgressBar1.Properties.Maximum = OfTotal
-                    ProgressBar1.EditValue = 0
+                    If i = 0 Then ProgressBar1.EditValue = 0
                     ProgressBar1.Visible = True
                     lblProgress.Text = "Decoding/Converting..."
                     Application.DoEvents()
@@ -1100,6 +1104,7 @@ Public Class frmAtmosDecode
         End Try
         ' Hidden after both success and error.
         Me.ProgressBar1.Visible = False
+        _IsDecoding = False
     End Sub
     Private Async Function DecodeFileAsync(i As Integer, pRow As DataRow, pOfTotal As Integer) As Task(Of Integer)
         If Not pRow Is Nothing Then
