@@ -36,6 +36,24 @@ Public Class DecodeJobTests
     End Sub
 
     <Fact>
+    Public Sub AutoGainAppliesTheGainTheWindowWorkedOutForTheFolder()
+        ' The window hands over the finished gain (target minus the folder's loudest peak) in
+        ' AutolGainTarget; the file's own peak must not be taken off again.
+        Dim lFolder = NewFolder("gain")
+        Dim lDecoded = MakeAudio(Path.Combine(VelsaVo.GetDecoderTempFolder(), "gain.wav"), 6)
+        Dim lPeak = MaxVolume(lDecoded)
+        Dim lConverter As New clsWavConverter With {.ApplyAutoGain = True, .AutolGainTarget = -6D, .FileMaxPeak = lPeak}
+        Pump(lConverter.CreateFinalOutputForDecodedWavs(Path.Combine(lFolder, "gain.eac3"), 0, lFolder, True, "5.1"))
+        Assert.InRange(MaxVolume(Path.Combine(lFolder, "gain.wav")), lPeak - 6.5D, lPeak - 5.5D)
+    End Sub
+
+    Private Shared Function MaxVolume(pFile As String) As Decimal
+        Dim lOut = Run("ffmpeg", $"-hide_banner -i ""{pFile}"" -af volumedetect -f null -")
+        Dim lAt = lOut.IndexOf("max_volume:") + "max_volume:".Length
+        Return Decimal.Parse(lOut.Substring(lAt, lOut.IndexOf(" dB", lAt) - lAt).Trim, Globalization.CultureInfo.InvariantCulture)
+    End Function
+
+    <Fact>
     Public Sub ABadInputFileIsReportedAndNotDecoded()
         Dim lFolder = NewFolder("bad")
         Dim lBroken = Path.Combine(lFolder, "broken.eac3")

@@ -67,6 +67,33 @@ Public Class EncodeJobTests
     End Sub
 
     <Fact>
+    Public Sub AnUppercaseExtensionKeepsTheSourceAndNamesTheOutputsAfterIt()
+        Dim lFolder As String = Nothing
+        Dim lPrefix = MakeMasterSet("TrueHD_7.1.4", lFolder)
+        File.Move(Path.Combine(lFolder, "Live Song.wav"), Path.Combine(lFolder, "Live Song.WAV"))
+        Dim lJob = MakeJob(lFolder, lPrefix, "Dolby TrueHD", lPrefix & ".mlp", "TrueHD_7.1.4")
+        lJob.FileName = Path.Combine(lFolder, "Live Song.WAV")
+        Dim lProcess = MakeProcess(lJob, New Concurrent.ConcurrentQueue(Of Integer))
+
+        Assert.True(Pump(lProcess.StartProcess()), String.Join(vbLf, Errors))
+
+        Assert.Equal("pcm_s24le s32 12", Probe(Path.Combine(lFolder, "Live Song.WAV")))
+        Assert.StartsWith("truehd", Probe(Path.Combine(lFolder, "Live Song (TrueHD 7.1.4).mkv")))
+    End Sub
+
+    <Fact>
+    Public Sub TheJobXmlStaysWellFormedWithAnAmpersandInTheNames()
+        Dim lFolder = NewFolder("p3 & co")
+        Dim lJob = MakeJob(lFolder, "Simon_&_Garfunkel_X", "Dolby TrueHD", "Simon_&_Garfunkel_X.mlp", "X")
+        Dim lProcess As New DolbyEncodeFileProcess
+        Dim lXml = CStr(CallPrivate(lProcess, "CreateDEEXMLfile", Path.Combine(AppContext.BaseDirectory, "dee_configTemplate.xml"), lJob.DDEProperties))
+
+        Dim lJobXml = System.Xml.Linq.XDocument.Load(lXml)
+        Assert.Equal({"Simon_&_Garfunkel_X.atmos", "Simon_&_Garfunkel_X.mlp"}, lJobXml.Descendants("file_name").Select(Function(e) e.Value))
+        Assert.Equal(Chr(34) & lFolder & Chr(34), lJobXml.Descendants("storage_path").First.Value)
+    End Sub
+
+    <Fact>
     Public Sub DeeProgressLinesMoveTheJobsProgress()
         Dim lProgress As New Concurrent.ConcurrentQueue(Of Integer)
         Dim lProcess = MakeProcess(MakeJob(Work, "x", "Dolby TrueHD", "x.mlp", "x"), lProgress)
