@@ -160,4 +160,20 @@ Public Class EncodeJobTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub P10_AClosedQueueWindowLeavesTheQueueMessagesToTheNextOne()
+        Dim lOldQueue As New frmProcessQueue("Atmos Encoding Queue")
+        lOldQueue.Show()
+        lOldQueue.Dispose()
+        Dim lQueue As New frmProcessQueue("Atmos Encoding Queue")
+        Try
+            lQueue.Show()
+            Pump(DolbyEncodeBatchController.SendMessageToProcessQueueFormAsync("ProcessQueueIsRunning", True).ContinueWith(Function(t) True))
+            Pump(Task.Delay(1000).ContinueWith(Function(t) True))
+            Assert.True(lQueue.btnStopProcessing.Enabled)
+        Finally
+            lQueue.Dispose()
+        End Try
+    End Sub
+
 End Class
