@@ -40,6 +40,42 @@ Public Class EncoderWindowTests
     End Sub
 
     <Fact>
+    Public Sub P1_AFolderDroppedTogetherWithAFileAddsBoth()
+        Dim lFolder = NewFolder("p1drop2")
+        MakeAudio(Path.Combine(Directory.CreateDirectory(Path.Combine(lFolder, "Disc 1")).FullName, "concert 712.wav"), 10)
+        Dim lFile = MakeAudio(Path.Combine(NewFolder("p1drop2"), "encore.wav"), 10)
+        Using lForm = ShowEncoderWindow()
+            Dim lDrop As New System.Windows.Forms.DataObject(System.Windows.Forms.DataFormats.FileDrop, New String() {lFolder, lFile})
+            CallPrivate(lForm, "gridControl1_DragDrop", lForm.GridControl1, New System.Windows.Forms.DragEventArgs(lDrop, 0, 0, 0, System.Windows.Forms.DragDropEffects.Copy, System.Windows.Forms.DragDropEffects.Copy))
+
+            Assert.Equal({"concert 712.wav", "encore.wav"}, GridRows(lForm).Select(Function(r) CStr(r("FileName"))))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub P1_AFileOfAnHourOrMoreShowsItsLengthInMinutes()
+        Dim lFile = Path.Combine(NewFolder("p1hour"), "long concert.wav")
+        Run("ffmpeg", $"-v error -y -f lavfi -i anullsrc=r=8000:cl=mono -t 3700 -c:a pcm_u8 ""{lFile}""")
+        Using lForm = ShowEncoderWindow()
+            Dim lArguments As Object() = {New FileInfo(lFile), "", "", "", ""}
+            CallPrivate(lForm, "GetMediaInfo", lArguments)
+            Assert.Equal("61:40.000", lArguments(4))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub P2_A24ChannelWavWithAnUpperCaseExtensionIsRemixedBesideIt()
+        Dim lFolder = NewFolder("p2remix")
+        Dim lSource = MakeAudio(Path.Combine(lFolder, "Concert.WAV"), 24)
+        Using lForm = ShowEncoderWindow()
+            Dim lRemixed = Pump(DirectCast(CallPrivate(lForm, "Remix24ChannelWav", lSource, 24), Task(Of String)))
+            Assert.Equal(Path.Combine(lFolder, "Concert.temp.wav"), lRemixed)
+            Assert.True(File.Exists(lSource))
+            Assert.Equal("pcm_s24le s32 24", Probe(lRemixed))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub P2_CreatesAnAtmosMasterFileSetFromAWavAndAChannelLayout()
         Dim lFolder = NewFolder("p2")
         MakeAudio(Path.Combine(lFolder, "Song. One.wav"), 12)
