@@ -1016,12 +1016,8 @@ Public Class frmMergeSplitAudio
             Dim lFiles As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
 
             If lFiles.Count > 0 Then
-                ' If the first dropped item is a folder that yields files, those files replace the
-                ' whole dropped list.
-                Dim lNewfiles = GetFilesIfDraggedObjectIsFolder(lFiles(0), mSupportedFileMediaTypesForProcessing)
-                If lNewfiles.Count > 0 Then
-                    lFiles = lNewfiles.ToArray
-                End If
+                ' Each dropped folder that yields files is replaced by those files; other items are kept.
+                lFiles = lFiles.SelectMany(Function(lDropped) GetFilesIfDraggedObjectIsFolder(lDropped, mSupportedFileMediaTypesForProcessing).DefaultIfEmpty(lDropped)).ToArray
             End If
 
             For Each ltrack In lFiles

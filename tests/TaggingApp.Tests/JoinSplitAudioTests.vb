@@ -75,6 +75,24 @@ Public Class JoinSplitAudioTests
     End Sub
 
     <Fact>
+    Public Sub AFolderDroppedTogetherWithAFileListsBoth()
+        OnUiThread(Sub()
+            Directory.CreateDirectory(Path.Combine(Folder, "Disc 2"))
+            Dim lInFolder = MakeTone(Path.Combine("Disc 2", "02 second.flac"), 3)
+            Dim lFirst = MakeTone("01 first.flac", 2)
+            Using lForm As New frmMergeSplitAudio
+                lForm.Show()
+                Application.DoEvents()
+                CallMember(lForm, "gridControl1_DragDrop", lForm.GridControl1, New DragEventArgs(New DataObject(DataFormats.FileDrop, {Path.Combine(Folder, "Disc 2"), lFirst}), 0, 0, 0, DragDropEffects.All, DragDropEffects.All))
+
+                Dim lRows = CType(GetMember(lForm, "mdtFileData"), DataTable)
+                Assert.Equal({lInFolder, lFirst}, lRows.Rows.Cast(Of DataRow).OrderBy(Function(r) CDec(r("Order"))).Select(Function(r) Path.Combine(CStr(r("Folder")), CStr(r("FileName")))))
+                lForm.Close()
+            End Using
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub SilencesAreFoundWhereTheDecimalSeparatorIsAComma()
         OnUiThread(Sub()
             Dim lAlbum = Path.Combine(Folder, "album.flac")
