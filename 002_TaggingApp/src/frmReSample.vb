@@ -734,10 +734,7 @@ Public Class frmReSample
 
                 Dim paths As String() = DirectCast(e.Data.GetData(DataFormats.FileDrop), String())
                 If paths.Count > 0 Then
-                    Dim folderFilesList = GetFilesIfDraggedObjectIsFolder(paths(0), mSupportedFileMediaTypesForProcessing)
-                    If folderFilesList.Count > 0 Then
-                        paths = folderFilesList.ToArray
-                    End If
+                    paths = paths.SelectMany(Function(lDropped) GetFilesIfDraggedObjectIsFolder(lDropped, mSupportedFileMediaTypesForProcessing).DefaultIfEmpty(lDropped)).ToArray
                 End If
                 For n As Integer = 0 To paths.Count - 1 Step 1
                     Dim afileInfo = New FileInfo(paths(n))
