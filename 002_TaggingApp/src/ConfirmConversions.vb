@@ -22,12 +22,8 @@ Partial Public Class frmConvertMKVtoFLAC
                 filePaths = CType(e.Data.GetData(DataFormats.FileDrop), String())
 
                 If filePaths.Count > 0 Then
-                    ' Only the first path is checked as a folder. If that folder yields files, its
-                    ' contents replace the whole dropped list.
-                    Dim filesList As List(Of String) = GetFilesIfDraggedObjectIsFolder(filePaths(0), "ALL")
-                    If filesList.Count > 0 Then
-                        filePaths = filesList.ToArray
-                    End If
+                    ' Each dropped folder that yields files is replaced by its contents; other paths are kept.
+                    filePaths = filePaths.SelectMany(Function(lDropped) GetFilesIfDraggedObjectIsFolder(lDropped, "ALL").DefaultIfEmpty(lDropped)).ToArray
                 End If
                 If filePaths.Count = 1 Then
                     Dim file = New System.IO.FileInfo(filePaths(0))
