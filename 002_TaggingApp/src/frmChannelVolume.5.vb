@@ -281,12 +281,8 @@ Partial Public Class frmChannelVolume
 				' Try deepscan here...
 				If pList.Count > 0 Then
 
-					' Only the first dropped path is expanded as a folder. When it yields files,
-					' they replace the whole drop list.
-					Dim deepScan As List(Of String) = Await GetFilesIfDraggedObjectIsFolderAsync(pList(0), mSupportedFileMediaTypesForProcessing)
-					If deepScan.Count > 0 Then
-						pList = deepScan.ToArray
-					End If
+					' Each dropped folder that yields files is replaced by those files; other paths are kept.
+					pList = Await Task.Run(Function() pList.SelectMany(Function(lDropped) GetFilesIfDraggedObjectIsFolder(lDropped, mSupportedFileMediaTypesForProcessing).DefaultIfEmpty(lDropped)).ToArray)
 
 				End If
 
