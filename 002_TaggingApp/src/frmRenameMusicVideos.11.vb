@@ -89,12 +89,8 @@ Partial Public Class frmRenameMusicVideos
                 Dim hi = lView.CalcHitInfo(lLocationInControl)
                 Dim lFiles As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
                 If lFiles.Count > 0 Then
-                    ' Only the first dropped item is checked for folder expansion; if it yields
-                    ' files, they replace the whole dropped list.
-                    Dim lSongList = Await GetFilesIfDraggedObjectIsFolderAsync(lFiles(0), mSupportedFileMediaTypesForProcessing)
-                    If lSongList.Count > 0 Then
-                        lFiles = lSongList.ToArray
-                    End If
+                    ' Each dropped folder that yields files is replaced by those files; other items are kept.
+                    lFiles = Await Task.Run(Function() lFiles.SelectMany(Function(lDropped) GetFilesIfDraggedObjectIsFolder(lDropped, mSupportedFileMediaTypesForProcessing).DefaultIfEmpty(lDropped)).ToArray)
                 End If
                 ' A single file with splitting enabled goes to chapter splitting; everything else
                 ' converts MKVs or loads the grid.
