@@ -676,12 +676,8 @@ Public Class frmAtmosDecode
 
                 Dim paths As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
                 If paths.Count > 0 Then
-                    ' If the helper returns files for the first dropped path, that list replaces
-                    ' everything that was dropped.
-                    Dim mFromFolder As List(Of String) = modUtils.GetFilesIfDraggedObjectIsFolder(paths(0), mSupportedFileTypesForProcessing)
-                    If mFromFolder.Count > 0 Then
-                        paths = mFromFolder.ToArray
-                    End If
+                    ' Each dropped folder that yields files is replaced by those files; other items are kept.
+                    paths = paths.SelectMany(Function(lDropped) modUtils.GetFilesIfDraggedObjectIsFolder(lDropped, mSupportedFileTypesForProcessing).DefaultIfEmpty(lDropped)).ToArray
                 End If
                 Dim pList As New List(Of String)
 
