@@ -97,8 +97,16 @@ Partial Public Module modUtils
         Return lFolder
     End Function
 
-    Public Function GetFilesIfDraggedObjectIsFolderAsync(ByVal pPath As String, ByVal pExtensions As String) As Task(Of List(Of String))
-        Return Task.Run(Function() GetFilesIfDraggedObjectIsFolder(pPath, pExtensions))
+    ''' <summary>
+    ''' The dropped paths, each folder that yields files (see GetFilesIfDraggedObjectIsFolder)
+    ''' replaced by those files; other paths are kept.
+    ''' </summary>
+    Public Function GetFilesIfDraggedObjectsAreFolders(ByVal pPaths As IEnumerable(Of String), ByVal pExtensions As String) As String()
+        Return pPaths.SelectMany(Function(lDropped) GetFilesIfDraggedObjectIsFolder(lDropped, pExtensions).DefaultIfEmpty(lDropped)).ToArray
+    End Function
+
+    Public Function GetFilesIfDraggedObjectsAreFoldersAsync(ByVal pPaths As IEnumerable(Of String), ByVal pExtensions As String) As Task(Of String())
+        Return Task.Run(Function() GetFilesIfDraggedObjectsAreFolders(pPaths, pExtensions))
     End Function
 
     ''' <summary>Audio duration (else general duration) in seconds; 0 on failure.</summary>

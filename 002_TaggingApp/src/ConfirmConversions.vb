@@ -23,7 +23,7 @@ Partial Public Class frmConvertMKVtoFLAC
 
                 If filePaths.Count > 0 Then
                     ' Each dropped folder that yields files is replaced by its contents; other paths are kept.
-                    filePaths = filePaths.SelectMany(Function(lDropped) GetFilesIfDraggedObjectIsFolder(lDropped, "ALL").DefaultIfEmpty(lDropped)).ToArray
+                    filePaths = GetFilesIfDraggedObjectsAreFolders(filePaths, "ALL")
                 End If
                 If filePaths.Count = 1 Then
                     Dim file = New System.IO.FileInfo(filePaths(0))

@@ -282,7 +282,7 @@ Partial Public Class frmChannelVolume
 				If pList.Count > 0 Then
 
 					' Each dropped folder that yields files is replaced by those files; other paths are kept.
-					pList = Await Task.Run(Function() pList.SelectMany(Function(lDropped) GetFilesIfDraggedObjectIsFolder(lDropped, mSupportedFileMediaTypesForProcessing).DefaultIfEmpty(lDropped)).ToArray)
+					pList = Await GetFilesIfDraggedObjectsAreFoldersAsync(pList, mSupportedFileMediaTypesForProcessing)
 
 				End If
 

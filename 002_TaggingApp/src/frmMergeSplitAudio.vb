@@ -1017,7 +1017,7 @@ Public Class frmMergeSplitAudio
 
             If lFiles.Count > 0 Then
                 ' Each dropped folder that yields files is replaced by those files; other items are kept.
-                lFiles = lFiles.SelectMany(Function(lDropped) GetFilesIfDraggedObjectIsFolder(lDropped, mSupportedFileMediaTypesForProcessing).DefaultIfEmpty(lDropped)).ToArray
+                lFiles = GetFilesIfDraggedObjectsAreFolders(lFiles, mSupportedFileMediaTypesForProcessing)
             End If
 
             For Each ltrack In lFiles

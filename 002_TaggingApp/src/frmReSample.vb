@@ -734,7 +734,7 @@ Public Class frmReSample
 
                 Dim paths As String() = DirectCast(e.Data.GetData(DataFormats.FileDrop), String())
                 If paths.Count > 0 Then
-                    paths = paths.SelectMany(Function(lDropped) GetFilesIfDraggedObjectIsFolder(lDropped, mSupportedFileMediaTypesForProcessing).DefaultIfEmpty(lDropped)).ToArray
+                    paths = GetFilesIfDraggedObjectsAreFolders(paths, mSupportedFileMediaTypesForProcessing)
                 End If
                 For n As Integer = 0 To paths.Count - 1 Step 1
                     Dim afileInfo = New FileInfo(paths(n))

@@ -41,7 +41,6 @@ Partial Public Class frmRemixAudio
                 Dim lHitTest = TryCast(lGridView.MainView, GridView).CalcHitInfo(lGridView.PointToClient(New Point(e.X, e.Y)))
 
                 Dim lList As String() = e.Data.GetData(DataFormats.FileDrop)
-                Dim lFileLocs As List(Of String) = Nothing
                 Dim lValidExtensions = mSupportedFileMediaTypesForProcessing
                 If _RemixMCHtoStereo Then
                     ' The .m4a extension is accepted only for the stereo downmix, and is appended
@@ -52,16 +51,7 @@ Partial Public Class frmRemixAudio
                 If lList.Length > 0 Then
                     ' Each dropped item is expanded as a folder. If that expansion finds matching
                     ' files, they take the item's place. Otherwise the dropped path is used as it is.
-                    Dim lExpandedList As New List(Of String)
-                    For Each lDroppedItem In lList
-                        lFileLocs = GetFilesIfDraggedObjectIsFolder(lDroppedItem, lValidExtensions)
-                        If lFileLocs.Count > 0 Then
-                            lExpandedList.AddRange(lFileLocs)
-                        Else
-                            lExpandedList.Add(lDroppedItem)
-                        End If
-                    Next
-                    lList = lExpandedList.ToArray
+                    lList = GetFilesIfDraggedObjectsAreFolders(lList, lValidExtensions)
                 End If
 
                 ' This returns before any file is read, so nothing is added and the label stays

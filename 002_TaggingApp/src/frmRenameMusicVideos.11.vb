@@ -90,7 +90,7 @@ Partial Public Class frmRenameMusicVideos
                 Dim lFiles As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
                 If lFiles.Count > 0 Then
                     ' Each dropped folder that yields files is replaced by those files; other items are kept.
-                    lFiles = Await Task.Run(Function() lFiles.SelectMany(Function(lDropped) GetFilesIfDraggedObjectIsFolder(lDropped, mSupportedFileMediaTypesForProcessing).DefaultIfEmpty(lDropped)).ToArray)
+                    lFiles = Await GetFilesIfDraggedObjectsAreFoldersAsync(lFiles, mSupportedFileMediaTypesForProcessing)
                 End If
                 ' A single file with splitting enabled goes to chapter splitting; everything else
                 ' converts MKVs or loads the grid.

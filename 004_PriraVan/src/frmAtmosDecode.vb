@@ -677,7 +677,7 @@ Public Class frmAtmosDecode
                 Dim paths As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
                 If paths.Count > 0 Then
                     ' Each dropped folder that yields files is replaced by those files; other items are kept.
-                    paths = paths.SelectMany(Function(lDropped) modUtils.GetFilesIfDraggedObjectIsFolder(lDropped, mSupportedFileTypesForProcessing).DefaultIfEmpty(lDropped)).ToArray
+                    paths = modUtils.GetFilesIfDraggedObjectsAreFolders(paths, mSupportedFileTypesForProcessing)
                 End If
                 Dim pList As New List(Of String)
 

@@ -321,17 +321,7 @@ Partial Public Class frmAtmosEncode
                 'a subfolder if the parent folder is dragged on (only one folder can be hit with the pointer)
                 'Get the files from the parent and children folders
                 If files.Count > 0 Then
-                    Dim AllDroppedFiles As New List(Of String)
-                    For Each sDropped As String In files
-                        Dim FilesInSubFolders As List(Of String) = GetFilesIfDraggedObjectIsFolder(sDropped, mSupportedFileMediaTypesForProcessing)
-                        If FilesInSubFolders.Count > 0 Then
-                            'We have subfolders to be also processed
-                            AllDroppedFiles.AddRange(FilesInSubFolders)
-                        Else
-                            AllDroppedFiles.Add(sDropped)
-                        End If
-                    Next
-                    files = AllDroppedFiles.ToArray
+                    files = GetFilesIfDraggedObjectsAreFolders(files, mSupportedFileMediaTypesForProcessing)
                 End If
 
 
