@@ -304,7 +304,7 @@ Partial Public Class frmFileManager
         ' Folder View
         With GridView1
 
-            CType(.VisibleColumns(0), Columns.GridColumn).Width = 40
+            .VisibleColumns(0).Width = 40
 
             .Columns("FolderKey").Visible = False
             .Columns("FolderKey").OptionsColumn.AllowShowHide = False
@@ -380,7 +380,7 @@ Partial Public Class frmFileManager
 
         With GridView1
 
-            CType(.VisibleColumns(0), Columns.GridColumn).Width = 40
+            .VisibleColumns(0).Width = 40
 
             .Columns("Copied").Width = 45
 
@@ -414,7 +414,7 @@ Partial Public Class frmFileManager
 
         ' In Custom mode the view raises CustomColumnSort for Movie rather than comparing the
         ' values itself.
-        CType(GridView1.Columns("Movie"), Columns.GridColumn).SortMode = ColumnSortMode.Custom
+        GridView1.Columns("Movie").SortMode = ColumnSortMode.Custom
 
     End Sub
 
@@ -498,7 +498,7 @@ Partial Public Class frmFileManager
 
         With GridView1
 
-            CType(.VisibleColumns(0), Columns.GridColumn).Width = 40
+            .VisibleColumns(0).Width = 40
 
             .Columns("FolderKey").Visible = False
             .Columns("FolderKey").OptionsColumn.AllowShowHide = False

@@ -256,7 +256,7 @@ Partial Public Class frmFileManager
             Else
                 Dim videoTimeSpan As TimeSpan = TimeSpan.FromSeconds(GetSingle(e.Value))
                 ' Milliseconds are shown as three digits, for example 07:12:045.
-                e.DisplayText = String.Format("{0:d2}:{1:d2}:{2:d3}", CInt(Math.Truncate(videoTimeSpan.TotalMinutes)), videoTimeSpan.Seconds, CInt(videoTimeSpan.Milliseconds))
+                e.DisplayText = String.Format("{0:d2}:{1:d2}:{2:d3}", CInt(Math.Truncate(videoTimeSpan.TotalMinutes)), videoTimeSpan.Seconds, videoTimeSpan.Milliseconds)
             End If
         End If
     End Sub

@@ -242,7 +242,7 @@ Partial Public Class frmRenameMusicVideos
                 ' if the pointer has been moved 
                 ' beyond the system drag threshold.
                 '~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~~
-                view.GridControl.DoDragDrop(CType(downHitInfo, Object), DragDropEffects.All)
+                view.GridControl.DoDragDrop(downHitInfo, DragDropEffects.All)
                 ' Resets the downHitInfo
                 downHitInfo = Nothing
             End If
