@@ -8,297 +8,297 @@ Imports VelsaVo
 Partial Public Class frmFileManager
 	Inherits DevExpress.XtraEditors.XtraForm
 
-	Partial Friend NotInheritable Class gx
-		Public bth As DataRow, bti As gw
+	Partial Friend NotInheritable Class TVSeriesRowClosure
+		Public Row As DataRow, FolderInfoState As FolderInfoClosure
 
-		Friend Sub btj()
-			With bti.btd
-				bth("TVSeries") = .TVSeries
-				bth("Episodes") = .TVSeries.Episodes
-				bth("Genre") = .TVSeries.Genre
-				bth("Cast") = .TVSeries.Cast
-				bth("IMDB") = .TVSeries.IMDB
-				bth("Plot") = .TVSeries.Plot
-				bth("NFOinfo") = .TVSeries.NFOinfo
+		Friend Sub FillTVSeriesRow()
+			With FolderInfoState.FolderInfo
+				Row("TVSeries") = .TVSeries
+				Row("Episodes") = .TVSeries.Episodes
+				Row("Genre") = .TVSeries.Genre
+				Row("Cast") = .TVSeries.Cast
+				Row("IMDB") = .TVSeries.IMDB
+				Row("Plot") = .TVSeries.Plot
+				Row("NFOinfo") = .TVSeries.NFOinfo
 				' Duration is converted with GetInt before it is stored.
-				bth("Runtime") = GetInt(.Duration)
-				bth("Video") = .Video
-				bth("Audio") = .Audio
-				bth("Media") = .Media
-				bth("Folder") = .Folder
-				bth("Source") = .Source
-				bth("Date") = .DateInfo
-				bth("MediaSize") = .MediaSize
-				bth("Poster") = .Poster
-				bth("PosterSize") = .PosterSize
-				bth("FanartSize") = .FanartSize
-				bth("HashCode") = .HashCodeForFolder
+				Row("Runtime") = GetInt(.Duration)
+				Row("Video") = .Video
+				Row("Audio") = .Audio
+				Row("Media") = .Media
+				Row("Folder") = .Folder
+				Row("Source") = .Source
+				Row("Date") = .DateInfo
+				Row("MediaSize") = .MediaSize
+				Row("Poster") = .Poster
+				Row("PosterSize") = .PosterSize
+				Row("FanartSize") = .FanartSize
+				Row("HashCode") = .HashCodeForFolder
 			End With
 		End Sub
 	End Class
 
 
-	Friend NotInheritable Class gy
-		Public btk As DataRow, btl As gw
+	Friend NotInheritable Class FolderRowAddClosure
+		Public Row As DataRow, FolderInfoState As FolderInfoClosure
 
-		Friend Sub btm()
-			btl.bte._mdtFolders.Rows.Add(btk)
+		Friend Sub AddFolderRow()
+			FolderInfoState.FileManager._mdtFolders.Rows.Add(Row)
 		End Sub
 	End Class
 
-	Friend NotInheritable Class gz
-		Public btn() As DataRow, bto As frmFileManager
+	Friend NotInheritable Class VideoFileRowsClosure
+		Public Rows() As DataRow, FileManager As frmFileManager
 
 		''' <summary>
 		''' Only the array reference is copied, so both instances share the same row array.
 		''' </summary>
-		Public Sub New(ByVal arg0 As gz)
+		Public Sub New(ByVal arg0 As VideoFileRowsClosure)
 			If arg0 IsNot Nothing Then
-				btn = arg0.btn
+				Rows = arg0.Rows
 			End If
 		End Sub
 	End Class
 
-	Friend NotInheritable Class ha
-		Public btp As Integer, btq As gz
+	Friend NotInheritable Class VideoFileRemoveClosure
+		Public Index As Integer, RowsState As VideoFileRowsClosure
 
-		Public Sub New(ByVal arg0 As ha)
+		Public Sub New(ByVal arg0 As VideoFileRemoveClosure)
 			If arg0 IsNot Nothing Then
-				btp = arg0.btp
+				Index = arg0.Index
 			End If
 		End Sub
 
-		Friend Sub btr()
-			' btp must be a valid index into the shared array.
-			btq.bto._mdtVideoFiles.Rows.Remove(btq.btn(btp))
+		Friend Sub RemoveVideoFileRow()
+			' Index must be a valid index into the shared array.
+			RowsState.FileManager._mdtVideoFiles.Rows.Remove(RowsState.Rows(Index))
 		End Sub
 	End Class
 
-	Friend NotInheritable Class hb
-		Public bts() As DataRow, btt As frmFileManager
+	Friend NotInheritable Class EpisodeRowsClosure
+		Public Rows() As DataRow, FileManager As frmFileManager
 
-		Public Sub New(ByVal arg0 As hb)
+		Public Sub New(ByVal arg0 As EpisodeRowsClosure)
 			If arg0 IsNot Nothing Then
-				bts = arg0.bts
+				Rows = arg0.Rows
 			End If
 		End Sub
 	End Class
 
-	Friend NotInheritable Class hc
-		Public btu As Integer, btv As hb
+	Friend NotInheritable Class EpisodeRemoveClosure
+		Public Index As Integer, RowsState As EpisodeRowsClosure
 
-		Public Sub New(ByVal arg0 As hc)
+		Public Sub New(ByVal arg0 As EpisodeRemoveClosure)
 			If arg0 IsNot Nothing Then
-				btu = arg0.btu
+				Index = arg0.Index
 			End If
 		End Sub
 
-		Friend Sub btw()
-			btv.btt._mdtEpisodeFiles.Rows.Remove(btv.bts(btu))
+		Friend Sub RemoveEpisodeRow()
+			RowsState.FileManager._mdtEpisodeFiles.Rows.Remove(RowsState.Rows(Index))
 		End Sub
 	End Class
 
-	Friend NotInheritable Class hd
-		Public btx As DataRow, bty As frmFileManager
+	Friend NotInheritable Class FileRowAddClosure
+		Public Row As DataRow, FileManager As frmFileManager
 
-		Friend Sub btz()
-			bty._mdtFiles.Rows.Add(btx)
+		Friend Sub AddFileRow()
+			FileManager._mdtFiles.Rows.Add(Row)
 		End Sub
 	End Class
 
-	Friend NotInheritable Class he
-		Public bua As DataRow, bub As frmFileManager
+	Friend NotInheritable Class VideoFileRowAddClosure
+		Public Row As DataRow, FileManager As frmFileManager
 
-		Friend Sub buc()
-			bub._mdtVideoFiles.Rows.Add(bua)
+		Friend Sub AddVideoFileRow()
+			FileManager._mdtVideoFiles.Rows.Add(Row)
 		End Sub
 	End Class
 
-	Friend NotInheritable Class hf
-		Public bud As DataRow, bue As frmFileManager
+	Friend NotInheritable Class EpisodeRowAddClosure
+		Public Row As DataRow, FileManager As frmFileManager
 
-		Friend Sub buf()
-			bue._mdtEpisodeFiles.Rows.Add(bud)
+		Friend Sub AddEpisodeRow()
+			FileManager._mdtEpisodeFiles.Rows.Add(Row)
 		End Sub
 	End Class
 
-	Friend NotInheritable Class hg
-		Public bug As String, buh As hh
+	Friend NotInheritable Class FolderScanClosure
+		Public FolderPath As String, ThrottleState As FolderScanThrottleClosure
 
-		Public Sub New(ByVal arg0 As hg)
+		Public Sub New(ByVal arg0 As FolderScanClosure)
 			If arg0 IsNot Nothing Then
-				bug = arg0.bug
+				FolderPath = arg0.FolderPath
 			End If
 		End Sub
 
 		''' <summary>
 		''' The semaphore slot is released in Finally, even when the scan throws.
 		''' </summary>
-		Friend Async Function bui() As Task
+		Friend Async Function ScanFolderAsync() As Task
 			Try
 				' The same path is passed both as the directory to scan and as its source folder.
-				Await buh.buk.GetFoldersToProcessAsync(New DirectoryInfo(bug), bug)
+				Await ThrottleState.FileManager.GetFoldersToProcessAsync(New DirectoryInfo(FolderPath), FolderPath)
 			Finally
-				buh.buj.Release()
+				ThrottleState.Throttle.Release()
 			End Try
 		End Function
 	End Class
 
-	Friend NotInheritable Class hh
-		Public buj As SemaphoreSlim, buk As frmFileManager
+	Friend NotInheritable Class FolderScanThrottleClosure
+		Public Throttle As SemaphoreSlim, FileManager As frmFileManager
 
-		Public Sub New(ByVal arg0 As hh)
+		Public Sub New(ByVal arg0 As FolderScanThrottleClosure)
 			If arg0 IsNot Nothing Then
-				buj = arg0.buj
+				Throttle = arg0.Throttle
 			End If
 		End Sub
 	End Class
 
-	Friend NotInheritable Class hi
-		Public bul As String, bum As hj
+	Friend NotInheritable Class SourceProcessClosure
+		Public Source As String, SourcesState As SourcesThrottleClosure
 
-		Public Sub New(ByVal arg0 As hi)
+		Public Sub New(ByVal arg0 As SourceProcessClosure)
 			If arg0 IsNot Nothing Then
-				bul = arg0.bul
+				Source = arg0.Source
 			End If
 		End Sub
 
 		''' <summary>
-		''' The slot in bup is released in Finally, even when processing the source fails.
+		''' The slot in Throttle is released in Finally, even when processing the source fails.
 		''' </summary>
-		Friend Async Function bun() As Task
+		Friend Async Function ProcessSourceAsync() As Task
 			Try
-				Await bum.buq.ProcessMediaDirectoriesForSourceAsync(bul, bum.buo)
+				Await SourcesState.FileManager.ProcessMediaDirectoriesForSourceAsync(Source, SourcesState.TasksPerSource)
 			Finally
-				bum.bup.Release()
+				SourcesState.Throttle.Release()
 			End Try
 		End Function
 	End Class
 
-	Friend NotInheritable Class hj
-		Public buo As Integer, bup As SemaphoreSlim
+	Friend NotInheritable Class SourcesThrottleClosure
+		Public TasksPerSource As Integer, Throttle As SemaphoreSlim
 
-		Public buq As frmFileManager
+		Public FileManager As frmFileManager
 
-		Public Sub New(ByVal arg0 As hj)
+		Public Sub New(ByVal arg0 As SourcesThrottleClosure)
 			If arg0 IsNot Nothing Then
-				buo = arg0.buo
-				bup = arg0.bup
+				TasksPerSource = arg0.TasksPerSource
+				Throttle = arg0.Throttle
 			End If
 		End Sub
 	End Class
 
-	Friend NotInheritable Class hk
-		Public bur As String, bus As SemaphoreSlim, but As frmFileManager
+	Friend NotInheritable Class SourceFoldersClosure
+		Public Source As String, Throttle As SemaphoreSlim, FileManager As frmFileManager
 
-		Public Sub New(ByVal arg0 As hk)
+		Public Sub New(ByVal arg0 As SourceFoldersClosure)
 			If arg0 IsNot Nothing Then
-				bur = arg0.bur
-				bus = arg0.bus
+				Source = arg0.Source
+				Throttle = arg0.Throttle
 			End If
 		End Sub
 
-		Friend Function buu(ByVal x As clsFolderToProcess) As Boolean
+		Friend Function IsFromSource(ByVal x As clsFolderToProcess) As Boolean
 			' The ordinal comparison is exact and case-sensitive, overriding Option Compare Text.
-			Return x.SoureFolder.Equals(bur, StringComparison.Ordinal)
+			Return x.SoureFolder.Equals(Source, StringComparison.Ordinal)
 		End Function
 	End Class
 
-	Friend NotInheritable Class hl
-		Public buv As clsFolderToProcess, buw As hk
+	Friend NotInheritable Class FolderProcessClosure
+		Public Folder As clsFolderToProcess, SourceState As SourceFoldersClosure
 
-		Public Sub New(ByVal arg0 As hl)
+		Public Sub New(ByVal arg0 As FolderProcessClosure)
 			If arg0 IsNot Nothing Then
-				buv = arg0.buv
+				Folder = arg0.Folder
 			End If
 		End Sub
 
 		''' <summary>
-		''' Processes one queued folder. The slot taken from bus is released in Finally, so a failed
+		''' Processes one queued folder. The slot taken from Throttle is released in Finally, so a failed
 		''' scan or a Nothing result still lets the next waiting folder start.
 		''' </summary>
-		Friend Async Function bux() As Task
+		Friend Async Function ProcessFolderAsync() As Task
 			Try
-				Dim folderDir As DirectoryInfo = buv.Directory
-				Dim sourceFolder As String = buv.SoureFolder
-				Dim folderHash As String = buv.HashCode
+				Dim folderDir As DirectoryInfo = Folder.Directory
+				Dim sourceFolder As String = Folder.SoureFolder
+				Dim folderHash As String = Folder.HashCode
 				Dim folderInfo As clsMediaFolderInfo
 				folderInfo = Await (New clsMediaFileFolderProcessor() With {
-					.GetCodecInfo = buw.but.mGetCodecInfo,
-					.GetCodecForFirstMediaFileOnly = buw.but.mGetCodecForFirstMediaFileOnly
-				}).ProcessFolderFilesAsync(folderDir, buw.but.mMEDIATYPE_MODE, sourceFolder, buw.but._AddFolderMediaFilesToGrid)
+					.GetCodecInfo = SourceState.FileManager.mGetCodecInfo,
+					.GetCodecForFirstMediaFileOnly = SourceState.FileManager.mGetCodecForFirstMediaFileOnly
+				}).ProcessFolderFilesAsync(folderDir, SourceState.FileManager.mMEDIATYPE_MODE, sourceFolder, SourceState.FileManager._AddFolderMediaFilesToGrid)
 				' All grid rows are added under oDRLock, so parallel folder tasks never write to
 				' the tables at once. A Nothing result adds no rows at all.
-				SyncLock buw.but.oDRLock
+				SyncLock SourceState.FileManager.oDRLock
 					If folderInfo IsNot Nothing Then
 						folderInfo.HashCodeForFolder = folderHash
 						' Option Compare Text makes these mode names match regardless of case. Any
 						' other mode adds nothing.
-						Select Case buw.but.mMEDIATYPE_MODE
+						Select Case SourceState.FileManager.mMEDIATYPE_MODE
 							Case "Movies"
-								buw.but.AddMovieFolderInfo(folderInfo, False)
+								SourceState.FileManager.AddMovieFolderInfo(folderInfo, False)
 							Case "Music"
 								Dim mFKey As Integer
 								' The increment, the read and the parent row insert share
 								' oKeyLock, so each folder gets its own key. For example, the
 								' third folder to finish gets 3, and its row exists before any
 								' track row uses that key.
-								SyncLock buw.but.oKeyLock
-									buw.but.mFolderCount += 1
-									mFKey = buw.but.mFolderCount
+								SyncLock SourceState.FileManager.oKeyLock
+									SourceState.FileManager.mFolderCount += 1
+									mFKey = SourceState.FileManager.mFolderCount
 									folderInfo.AlbumKey = mFKey
-									buw.but.AddAlbumFolderInfo(folderInfo, False)
+									SourceState.FileManager.AddAlbumFolderInfo(folderInfo, False)
 								End SyncLock
 								' Child rows are tied to their parent folder only through mFKey.
-								If buw.but._AddFolderMediaFilesToGrid Then
+								If SourceState.FileManager._AddFolderMediaFilesToGrid Then
 									' Tracks are added in track-number order, not in the order
 									' they were scanned.
 									For Each pt As MusicTrackProperties In folderInfo.AlbumProperties.TrackList.OrderBy(Function(x) x.Track)
-										buw.but.AddTrackInfo(mFKey, pt.FileName, pt.Title, pt.Artist, folderInfo.AlbumProperties.Album, pt.Audio, "", pt.DateInfo, pt.Duration)
+										SourceState.FileManager.AddTrackInfo(mFKey, pt.FileName, pt.Title, pt.Artist, folderInfo.AlbumProperties.Album, pt.Audio, "", pt.DateInfo, pt.Duration)
 									Next
 								End If
 							Case "Music Videos"
 								Dim mFKey As Integer
-								SyncLock buw.but.oKeyLock
-									buw.but.mFolderCount += 1
-									mFKey = buw.but.mFolderCount
+								SyncLock SourceState.FileManager.oKeyLock
+									SourceState.FileManager.mFolderCount += 1
+									mFKey = SourceState.FileManager.mFolderCount
 									folderInfo.FolderKey = mFKey
-									buw.but.AddMusicVideoFolderInfo(folderInfo, False)
+									SourceState.FileManager.AddMusicVideoFolderInfo(folderInfo, False)
 								End SyncLock
-								If buw.but._AddFolderMediaFilesToGrid Then
+								If SourceState.FileManager._AddFolderMediaFilesToGrid Then
 									For Each pt As MusicTrackProperties In folderInfo.AlbumProperties.TrackList.OrderBy(Function(x) x.Track)
-										buw.but.AddFileInfo(mFKey, pt.FileName, pt.Video, pt.Audio, pt.DateInfo, pt.Duration, pt.Title)
+										SourceState.FileManager.AddFileInfo(mFKey, pt.FileName, pt.Video, pt.Audio, pt.DateInfo, pt.Duration, pt.Title)
 									Next
 								End If
 							Case "TV Series"
 								Dim mFKey As Integer
-								SyncLock buw.but.oKeyLock
-									buw.but.mFolderCount += 1
-									mFKey = buw.but.mFolderCount
+								SyncLock SourceState.FileManager.oKeyLock
+									SourceState.FileManager.mFolderCount += 1
+									mFKey = SourceState.FileManager.mFolderCount
 									folderInfo.FolderKey = mFKey
-									buw.but.AddTVSeriesFolderInfo(folderInfo, False)
+									SourceState.FileManager.AddTVSeriesFolderInfo(folderInfo, False)
 								End SyncLock
-								If buw.but._AddFolderMediaFilesToGrid Then
+								If SourceState.FileManager._AddFolderMediaFilesToGrid Then
 									' Episodes are added in file-name order.
 									For Each pt As EpisodeProperties In folderInfo.TVSeries.EpisodesList.OrderBy(Function(x) x.FileName)
-										buw.but.AddEpisodeInfo(mFKey, pt)
+										SourceState.FileManager.AddEpisodeInfo(mFKey, pt)
 									Next
 								End If
 						End Select
 					End If
 				End SyncLock
 			Finally
-				buw.bus.Release()
+				SourceState.Throttle.Release()
 			End Try
 		End Function
 	End Class
 
-	Partial Friend NotInheritable Class hm
-		Public buy As clsFolderInDatabase, buz As hn
+	Partial Friend NotInheritable Class DatabaseFolderClosure
+		Public Folder As clsFolderInDatabase, FileManagerState As DatabaseFoldersClosure
 
-		Public Sub New(ByVal arg0 As hm)
+		Public Sub New(ByVal arg0 As DatabaseFolderClosure)
 			If arg0 IsNot Nothing Then
-				buy = arg0.buy
+				Folder = arg0.Folder
 			End If
 		End Sub
 	End Class

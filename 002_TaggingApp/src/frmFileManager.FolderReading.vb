@@ -9,33 +9,33 @@ Partial Public Class frmFileManager
     Inherits DevExpress.XtraEditors.XtraForm
 
     ''' <summary>
-    ''' Closure state for a folder row being filled from its folder info (see gx, gy).
+    ''' Closure state for a folder row being filled from its folder info (see TVSeriesRowClosure, FolderRowAddClosure).
     ''' </summary>
-    Friend NotInheritable Class gw
-        Public btd As clsMediaFolderInfo, bte As frmFileManager
+    Friend NotInheritable Class FolderInfoClosure
+        Public FolderInfo As clsMediaFolderInfo, FileManager As frmFileManager
 
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal arg0 As gw)
+        Public Sub New(ByVal arg0 As FolderInfoClosure)
             If arg0 IsNot Nothing Then
-                btd = arg0.btd
+                FolderInfo = arg0.FolderInfo
             End If
         End Sub
     End Class
 
     ''' <summary>
-    ''' Closure state for a database folder being checked (see hm).
+    ''' Closure state for a database folder being checked (see DatabaseFolderClosure).
     ''' </summary>
-    Friend NotInheritable Class hn
-        Public bva As frmFileManager
+    Friend NotInheritable Class DatabaseFoldersClosure
+        Public FileManager As frmFileManager
 
         Public Sub New()
         End Sub
 
-        Public Sub New(ByVal arg0 As hn)
+        Public Sub New(ByVal arg0 As DatabaseFoldersClosure)
             If arg0 IsNot Nothing Then
-                bva = arg0.bva
+                FileManager = arg0.FileManager
             End If
         End Sub
     End Class
