@@ -140,12 +140,12 @@ Partial Public Class frmMusicVideoScraper2
             ' parsed one. Genre and TMDBID have no folder-name source.
             GetArtistTitleAndYearFromFileFolderName(strDirectoryFilename, strArtistName, strAlbumName, strYear, strThisAlbumSecondaryType)
 
-            Dim ttt As New clsMusicVideoNFOs
-            strConcertID = ttt.GetValueFromNFO(mCurrentFolderToProcess, "TMDBID", "")
-            strArtistName = ttt.GetValueFromNFO(mCurrentFolderToProcess, "artist", strArtistName)
-            strAlbumName = ttt.GetValueFromNFO(mCurrentFolderToProcess, "album", strAlbumName)
-            strYear = ttt.GetValueFromNFO(mCurrentFolderToProcess, "year", strYear)
-            strGenre = ttt.GetValueFromNFO(mCurrentFolderToProcess, "genre", strGenre)
+            Dim lNFOs As New clsMusicVideoNFOs
+            strConcertID = lNFOs.GetValueFromNFO(mCurrentFolderToProcess, "TMDBID", "")
+            strArtistName = lNFOs.GetValueFromNFO(mCurrentFolderToProcess, "artist", strArtistName)
+            strAlbumName = lNFOs.GetValueFromNFO(mCurrentFolderToProcess, "album", strAlbumName)
+            strYear = lNFOs.GetValueFromNFO(mCurrentFolderToProcess, "year", strYear)
+            strGenre = lNFOs.GetValueFromNFO(mCurrentFolderToProcess, "genre", strGenre)
 
 
             ' This keeps only the text after the first colon. For example, "Artist: Live Show"
