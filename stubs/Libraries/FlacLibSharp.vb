@@ -1,5 +1,5 @@
 ' Stand-in for the FlacLibSharp library (not served by any registry here): FlacFile with its Vorbis
-' comment block, as frmMusicAudioBatchLauncher.4.vb reads and writes the REPLAYGAIN_* tags. Reading and
+' comment block, as frmMusicAudioBatchLauncher.ReplayGainAndCoverArtUpdate.vb reads and writes the REPLAYGAIN_* tags. Reading and
 ' writing the FLAC file is handed on to TagLibSharp.
 Namespace FlacLibSharp
 
