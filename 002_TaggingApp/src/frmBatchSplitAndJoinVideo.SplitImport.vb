@@ -199,11 +199,11 @@ Partial Public Class frmBatchSplitAndJoinVideo
     ''' </summary>
     Private Sub RunExeBG(pExePathAndName As String, pCommandLineArgs As String)
         Try
-            Dim PhotoshopProcessInfo As ProcessStartInfo = New ProcessStartInfo(pExePathAndName, pCommandLineArgs)
-            PhotoshopProcessInfo.CreateNoWindow = True
-            PhotoshopProcessInfo.UseShellExecute = False
+            Dim lProcessInfo As ProcessStartInfo = New ProcessStartInfo(pExePathAndName, pCommandLineArgs)
+            lProcessInfo.CreateNoWindow = True
+            lProcessInfo.UseShellExecute = False
             Dim lProcess As New Process With {
-                .StartInfo = PhotoshopProcessInfo
+                .StartInfo = lProcessInfo
             }
             lProcess.Start()
             lProcess.WaitForExit()
@@ -376,14 +376,14 @@ Partial Public Class frmBatchSplitAndJoinVideo
         _DurationOfFile = pDurationOfFile
 
         Try
-            Dim PhotoshopProcessInfo As ProcessStartInfo = New ProcessStartInfo(pExePathAndName, pCommandLineArgs)
-            PhotoshopProcessInfo.CreateNoWindow = True
-            PhotoshopProcessInfo.UseShellExecute = False
+            Dim lProcessInfo As ProcessStartInfo = New ProcessStartInfo(pExePathAndName, pCommandLineArgs)
+            lProcessInfo.CreateNoWindow = True
+            lProcessInfo.UseShellExecute = False
 
             ' The following commands are needed to redirect the standard output.
             ' This means that it will be redirected to the Process.StandardOutput StreamReader.
-            PhotoshopProcessInfo.RedirectStandardError = True
-            PhotoshopProcessInfo.RedirectStandardOutput = True
+            lProcessInfo.RedirectStandardError = True
+            lProcessInfo.RedirectStandardOutput = True
 
             Dim lProcess As New Process() With {
                 .EnableRaisingEvents = True
@@ -393,7 +393,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
             AddHandler lProcess.OutputDataReceived, AddressOf OnDataReceived
             AddHandler lProcess.ErrorDataReceived, AddressOf OnErrorReceived
 
-            lProcess.StartInfo = PhotoshopProcessInfo
+            lProcess.StartInfo = lProcessInfo
             lProcess.Start()
 
             ' Start the asynchronous read of the output streams.
