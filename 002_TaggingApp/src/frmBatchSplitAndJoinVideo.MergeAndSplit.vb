@@ -185,16 +185,16 @@ Partial Public Class frmBatchSplitAndJoinVideo
 
     Private Async Function RunMKVPropeditAndWait(pSelectedFile As String, pChapterFile As String) As Task(Of Boolean)
 
-        Dim FFMpegApplication As String
-        Dim FFMpegArguments As String
+        Dim MKVPropeditApplication As String
+        Dim MKVPropeditArguments As String
 
-        FFMpegApplication = Path.Combine(AppContext.BaseDirectory, "mkvpropedit")
+        MKVPropeditApplication = Path.Combine(AppContext.BaseDirectory, "mkvpropedit")
         ' An empty --chapters file name makes mkvpropedit remove all chapters.
-        FFMpegArguments = """" & pSelectedFile & """ --chapters """"" 'remove any existing chapters
+        MKVPropeditArguments = """" & pSelectedFile & """ --chapters """"" 'remove any existing chapters
 
         'Remove the current chapters
         If DoesMKVHaveChapters(pSelectedFile) Then
-            Dim RunMKVToolNIXTask1 = New Task(Sub() RunProcessAndWait(FFMpegApplication, FFMpegArguments), TaskCreationOptions.LongRunning Or TaskCreationOptions.PreferFairness)
+            Dim RunMKVToolNIXTask1 = New Task(Sub() RunProcessAndWait(MKVPropeditApplication, MKVPropeditArguments), TaskCreationOptions.LongRunning Or TaskCreationOptions.PreferFairness)
             RunMKVToolNIXTask1.Start()
 
             Await RunMKVToolNIXTask1
@@ -202,9 +202,9 @@ Partial Public Class frmBatchSplitAndJoinVideo
 
         Application.DoEvents()
 
-        FFMpegArguments = """" & pSelectedFile & """ --chapters """ & pChapterFile & """" 'add new chapters
+        MKVPropeditArguments = """" & pSelectedFile & """ --chapters """ & pChapterFile & """" 'add new chapters
 
-        Dim RunMKVToolNIXTask2 = New Task(Sub() RunProcessAndWait(FFMpegApplication, FFMpegArguments), TaskCreationOptions.LongRunning Or TaskCreationOptions.PreferFairness)
+        Dim RunMKVToolNIXTask2 = New Task(Sub() RunProcessAndWait(MKVPropeditApplication, MKVPropeditArguments), TaskCreationOptions.LongRunning Or TaskCreationOptions.PreferFairness)
         RunMKVToolNIXTask2.Start()
 
         Await RunMKVToolNIXTask2
@@ -222,11 +222,11 @@ Partial Public Class frmBatchSplitAndJoinVideo
     ''' </summary>
     Private Async Function RemoveExistingChaptersWait(pSelectedFile As String) As Task(Of Boolean)
 
-        Dim FFMpegApplication As String
-        Dim FFMpegArguments As String
+        Dim MKVPropeditApplication As String
+        Dim MKVPropeditArguments As String
 
-        FFMpegApplication = Path.Combine(AppContext.BaseDirectory, "mkvpropedit.exe")
-        FFMpegArguments = """" & pSelectedFile & """ --chapters """""
+        MKVPropeditApplication = Path.Combine(AppContext.BaseDirectory, "mkvpropedit.exe")
+        MKVPropeditArguments = """" & pSelectedFile & """ --chapters """""
 
         'remove any existing chapters
         If pSelectedFile.ToLower.EndsWith(".m2ts") Or pSelectedFile.ToLower.EndsWith(".mp4") Then     'no chapters
@@ -237,7 +237,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
 
             ' mkvpropedit runs only when chapters are present.
             If DoesMKVHaveChapters(pSelectedFile) Then 'don't remove chapters if they do not exist -- will generate an error
-                Dim RunMKVToolNIXTask = New Task(Sub() RunProcessAndWait(FFMpegApplication, FFMpegArguments), TaskCreationOptions.LongRunning Or TaskCreationOptions.PreferFairness)
+                Dim RunMKVToolNIXTask = New Task(Sub() RunProcessAndWait(MKVPropeditApplication, MKVPropeditArguments), TaskCreationOptions.LongRunning Or TaskCreationOptions.PreferFairness)
                 RunMKVToolNIXTask.Start()
 
                 Await RunMKVToolNIXTask
