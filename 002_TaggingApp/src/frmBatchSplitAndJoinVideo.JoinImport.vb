@@ -191,7 +191,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
             Dim mWarning As String = ""
             Dim mFolderName As String = pDirectory.Name
             Dim mMedia As String = ""
-            Dim mAudio As String = ""
+            Dim mVideo As String = ""
 
             Dim objListOFMediaFilesInFolder As New List(Of IO.FileInfo)
             Dim mExtension As String
@@ -230,11 +230,11 @@ Partial Public Class frmBatchSplitAndJoinVideo
                         'Check if mkv file has chapters (Only applicabkle to MKV files)
                         mNoOfChapters = GetNumberOfChapters(mMediaFileInFolder.FullName)
 
-                        mMedia = GetMediaInfo2(mMediaFileInFolder, mAudio, "", "", "", "", "")
+                        mMedia = GetMediaInfo2(mMediaFileInFolder, mVideo, "", "", "", "", "")
 
                         ' The key joins both strings returned by the media info call. Any
                         ' difference in either string marks the file as not matching.
-                        mKey = mAudio.Trim & "|" & mMedia.Trim
+                        mKey = mVideo.Trim & "|" & mMedia.Trim
 
                         ' The dictionary is new for each folder, so codecs are compared only
                         ' within one folder. Only the first file's key is ever added, so every
@@ -248,7 +248,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
                         End If
 
                         Application.DoEvents()
-                        AddJoinFilesToGridvieww(pDirectory.FullName, mFolderName, objListOFMediaFilesInFolder.Count, mWarning, mMediaFileInFolder.Name, mNoOfChapters, mAudio, mMedia)
+                        AddJoinFilesToGridvieww(pDirectory.FullName, mFolderName, objListOFMediaFilesInFolder.Count, mWarning, mMediaFileInFolder.Name, mNoOfChapters, mVideo, mMedia)
                         Application.DoEvents()
 
                         ' This relies on the row just added being the last row of the table.
