@@ -22,13 +22,12 @@ Partial Public Class frmMusicAudioBatchLauncher
     ''' Always returns True.
     ''' </summary>
     Private Async Function ProcessFile(pFileName As FileInfo) As Task(Of Boolean)
-        Dim fileNameFullPath As String = ""
+        Dim lChannels As String = ""
 
         Try
             Using oInfo As New MediaInfo(pFileName.FullName)
-                ' Holds the channel-layout text rather than a path; stays empty when MediaInfo
-                ' fails, and the row is still added.
-                fileNameFullPath = oInfo.Get_(StreamKind.Audio, 0, "Channel(s)", InfoKind.Text, InfoKind.Name)
+                ' Stays empty when MediaInfo fails, and the row is still added.
+                lChannels = oInfo.Get_(StreamKind.Audio, 0, "Channel(s)", InfoKind.Text, InfoKind.Name)
             End Using
 
         Catch ex As Exception
@@ -51,7 +50,7 @@ Partial Public Class frmMusicAudioBatchLauncher
 
                                    nrow(0) = pFilePath
                                    nrow(1) = pFileName.Name
-                                   nrow(5) = fileNameFullPath
+                                   nrow(5) = lChannels
 
 
                                    nrow(6) = SilentChecr.SilentChannels
