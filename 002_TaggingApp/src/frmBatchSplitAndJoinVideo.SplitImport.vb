@@ -18,7 +18,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
         Try
             ' Browse for folder
             XtraFolderBrowserDialog1.RootFolder = Environment.SpecialFolder.MyComputer
-            XtraFolderBrowserDialog1.DialogStyle = CType(gFolderDialogStyle, FolderBrowserDialogStyle)
+            XtraFolderBrowserDialog1.DialogStyle = gFolderDialogStyle
             _LastSplitFolderSelected = GetInitialDirectory(_LastSplitFolderSelected)
             If _LastSplitFolderSelected <> "" Then XtraFolderBrowserDialog1.SelectedPath = _LastSplitFolderSelected
             If XtraFolderBrowserDialog1.ShowDialog(Me) = DialogResult.OK Then

@@ -21,7 +21,7 @@ Partial Public Class frmMediaFileChapterEditor
         Try
             ' This is the scale against the 96 DPI baseline; at 144 DPI it is 1.5, so the 50 pixel
             ' Chapter column becomes 75.
-            TextScaleFactor = CDbl(GridControl1.DeviceDpi / 96)
+            TextScaleFactor = GridControl1.DeviceDpi / 96
         Catch ex As Exception
             TextScaleFactor = 1 'work around for treelist in windows 11 with scale set
         End Try

@@ -90,7 +90,7 @@ Partial Public Class frmMusicAudioBatchLauncher
             With Me.GridView1.Columns(Me.mdtSources.Columns(2).ColumnName)
                 .Caption = "Cover Art"
                 ' Width follows the text scale. For example, a factor of 1.5 gives 90 x 1.5 = 135.
-                .Width = CInt(CDbl(90) * Me.TextScaleFactor)
+                .Width = CInt(90 * Me.TextScaleFactor)
                 .Visible = True
             End With
             Me.SetColunHeadersForCoverARt()
