@@ -19,8 +19,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
                 Dim HH As String = TempArr1(0)
                 Dim mm As String = TempArr1(1)
                 Dim ss As String = TempArr1(2)
-                Dim TimeMilliSeconds As Integer = (CInt(HH) * 3600000) + (CInt(mm) * 60000) + (CInt(ss) * 1000)
-                Return TimeMilliSeconds
+                Return (CInt(HH) * 3600000) + (CInt(mm) * 60000) + (CInt(ss) * 1000)
             End If
 
         Catch ex As Exception
@@ -66,8 +65,6 @@ Partial Public Class frmBatchSplitAndJoinVideo
         Try
 
             Dim folders As New List(Of List(Of String))
-
-            Dim totalRows As Integer = GridView1.RowCount
 
             btnStop.Enabled = True
 

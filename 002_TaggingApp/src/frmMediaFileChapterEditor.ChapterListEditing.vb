@@ -156,8 +156,6 @@ Partial Public Class frmMediaFileChapterEditor
                                     mdtFiles.Rows.Add(drRow)
                                 End If
                             Catch exInner As Exception
-                                Dim i2 As Integer = lIdx
-                                Dim i3 As Integer = mdtFiles.Rows.Count
                                 Exit Do
                             End Try
                             lIdx += 1
@@ -489,12 +487,7 @@ Partial Public Class frmMediaFileChapterEditor
                 lDurationMs = GetInt(oMediaInfo.Get_(StreamKind.General, 0, "Duration", InfoKind.Text, InfoKind.Name))
                 If lDurationMs = 0 Then lDurationMs = GetInt(oMediaInfo.Get_(StreamKind.Audio, 0, "Duration", InfoKind.Text, InfoKind.Name))
             End Using
-            Dim t As TimeSpan = TimeSpan.FromMilliseconds(lDurationMs)
-            Dim ttt As TimeSpan = TimeSpan.FromMilliseconds(CDec(lDurationMs))
-
-            Dim lStartMain As TimeSpan = TimeSpan.FromMilliseconds(CDec(lDurationMs))
-
-            Return (ConvertStartTimeToStringWithHours(lStartMain))
+            Return ConvertStartTimeToStringWithHours(TimeSpan.FromMilliseconds(CDec(lDurationMs)))
         Catch exINner As Exception
         End Try
         Return "00:00:00.000000"

@@ -507,7 +507,6 @@ Partial Public Class frmMusicAudioBatchLauncher
             If GridView1.GetSelectedRows(i) >= 0 Then
                 If GridView1.IsGroupRow(i) = False Then
                     lDrList.Add(GridView1.GetDataRow(GridView1.GetSelectedRows(i)))
-                    Dim s As DataRow = lDrList(lDrList.Count - 1)
                 End If
             End If
         Next
