@@ -42,7 +42,7 @@ Partial Public Class frmChannelVolume
             End Using
         Catch ex As Exception
             ' Write failures are reported with the file name and are not rethrown.
-            XtraMessageBox.Show("Error in WriteFooterToDRFile: " & pCUEFileName & vbNewLine & ex.Message.ToString())
+            XtraMessageBox.Show("Error in WriteFooterToDRFile: " & pCUEFileName & vbNewLine & ex.Message)
         End Try
     End Sub
 

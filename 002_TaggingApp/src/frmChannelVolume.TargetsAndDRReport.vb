@@ -493,7 +493,7 @@ Partial Public Class frmChannelVolume
             fInfo.Directory.LastWriteTime = lastWriteTime
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error in Exporting DR file: " + DRFilePath + ControlChars.NewLine + ex.Message.ToString)
+            XtraMessageBox.Show("Error in Exporting DR file: " + DRFilePath + ControlChars.NewLine + ex.Message)
         End Try
     End Sub
 
@@ -528,7 +528,7 @@ Partial Public Class frmChannelVolume
             End Using
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error in WriteHeaderToDRFile: " + pDRFileName + ControlChars.NewLine + ex.Message.ToString)
+            XtraMessageBox.Show("Error in WriteHeaderToDRFile: " + pDRFileName + ControlChars.NewLine + ex.Message)
         End Try
 
     End Sub
@@ -567,7 +567,7 @@ Partial Public Class frmChannelVolume
             End Using
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error in WriteTracksToDRFile: " + pDRFileName + ControlChars.NewLine + ex.Message.ToString)
+            XtraMessageBox.Show("Error in WriteTracksToDRFile: " + pDRFileName + ControlChars.NewLine + ex.Message)
         End Try
 
     End Sub
@@ -640,7 +640,7 @@ Partial Public Class frmChannelVolume
             End Using
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error in WriteTracksLevelsToDRFile: " + pDRFileName + ControlChars.NewLine + ex.Message.ToString)
+            XtraMessageBox.Show("Error in WriteTracksLevelsToDRFile: " + pDRFileName + ControlChars.NewLine + ex.Message)
         End Try
 
     End Sub

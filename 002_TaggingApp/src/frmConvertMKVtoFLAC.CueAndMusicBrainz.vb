@@ -68,7 +68,7 @@ Partial Public Class frmConvertMKVtoFLAC
             XtraMessageBox.Show("Cue file Saved:  " & sCUEFileName)
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error writing CUE file " & sCUEFileName & " - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error writing CUE file " & sCUEFileName & " - " & ex.Message)
 
         End Try
     End Sub
@@ -135,7 +135,7 @@ Partial Public Class frmConvertMKVtoFLAC
 
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error writing: " & pCUEFileName & " file - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error writing: " & pCUEFileName & " file - " & ex.Message)
 
         End Try
     End Sub
@@ -167,7 +167,7 @@ Partial Public Class frmConvertMKVtoFLAC
             End Using
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error writing cue file: " & pCUEFileName & vbNewLine & ex.Message.ToString)
+            XtraMessageBox.Show("Error writing cue file: " & pCUEFileName & vbNewLine & ex.Message)
             Throw
         End Try
     End Sub
@@ -183,7 +183,7 @@ Partial Public Class frmConvertMKVtoFLAC
             End If
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error: " & ex.Message.ToString)
+            XtraMessageBox.Show("Error: " & ex.Message)
         End Try
     End Sub
 

@@ -330,7 +330,7 @@ Partial Public Class frmConvertMKVtoFLAC
                     While sr.Peek <> -1
                         ' A single line that does not start with a number makes hasNumber False,
                         ' and then every line gets a generated number prefix.
-                        If Not DoesStringStartWithANumber(sr.ReadLine.ToString.Trim) Then
+                        If Not DoesStringStartWithANumber(sr.ReadLine.Trim) Then
                             hasNumber = False
                             Exit While
                         End If
@@ -341,7 +341,7 @@ Partial Public Class frmConvertMKVtoFLAC
                 Using stringReader As New StringReader(TextFromClipboard)
                     While stringReader.Peek <> -1
                         Try
-                            Dim clipBoardLine As String = stringReader.ReadLine.ToString.Trim
+                            Dim clipBoardLine As String = stringReader.ReadLine.Trim
                             If hasNumber Then
                                 ' Clipboard line n fills row n. Rows past the last clipboard line
                                 ' keep their old values.

@@ -596,7 +596,7 @@ Partial Public Class frmRemixAudio
             pChannels = ""
             pChannelLayout = ""
             ' Shown once per failing file, so a tree walk can raise one box per bad file.
-            XtraMessageBox.Show("Error getting media file codec data: " & pMusicFile.FullName & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error getting media file codec data: " & pMusicFile.FullName & vbCrLf & ex.Message)
         End Try
 
     End Sub

@@ -233,7 +233,7 @@ Partial Public Class uctrlChannelVolumes
             Catch ex As Exception
             End Try
         Catch ex As Exception
-            XtraMessageBox.Show("Error getting media file codec data: " & pMusicFileName & vbCrLf & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error getting media file codec data: " & pMusicFileName & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
