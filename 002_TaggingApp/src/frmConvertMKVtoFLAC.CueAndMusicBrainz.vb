@@ -89,8 +89,7 @@ Partial Public Class frmConvertMKVtoFLAC
         Else
             ' From one hour on, hours are folded into the minutes field, so 1 h 05 min is written
             ' as minutes "65".
-            Dim x As Integer = (pStartTime.Hours * 60) + pStartTime.Minutes
-            s = x.ToString & ":" & pStartTime.Seconds.ToString.PadLeft(2, "0") & ":" & ConvertToFrames(pStartTime.Milliseconds).ToString.PadLeft(2, "0").Substring(0, 2)
+            s = ((pStartTime.Hours * 60) + pStartTime.Minutes).ToString & ":" & pStartTime.Seconds.ToString.PadLeft(2, "0") & ":" & ConvertToFrames(pStartTime.Milliseconds).ToString.PadLeft(2, "0").Substring(0, 2)
 
         End If
 

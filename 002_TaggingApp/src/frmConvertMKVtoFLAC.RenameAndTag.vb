@@ -364,8 +364,7 @@ Partial Public Class frmConvertMKVtoFLAC
             Next
 
         Catch ex As Exception
-            Dim exMsg = ex.Message
-            XtraMessageBox.Show("Renaming and Tagging stopped: " & exMsg, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Renaming and Tagging stopped: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Exit Sub
         End Try
 
@@ -521,7 +520,7 @@ Partial Public Class frmConvertMKVtoFLAC
                 ' repeats the name marks both itself and that first row on column 1.
                 currentRow.ClearErrors()
             Else
-                Dim iDup As Integer = pResultsCtr(pSongName).ToString
+                Dim iDup As Integer = pResultsCtr(pSongName)
                 GridView1.GetDataRow(iDup).SetColumnError(1, "Duplicate")
                 pDupIDs.Add(pSongName)
                 currentRow.SetColumnError(1, "Duplicate")

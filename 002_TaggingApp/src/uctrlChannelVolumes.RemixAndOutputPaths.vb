@@ -297,7 +297,6 @@ Partial Public Class uctrlChannelVolumes
 
             Dim lOriginalFolder As String = fInfo.Directory.FullName
             Dim fname As String = fInfo.Name
-            Dim lOutputFilePath As String
 
             ' "#REMIXED#" is a marker value, not a folder. The output goes to a "Remixed"
             ' subfolder beside the original, so D:\Music\a.flac becomes D:\Music\Remixed\a.flac.
@@ -367,8 +366,7 @@ Partial Public Class uctrlChannelVolumes
             End Try
 
             'Leave file name unchanged when backing up file
-            lOutputFilePath = Path.Combine(lp, fname)
-            Return lOutputFilePath
+            Return Path.Combine(lp, fname)
 
         Catch ex As Exception
             XtraMessageBox.Show("Error in MakeOutputPaths: " & pBackupParentFolder & vbLf & vbCr & ex.Message, "Error",
