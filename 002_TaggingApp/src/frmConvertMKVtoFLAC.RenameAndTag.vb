@@ -236,7 +236,7 @@ Partial Public Class frmConvertMKVtoFLAC
         End If
 
         Dim strFileName As String = ""
-        Dim pFolder As String = ""
+        Dim strNewFileName As String = ""
         Dim bolFound As Boolean = False
 
         Dim pErrorCount As Integer = 0
@@ -290,37 +290,37 @@ Partial Public Class frmConvertMKVtoFLAC
                     oFileInfo = New IO.FileInfo(strFileName)
                     _InputFileExtension = oFileInfo.Extension
                     Try
-                        pFolder = IO.Path.Combine(CStr(PRow("folder")), PRow("NewName").ToString)
-                        Dim oFileInfoNew = New IO.FileInfo(pFolder)
+                        strNewFileName = IO.Path.Combine(CStr(PRow("folder")), PRow("NewName").ToString)
+                        Dim oFileInfoNew = New IO.FileInfo(strNewFileName)
                         ' The original extension is appended whenever the new name does not
                         ' already end with it. For example, "Track 01" for a .flac file becomes
                         ' "Track 01.flac", and "Track 01.mp3" becomes "Track 01.mp3.flac".
                         If Not _InputFileExtension = oFileInfoNew.Extension Then
-                            pFolder &= _InputFileExtension
+                            strNewFileName &= _InputFileExtension
                         End If
 
-                        If Not strFileName = pFolder Then
+                        If Not strFileName = strNewFileName Then
                             Try
                                 ' File.Move without overwrite throws when the destination exists,
                                 ' so an existing file with the target name is deleted first and
                                 ' its content is lost.
-                                If IO.File.Exists(pFolder) AndAlso Not String.Equals(strFileName, pFolder, StringComparison.OrdinalIgnoreCase) Then
-                                    IO.File.Delete(pFolder)
+                                If IO.File.Exists(strNewFileName) AndAlso Not String.Equals(strFileName, strNewFileName, StringComparison.OrdinalIgnoreCase) Then
+                                    IO.File.Delete(strNewFileName)
                                 End If
-                                IO.File.Move(strFileName, pFolder)
+                                IO.File.Move(strFileName, strNewFileName)
                                 ' Tagging below builds each file path from Folder plus Original,
                                 ' so Original must name the file as it is on disk after the move.
-                                PRow("Original") = IO.Path.GetFileName(pFolder)
+                                PRow("Original") = IO.Path.GetFileName(strNewFileName)
                                 bolFound = True
                             Catch ex As Exception
                                 XtraMessageBox.Show("File Rename failed for: " & vbCrLf &
-                                                    strFileName & " to " & pFolder & vbCrLf & "Error: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                                    strFileName & " to " & strNewFileName & vbCrLf & "Error: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             End Try
                         Else
                             bolFound = True
                         End If
                     Catch ex As Exception
-                        XtraMessageBox.Show("Rename failed for: " & strFileName & " to " & pFolder & vbCrLf & " Error: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                        XtraMessageBox.Show("Rename failed for: " & strFileName & " to " & strNewFileName & vbCrLf & " Error: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                     End Try
 
                     ' DoEvents keeps the form repainting between file moves during a long rename
