@@ -113,10 +113,10 @@ Partial Public Class frmConvertMKVtoFLAC
 
                     _MatroskaFilesList.Add(oMT.MatroskaFileID, oMT)
 
-                    Dim RowIndex As DataRow = AddMatroskaChpteredFileToGrid(outputFile, outputFile, TagExt, oFFile.Directory.FullName, oMT)
+                    Dim AddedRow As DataRow = AddMatroskaChpteredFileToGrid(outputFile, outputFile, TagExt, oFFile.Directory.FullName, oMT)
 
-                    If Not RowIndex Is Nothing Then
-                        With RowIndex
+                    If Not AddedRow Is Nothing Then
+                        With AddedRow
                             .Item("Track") = CurrentIndex + 1
                             .Item("TrackCount") = NoOfChapters
                             .Item("Duration") = Duration
@@ -129,7 +129,7 @@ Partial Public Class frmConvertMKVtoFLAC
 
                             ' This runs after Artist and Title are set so the new file name can
                             ' use them.
-                            UpdateTrackNewName(RowIndex, _UseArtistInFileName, "")
+                            UpdateTrackNewName(AddedRow, _UseArtistInFileName, "")
 
                             ' A missing key stops this block, but IDs already assigned stay on the
                             ' row.
