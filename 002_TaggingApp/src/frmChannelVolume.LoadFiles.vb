@@ -9,12 +9,12 @@ Partial Public Class frmChannelVolume
     ''' Appends a summary footer to the given report file. All values arrive as preformatted strings
     ''' and are written without validation.
     ''' </summary>
-    Private Sub WriteFooterToDRFile(pCUEFileName As String, pNoOfTracks As String, pDR As String, pSampeRate As String, pChannels As String, pBits As String, pBitrate As String, pCodec As String)
+    Private Sub WriteFooterToDRFile(pDRFileName As String, pNoOfTracks As String, pDR As String, pSampeRate As String, pChannels As String, pBits As String, pBitrate As String, pCodec As String)
         Try
             ' AppendText opens the file at its end, so the footer goes after the existing report
             ' text.
-            Using sw As System.IO.StreamWriter = System.IO.File.AppendText(pCUEFileName)
-                If System.IO.File.Exists(pCUEFileName) Then
+            Using sw As System.IO.StreamWriter = System.IO.File.AppendText(pDRFileName)
+                If System.IO.File.Exists(pDRFileName) Then
                     sw.Write("--------------------------------------------------------------------------------")
                     sw.Write(System.Environment.NewLine)
                     sw.Write(System.Environment.NewLine)
@@ -42,7 +42,7 @@ Partial Public Class frmChannelVolume
             End Using
         Catch ex As Exception
             ' Write failures are reported with the file name and are not rethrown.
-            XtraMessageBox.Show("Error in WriteFooterToDRFile: " & pCUEFileName & vbNewLine & ex.Message)
+            XtraMessageBox.Show("Error in WriteFooterToDRFile: " & pDRFileName & vbNewLine & ex.Message)
         End Try
     End Sub
 
