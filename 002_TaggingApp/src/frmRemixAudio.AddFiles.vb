@@ -199,7 +199,7 @@ Partial Public Class frmRemixAudio
 
     Private Sub ImportFolderFiles(pDirectory As DirectoryInfo, Optional pSuppressNoMediaFilesMessage As Boolean = False)
 
-        Dim IB As Integer = 0
+        Dim lFilesListed As Integer = 0
         Dim pLines As New List(Of String)
         Dim lExt As String = ""
         Dim lArtistName As String = ""
@@ -258,7 +258,7 @@ Partial Public Class frmRemixAudio
                                                 lAlbumName, lTitle, lAlbumArtist, lYear, lComments, lGenre,
                                                 lSamplingRate, lNoOfChannels, lChannelLayout)
 
-                            IB += 1
+                            lFilesListed += 1
 
                         End If
                     Else
@@ -269,7 +269,7 @@ Partial Public Class frmRemixAudio
                                                 lAlbumName, lTitle, lAlbumArtist, lYear, lComments, lGenre,
                                                 lSamplingRate, lNoOfChannels, lChannelLayout)
 
-                            IB += 1
+                            lFilesListed += 1
                         ElseIf _DoRemixSpecial And (lNoOfChannels = "4" Or lNoOfChannels = "5" Or lNoOfChannels = "6") Then
                             lArtistName = GetArtistName(lFile.FullName, lAlbumName, lTitle, lAlbumArtist, lYear, lComments, lGenre)
 
@@ -277,7 +277,7 @@ Partial Public Class frmRemixAudio
                                                 lAlbumName, lTitle, lAlbumArtist, lYear, lComments, lGenre,
                                                 lSamplingRate, lNoOfChannels, lChannelLayout)
 
-                            IB += 1
+                            lFilesListed += 1
                         ElseIf _RemixMCHtoStereo And (lNoOfChannels = "4" Or lNoOfChannels = "5" Or lNoOfChannels = "6" Or lNoOfChannels = "8") Then
                             lArtistName = GetArtistName(lFile.FullName, lAlbumName, lTitle, lAlbumArtist, lYear, lComments, lGenre)
 
@@ -285,7 +285,7 @@ Partial Public Class frmRemixAudio
                                                 lAlbumName, lTitle, lAlbumArtist, lYear, lComments, lGenre,
                                                 lSamplingRate, lNoOfChannels, lChannelLayout)
 
-                            IB += 1
+                            lFilesListed += 1
 
                         ElseIf _5pt1RearsToSLSR And lNoOfChannels = "6" And lChannelLayout <> "L R C LFE Ls Rs" Or
                                 _5pt1SidesToBLBR And lNoOfChannels = "6" And lChannelLayout <> "L R C LFE Lb Rb" Then
@@ -298,7 +298,7 @@ Partial Public Class frmRemixAudio
                                                 lAlbumName, lTitle, lAlbumArtist, lYear, lComments, lGenre,
                                                 lSamplingRate, lNoOfChannels, lChannelLayout)
 
-                            IB += 1
+                            lFilesListed += 1
 
                         ElseIf Not _5pt1RearsToSLSR And Not _5pt1SidesToBLBR AndAlso
                             _NO_OF_SOURCE_CHANNELS_TO_FIND = lNoOfChannels Then
@@ -309,7 +309,7 @@ Partial Public Class frmRemixAudio
                                                 lAlbumName, lTitle, lAlbumArtist, lYear, lComments, lGenre,
                                                 lSamplingRate, lNoOfChannels, lChannelLayout)
 
-                            IB += 1
+                            lFilesListed += 1
 
                         End If
                     End If
@@ -318,7 +318,7 @@ Partial Public Class frmRemixAudio
 
             ' A folder is recorded only if at least one file from it was listed. The first
             ' LastWriteTime seen for a folder is kept.
-            If IB > 0 AndAlso Not _FoldersProcessed.ContainsKey(pDirectory.FullName) Then
+            If lFilesListed > 0 AndAlso Not _FoldersProcessed.ContainsKey(pDirectory.FullName) Then
                 _FoldersProcessed.Add(pDirectory.FullName, pDirectory.LastWriteTime)
             End If
 
@@ -330,7 +330,7 @@ Partial Public Class frmRemixAudio
             Application.DoEvents()
 
             ' Tree walks pass True so that an unmatched subfolder does not raise a message box.
-            If IB = 0 And Not pSuppressNoMediaFilesMessage Then XtraMessageBox.Show("Folder does Not contain any supported media files or " & vbCrLf &
+            If lFilesListed = 0 And Not pSuppressNoMediaFilesMessage Then XtraMessageBox.Show("Folder does Not contain any supported media files or " & vbCrLf &
                                    "contain correct number of channels for selected Remix Option")
 
         Catch ex As Exception
