@@ -336,7 +336,7 @@ Partial Public Class frmChannelVolume
 				End If
 
 				'#######
-				Dim completedTasks As Integer = 1 ' Counter for completed tasks
+				Dim controlNumber As Integer = 1 ' Position (from 1) of the control in mVolumeControls
 				Dim ListOfTasks As New List(Of Task)
 
 				Dim throttler As New SemaphoreSlim(maxProcesses)
@@ -344,7 +344,7 @@ Partial Public Class frmChannelVolume
 				For Each vChan In Me.mVolumeControls
 
 					'control the number of triggered processes (only the newly added file controls are processed)
-					If completedTasks > FileCount Then
+					If controlNumber > FileCount Then
 						Await throttler.WaitAsync()
 
 						ListOfTasks.Add(Task.Run(Async Sub()
@@ -365,7 +365,7 @@ Partial Public Class frmChannelVolume
 					End If
 
 
-					completedTasks = completedTasks + 1
+					controlNumber = controlNumber + 1
 
 				Next
 
