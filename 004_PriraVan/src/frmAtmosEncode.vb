@@ -75,7 +75,7 @@ Partial Public Class frmAtmosEncode
     ''' These settings fields are only declared here, so until assigned the strings are Nothing, the
     ''' Booleans False and _NoOfProcesses 0; readers must cope with those defaults.
     ''' </summary>
-    Dim _NoOfProcesses As Integer ' the other settings fields are declared in frmAtmosEncode.2.vb
+    Dim _NoOfProcesses As Integer ' the other settings fields are declared in frmAtmosEncode.Startup.vb
 
     Private _drmEncoderJobQueue As frmEncoderQueue
     Private _frmEncoderJobQueue As frmProcessQueue
