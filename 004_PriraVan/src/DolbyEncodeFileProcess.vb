@@ -399,9 +399,9 @@ Public Class DolbyEncodeFileProcess
 
                 ' LongRunning gives the blocking WaitForExit inside RunDEE its own thread rather
                 ' than holding a thread-pool thread.
-                Dim lvDewnThread As New Task(Sub() RunDEE(lvArguments), TaskCreationOptions.LongRunning)
-                lvDewnThread.Start()
-                Await lvDewnThread
+                Dim lvTask As New Task(Sub() RunDEE(lvArguments), TaskCreationOptions.LongRunning)
+                lvTask.Start()
+                Await lvTask
                 Await Task.Delay(50)
 
                 DeleteTempFile(_EncodeOuputFolder, _OutputFilePrefix & ".mlp.log")
@@ -585,9 +585,9 @@ Public Class DolbyEncodeFileProcess
             lvArguments = "-i """ & pInputFile & """ -c:a:0 copy """ & pOutputMKVfilename & """"
         End If
 
-        Dim lvDewnThread As New Task(Sub() RunFFmpeg(lvArguments), TaskCreationOptions.LongRunning)
-        lvDewnThread.Start()
-        Await lvDewnThread
+        Dim lvTask As New Task(Sub() RunFFmpeg(lvArguments), TaskCreationOptions.LongRunning)
+        lvTask.Start()
+        Await lvTask
 
         If Not File.Exists(pOutputMKVfilename) Then
             RaiseEvent ProcessError("Error creating Output file in 'ConvertToMKVAsync': " & pOutputMKVfilename)
@@ -601,15 +601,15 @@ Public Class DolbyEncodeFileProcess
         Dim lvArguments As String
         If pUseMp4Box Then
             lvArguments = "-add """ & _InputFileName & "#audio"" -new """ & pOutputMP4filename & """"
-            Dim lvDewnThread As New Task(Sub() RunMP4box(lvArguments), TaskCreationOptions.LongRunning)
-            lvDewnThread.Start()
-            Await lvDewnThread
+            Dim lvTask As New Task(Sub() RunMP4box(lvArguments), TaskCreationOptions.LongRunning)
+            lvTask.Start()
+            Await lvTask
         Else
             ' "-strict -2" lets ffmpeg write streams it marks as experimental.
             lvArguments = "-i """ & pInputFile & """ -map 0:a -codec copy -strict -2 """ & pOutputMP4filename & """"
-            Dim lvDewnThread1 As New Task(Sub() RunFFmpeg(lvArguments), TaskCreationOptions.LongRunning)
-            lvDewnThread1.Start()
-            Await lvDewnThread1
+            Dim lvTask As New Task(Sub() RunFFmpeg(lvArguments), TaskCreationOptions.LongRunning)
+            lvTask.Start()
+            Await lvTask
         End If
 
         ' Failure is reported only through ProcessError; the function returns True either way.
@@ -623,9 +623,9 @@ Public Class DolbyEncodeFileProcess
 
     Private Async Function ConvertToEAC3Async(pInputFile As String, pOutputEAC3filename As String) As Task(Of Boolean)
 
-        Dim lvDewnThread1 As New Task(Sub() RunFFmpeg("-y -i """ & pInputFile & """ -map 0:a:0 -acodec copy -vn """ & pOutputEAC3filename & """"), TaskCreationOptions.LongRunning)
-        lvDewnThread1.Start()
-        Await lvDewnThread1
+        Dim lvTask As New Task(Sub() RunFFmpeg("-y -i """ & pInputFile & """ -map 0:a:0 -acodec copy -vn """ & pOutputEAC3filename & """"), TaskCreationOptions.LongRunning)
+        lvTask.Start()
+        Await lvTask
         Return True
 
     End Function

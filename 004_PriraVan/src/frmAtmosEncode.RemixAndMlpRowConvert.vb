@@ -25,9 +25,9 @@ Partial Public Class frmAtmosEncode
         Else
             rtArgs = "-i """ & pInputFileName & """ -acodec pcm_s24le -af """ & panPan & """ """ & outputFile & """"
         End If
-        Dim ldUtsTask As Task = New Task(Sub() RunFFmpeg(rtArgs), TaskCreationOptions.LongRunning)
-        ldUtsTask.Start()
-        Await ldUtsTask
+        Dim lTask As Task = New Task(Sub() RunFFmpeg(rtArgs), TaskCreationOptions.LongRunning)
+        lTask.Start()
+        Await lTask
         ' Success is judged only by the output file existing, not by the converter's exit status.
         If File.Exists(outputFile) Then
             Return outputFile
@@ -50,9 +50,9 @@ Partial Public Class frmAtmosEncode
         Me.Label1.Text = "Processing file: " & i & " of " & pOfTotal
         ' Lets the label repaint before the long conversion starts.
         Application.DoEvents()
-        Dim ldUtsTask As Task = New Task(Sub() ConvertFileProcess(FolderName, FileName, False), TaskCreationOptions.LongRunning)
-        ldUtsTask.Start()
-        Await ldUtsTask
+        Dim lTask As Task = New Task(Sub() ConvertFileProcess(FolderName, FileName, False), TaskCreationOptions.LongRunning)
+        lTask.Start()
+        Await lTask
 
         Return 1
     End Function
