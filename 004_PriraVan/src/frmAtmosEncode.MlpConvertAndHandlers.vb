@@ -223,12 +223,12 @@ Partial Public Class frmAtmosEncode
 
     ''' <summary>
     ''' TrueHD uses the optimise toggle and no bitrate list. Blu-ray Digital Plus offers 1152 to
-    ''' 1664, and Online offers the 640 to 1024 values held in TureHDRates. Any other text leaves
+    ''' 1664, and Online offers the 640 to 1024 values held in DDPOnlineRates. Any other text leaves
     ''' the controls as they were.
     ''' </summary>
     Private Sub cboFormat_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboFormat.SelectedIndexChanged
 
-        Dim TureHDRates As New List(Of Integer) From {
+        Dim DDPOnlineRates As New List(Of Integer) From {
             640,
             768,
             1024
@@ -267,7 +267,7 @@ Partial Public Class frmAtmosEncode
                 cboBitRate.Enabled = True
                 cboBitRate.Text = ""
                 cboBitRate.Properties.Items.Clear()
-                For Each iRate In TureHDRates
+                For Each iRate In DDPOnlineRates
                     cboBitRate.Properties.Items.Add(iRate.ToString())
                 Next
         End Select
