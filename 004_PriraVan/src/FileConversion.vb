@@ -19,7 +19,7 @@ Public ChannelConfigID As Integer
 Public TruehdDecPresentation As Integer
 Public DialNorm As String
 Public CreateMCHInterleavedOutput As Boolean = True
-Public RearChannelsBeforeRears As Boolean = False
+Public RearChannelsBeforeSides As Boolean = False
 Public SplitMKVIntoChapterFiles As Boolean = False
 Public ApplyAutoGain As Boolean = False
 Public TargetPeakGain As Decimal = -1

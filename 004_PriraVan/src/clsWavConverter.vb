@@ -19,7 +19,7 @@ Public Class clsWavConverter
     Dim _ApplyAutoGain As Boolean = False
     Dim _AutolGainTarget As Decimal = 0
     Dim _FileMaxPeak As Decimal
-    Dim _RearChannelsBeforeRears As Boolean = False
+    Dim _RearChannelsBeforeSides As Boolean = False
 
     Dim _SplitMKVIntoChapterFiles As Boolean = False
 
@@ -54,9 +54,9 @@ Public Class clsWavConverter
         End Set
     End Property
 
-    Public WriteOnly Property RearChannelsBeforeRears As Boolean
+    Public WriteOnly Property RearChannelsBeforeSides As Boolean
         Set(value As Boolean)
-            _RearChannelsBeforeRears = value
+            _RearChannelsBeforeSides = value
         End Set
     End Property
 
@@ -211,7 +211,7 @@ Public Class clsWavConverter
                 ChannelList = New List(Of String) From {"FL", "FR", "FC", "LFE", "BL", "BR"}
             Case "7.1"
                 ' With the swap, the BL/BR files are numbered before SL/SR.
-                If Not _RearChannelsBeforeRears Then
+                If Not _RearChannelsBeforeSides Then
                     ChannelList = New List(Of String) From {"FL", "FR", "FC", "LFE", "SL", "SR", "BL", "BR"}
                 Else
                     ChannelList = New List(Of String) From {"FL", "FR", "FC", "LFE", "BL", "BR", "SL", "SR"}
@@ -221,25 +221,25 @@ Public Class clsWavConverter
             Case "5.1.4"
                 ChannelList = New List(Of String) From {"FL", "FR", "FC", "LFE", "BL", "BR", "TFL", "TFR", "TBL", "TBR"}
             Case "7.1.2"
-                If Not _RearChannelsBeforeRears Then
+                If Not _RearChannelsBeforeSides Then
                     ChannelList = New List(Of String) From {"FL", "FR", "FC", "LFE", "SL", "SR", "BL", "BR", "TBL", "TBR"}
                 Else
                     ChannelList = New List(Of String) From {"FL", "FR", "FC", "LFE", "BL", "BR", "SL", "SR", "TBL", "TBR"}
                 End If
             Case "7.1.4"
-                If Not _RearChannelsBeforeRears Then
+                If Not _RearChannelsBeforeSides Then
                     ChannelList = New List(Of String) From {"FL", "FR", "FC", "LFE", "SL", "SR", "BL", "BR", "TFL", "TFR", "TBL", "TBR"}
                 Else
                     ChannelList = New List(Of String) From {"FL", "FR", "FC", "LFE", "BL", "BR", "SL", "SR", "TFL", "TFR", "TBL", "TBR"}
                 End If
             Case "9.1.4"
-                If Not _RearChannelsBeforeRears Then
+                If Not _RearChannelsBeforeSides Then
                     ChannelList = New List(Of String) From {"FL", "FR", "FC", "LFE", "SL", "SR", "BL", "BR", "WL", "WR", "TFL", "TFR", "TBL", "TBR"}
                 Else
                     ChannelList = New List(Of String) From {"FL", "FR", "FC", "LFE", "BL", "BR", "SL", "SR", "WL", "WR", "TFL", "TFR", "TBL", "TBR"}
                 End If
             Case "9.1.6"
-                If Not _RearChannelsBeforeRears Then
+                If Not _RearChannelsBeforeSides Then
                     ChannelList = New List(Of String) From {"FL", "FR", "FC", "LFE", "SL", "SR", "BL", "BR", "WL", "WR", "TFL", "TFR", "TCL", "TCR", "TBL", "TBR"}
                 Else
                     ChannelList = New List(Of String) From {"FL", "FR", "FC", "LFE", "BL", "BR", "SL", "SR", "WL", "WR", "TFL", "TFR", "TCL", "TCR", "TBL", "TBR"}
@@ -499,7 +499,7 @@ Public Class clsWavConverter
             For i As Integer = 0 To NumberOfChannels - 1
                 ChannelMap = ChannelMap & "|c" & i & "=c" & i
             Next
-            If _RearChannelsBeforeRears Then
+            If _RearChannelsBeforeSides Then
                 ChannelMap = ChannelMap.Replace("c4=c4|c5=c5|c6=c6|c7=c7", "c4=c6|c5=c7|c6=c4|c7=c5")
             End If
             ChannelMap = "pan=16c" & ChannelMap
@@ -510,7 +510,7 @@ Public Class clsWavConverter
             For i As Integer = 0 To NumberOfChannels - 1
                 ChannelMap = ChannelMap & "|" & i
             Next
-            If _RearChannelsBeforeRears AndAlso Not pChannelLayout.StartsWith("5.1") Then
+            If _RearChannelsBeforeSides AndAlso Not pChannelLayout.StartsWith("5.1") Then
                 ChannelMap = ChannelMap.Replace("4|5|6|7", "6|7|4|5")
             End If
             ' The loop adds a leading "|", so "channelmap=|0|1" is turned into "channelmap=0|1".

@@ -30,7 +30,7 @@ Public Class frmAtmosDecode
     Private _TruehdDecPresentation As Integer = 16
     Private _CreateMCHInterleavedOutput As Boolean = True
     Private _ChannelGain As Decimal = 0.0
-    Private _RearChannelsBeforeRears As Boolean = False
+    Private _RearChannelsBeforeSides As Boolean = False
     Private _SplitMKVIntoChapterFiles As Boolean = False
     Private _AutoCalculateGainToApply As Boolean
     Private _AutoGainToApply As Decimal = 0
@@ -330,9 +330,9 @@ Public Class frmAtmosDecode
 
     Private Sub chkSidesChannelsBeforeRears_CheckedChanged(sender As Object, e As EventArgs) Handles chkRearChannelsBeforeSides.CheckedChanged
         If chkRearChannelsBeforeSides.Checked Then
-            _RearChannelsBeforeRears = True
+            _RearChannelsBeforeSides = True
         Else
-            _RearChannelsBeforeRears = False
+            _RearChannelsBeforeSides = False
         End If
     End Sub
 
@@ -892,7 +892,7 @@ Public Class frmAtmosDecode
 
         ' Reset on every run. Only the 7.x and 9.x layouts below copy the checkbox into it, so
         ' other layouts always decode with the default order.
-        _RearChannelsBeforeRears = False
+        _RearChannelsBeforeSides = False
         _CurrentDecodeSessionMaxVolume = -100
 
         Dim mOkToDecode As Boolean = True
@@ -917,20 +917,20 @@ Public Class frmAtmosDecode
             Case "7.1.2"
                 _ChannelConfigID = 15
                 If _TruehdDecPresentation <> 16 Then mOkToDecode = False
-                _RearChannelsBeforeRears = chkRearChannelsBeforeSides.Checked
+                _RearChannelsBeforeSides = chkRearChannelsBeforeSides.Checked
             Case "7.1.4"
                 _ChannelConfigID = 16
                 If _TruehdDecPresentation <> 16 Then mOkToDecode = False
-                _RearChannelsBeforeRears = chkRearChannelsBeforeSides.Checked
+                _RearChannelsBeforeSides = chkRearChannelsBeforeSides.Checked
             Case "9.1.4"
                 _ChannelConfigID = 19
                 If _TruehdDecPresentation <> 16 Then mOkToDecode = False
-                _RearChannelsBeforeRears = chkRearChannelsBeforeSides.Checked
+                _RearChannelsBeforeSides = chkRearChannelsBeforeSides.Checked
 
             Case "9.1.6"
                 _ChannelConfigID = 20
                 If _TruehdDecPresentation <> 16 Then mOkToDecode = False
-                _RearChannelsBeforeRears = chkRearChannelsBeforeSides.Checked
+                _RearChannelsBeforeSides = chkRearChannelsBeforeSides.Checked
 
         End Select
         If GridView1.RowCount = 0 Then
@@ -1001,7 +1001,7 @@ Public Class frmAtmosDecode
                         .DialNorm = "",
                         .ChannelGain = _ChannelGain,
                         .CreateMCHInterleavedOutput = chkOutputMCH.Checked,
-                        .RearChannelsBeforeRears = chkRearChannelsBeforeSides.Checked,
+                        .RearChannelsBeforeSides = chkRearChannelsBeforeSides.Checked,
                         .TargetPeakGain = _TargetPeakGain,
                         .TruehdDecPresentation = _TruehdDecPresentation,
                         .SplitMKVIntoChapterFiles = chkSplitMKV.Checked
@@ -1176,7 +1176,7 @@ Public Class frmAtmosDecode
                 .AutolGainTarget = _AutoGainToApply,
                 .FileMaxPeak = GetDecimal(pRow.Item("MaxPeak")),
                 .FixedChannelGain = spinChannelGain.Value,
-                .RearChannelsBeforeRears = _RearChannelsBeforeRears,
+                .RearChannelsBeforeSides = _RearChannelsBeforeSides,
                 .SplitMKVIntoChapterFiles = _SplitMKVIntoChapterFiles
             }
 
