@@ -39,18 +39,18 @@ Partial Public Class frmAtmosEncode
 #End Region
 
     Private Async Function ConvetrMLPFileAsync(ByVal i As Integer, ByVal pRow As DataRow, ByVal pOfTotal As Integer) As Task(Of Integer)
-        Dim FolderName As String = ""
-        Dim FileName As String = ""
+        Dim lFullFilename As String = ""
+        Dim lFolder As String = ""
         If pRow IsNot Nothing Then
             Dim row As DataRow = pRow
-            FolderName = Path.Combine(CStr(row.Item("Folder")), CStr(row.Item("FileName")))
-            FileName = CStr(row.Item("Folder"))
+            lFullFilename = Path.Combine(CStr(row.Item("Folder")), CStr(row.Item("FileName")))
+            lFolder = CStr(row.Item("Folder"))
             row = Nothing
         End If
         Me.Label1.Text = "Processing file: " & i & " of " & pOfTotal
         ' Lets the label repaint before the long conversion starts.
         Application.DoEvents()
-        Dim lTask As Task = New Task(Sub() ConvertFileProcess(FolderName, FileName, False), TaskCreationOptions.LongRunning)
+        Dim lTask As Task = New Task(Sub() ConvertFileProcess(lFullFilename, lFolder, False), TaskCreationOptions.LongRunning)
         lTask.Start()
         Await lTask
 
