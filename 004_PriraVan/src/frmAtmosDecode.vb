@@ -256,8 +256,8 @@ Public Class frmAtmosDecode
                 XtraAddFilesDialog.Multiselect = False
                 XtraAddFilesDialog.Filter = "drp.exe|drp.exe"
                 If XtraAddFilesDialog.ShowDialog(Me) = System.Windows.Forms.DialogResult.OK Then
-                    Dim aa As New IO.FileInfo(XtraAddFilesDialog.FileName)
-                    gDolbyRefPlayerFolder = aa.Directory.FullName
+                    Dim mSelectedFile As New IO.FileInfo(XtraAddFilesDialog.FileName)
+                    gDolbyRefPlayerFolder = mSelectedFile.Directory.FullName
 
                     'check to see if it is DRP and not Dolby Digital Encoder 
                     If IsThereAGstlaunchExeFileInDeeFolder(gDolbyRefPlayerFolder) = False Then
@@ -412,16 +412,16 @@ Public Class frmAtmosDecode
                     If XtraOpenMKVFile.FileNames.Count > 1 Then
                         For i = 0 To XtraOpenMKVFile.FileNames.Count - 1
                             If i = 0 Then
-                                Dim aa As New System.IO.FileInfo(XtraOpenMKVFile.FileNames(0))
-                                _LastFolderSelected = aa.DirectoryName
+                                Dim mSelectedFile As New System.IO.FileInfo(XtraOpenMKVFile.FileNames(0))
+                                _LastFolderSelected = mSelectedFile.DirectoryName
                             End If
                             ProcessInputFile(XtraOpenMKVFile.FileNames(i))
                         Next
                         ConfigManager.Write("LastDecodeFolder", _LastFolderSelected)
                         ConfigManager.Persist()
                     ElseIf XtraOpenMKVFile.FileName <> "" Then
-                        Dim aa As New System.IO.FileInfo(XtraOpenMKVFile.FileName)
-                        _LastFolderSelected = aa.DirectoryName
+                        Dim mSelectedFile As New System.IO.FileInfo(XtraOpenMKVFile.FileName)
+                        _LastFolderSelected = mSelectedFile.DirectoryName
                         ProcessInputFile(XtraOpenMKVFile.FileName)
                         ConfigManager.Write("LastDecodeFolder", _LastFolderSelected)
                         ConfigManager.Persist()
@@ -780,27 +780,27 @@ Public Class frmAtmosDecode
     Private Sub OnErrorReceived(sender As Object, e As DataReceivedEventArgs)
         If Not e.Data Is Nothing Then
 
-            Dim ss As String
+            Dim mLine As String
             Try
-                ss = e.Data.Trim
+                mLine = e.Data.Trim
             Catch ex As Exception
                 Exit Sub
             End Try
             Try
-                If Not ss.EndsWith(" %)") Then
-                    If ss.Contains("Peak level dB: ") Then
-                        Dim a() As String = ss.Split(":")
+                If Not mLine.EndsWith(" %)") Then
+                    If mLine.Contains("Peak level dB: ") Then
+                        Dim a() As String = mLine.Split(":")
                         _CurrentFileMaxVolume = GetSingle(a(1).Trim)
-                    ElseIf ss.StartsWith("Frames") Then
+                    ElseIf mLine.StartsWith("Frames") Then
                         Me.lblProgress.Invoke(Sub()
                                                   ' The line is cut after its first "]". If there is
                                                   ' no "]", IndexOf returns -1 and the label is set to
                                                   ' an empty string.
-                                                  Me.lblProgress.Text = ss.Substring(0, ss.IndexOf("]") + 1)
+                                                  Me.lblProgress.Text = mLine.Substring(0, mLine.IndexOf("]") + 1)
                                               End Sub)
-                    ElseIf ss.StartsWith("Source") Then
+                    ElseIf mLine.StartsWith("Source") Then
                         Me.lblProgress.Invoke(Sub()
-                                                  Me.lblProgress.Text = ss
+                                                  Me.lblProgress.Text = mLine
                                               End Sub)
 
                     End If
@@ -815,16 +815,16 @@ Public Class frmAtmosDecode
         Dim pc As Single = 0.0
 
         If Not e.Data Is Nothing Then
-            Dim ss As String
+            Dim mLine As String
             Try
-                ss = e.Data.Trim
+                mLine = e.Data.Trim
             Catch ex As Exception
                 Exit Sub
             End Try
 
             Try
-                If ss.EndsWith(" %)") Then
-                    Dim mXX = ss.Substring((ss.LastIndexOf("(")), ss.Length - 2)
+                If mLine.EndsWith(" %)") Then
+                    Dim mXX = mLine.Substring((mLine.LastIndexOf("(")), mLine.Length - 2)
                     pc = CType(mXX.Trim, Single)
                     Me.ProgressBar1.Invoke(Sub()
                                                Me.ProgressBar1.EditValue = pc
@@ -981,7 +981,7 @@ Public Class frmAtmosDecode
                     If mFileName.ToLower.EndsWith(".mkv") Then
                         mAudioTrackNo = mAudioTrackNo + GetInt(row.Item("VideoCount"))
                     End If
-                    Dim bb As New FileDecodeSettings With {
+                    Dim mFileDecodeSettings As New FileDecodeSettings With {
                          .FileName = mFileName,
                          .FolderName = mPrevFolder,
                          .AtmosStreamNo = mAudioTrackNo,
@@ -990,7 +990,7 @@ Public Class frmAtmosDecode
                          .DialNorm = GetString(row.Item("DialNorm")),
                          .TruehdDecPresentation = _TruehdDecPresentation
                         }
-                    _DolbyDeccodeBatchController.AddFileDecodeSettings(bb)
+                    _DolbyDeccodeBatchController.AddFileDecodeSettings(mFileDecodeSettings)
 
                 Next
 
