@@ -23,17 +23,17 @@ Friend Class clsAtmosHelperConfigUpdate
             ' EnumerateFiles already throws for a missing folder, so the query is made inside the Try.
             Dim fi As IEnumerable(Of FileInfo) = From file As FileInfo In di.EnumerateFiles("PriraVan1.config", SearchOption.AllDirectories) Order By file.LastWriteTime Descending        'config files, most recent first
 
-            Dim aux As Integer = 1
+            Dim lPosition As Integer = 1
             For Each file In fi
                 ' Only the entry at position 2 is copied, and any older ones are ignored. With a
                 ' single match, nothing is copied.
-                If aux = 2 Then 'take the 2nd config file from the list, as settings in the highest one may be at the default (blank) values.
+                If lPosition = 2 Then 'take the 2nd config file from the list, as settings in the highest one may be at the default (blank) values.
                     ' Overwrite is True, so an existing settings file in the new folder is
                     ' replaced.
                     file.CopyTo(Path.Combine(gAppDataPath, "AtmosHelper9Settings.xml"), True)
                     UpgradeIsolatedStorageConfig = True
                 End If
-                aux = aux + 1
+                lPosition = lPosition + 1
             Next
         Catch ex As Exception
 
