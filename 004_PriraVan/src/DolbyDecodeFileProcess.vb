@@ -225,8 +225,7 @@ Public Class DolbyDecodeFileProcess
             End If
 
             ' Convert the value to Decimal using the en-US culture
-            Dim decimalValue As Decimal = CDec(Convert.ChangeType(value, GetType(Decimal), New CultureInfo("en-US")))
-            Return decimalValue
+            Return CDec(Convert.ChangeType(value, GetType(Decimal), New CultureInfo("en-US")))
         Catch ex As Exception
             Return Nothing
         End Try

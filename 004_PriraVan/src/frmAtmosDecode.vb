@@ -789,8 +789,7 @@ Public Class frmAtmosDecode
             Try
                 If Not mLine.EndsWith(" %)") Then
                     If mLine.Contains("Peak level dB: ") Then
-                        Dim a() As String = mLine.Split(":")
-                        _CurrentFileMaxVolume = GetSingle(a(1).Trim)
+                        _CurrentFileMaxVolume = GetSingle(mLine.Split(":")(1).Trim)
                     ElseIf mLine.StartsWith("Frames") Then
                         Me.lblProgress.Invoke(Sub()
                                                   ' The line is cut after its first "]". If there is
@@ -824,8 +823,7 @@ Public Class frmAtmosDecode
 
             Try
                 If mLine.EndsWith(" %)") Then
-                    Dim mXX = mLine.Substring((mLine.LastIndexOf("(")), mLine.Length - 2)
-                    pc = CType(mXX.Trim, Single)
+                    pc = CType(mLine.Substring((mLine.LastIndexOf("(")), mLine.Length - 2).Trim, Single)
                     Me.ProgressBar1.Invoke(Sub()
                                                Me.ProgressBar1.EditValue = pc
                                            End Sub)
@@ -1151,8 +1149,7 @@ Public Class frmAtmosDecode
         End If
 
         Dim mAtmosFileDecoder As New clsAtmosFileDecoder
-        Dim mResult As Decimal = Await mAtmosFileDecoder.GetMaxPeakVolumeAsync(mFileName)
-        Return mResult
+        Return Await mAtmosFileDecoder.GetMaxPeakVolumeAsync(mFileName)
     End Function
     Private Async Function CreateFinalWavFileAsync(i As Integer, pRow As DataRow, pOfTotal As Integer) As Task(Of String)
         Dim mFileName As String = ""

@@ -544,13 +544,9 @@ Partial Public Class frmAtmosEncode
 
     Private Function ReplaceChars(pInputFileName As String) As String
         'converts some of the invalid file name characters to underscores to avoid issues with File operations
-        Dim lUpdatedFileName As String
-
         ' ". " is replaced before single spaces, so "Track 1. Intro: 50%" becomes
         ' "Track_1_Intro_50" rather than containing "._".
-        lUpdatedFileName = pInputFileName.Replace(". ", "_").Replace(" ", "_").Replace("%", "").Replace(":", "")
-
-        Return lUpdatedFileName
+        Return pInputFileName.Replace(". ", "_").Replace(" ", "_").Replace("%", "").Replace(":", "")
 
     End Function
 

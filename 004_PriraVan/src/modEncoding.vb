@@ -103,15 +103,11 @@ Module modEncoding
             Dim lTimeSplit = pTimeString.Replace(".", ":").Split(":")
             If UBound(lTimeSplit) = 2 Then
                 ' hh:mm:ss
-                Dim lHours As String = lTimeSplit(0)
-                Dim lMinutes As String = lTimeSplit(1)
-                Dim lSeconds As String = lTimeSplit(2)
-                Return "00:" & lTimeSplit(0) & ":" & lTimeSplit(1) & ":" & lSeconds.Substring(0, 2)
+                Return "00:" & lTimeSplit(0) & ":" & lTimeSplit(1) & ":" & lTimeSplit(2).Substring(0, 2)
 
             ElseIf UBound(lTimeSplit) = 3 Then
                 ' hh:mm:ss:FF
-                Dim lFrames As String = lTimeSplit(3)
-                Return lTimeSplit(0) & ":" & lTimeSplit(1) & ":" & lTimeSplit(2) & ":" & lFrames.Substring(0, 2)
+                Return lTimeSplit(0) & ":" & lTimeSplit(1) & ":" & lTimeSplit(2) & ":" & lTimeSplit(3).Substring(0, 2)
             End If
         Catch ex As Exception
             ' A last field shorter than two characters, or a Nothing input, lands here. Any other

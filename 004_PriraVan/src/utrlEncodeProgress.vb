@@ -199,9 +199,8 @@ Public Class utrlEncodeProgress
         Try
 
             Dim Program As String = System.IO.Path.Combine(AppContext.BaseDirectory, "ffmpeg.exe")
-            Dim Program2 As String = Program
 
-            Dim psi As New ProcessStartInfo(Program2, pArguments)
+            Dim psi As New ProcessStartInfo(Program, pArguments)
 
             psi.CreateNoWindow = True
             psi.UseShellExecute = False
@@ -228,9 +227,8 @@ Public Class utrlEncodeProgress
         Try
 
             Dim Program As String = System.IO.Path.Combine(AppContext.BaseDirectory, "MP4Box.exe")
-            Dim Program2 As String = Program
 
-            Dim psi As New ProcessStartInfo(Program2, pArguments)
+            Dim psi As New ProcessStartInfo(Program, pArguments)
 
             psi.CreateNoWindow = True
             psi.UseShellExecute = False
