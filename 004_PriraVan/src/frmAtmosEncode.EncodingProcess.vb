@@ -189,7 +189,7 @@ Partial Public Class frmAtmosEncode
                     If String.IsNullOrEmpty(toppedWavPath) Then
                         Throw New IOException("Remix did not return an output file.")
                     End If
-                    lFullFilename = toppedWavPath.ToString
+                    lFullFilename = toppedWavPath
                     Await Task.Delay(100)
                     Me.Label1.Text = lStartLabel
                     Application.DoEvents()

@@ -93,7 +93,7 @@ Partial Public Class frmAtmosEncode
 			.Columns("ADMBWF").OptionsColumn.FixedWidth = True
 
 
-			For Each iColumn As GridColumn In CType(.Columns, IEnumerable)
+			For Each iColumn As GridColumn In .Columns
 
 				' All columns built above are String or Boolean, so every filter here gets the
 				' Excel popup.

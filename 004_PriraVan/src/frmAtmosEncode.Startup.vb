@@ -95,7 +95,7 @@ Partial Public Class frmAtmosEncode
         Try
             ' DeviceDpi divided by the 96 DPI baseline gives the scale, so 144 DPI yields 1.5 and
             ' 96 DPI yields 1.
-            TextScaleFactor = CDbl(GridControl1.DeviceDpi / 96)
+            TextScaleFactor = GridControl1.DeviceDpi / 96
         Catch ex As Exception
             ' If the DPI can't be read, text stays at 100% scale rather than leaving the factor
             ' unset.
