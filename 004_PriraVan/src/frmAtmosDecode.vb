@@ -672,7 +672,7 @@ Public Class frmAtmosDecode
         Try
             If e.Data.GetDataPresent(DataFormats.FileDrop) Then
                 Dim GC As DevExpress.XtraGrid.GridControl = TryCast(sender, DevExpress.XtraGrid.GridControl)
-                Dim hi As GridHitInfo = TryCast(TryCast(GC.MainView, DevExpress.XtraGrid.Views.Grid.GridView).CalcHitInfo(GC.PointToClient(New Point(e.X, e.Y))), GridHitInfo)
+                Dim hi As GridHitInfo = TryCast(GC.MainView, DevExpress.XtraGrid.Views.Grid.GridView).CalcHitInfo(GC.PointToClient(New Point(e.X, e.Y)))
 
                 Dim paths As String() = CType(e.Data.GetData(DataFormats.FileDrop), String())
                 If paths.Count > 0 Then
