@@ -1,6 +1,6 @@
-' Helpers that both programs (TaggingApp and PriraVan) share; each helper adds only its own members here.
+' Helpers that both programs (TaggingApp and PriraVan) share.
 Partial Public Module modUtils
-    ' ---- added for PriraVan (helper "priravan"); written from the callers in 004_PriraVan and 002_TaggingApp ----
+    ' ---- helpers that PriraVan and TaggingApp call ----
 
     ''' <summary>Longest full path name Windows accepts without the long-path prefix.</summary>
     Public Const MAX_PATH As Integer = 260
@@ -88,7 +88,7 @@ Partial Public Module modUtils
         Return pFileName.Replace("<", "").Replace(">", "").Replace(":", "").Replace("/", "").Replace("\", "").Replace("|", "").Replace("?", "").Replace("*", "").Replace("""", "")
     End Function
 
-    ' ---- added for TaggingApp (helper "tagging"); generic helpers that use no program type ----
+    ' ---- helpers that TaggingApp calls; generic, they use no program type ----
 
     ''' <summary>Work folder for conversions under the temp folder; created when missing.</summary>
     Public Function GetConversionTempFolder() As String
@@ -338,7 +338,7 @@ Partial Public Module modUtils
         End Try
         Return ""
     End Function
-    ' ---- end of TaggingApp's additions ----
+    ' ---- end of TaggingApp's helpers ----
 
     ''' <summary>File.Move with the overwrite flag of newer .NET (Mono 6.8 has only the two-argument File.Move).</summary>
     Public Sub FileMove(ByVal pSourceFileName As String, ByVal pDestFileName As String, ByVal pOverwrite As Boolean)
