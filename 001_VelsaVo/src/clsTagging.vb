@@ -155,7 +155,7 @@ Public Class clsTagging
       If Not pPict Is Nothing Then
         Dim binData As Byte() = pPict.Data.Data
         Using mStream As New System.IO.MemoryStream
-          mStream.Write(binData, 0, Convert.ToInt32(binData.Length))
+          mStream.Write(binData, 0, binData.Length)
           mStream.Position = 0
           Using tmpImg As System.Drawing.Image = System.Drawing.Image.FromStream(mStream)
             mImg = New System.Drawing.Bitmap(tmpImg)
