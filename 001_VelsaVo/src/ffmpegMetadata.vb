@@ -190,8 +190,7 @@ Public Class ffmpegMetadata
     ''' </summary>
     Private Function GetChannelLayoutChannels(channel_layout As String) As String
         If ChannelMappingDict.ContainsKey(channel_layout) Then
-            Dim cl = ChannelMappingDict(channel_layout)
-            Return TranslateChannelNamesToUserDefined(cl.ChannelNames)
+            Return TranslateChannelNamesToUserDefined(ChannelMappingDict(channel_layout).ChannelNames)
         Else
             Return "Unknown Channel map"
         End If

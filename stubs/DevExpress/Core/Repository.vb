@@ -474,8 +474,7 @@ Namespace DevExpress.XtraEditors.Repository
 
         ''' <summary>A copy with the same settings (a new item for another column).</summary>
         Public Function Clone() As RepositoryItemTimeSpanEdit
-            Dim c = DirectCast(MemberwiseClone(), RepositoryItemTimeSpanEdit)
-            Return c
+            Return DirectCast(MemberwiseClone(), RepositoryItemTimeSpanEdit)
         End Function
 
         Public Shadows Property MinValue As TimeSpan?

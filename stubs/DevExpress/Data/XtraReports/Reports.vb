@@ -288,8 +288,7 @@ Namespace DevExpress.XtraReports.UI
             If drv IsNot Nothing Then Return If(drv.Row.Table.Columns.Contains(field), drv(field), Nothing)
             Dim dr = TryCast(row, DataRow)
             If dr IsNot Nothing Then Return If(dr.Table.Columns.Contains(field), dr(field), Nothing)
-            Dim pd = TypeDescriptor.GetProperties(row).Find(field, True)
-            Return pd?.GetValue(row)
+            Return TypeDescriptor.GetProperties(row).Find(field, True)?.GetValue(row)
         End Function
 
         ''' <summary>The value of a field of the row being printed.</summary>
