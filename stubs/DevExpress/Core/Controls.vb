@@ -380,7 +380,7 @@ Namespace DevExpress.XtraEditors
     Public Class CheckButton
         Inherits CheckBox
 
-        Public ReadOnly Property Appearance2 As New AppearanceObject
+        Public ReadOnly Property ButtonAppearance As New AppearanceObject
         Public ReadOnly Property ImageOptions As New SimpleButtonImageOptions
         Public ReadOnly Property AppearancePressed As New AppearanceObject
         Public Property ButtonStyle As BorderStyles
@@ -394,7 +394,7 @@ Namespace DevExpress.XtraEditors
 
         Public Shadows ReadOnly Property Appearance As AppearanceObject
             Get
-                Return Appearance2
+                Return ButtonAppearance
             End Get
         End Property
     End Class
