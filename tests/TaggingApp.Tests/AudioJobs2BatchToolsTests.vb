@@ -1,7 +1,7 @@
 ''' <summary>
-''' Batch Audio Tools (frmMusicAudioBatchLauncher): T17 ReplayGain analysed, written and removed,
-''' T18 cover and disc art checked, T19 album DR reported and DR files made, T20 MusicBrainz IDs
-''' reported, T21 silent channels found; and the rules they rest on (bs1770gain output parsing,
+''' Batch Audio Tools (frmMusicAudioBatchLauncher): ReplayGain analysed, written and removed,
+''' cover and disc art checked, album DR reported and DR files made, MusicBrainz IDs
+''' reported, silent channels found; and the rules they rest on (bs1770gain output parsing,
 ''' silent-channel detection).
 ''' </summary>
 <Collection("AudioJobs2")>

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Extract Audio from MKV (frmConvertMKVtoFLAC): T24 a chaptered MKV split into per-chapter audio
-''' from a chosen stream, T25 whole files converted, T26 output tracks tagged and renamed, T27
+''' Extract Audio from MKV (frmConvertMKVtoFLAC): a chaptered MKV split into per-chapter audio
+''' from a chosen stream, whole files converted, output tracks tagged and renamed,
 ''' ReplayGain added to the output folder; and the chapter-to-track naming rule.
 ''' </summary>
 <Collection("AudioJobs2")>
@@ -37,13 +37,13 @@ Public Class AudioJobs2ExtractTests
             Assert.Equal({"01. Intro.flac", "02. Lamplight.flac", "03. Harbour Song.flac"}, lRows.Select(Function(r) CStr(r("NewName"))).ToArray)
             Assert.Equal("48000 6 5.1 3", Probe(Path.Combine(lFolder, "Output-02.flac")))
 
-            ' T26: the tracks are tagged from the grid and renamed; a new name typed without its
+            ' The tracks are tagged from the grid and renamed; a new name typed without its
             ' extension keeps the file's own.
             lRows(1)("NewName") = "02. Lamplight"
             ClickAndWait(lForm, "btnRename_Click", "Renaming and Tagging Completed")
-            ' T26: a CUE sheet for the renamed tracks.
+            ' A CUE sheet for the renamed tracks.
             ClickAndWait(lForm, "btnSaveCue_Click_1", "Cue file Saved")
-            ' T27: ReplayGain for the output folder.
+            ' ReplayGain for the output folder.
             CallPrivate(lForm, "btnReplayGain_Click", Nothing, EventArgs.Empty)
             PumpUntil(Function() FlacTag(Path.Combine(lFolder, "03. Harbour Song.flac"), "REPLAYGAIN_ALBUM_GAIN") <> "", 60)
             lForm.Close()
@@ -166,7 +166,7 @@ Public Class AudioJobs2ExtractTests
             Dim lRows = DirectCast(GetPrivate(lForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow).ToList
             Assert.Equal({"01. Intro.mka", "02. Lamplight.mka"}, lRows.Select(Function(r) CStr(r("NewName"))).ToArray)
             Assert.Equal("48000 2 stereo 3", Probe(Path.Combine(lFolder, CStr(lRows(1)("Original")))))
-            ' T26: a MusicBrainz lookup (by release ID) tags the rows and enables Get Artwork for the
+            ' A MusicBrainz lookup (by release ID) tags the rows and enables Get Artwork for the
             ' release's group, whose art fanart.tv serves.
             Dialogs("frmMusicBrainzTagging") = Async Sub(f)
                                                    DirectCast(f, frmMusicBrainzTagging).TextAlbum.Text = "87c44b32-368c-417e-9c1e-40882dad3a8a"
@@ -184,7 +184,7 @@ Public Class AudioJobs2ExtractTests
             End Try
             Assert.True(lForm.btnGetArtwork.Enabled, String.Join(" / ", Messages))
             Assert.Equal("20b8c78d-234b-4edc-8c60-9d09ed41144f", GetPrivate(lForm, "_SelectedReleaseID"))
-            ' T26: Matroska tracks are renamed and, with the JRiver option, get JRiver XML tag files.
+            ' Matroska tracks are renamed and, with the JRiver option, get JRiver XML tag files.
             SetPrivate(lForm, "_UseJRiverXMLfiles", True)
             ClickAndWait(lForm, "btnRename_Click", "Renaming and Tagging Completed")
             lForm.Close()

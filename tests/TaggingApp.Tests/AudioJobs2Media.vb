@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Set-up shared by the tests of the audio jobs T12–T27 (Penteo files, folder renaming, batch audio
+''' Set-up shared by the tests of the audio tools (Penteo files, folder renaming, batch audio
 ''' tools, remix, MKV audio extraction): a work folder, settings kept there, media made with ffmpeg
 ''' and mkvmerge, probes, reflection access to the screens' private steps, and message boxes that
 ''' are answered (and remembered) as they open.

@@ -1,6 +1,6 @@
 ''' <summary>
-''' Update Penteo Files (frmCopyPenteoTags): T12 tags copied from the stereo sources to the Penteo
-''' outputs, outputs renamed, cover embedded; T13 a silent centre added to quad outputs; T14 the
+''' Update Penteo Files (frmCopyPenteoTags): tags copied from the stereo sources to the Penteo
+''' outputs, outputs renamed, cover embedded; a silent centre added to quad outputs; the
 ''' stereo inputs deleted afterwards; and the folder rule that holds back a folder whose counts differ.
 ''' </summary>
 <Collection("AudioJobs2")>
@@ -39,12 +39,12 @@ Public Class AudioJobs2PenteoTests
             Assert.Equal("Harbour Lights", FlacTag(lOut, "ALBUM"))
             Assert.Equal("Lanterns", FlacTag(lOut, "ARTIST"))
             Assert.Contains("type: 3 (Cover (front))", Run("metaflac", $"--list --block-type=PICTURE ""{lOut}"""))
-            ' T13: the quad output now carries a silent centre.
+            ' The quad output now carries a silent centre.
             Assert.Equal("48000 5 5.0 2", Probe(lOut))
             Assert.Equal("-inf", ChannelPeaks(lOut)(2))
             Assert.True(File.Exists(Path.Combine(lUneven, "Penteo 01.flac")))
 
-            ' T14: with the delete box ticked the same button deletes the stereo inputs.
+            ' With the delete box ticked the same button deletes the stereo inputs.
             lForm.chkDeleteStereoInputFiles.Checked = True
             ClickAndWait(lForm, "btnConvert_Click", "Completed 1 folders")
             Assert.Equal("Stereo Input files Deleted", lRows(0)("Errors"))
@@ -55,7 +55,7 @@ Public Class AudioJobs2PenteoTests
 
 End Class
 
-''' <summary>T12 cover art: the album-art screen finds fanart.tv covers through MusicBrainz and saves the picked one as folder.jpg.</summary>
+''' <summary>Cover art: the album-art screen finds fanart.tv covers through MusicBrainz and saves the picked one as folder.jpg.</summary>
 <Collection("AudioJobs2")>
 Public Class AudioJobs2AlbumArtTests
 

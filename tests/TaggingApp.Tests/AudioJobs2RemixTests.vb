@@ -1,7 +1,7 @@
 Imports DevExpress.XtraDiagram
 
 ''' <summary>
-''' Remix Channel Layout (frmRemixAudio, frmRemixDef): T22 remixes, T23 special remix + resample +
+''' Remix Channel Layout (frmRemixAudio, frmRemixDef): remixes, special remix + resample +
 ''' re-encode; and the rules they rest on (the pan filter built from the matrix editor's lines,
 ''' the Penteo 4.1 fix's channel order, files the chosen remix does not take).
 ''' </summary>

@@ -1,8 +1,8 @@
 Imports VelsaVo
 
 ''' <summary>
-''' Rename Audio Folders (frmMusicFolderRename): T15 "Artist - Album" folders split into
-''' Artist\Album, T16 Artist\Album folders joined into "Artist - Album"; and the folder-name rule
+''' Rename Audio Folders (frmMusicFolderRename): "Artist - Album" folders split into
+''' Artist\Album, Artist\Album folders joined into "Artist - Album"; and the folder-name rule
 ''' they rest on.
 ''' </summary>
 <Collection("AudioJobs2")>

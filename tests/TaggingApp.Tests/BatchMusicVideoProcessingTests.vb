@@ -1,6 +1,6 @@
 ''' <summary>
-''' Batch Creation Tools (frmBatchMusicVideoProcessing) over a tree of two concert folders: T29 Kodi
-''' NFO files, T30 CUE files from chapters, T31 M3U playlists, T32 JRiver sidecars, T33 scraping
+''' Batch Creation Tools (frmBatchMusicVideoProcessing) over a tree of two concert folders: Kodi
+''' NFO files, CUE files from chapters, M3U playlists, JRiver sidecars, scraping
 ''' each folder; and the rules they rest on (folder names parsed into artist, title and year, play
 ''' times in seconds, a folder without videos).
 ''' </summary>

@@ -1,7 +1,7 @@
 ''' <summary>
-''' Split &amp; Join Media Files (frmBatchSplitAndJoinVideo): T39 batch split of chaptered MKVs (a
-''' file without chapters is flagged and skipped), T40 batch join of each folder's files into one
-''' chaptered file with a CUE, T41 the preferences (a temporary working folder).
+''' Split &amp; Join Media Files (frmBatchSplitAndJoinVideo): batch split of chaptered MKVs (a
+''' file without chapters is flagged and skipped), batch join of each folder's files into one
+''' chaptered file with a CUE, the preferences (a temporary working folder).
 ''' </summary>
 <Collection("ConcertVideo")>
 Public Class BatchSplitAndJoinVideoTests

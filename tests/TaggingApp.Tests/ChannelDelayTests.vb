@@ -1,4 +1,4 @@
-''' <summary>Channel Delay (frmChannelDelay hosting uctrlChannelDelays, sox): job T6.</summary>
+''' <summary>Channel Delay (frmChannelDelay hosting uctrlChannelDelays, sox).</summary>
 Public Class ChannelDelayTests
     Inherits AudioTestMedia
 

@@ -1,4 +1,4 @@
-''' <summary>Channel Split &amp; Merge (frmChannelSplitMerge, clsChannleMapping, uctrlFileMergeList): jobs T7 and T8.</summary>
+''' <summary>Channel Split &amp; Merge (frmChannelSplitMerge, clsChannleMapping, uctrlFileMergeList).</summary>
 Public Class ChannelSplitMergeTests
     Inherits AudioTestMedia
 

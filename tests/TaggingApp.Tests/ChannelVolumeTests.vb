@@ -1,6 +1,6 @@
 Imports System.Globalization
 
-''' <summary>Channel Volume (frmChannelVolume, uctrlChannelVolumes, clsDRMeter, clsChannelPlayer): jobs T9, T10 and T11.</summary>
+''' <summary>Channel Volume (frmChannelVolume, uctrlChannelVolumes, clsDRMeter, clsChannelPlayer).</summary>
 Public Class ChannelVolumeTests
     Inherits AudioTestMedia
 

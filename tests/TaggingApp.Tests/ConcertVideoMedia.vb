@@ -1,7 +1,7 @@
 Imports System.Reflection
 
 ''' <summary>
-''' Set-up shared by the tests of the concert-video jobs (T29–T41, T47–T51, T54): a work folder,
+''' Set-up shared by the tests of the concert-video tools: a work folder,
 ''' concert videos with chapters and two audio streams made with ffmpeg, the local web stand-in,
 ''' reflection access to the screens' private steps, and the dialogs they open answered as they
 ''' appear (message boxes, the audio-stream picker, the album-tag dialog).

@@ -1,6 +1,6 @@
 Imports System.Diagnostics
 
-''' <summary>Join or Split Audio (frmMergeSplitAudio, clsConversion.MergeAudioFilesAsync, clsCUEfile): jobs T3 and T4.</summary>
+''' <summary>Join or Split Audio (frmMergeSplitAudio, clsConversion.MergeAudioFilesAsync, clsCUEfile).</summary>
 Public Class JoinSplitAudioTests
     Inherits AudioTestMedia
 

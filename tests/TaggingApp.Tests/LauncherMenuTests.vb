@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports TaggingApp.IsolatedStorage
 
 ''' <summary>
-''' The launcher's own jobs T59–T67: preferences, About, Help, update history, the update check and
+''' What the launcher does itself: preferences, About, Help, update history, the update check and
 ''' download (against the local stand-in service), skins, the developer-only HEVC test button, and
 ''' channel players ended on close. Settings are kept in a folder of the test.
 ''' </summary>

@@ -1,4 +1,4 @@
-''' <summary>MPEG-H Decoder (frmMPEGHDecoderQueue, utrlMPEGHDecodeProgress, the decoder stand-in): job T1.</summary>
+''' <summary>MPEG-H Decoder (frmMPEGHDecoderQueue, utrlMPEGHDecodeProgress, the decoder stand-in).</summary>
 Public Class MPEGHDecoderTests
     Inherits AudioTestMedia
 

@@ -1,8 +1,8 @@
 ''' <summary>
-''' Chapter Editor (frmMediaFileChapterEditor): T47 open an MKV and show its chapters and default
-''' audio stream, T48 edit (a dragged row moves), save the chapters into the file and export them,
-''' T49 a CUE with an audio-only MKA named from the album tags (made once for a one-stream file),
-''' T50 change the default audio stream (an MP4 keeps its streams), T51 chapter starts from the
+''' Chapter Editor (frmMediaFileChapterEditor): open an MKV and show its chapters and default
+''' audio stream, edit (a dragged row moves), save the chapters into the file and export them,
+''' a CUE with an audio-only MKA named from the album tags (made once for a one-stream file),
+''' change the default audio stream (an MP4 keeps its streams), chapter starts from the
 ''' track lengths of a MusicBrainz release; and the CUE time rule (75 frames a second).
 ''' </summary>
 <Collection("ConcertVideo")>

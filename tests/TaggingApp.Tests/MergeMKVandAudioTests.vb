@@ -1,5 +1,5 @@
 ''' <summary>
-''' Merge Video &amp; FLAC files (frmMergeMKVandAudio): T54 each video of a folder is remuxed with the
+''' Merge Video &amp; FLAC files (frmMergeMKVandAudio): each video of a folder is remuxed with the
 ''' FLAC of the same place in name order into MergedMKVs, the video's old FLAC left out and the new
 ''' one made the default stream; a folder whose video and audio counts differ is refused.
 ''' </summary>

@@ -1,8 +1,8 @@
 Imports DevExpress.XtraBars.Ribbon
 
 ''' <summary>
-''' Scrape a Concert Folder (frmMusicVideoScraper2) against the local TMDb stand-in: T34 search and
-''' load overview, rating, director and cast; T35 pick and save artwork; T36 save Concert.nfo and
+''' Scrape a Concert Folder (frmMusicVideoScraper2) against the local TMDb stand-in: search and
+''' load overview, rating, director and cast; pick and save artwork; save Concert.nfo and
 ''' the per-video NFO; and the check of the mandatory tags.
 ''' </summary>
 <Collection("ConcertVideo")>

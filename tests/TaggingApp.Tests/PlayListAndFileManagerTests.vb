@@ -1,9 +1,9 @@
 ''' <summary>
-''' Play List Editor (frmPlayList2): T52 an M3U saved with the path form the playlist preferences
-''' choose, T53 a track double-clicked in the Media File Manager. Media File Manager (frmFileManager):
-''' T55 a music source scanned into the database, a changed album folder rewritten in place and a renamed one
+''' Play List Editor (frmPlayList2): an M3U saved with the path form the playlist preferences
+''' choose, a track double-clicked in the Media File Manager. Media File Manager (frmFileManager):
+''' a music source scanned into the database, a changed album folder rewritten in place and a renamed one
 ''' stored under its new name, a TV series scanned with its episodes,
-''' T57 a selected folder copied to the destination, a changed file copied again by the file-by-file copy and the
+''' a selected folder copied to the destination, a changed file copied again by the file-by-file copy and the
 ''' program's own CSV export imported as a selection; and the rules they rest on.
 ''' </summary>
 <Collection("ConcertVideo")>

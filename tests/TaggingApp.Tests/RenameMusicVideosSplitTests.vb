@@ -1,6 +1,6 @@
 ''' <summary>
 ''' Split &amp; Rename Concerts (frmRenameMusicVideos opened with NoSpltMKVOption False, as the
-''' launcher does): T37 a chaptered MKV split into per-chapter MKVs, T38 per-chapter MP4s with the
+''' launcher does): a chaptered MKV split into per-chapter MKVs, per-chapter MP4s with the
 ''' chosen audio stream; a file with a FLAC stream is refused.
 ''' </summary>
 <Collection("ConcertVideo")>

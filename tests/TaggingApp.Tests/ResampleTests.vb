@@ -1,4 +1,4 @@
-''' <summary>Resample (frmReSample runs clsConversion.DoReSampling per file): job T28.</summary>
+''' <summary>Resample (frmReSample runs clsConversion.DoReSampling per file).</summary>
 Public Class ResampleTests
     Inherits AudioTestMedia
 

@@ -1,8 +1,8 @@
 ''' <summary>
 ''' Tag &amp; Rename (frmRenameMusicVideos opened with NoSpltMKVOption True, as the launcher does):
-''' T42 files loaded into the grid and their tags edited with Find &amp; Replace, T44 grid tags written
-''' to a FLAC, an MP3 and a chaptered MKV, T45 files renamed from their tags (duplicate names refused),
-''' T46 a CUE sheet saved; and the track-to-file-name rule they rest on.
+''' files loaded into the grid and their tags edited with Find &amp; Replace, grid tags written
+''' to a FLAC, an MP3 and a chaptered MKV, files renamed from their tags (duplicate names refused),
+''' a CUE sheet saved; and the track-to-file-name rule they rest on.
 ''' </summary>
 <Collection("ConcertVideo")>
 Public Class TagAndRenameTests
