@@ -1,7 +1,7 @@
 Imports System.IO.Compression
 Imports MMHUpdater
 
-''' <summary>Job U1: MMHUpdate.exe unpacks the update zip named on its command line over its own folder.</summary>
+''' <summary>MMHUpdate.exe unpacks the update zip named on its command line over its own folder.</summary>
 Public Class ProgramTests
     Private Shared Function RunMain(ParamArray args As String()) As String
         Dim output As New StringWriter
@@ -17,7 +17,7 @@ Public Class ProgramTests
 
     <Fact>
     Public Sub UnpacksTheZipOverItsOwnFolder()
-        Dim work = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "u1-" & Guid.NewGuid().ToString("N"))).FullName
+        Dim work = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "mmhupdate-" & Guid.NewGuid().ToString("N"))).FullName
         Dim name = Path.GetFileName(work)
         Dim target = Path.Combine(AppContext.BaseDirectory, name, "new.txt")
         Try
