@@ -439,7 +439,7 @@ Public Class frmLauncher
     End Sub
 
     Private Sub _MMHUpdater_InstallUpdateNow(pFileToInstall As String) Handles _MMHUpdater.InstallUpdateNow
-        Me.Invoke(Sub() Doit(pFileToInstall))
+        Me.Invoke(Sub() AskAndRunInstaller(pFileToInstall))
         Application.DoEvents()
         Application.DoEvents()
         Application.DoEvents()
@@ -450,7 +450,7 @@ Public Class frmLauncher
 
     End Sub
 
-    Private Sub Doit(pFileToInstall As String)
+    Private Sub AskAndRunInstaller(pFileToInstall As String)
         Dim response As DialogResult = XtraMessageBox.Show($"The update Installer is downloaded to your Downloads folder" & vbCrLf &
                                                     $"(Installer File: {pFileToInstall})" & vbCrLf & vbCrLf &
                                                     "Do you want to Exit MMH and auto run the Installer now?",
