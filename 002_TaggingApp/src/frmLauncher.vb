@@ -483,10 +483,10 @@ Public Class frmLauncher
                 ' Find the path of the current Launcher/App executable
                 ' Build the arguments to pass to the clsResourceUpdate
                 Try
-                    Dim UpdateAppWithArgs As String = Path.Combine(AppContext.BaseDirectory, "MMHUpdate.exe")
+                    Dim UpdateAppPath As String = Path.Combine(AppContext.BaseDirectory, "MMHUpdate.exe")
                     Dim clsResourceUpdateArg As String = pFileToInstall
 
-                    Dim p As ProcessStartInfo = New ProcessStartInfo(UpdateAppWithArgs, clsResourceUpdateArg) With {
+                    Dim p As ProcessStartInfo = New ProcessStartInfo(UpdateAppPath, clsResourceUpdateArg) With {
                     .CreateNoWindow = False,
                     .UseShellExecute = True,
                     .WindowStyle = ProcessWindowStyle.Normal,
