@@ -1205,12 +1205,12 @@ Public Class frmMergeSplitAudio
         End If
 
         Dim lRowNo As Integer = 0
-        Dim lNoOfRowsStataingWithNumber As Boolean = True
+        Dim lAllRowsStartWithNumber As Boolean = True
 
         Using lReader As New StringReader(Clipboard.GetText(TextDataFormat.UnicodeText))
             While lReader.Peek <> -1
                 If Not DoesStringStartWithANumber(lReader.ReadLine.ToString.Trim) Then
-                    lNoOfRowsStataingWithNumber = False
+                    lAllRowsStartWithNumber = False
                 End If
                 lRowNo += 1
             End While
@@ -1235,7 +1235,7 @@ Public Class frmMergeSplitAudio
                         End If
                     End If
 
-                    If Not lNoOfRowsStataingWithNumber Then
+                    If Not lAllRowsStartWithNumber Then
                         mdtFileData.Rows(lRowNo)("Title") = lTitle
                     Else
                         mdtFileData.Rows(lRowNo)("Title") = RemoveLeadingNumbers(lTitle)
