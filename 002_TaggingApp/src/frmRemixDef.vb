@@ -796,7 +796,7 @@ Public Class frmRemixDef
     Public ReadOnly Property RemixInputChannelsList() As List(Of Integer)
         Get
 
-            Dim ioi As New List(Of Integer)
+            Dim lInputChannels As New List(Of Integer)
 
             For Each item In DiagramControl1.Items
                 If Not item.Tag Is Nothing Then
@@ -804,13 +804,13 @@ Public Class frmRemixDef
 
                         Dim channelStr() As String = item.Tag.ToString.Split("|")
 
-                        ioi.Add(GetInt(channelStr(1)))
+                        lInputChannels.Add(GetInt(channelStr(1)))
 
                     End If
                 End If
             Next
 
-            Return ioi
+            Return lInputChannels
 
         End Get
 
