@@ -1013,7 +1013,7 @@ Public Class frmCopyPenteoTags
         ' has more than 8 channels, none equals it and all go to outputs. A file whose channel
         ' read fails counts as 0 and becomes the only input.
         Dim mLowestChannelCount As Integer = 8 'to later determine which files are the inputs
-        Dim mDummyList As New List(Of MusicFileInfo)
+        Dim mAllFiles As New List(Of MusicFileInfo)
         mListOfInputFiles = New List(Of MusicFileInfo)
         mListOfOutputFiles = New List(Of MusicFileInfo)
         Dim mNoOfChannels As Integer
@@ -1025,9 +1025,9 @@ Public Class frmCopyPenteoTags
             If mNoOfChannels < mLowestChannelCount Then
                 mLowestChannelCount = mNoOfChannels
             End If
-            mDummyList.Add(New MusicFileInfo(File, mNoOfChannels))
+            mAllFiles.Add(New MusicFileInfo(File, mNoOfChannels))
         Next
-        For Each item In mDummyList
+        For Each item In mAllFiles
             If item.NumberOfChannels = mLowestChannelCount Then
                 mListOfInputFiles.Add(item)
             Else
