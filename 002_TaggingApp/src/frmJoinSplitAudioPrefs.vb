@@ -46,19 +46,19 @@ Public Class frmJoinSplitAudioPrefs
 
     Public ReadOnly Property SilenceDuration() As Single
         Get
-            Return CSng(_SilenceDuration)
+            Return _SilenceDuration
         End Get
     End Property
 
     Public ReadOnly Property SilenceLevel() As Integer
         Get
-            Return CInt(_SilenceLeveldB)
+            Return _SilenceLeveldB
         End Get
     End Property
 
     Public ReadOnly Property SilenceInterval() As Single
         Get
-            Return CSng(_TimeBetweenSilence)
+            Return _TimeBetweenSilence
         End Get
     End Property
 

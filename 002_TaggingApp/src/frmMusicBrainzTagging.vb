@@ -1040,7 +1040,7 @@ Public Class frmMusicBrainzTagging
                                 End If
 
                             Finally
-                                If ourImage IsNot Nothing Then DirectCast(ourImage, IDisposable).Dispose()
+                                If ourImage IsNot Nothing Then ourImage.Dispose()
                             End Try
                             Application.DoEvents()
                         Next
@@ -1059,7 +1059,7 @@ Public Class frmMusicBrainzTagging
                                 End If
 
                             Finally
-                                If ourImage IsNot Nothing Then DirectCast(ourImage, IDisposable).Dispose()
+                                If ourImage IsNot Nothing Then ourImage.Dispose()
                             End Try
                             Application.DoEvents()
                         Next

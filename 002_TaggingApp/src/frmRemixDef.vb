@@ -417,7 +417,7 @@ Public Class frmRemixDef
             ' The same tag also goes to the connection point shape inside the container;
             ' GetChannelMapping reads it from each connector's BeginItem.
             s = CreateInputContainer(pChannelName & "   " & "(" & ChannlelNo & ")", "i" & pChannelName & "|" & ChannlelNo)
-            s.Position = New PointFloat(CInt(ChannlelNo - 1) * _HSpacing + 10, CInt(mVertPos))
+            s.Position = New PointFloat((ChannlelNo - 1) * _HSpacing + 10, mVertPos)
             s.Tag = "i" & pChannelName & "|" & ChannlelNo
 
             ' Channels cannot be deleted, so the Del key removes only mapping lines, as the
@@ -426,7 +426,7 @@ Public Class frmRemixDef
 
         Else
             s = CreateOutputContainer(pChannelName & "   " & "(" & ChannlelNo & ")", "o" & pChannelName & "|" & ChannlelNo)
-            s.Position = New PointFloat(CInt(ChannlelNo - 1) * _HSpacing + 10, CInt(mVertPos))
+            s.Position = New PointFloat((ChannlelNo - 1) * _HSpacing + 10, mVertPos)
             s.Tag = "o" & pChannelName & "|" & ChannlelNo
 
             s.CanDelete = False
@@ -966,7 +966,7 @@ Public Class frmRemixDef
             Dim mSplit() = pOutputChannel.Split("|")
             ' Output numbers are 1-based in the tag, but the pan filter counts from c0, so "oFR|2"
             ' becomes "c1".
-            pOutputChannel = "c" & CInt(GetInt(mSplit(1)) - 1)
+            pOutputChannel = "c" & (GetInt(mSplit(1)) - 1)
 
             'otherwise everytime through loop add inchannel mixing channel layout
             'b) If multiple on when connector starts put out 'volume*inchannel+' 

@@ -361,9 +361,9 @@ Public Class ucntrlTagEditor
                     If gUsePropercaseTags And Not Pfn.StartsWith("MUSICBRAINZ") Then
                         ' Distinct is taken after ToProper, so values that differ only in what
                         ' ToProper changes become one entry.
-                        ValueList = New List(Of String)(_SelectedRowList.Select(Function(x) CStr(ToProper(x(Pfn).ToString))).Distinct)
+                        ValueList = New List(Of String)(_SelectedRowList.Select(Function(x) ToProper(x(Pfn).ToString)).Distinct)
                     Else
-                        ValueList = New List(Of String)(_SelectedRowList.Select(Function(x) CStr(x(Pfn).ToString)).Distinct)
+                        ValueList = New List(Of String)(_SelectedRowList.Select(Function(x) x(Pfn).ToString).Distinct)
                     End If
 
                     If ValueList IsNot Nothing Then
