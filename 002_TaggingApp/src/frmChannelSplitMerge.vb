@@ -534,8 +534,7 @@ Public Class frmChannelSplitMerge
         If Me.GridView1.RowCount > 0 Then
             Dim lRow = Me.GridView1.GetDataRow(0)
             Me.UctrlChannelsSplit.ChannelCount = GetInt(lRow("Channels"))
-            Dim lChLayoutName = Me.mChannelMapping.GetChannelMapNameFromFile(IO.Path.Combine(CStr(lRow("FolderName")), CStr(lRow("FileName"))))
-            Me.UctrlChannelsSplit.ChannelLayoutName = lChLayoutName
+            Me.UctrlChannelsSplit.ChannelLayoutName = Me.mChannelMapping.GetChannelMapNameFromFile(IO.Path.Combine(CStr(lRow("FolderName")), CStr(lRow("FileName"))))
         End If
     End Sub
 
@@ -978,8 +977,7 @@ Public Class frmChannelSplitMerge
     Private Sub cboChannelMappings_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cboMergeChannelLayouts.SelectedIndexChanged
         If Me.cboMergeChannelLayouts.Text.Trim = "" Then Exit Sub
 
-        Dim layoutName = Me.cboMergeChannelLayouts.Text.Split("|")(0).Trim
-        Me.UctrlChannelsSplit.ChannelLayoutName = layoutName
+        Me.UctrlChannelsSplit.ChannelLayoutName = Me.cboMergeChannelLayouts.Text.Split("|")(0).Trim
     End Sub
 
 

@@ -1228,8 +1228,7 @@ Public Class frmMergeSplitAudio
                     ' after the second bar are ignored.
                     If lTitle.Contains("|") Then
                         Dim lTitleParts() As String = lTitle.Split("|")
-                        Dim lTitlePartsCount = lTitleParts.Count
-                        If lTitlePartsCount > 1 Then
+                        If lTitleParts.Count > 1 Then
                             mdtFileData.Rows(lRowNo)("Artist") = lTitleParts(1).Trim
                             lTitle = lTitleParts(0).Trim
                         End If

@@ -1082,8 +1082,7 @@ Public Class frmMusicBrainzTagging
             Dim client = New System.Net.Http.HttpClient()
             Dim response As HttpResponseMessage = Await client.GetAsync(uri)
             Dim responseByteArray As Byte() = Await response.Content.ReadAsByteArrayAsync()
-            Dim myImage As Image = Image.FromStream(New MemoryStream(responseByteArray))
-            Return myImage
+            Return Image.FromStream(New MemoryStream(responseByteArray))
 
         Catch
             Return Nothing
