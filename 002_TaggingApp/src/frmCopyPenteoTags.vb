@@ -1118,13 +1118,13 @@ Public Class frmCopyPenteoTags
             Application.DoEvents()
             Thread.Sleep(400)
             Application.DoEvents()
-            Dim mListOfFiles2 As New ArrayList
+            Dim mFlacFilesToRename As New ArrayList
             For Each file In pDirectory.GetFiles("*.flac").OrderByNatural(Function(x) x.Name, Nothing)
                 Application.DoEvents()
-                mListOfFiles2.Add(file)
+                mFlacFilesToRename.Add(file)
             Next
-            For j = 0 To mListOfFiles2.Count - 1
-                Dim myFile As FileInfo = CType(mListOfFiles2.Item(j), FileInfo)
+            For j = 0 To mFlacFilesToRename.Count - 1
+                Dim myFile As FileInfo = CType(mFlacFilesToRename.Item(j), FileInfo)
 
                 mNewFileName = myFile.Name
                 Application.DoEvents()
@@ -1172,17 +1172,17 @@ Public Class frmCopyPenteoTags
                 Application.DoEvents()
                 Thread.Sleep(300)
                 Application.DoEvents()
-                Dim mListOfFiles3 As New ArrayList
+                Dim mFlacFilesToRemix As New ArrayList
                 For Each file In pDirectory.GetFiles("*.flac").OrderByNatural(Function(x) x.Name, Nothing)
                     Application.DoEvents()
-                    mListOfFiles3.Add(file)
+                    mFlacFilesToRemix.Add(file)
 
                 Next
-                Dim mTotFiles = mListOfFiles3.Count
-                For i = 0 To mListOfFiles3.Count - 1
+                Dim mTotFiles = mFlacFilesToRemix.Count
+                For i = 0 To mFlacFilesToRemix.Count - 1
                     Label1.Text = "Processing folder: " & pCurrentRowNo + 1 & " of " & pNoOfRowsToDo & " - File: " & i + 1 & " of " & mTotFiles
                     Application.DoEvents()
-                    Dim myFile As FileInfo = CType(mListOfFiles3.Item(i), FileInfo)
+                    Dim myFile As FileInfo = CType(mFlacFilesToRemix.Item(i), FileInfo)
                     If GetMediaChannels(myFile) = "4" Then
                         If _RemixQuadSilentC Then
                             DoAddSilentChannelToQuad(myFile.FullName, 5)
