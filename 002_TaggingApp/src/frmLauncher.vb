@@ -371,8 +371,8 @@ Public Class frmLauncher
     End Sub
 
     Private Sub ctnPentoTags_Click(sender As System.Object, e As System.EventArgs) Handles ctnPentoTags.Click
-        Dim frmPG2 As New frmCopyPenteoTags(False)
-        frmPG2.Show(Me)
+        Dim lfrmCopyPenteoTags As New frmCopyPenteoTags(False)
+        lfrmCopyPenteoTags.Show(Me)
     End Sub
 
     Private Sub btnMergeMKVandAudio_Click(sender As System.Object, e As System.EventArgs) Handles btnMergeMKVandAudio.Click
