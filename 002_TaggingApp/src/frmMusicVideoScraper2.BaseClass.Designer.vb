@@ -1,4 +1,0 @@
-Partial Class frmMusicVideoScraper2
-    Inherits DevExpress.XtraEditors.XtraForm
-
-End Class
