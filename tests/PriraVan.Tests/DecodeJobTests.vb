@@ -7,7 +7,7 @@
 Public Class DecodeJobTests
 
     <Fact>
-    Public Sub P7_DecodesAnEac3StreamInAnMkvToA24BitWav()
+    Public Sub DecodesAnEac3StreamInAnMkvToA24BitWav()
         Dim lFolder = NewFolder("p7")
         Dim lStream = MakeAudio(Path.Combine(lFolder, "film.eac3"), 6, "eac3 -b:a 640k")
         Dim lMkv = Path.Combine(lFolder, "film.mkv")

@@ -48,7 +48,7 @@ Public Class EncodeJobTests
     End Function
 
     <Fact>
-    Public Sub P3_EncodesAMasterToTrueHDAndWrapsItInMkvMp4AndM4a()
+    Public Sub EncodesAMasterToTrueHDAndWrapsItInMkvMp4AndM4a()
         Dim lFolder As String = Nothing
         Dim lPrefix = MakeMasterSet("TrueHD_7.1.4", lFolder)
         Dim lProgress As New Concurrent.ConcurrentQueue(Of Integer)
@@ -132,7 +132,7 @@ Public Class EncodeJobTests
     End Sub
 
     <Fact>
-    Public Sub P10_TheQueueWindowShowsEachJobsProgressAndStopsTheJobsNotStarted()
+    Public Sub TheQueueWindowShowsEachJobsProgressAndStopsTheJobsNotStarted()
         Dim lController As New DolbyEncodeBatchController With {.NoOfEncodesToRun = 1}
         Dim lOutputs As New List(Of String)
         For Each lSong In {"Song A", "Song B", "Song C"}
@@ -161,7 +161,7 @@ Public Class EncodeJobTests
     End Sub
 
     <Fact>
-    Public Sub P10_AClosedQueueWindowLeavesTheQueueMessagesToTheNextOne()
+    Public Sub AClosedQueueWindowLeavesTheQueueMessagesToTheNextOne()
         Dim lOldQueue As New frmProcessQueue("Atmos Encoding Queue")
         lOldQueue.Show()
         lOldQueue.Dispose()

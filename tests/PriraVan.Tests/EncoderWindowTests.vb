@@ -7,7 +7,7 @@
 Public Class EncoderWindowTests
 
     <Fact>
-    Public Sub P1_BuildsTheEncodeListFromAFolderLeavingOutStereoFiles()
+    Public Sub BuildsTheEncodeListFromAFolderLeavingOutStereoFiles()
         Dim lFolder = NewFolder("p1")
         MakeAudio(Path.Combine(lFolder, "concert 712.wav"), 10)
         MakeAudio(Path.Combine(lFolder, "stereo.wav"), 2)
@@ -26,7 +26,7 @@ Public Class EncoderWindowTests
     End Sub
 
     <Fact>
-    Public Sub P1_AFolderDroppedOnTheListAddsTheFilesInItsSubfolders()
+    Public Sub AFolderDroppedOnTheListAddsTheFilesInItsSubfolders()
         Dim lFolder = NewFolder("p1drop")
         MakeAudio(Path.Combine(Directory.CreateDirectory(Path.Combine(lFolder, "Disc 1")).FullName, "concert 712.wav"), 10)
         MakeAudio(Path.Combine(lFolder, "stereo.wav"), 2)
@@ -40,7 +40,7 @@ Public Class EncoderWindowTests
     End Sub
 
     <Fact>
-    Public Sub P1_AFolderDroppedTogetherWithAFileAddsBoth()
+    Public Sub AFolderDroppedTogetherWithAFileAddsBoth()
         Dim lFolder = NewFolder("p1drop2")
         MakeAudio(Path.Combine(Directory.CreateDirectory(Path.Combine(lFolder, "Disc 1")).FullName, "concert 712.wav"), 10)
         Dim lFile = MakeAudio(Path.Combine(NewFolder("p1drop2"), "encore.wav"), 10)
@@ -53,7 +53,7 @@ Public Class EncoderWindowTests
     End Sub
 
     <Fact>
-    Public Sub P1_AFileOfAnHourOrMoreShowsItsLengthInMinutes()
+    Public Sub AFileOfAnHourOrMoreShowsItsLengthInMinutes()
         Dim lFile = Path.Combine(NewFolder("p1hour"), "long concert.wav")
         Run("ffmpeg", $"-v error -y -f lavfi -i anullsrc=r=8000:cl=mono -t 3700 -c:a pcm_u8 ""{lFile}""")
         Using lForm = ShowEncoderWindow()
@@ -64,7 +64,7 @@ Public Class EncoderWindowTests
     End Sub
 
     <Fact>
-    Public Sub P2_A24ChannelWavWithAnUpperCaseExtensionIsRemixedBesideIt()
+    Public Sub A24ChannelWavWithAnUpperCaseExtensionIsRemixedBesideIt()
         Dim lFolder = NewFolder("p2remix")
         Dim lSource = MakeAudio(Path.Combine(lFolder, "Concert.WAV"), 24)
         Using lForm = ShowEncoderWindow()
@@ -76,7 +76,7 @@ Public Class EncoderWindowTests
     End Sub
 
     <Fact>
-    Public Sub P2_CreatesAnAtmosMasterFileSetFromAWavAndAChannelLayout()
+    Public Sub CreatesAnAtmosMasterFileSetFromAWavAndAChannelLayout()
         Dim lFolder = NewFolder("p2")
         MakeAudio(Path.Combine(lFolder, "Song. One.wav"), 12)
         Using lForm = ShowEncoderWindow()
@@ -102,7 +102,7 @@ Public Class EncoderWindowTests
     End Sub
 
     <Fact>
-    Public Sub P5_ChannelLayoutsComeFromTheZipBesideTheProgram()
+    Public Sub ChannelLayoutsComeFromTheZipBesideTheProgram()
         Using lForm = ShowEncoderWindow()
             Dim lLayouts = lForm.cboChannelLayouts.Properties.Items.Cast(Of Object).Select(Function(i) i.ToString).ToList
             Assert.Contains("7.1.4", lLayouts)
@@ -137,7 +137,7 @@ Public Class EncoderWindowTests
     End Sub
 
     <Fact>
-    Public Sub P6_WrapsAnMlpStreamIntoMkvMp4AndM4a()
+    Public Sub WrapsAnMlpStreamIntoMkvMp4AndM4a()
         Dim lFolder = NewFolder("p6")
         MakeAudio(Path.Combine(lFolder, "live_set.mlp"), 6, "truehd -strict -2", "-f truehd")
         Using lForm = ShowEncoderWindow()
@@ -152,7 +152,7 @@ Public Class EncoderWindowTests
     End Sub
 
     <Fact>
-    Public Sub P9_AFileFromTheDecoderIsAddedToTheEncodeList()
+    Public Sub AFileFromTheDecoderIsAddedToTheEncodeList()
         Dim lFolder = NewFolder("p9")
         Dim lDecoded = MakeAudio(Path.Combine(lFolder, "decoded.wav"), 12)
         Using lForm = ShowEncoderWindow()

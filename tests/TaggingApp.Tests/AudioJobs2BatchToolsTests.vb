@@ -39,7 +39,7 @@ Public Class AudioJobs2BatchToolsTests
     End Function
 
     <Fact>
-    Public Sub T17_AnalysesWritesAndRemovesReplayGain()
+    Public Sub AnalysesWritesAndRemovesReplayGain()
         Dim lRoot = MakeMusicTree("t17")
         Dim lSong = Path.Combine(lRoot, "Lanterns - Harbour Lights", "01 Song 1.flac")
         Using lForm = OpenBatchTools(lRoot, Function(f) f.rbtnAnalyzeReplyGain)
@@ -89,7 +89,7 @@ Public Class AudioJobs2BatchToolsTests
     End Sub
 
     <Fact>
-    Public Sub T18_ReportsCoverAndDiscArt()
+    Public Sub ReportsCoverAndDiscArt()
         Dim lRoot = MakeMusicTree("t18")
         Using lForm = OpenBatchTools(lRoot, Function(f) f.rbtnAnalyzeAlbumArt)
             ClickAndWait(lForm, "btnStartProcessing_Click", "Completed check for Cover Art")
@@ -102,7 +102,7 @@ Public Class AudioJobs2BatchToolsTests
     End Sub
 
     <Fact>
-    Public Sub T19_ReportsAlbumDrAndCreatesDrFiles()
+    Public Sub ReportsAlbumDrAndCreatesDrFiles()
         Dim lRoot = NewFolder("t19")
         Dim lAlbum = Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns - Noise")).FullName
         ' drmeter needs music that changes; a steady sine gives no value.
@@ -120,7 +120,7 @@ Public Class AudioJobs2BatchToolsTests
     End Sub
 
     <Fact>
-    Public Sub T20_ReportsMusicBrainzIds()
+    Public Sub ReportsMusicBrainzIds()
         Dim lRoot = MakeMusicTree("t20")
         ' A damaged file before the album's tracks leaves them listed.
         File.WriteAllText(Path.Combine(lRoot, "Lanterns - Harbour Lights", "00 Damaged.flac"), "not audio")
@@ -134,7 +134,7 @@ Public Class AudioJobs2BatchToolsTests
     End Sub
 
     <Fact>
-    Public Sub T21_FindsSilentChannels()
+    Public Sub FindsSilentChannels()
         Dim lRoot = MakeMusicTree("t21")
         Using lForm = OpenBatchTools(lRoot, Function(f) f.rbtnCheckSilentChannels)
             ClickAndWait(lForm, "btnStartProcessing_Click", "Completed check for Silent Channel Check", 300)

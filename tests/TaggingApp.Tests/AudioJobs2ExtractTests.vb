@@ -17,7 +17,7 @@ Public Class AudioJobs2ExtractTests
     End Function
 
     <Fact>
-    Public Sub T24_T26_T27_SplitsAChapteredMkvTagsAndRenamesTheTracksThenAddsReplayGain()
+    Public Sub SplitsAChapteredMkvTagsAndRenamesTheTracksThenAddsReplayGain()
         Dim lFolder = NewFolder("t24")
         Dim lMkv = MakeConcertMkv(Path.Combine(lFolder, "The Paper Lanterns - Live at Harbour Hall.mkv"), {"Intro", "Lamplight", "Harbour Song"})
         ' Without a Title the album comes from the file name.
@@ -63,7 +63,7 @@ Public Class AudioJobs2ExtractTests
     End Sub
 
     <Fact>
-    Public Sub T25_ConvertsWholeFilesToAnotherFormat()
+    Public Sub ConvertsWholeFilesToAnotherFormat()
         Dim lFolder = NewFolder("t25")
         ' An upper-case extension too: the source stays and its output gets the new extension.
         Dim lFiles = {MakeAudio(Path.Combine(lFolder, "one.flac"), "5.1", 6, 2), MakeAudio(Path.Combine(lFolder, "two.flac"), "stereo", 2, 2), MakeAudio(Path.Combine(lFolder, "Three.FLAC"), "stereo", 2, 2)}
@@ -84,7 +84,7 @@ Public Class AudioJobs2ExtractTests
     End Sub
 
     <Fact>
-    Public Sub T25_MlpFilesDroppedOnTheGridConvertToM4A()
+    Public Sub MlpFilesDroppedOnTheGridConvertToM4A()
         Dim lFolder = NewFolder("t25mlp")
         Dim lDropped = {"Side A.mlp", "Side B.mlp"}.Select(Function(n) Path.Combine(lFolder, n)).ToList
         For Each lMlp In lDropped
@@ -105,7 +105,7 @@ Public Class AudioJobs2ExtractTests
     End Sub
 
     <Fact>
-    Public Sub T25_MpegHFilesGoThroughTheMpegHDecoder()
+    Public Sub MpegHFilesGoThroughTheMpegHDecoder()
         Dim lFolder = NewFolder("t25mpegh")
         Dim lFiles = {"Track one", "Track two"}.Select(Function(n) MakeAudio(Path.Combine(lFolder, n & ".m4a"), "5.1", 6, 2)).ToArray
         ' ffmpeg writes no MPEG-H: the AAC sample entry and its box take MPEG-H's names (mhm1, mhaC),

@@ -20,7 +20,7 @@ Public Class AudioJobs2PenteoTests
     End Function
 
     <Fact>
-    Public Sub T12_T13_T14_TagsRenamesAddsSilentCentreThenDeletesStereoInputs()
+    Public Sub TagsRenamesAddsSilentCentreThenDeletesStereoInputs()
         Dim lAlbum = MakeAlbum("Lanterns - Harbour Lights", 2, 2)
         Dim lUneven = MakeAlbum("Lanterns - Uneven", 2, 1)
         Using lForm = ShowForm(New frmCopyPenteoTags(False))
@@ -60,7 +60,7 @@ End Class
 Public Class AudioJobs2AlbumArtTests
 
     <Fact>
-    Public Sub T12_FindsCoverArtOnTheWebAndSavesItAsFolderJpg()
+    Public Sub FindsCoverArtOnTheWebAndSavesItAsFolderJpg()
         StartStubService()
         Dim lFolder = NewFolder("The Paper Lanterns - Lamplight")
         Dim lSaved As String = ""

@@ -25,7 +25,7 @@ Public Class AudioJobs2RemixTests
     End Function
 
     <Fact>
-    Public Sub T22_AddsASilentCentreToQuadsAndFolds71To51InParallel()
+    Public Sub AddsASilentCentreToQuadsAndFolds71To51InParallel()
         Dim lFolder = NewFolder("t22")
         MakeAudio(Path.Combine(lFolder, "01 quad.flac"), "quad", 4)
         MakeAudio(Path.Combine(lFolder, "02 quad.flac"), "quad", 4)
@@ -55,7 +55,7 @@ Public Class AudioJobs2RemixTests
     End Sub
 
     <Fact>
-    Public Sub T23_ResamplesAndReencodesToEac3OrFlac()
+    Public Sub ResamplesAndReencodesToEac3OrFlac()
         Dim lFolder = NewFolder("t23")
         MakeAudio(Path.Combine(lFolder, "01 five.flac"), "5.1", 6)
         MakeAudio(Path.Combine(lFolder, "02 quad.flac"), "quad", 4)
@@ -107,7 +107,7 @@ Public Class AudioJobs2RemixTests
     End Sub
 
     <Fact>
-    Public Sub T22_AppliesTheUserMatrixDrawnInTheMatrixEditor()
+    Public Sub AppliesTheUserMatrixDrawnInTheMatrixEditor()
         Dim lFolder = NewFolder("t22user")
         MakeAudio(Path.Combine(lFolder, "01 five.flac"), "5.1", 6)
         MakeAudio(Path.Combine(lFolder, "02 quad.flac"), "quad", 4)

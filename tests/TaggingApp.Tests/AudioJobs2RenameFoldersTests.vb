@@ -9,7 +9,7 @@ Imports VelsaVo
 Public Class AudioJobs2RenameFoldersTests
 
     <Fact>
-    Public Sub T15_SplitsArtistAlbumFoldersIntoArtistThenAlbum()
+    Public Sub SplitsArtistAlbumFoldersIntoArtistThenAlbum()
         Dim lRoot = NewFolder("t15")
         MakeAudio(Path.Combine(Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns - Harbour Lights (2001)")).FullName, "01.flac"), "stereo", 2, 1)
         MakeAudio(Path.Combine(Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns – Second Tide")).FullName, "01.flac"), "stereo", 2, 1)
@@ -37,7 +37,7 @@ Public Class AudioJobs2RenameFoldersTests
     End Sub
 
     <Fact>
-    Public Sub T16_JoinsArtistAndAlbumFoldersIntoOneFolderName()
+    Public Sub JoinsArtistAndAlbumFoldersIntoOneFolderName()
         Dim lRoot = NewFolder("t16")
         MakeAudio(Path.Combine(Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns", "Harbour Lights")).FullName, "01.flac"), "stereo", 2, 1)
         MakeAudio(Path.Combine(Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns", "Second Tide")).FullName, "01.flac"), "stereo", 2, 1)

@@ -47,7 +47,7 @@ Public Class BatchMusicVideoProcessingTests
     End Function
 
     <Fact>
-    Public Sub T29_CreatesAKodiNfoForEachConcertVideo()
+    Public Sub CreatesAKodiNfoForEachConcertVideo()
         Dim lRoot = MakeConcerts("t29", False)
         Dim lLog = RunTools(lRoot, "chkCreateNFOs", Sub(f) f.chkShowDialogIfDataMissing.Checked = False)
         Dim lNfo = File.ReadAllText(Path.Combine(lRoot, Solvang, Solvang & ".nfo"))
@@ -63,7 +63,7 @@ Public Class BatchMusicVideoProcessingTests
     End Sub
 
     <Fact>
-    Public Sub T30_CreatesCueFilesFromTheChapters()
+    Public Sub CreatesCueFilesFromTheChapters()
         Dim lRoot = MakeConcerts("t30", True)
         RunTools(lRoot, "chkCreateCUEs")
         For Each lConcert In {Lanterns, Solvang}
@@ -75,7 +75,7 @@ Public Class BatchMusicVideoProcessingTests
     End Sub
 
     <Fact>
-    Public Sub T31_CreatesM3uPlaylistsWithPlayTimes()
+    Public Sub CreatesM3uPlaylistsWithPlayTimes()
         Dim lRoot = MakeConcerts("t31", True)
         RunTools(lRoot, "chkCreateM3Us", Sub(f) f.chkCreateCUEs.Checked = True)
         Dim lM3u = File.ReadAllLines(Path.Combine(lRoot, Solvang & ".m3u"))
@@ -85,7 +85,7 @@ Public Class BatchMusicVideoProcessingTests
     End Sub
 
     <Fact>
-    Public Sub T32_CreatesJRiverSidecars()
+    Public Sub CreatesJRiverSidecars()
         Dim lRoot = MakeConcerts("t32", False)
         RunTools(lRoot, "chkCreateJRiverXML")
         Dim lXml = File.ReadAllText(Path.Combine(lRoot, Lanterns, Lanterns & "_mkv_JRSidecar.xml"))
@@ -95,7 +95,7 @@ Public Class BatchMusicVideoProcessingTests
     End Sub
 
     <Fact>
-    Public Sub T33_ScrapesEveryConcertFolderAutomatically()
+    Public Sub ScrapesEveryConcertFolderAutomatically()
         CVStartService()
         Dim lRoot = MakeConcerts("t33", False)
         RunTools(lRoot, "chkScrapeFolders", Sub(f)

@@ -34,7 +34,7 @@ Public Class BatchSplitAndJoinVideoTests
     End Function
 
     <Fact>
-    Public Sub T39_SplitsEachChapteredMkvBesideItsSource()
+    Public Sub SplitsEachChapteredMkvBesideItsSource()
         Dim lRoot = SplitTwoFolders("t39", "")
         For Each lFolder In {"A", "B"}
             Dim lParts = Directory.GetFiles(Path.Combine(lRoot, lFolder), "Output-*.mkv").OrderBy(Function(f) f).ToList
@@ -44,7 +44,7 @@ Public Class BatchSplitAndJoinVideoTests
     End Sub
 
     <Fact>
-    Public Sub T41_PreferencesSplitInATemporaryFolder()
+    Public Sub PreferencesSplitInATemporaryFolder()
         Dim lTemporary = CVFolder("temp")
         Dim lRoot = SplitTwoFolders("t41", lTemporary)
         ' Preferences saved while the screen is open (its Preferences item) hold for its next split.
@@ -61,7 +61,7 @@ Public Class BatchSplitAndJoinVideoTests
     End Sub
 
     <Fact>
-    Public Sub T40_JoinsEachFolderIntoOneChapteredFileWithACue()
+    Public Sub JoinsEachFolderIntoOneChapteredFileWithACue()
         Dim lRoot = CVFolder("t40")
         ' Aria, imported last, sorts first among the folder groups.
         For Each lConcert In {"ConcertA", "ConcertB", "Aria"}

@@ -24,7 +24,7 @@ Public Class MediaFileChapterEditorTests
     End Function
 
     <Fact>
-    Public Sub T47_ShowsTheChaptersAndTheDefaultAudioStream()
+    Public Sub ShowsTheChaptersAndTheDefaultAudioStream()
         Using lForm = OpenConcert("t47")
             Dim lRows = DirectCast(CVGet(lForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow)
             Assert.Equal({"Opening Song", "Second Song", "Encore"}, lRows.Select(Function(r) CStr(r("Title"))))
@@ -34,7 +34,7 @@ Public Class MediaFileChapterEditorTests
     End Sub
 
     <Fact>
-    Public Sub T48_SavesEditedChaptersIntoTheFileAndExportsThem()
+    Public Sub SavesEditedChaptersIntoTheFileAndExportsThem()
         Using lForm = OpenConcert("t48")
             lForm.GridView1.SetRowCellValue(1, "Title", "Second Song (Live)")
             CVClickAndWait(lForm, "btnSave_Click", "Chapters saved to original file")
@@ -45,7 +45,7 @@ Public Class MediaFileChapterEditorTests
     End Sub
 
     <Fact>
-    Public Sub T48_ADraggedChapterRowMovesToTheRowItIsDroppedOn()
+    Public Sub ADraggedChapterRowMovesToTheRowItIsDroppedOn()
         Using lForm = OpenConcert("t48drag")
             Dim lRowAt = Function(pRow As Integer) Enumerable.Range(0, lForm.GridControl1.Height).Select(Function(y) New Drawing.Point(60, y)).First(Function(p) lForm.GridView1.CalcHitInfo(p).RowHandle = pRow)
             Dim lDrop = lForm.GridControl1.PointToScreen(lRowAt(0))
@@ -56,7 +56,7 @@ Public Class MediaFileChapterEditorTests
     End Sub
 
     <Fact>
-    Public Sub T49_SavesACueWithAnAudioOnlyMka()
+    Public Sub SavesACueWithAnAudioOnlyMka()
         Using lForm = OpenConcert("t49")
             CVPickStream = 0
             CVClickAndWait(lForm, "btnSaveCue_Click", "Cue file Saved")
@@ -71,7 +71,7 @@ Public Class MediaFileChapterEditorTests
     End Sub
 
     <Fact>
-    Public Sub T49_ACueOfAOneStreamFileIsMadeOnce()
+    Public Sub ACueOfAOneStreamFileIsMadeOnce()
         Using lForm = OpenConcert("t49one")
             Dim lOne = Path.Combine(Path.GetDirectoryName(WorkingFile(lForm)), "Harbour Hall Stereo.mka")
             CVRun("mkvmerge", $"-o ""{lOne}"" --no-video -a 1 ""{WorkingFile(lForm)}""")
@@ -86,7 +86,7 @@ Public Class MediaFileChapterEditorTests
     End Sub
 
     <Fact>
-    Public Sub T49_TheStreamTickedInTheSortedStreamListIsTheOneReturned()
+    Public Sub TheStreamTickedInTheSortedStreamListIsTheOneReturned()
         Dim lStreams As New List(Of clsAudioStream) From {New clsAudioStream With {.StreamNo = 0, .StreamInfo = "AC-3 2Ch", .Channels = "2"},
                                                           New clsAudioStream With {.StreamNo = 1, .StreamInfo = "AAC 1Ch", .Channels = "1"}}
         Using lForm As New frmSelectAudioStream("MultiSelect+SelectAudioExtractType")
@@ -101,7 +101,7 @@ Public Class MediaFileChapterEditorTests
     End Sub
 
     <Fact>
-    Public Sub T50_ChangesTheDefaultAudioStream()
+    Public Sub ChangesTheDefaultAudioStream()
         Using lForm = OpenConcert("t50")
             CVPickStream = 1
             CVClickAndWait(lForm, "btnSetAudioStream_Click", "Default Audio Stream saved")
@@ -110,7 +110,7 @@ Public Class MediaFileChapterEditorTests
     End Sub
 
     <Fact>
-    Public Sub T50_ChangesTheDefaultAudioStreamOfAnMp4AndKeepsItsStreams()
+    Public Sub ChangesTheDefaultAudioStreamOfAnMp4AndKeepsItsStreams()
         Using lForm = OpenConcert("t50mp4", ".mp4")
             CVPickStream = 1
             CVClickAndWait(lForm, "btnSetAudioStream_Click", "Default Audio Stream saved")
@@ -119,7 +119,7 @@ Public Class MediaFileChapterEditorTests
     End Sub
 
     <Fact>
-    Public Sub T51_ChapterStartsFromTheTrackLengthsOfAMusicBrainzRelease()
+    Public Sub ChapterStartsFromTheTrackLengthsOfAMusicBrainzRelease()
         CVStartService()
         Using lForm = OpenConcert("t51")
             CVSet(lForm, "_Artist", "The Paper Lanterns")

@@ -18,7 +18,7 @@ Public Class MergeMKVandAudioTests
     End Function
 
     <Fact>
-    Public Sub T54_MergesEachVideoWithItsFlacIntoMergedMKVs()
+    Public Sub MergesEachVideoWithItsFlacIntoMergedMKVs()
         Dim lFolder = MakePairs("t54", 2)
         Using lForm = CVShow(New frmMergeMKVandAudio(False))
             Assert.Equal(2, CVCall(lForm, "ProcessInputFolderMediaFiles", New DirectoryInfo(lFolder)))

@@ -31,7 +31,7 @@ Public Class MusicVideoScraperTests
     End Sub
 
     <Fact>
-    Public Sub T34_T35_T36_ScrapesPicksArtAndSavesTheNfos()
+    Public Sub ScrapesPicksArtAndSavesTheNfos()
         Using lForm = ScrapeFolder("t34")
             Dim lFolder = lForm.CurrentFolderToProcess.FullName
             Pick(lForm, lForm.GalleryControl1)

@@ -41,7 +41,7 @@ Public Class PlayListAndFileManagerTests
     End Function
 
     <Fact>
-    Public Sub T52_SavesAnExtendedM3uWithPathsRelativeToThePlaylist()
+    Public Sub SavesAnExtendedM3uWithPathsRelativeToThePlaylist()
         Assert.Equal({"#EXTM3U", "#EXTINF:3,Lanterns - Song 1", "..\Music\Album\01 Song 1.flac", "#EXTINF:3,Lanterns - Song 2", "..\Music\Album\02 Song 2.flac"},
                      SavedPlaylist("Relative", False))
     End Sub
@@ -53,7 +53,7 @@ Public Class PlayListAndFileManagerTests
     End Sub
 
     <Fact>
-    Public Sub T53_ATrackDoubleClickedInTheMediaFileManagerIsAddedToTheOpenPlaylist()
+    Public Sub ATrackDoubleClickedInTheMediaFileManagerIsAddedToTheOpenPlaylist()
         Dim lFolder = CVFolder("t53")
         Dim lTrack = MakeTrack(lFolder, "05 Harbour Song.flac", "Harbour Song")
         SetPrefs("SMusicFolders", lFolder, "SMediaMode", "Music")
@@ -86,7 +86,7 @@ Public Class PlayListAndFileManagerTests
     End Sub
 
     <Fact>
-    Public Sub T55_ScansAMusicSourceIntoTheDatabaseAndRewritesAChangedFolder()
+    Public Sub ScansAMusicSourceIntoTheDatabaseAndRewritesAChangedFolder()
         Dim lConfig = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", CVFolder("t55config"))
         Try
@@ -135,7 +135,7 @@ Public Class PlayListAndFileManagerTests
     End Sub
 
     <Fact>
-    Public Sub T55_ScansATVSeriesWithItsEpisodes()
+    Public Sub ScansATVSeriesWithItsEpisodes()
         Dim lConfig = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", CVFolder("t55tvconfig"))
         Try
@@ -163,7 +163,7 @@ Public Class PlayListAndFileManagerTests
     End Sub
 
     <Fact>
-    Public Sub T57_CopiesASelectedFolderToTheDestination()
+    Public Sub CopiesASelectedFolderToTheDestination()
         Dim lRoot = CVFolder("t57")
         Dim lAlbum = Path.Combine(lRoot, "Lanterns", "Harbour Lights (2019)")
         MakeTrack(lAlbum, "01 Song 1.flac", "Song 1")
@@ -178,7 +178,7 @@ Public Class PlayListAndFileManagerTests
     End Sub
 
     <Fact>
-    Public Sub T57_AFileCopyRecopiesAFileChangedSinceTheLastCopy()
+    Public Sub AFileCopyRecopiesAFileChangedSinceTheLastCopy()
         ' the file-by-file copy used for FAT drives: the source edited an hour after the copy was made
         Dim lSource = CVFolder("t57src"), lDest = CVFolder("t57fat")
         File.WriteAllText(Path.Combine(lSource, "notes.txt"), "new notes")
@@ -191,7 +191,7 @@ Public Class PlayListAndFileManagerTests
     End Sub
 
     <Fact>
-    Public Sub T57_ItsOwnCsvExportIsAcceptedAndItsFolderRowIsMarked()
+    Public Sub ItsOwnCsvExportIsAcceptedAndItsFolderRowIsMarked()
         Dim lConfig = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", CVFolder("t57csvconfig"))
         Try

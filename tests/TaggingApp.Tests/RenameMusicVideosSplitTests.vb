@@ -18,7 +18,7 @@ Public Class RenameMusicVideosSplitTests
     End Function
 
     <Fact>
-    Public Sub T37_SplitsAChapteredMkvIntoChapterFiles()
+    Public Sub SplitsAChapteredMkvIntoChapterFiles()
         Dim lFolder = Split("t37", "MKV", "aac", 0)
         Dim lParts = Directory.GetFiles(lFolder, "Output-*.mkv").OrderBy(Function(f) f).ToList
         Assert.Equal(3, lParts.Count)
@@ -27,7 +27,7 @@ Public Class RenameMusicVideosSplitTests
     End Sub
 
     <Fact>
-    Public Sub T38_SplitsIntoChapterMp4sWithTheChosenAudioStream()
+    Public Sub SplitsIntoChapterMp4sWithTheChosenAudioStream()
         Dim lFolder = Split("t38", "MP4", "aac", 1)
         Dim lParts = Directory.GetFiles(lFolder, "Output-*.mp4").OrderBy(Function(f) f).ToList
         Assert.Equal(3, lParts.Count)
@@ -35,7 +35,7 @@ Public Class RenameMusicVideosSplitTests
     End Sub
 
     <Fact>
-    Public Sub T38_AFileWithoutChaptersThatCannotBecomeAnMp4IsReportedAndNotListed()
+    Public Sub AFileWithoutChaptersThatCannotBecomeAnMp4IsReportedAndNotListed()
         ' VP8 video, which the MP4 container does not take
         Dim lFile = Path.Combine(CVFolder("t38vp8"), "Harbour Hall.mkv")
         CVRun("ffmpeg", $"-v error -y -f lavfi -i testsrc=size=160x120:rate=25:duration=4 -f lavfi -i sine=duration=4 -c:v libvpx -c:a ac3 ""{lFile}""")

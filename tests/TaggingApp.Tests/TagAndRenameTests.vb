@@ -36,7 +36,7 @@ Public Class TagAndRenameTests
     End Function
 
     <Fact>
-    Public Sub T42_LoadsFilesIntoTheGridAndReplacesTextInTheirTags()
+    Public Sub LoadsFilesIntoTheGridAndReplacesTextInTheirTags()
         Using lForm = Open(MakeAlbum("t42"))
             Assert.Equal({"Song 1", "Song 2"}, Rows(lForm).Select(Function(r) CStr(r("Title"))))
             Assert.Equal("Harbour Lights", CStr(Rows(lForm)(1)("Album")))
@@ -52,7 +52,7 @@ Public Class TagAndRenameTests
     End Sub
 
     <Fact>
-    Public Sub T42_LoadsAMatroskaAudioFileWithAnUpperCaseExtension()
+    Public Sub LoadsAMatroskaAudioFileWithAnUpperCaseExtension()
         Dim lFile = Path.Combine(CVFolder("t42mka"), "03 - Harbour Song.MKA")
         CVRun("ffmpeg", $"-v error -y -f lavfi -i sine=duration=2 -c:a flac -metadata TITLE=""Harbour Song"" -f matroska ""{lFile}""")
         Using lForm = Open({lFile})
@@ -62,7 +62,7 @@ Public Class TagAndRenameTests
     End Sub
 
     <Fact>
-    Public Sub T42_AFolderImportLeavesOutAFileWithoutExtension()
+    Public Sub AFolderImportLeavesOutAFileWithoutExtension()
         Dim lFiles = MakeAlbum("t42folder")
         File.WriteAllText(Path.Combine(Path.GetDirectoryName(lFiles(0)), "README"), "notes")
         Using lForm = CVShow(New frmRenameMusicVideos With {.NoSpltMKVOption = True})
@@ -72,7 +72,7 @@ Public Class TagAndRenameTests
     End Sub
 
     <Fact>
-    Public Sub T42_PastedChapterTextTitlesEachRowFromItsChapterName()
+    Public Sub PastedChapterTextTitlesEachRowFromItsChapterName()
         Using lForm = Open(MakeAlbum("t42paste"))
             Clipboard.SetText("CHAPTER01=00:00:00.000" & vbLf & "CHAPTER01NAME=Intro" & vbLf & "CHAPTER02=00:03:10.000" & vbLf & "CHAPTER02NAME=Encore")
             ' the text editor that opens first is left with Copy
@@ -87,7 +87,7 @@ Public Class TagAndRenameTests
     End Sub
 
     <Fact>
-    Public Sub T42_TheTagEditorTakesTextForTheDiscSubtitleAndNumbersForTheDisc()
+    Public Sub TheTagEditorTakesTextForTheDiscSubtitleAndNumbersForTheDisc()
         Using lForm = Open(MakeAlbum("t42sub"))
             lForm.UcntrlTagEditor1.LoadTagFromGrid("All")
             Assert.True(lForm.UcntrlTagEditor1.ddtbDisc.NumericOnly)
@@ -98,7 +98,7 @@ Public Class TagAndRenameTests
     End Sub
 
     <Fact>
-    Public Sub T44_WritesTheGridTagsToTheFile()
+    Public Sub WritesTheGridTagsToTheFile()
         Dim lFiles = MakeAlbum("t44")
         ' and an MP3 of the second song with the same tags: only its title is changed
         Dim lMp3 = Path.ChangeExtension(lFiles(1), ".mp3")
@@ -121,7 +121,7 @@ Public Class TagAndRenameTests
     End Sub
 
     <Fact>
-    Public Sub T44_WritesChapterTitlesAndAlbumTagsIntoAMatroskaFile()
+    Public Sub WritesChapterTitlesAndAlbumTagsIntoAMatroskaFile()
         Dim lFile = MakeConcertVideo(Path.Combine(CVFolder("t44mkv"), "Harbour Hall.mkv"))
         Using lForm = Open({lFile})
             Dim lRows = Rows(lForm)
@@ -137,7 +137,7 @@ Public Class TagAndRenameTests
     End Sub
 
     <Fact>
-    Public Sub T45_RenamesTheFilesFromTheirTags()
+    Public Sub RenamesTheFilesFromTheirTags()
         Dim lFiles = MakeAlbum("t45")
         Using lForm = Open(lFiles)
             Dim lRow = Rows(lForm)(1)
@@ -152,7 +152,7 @@ Public Class TagAndRenameTests
     End Sub
 
     <Fact>
-    Public Sub T45_RefusesTwoFilesWithTheSameNewName()
+    Public Sub RefusesTwoFilesWithTheSameNewName()
         Dim lFiles = MakeAlbum("t45dup")
         Dim lCount = CVMessages.Count
         Using lForm = Open(lFiles)
@@ -166,7 +166,7 @@ Public Class TagAndRenameTests
     End Sub
 
     <Fact>
-    Public Sub T46_SavesACueSheetForTheAlbum()
+    Public Sub SavesACueSheetForTheAlbum()
         Dim lFiles = MakeAlbum("t46")
         Using lForm = Open(lFiles)
             CVCall(lForm, "SaveCueFileForGroupHandle", -1)
