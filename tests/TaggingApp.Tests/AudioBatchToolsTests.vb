@@ -4,8 +4,8 @@
 ''' reported, silent channels found; and the rules they rest on (bs1770gain output parsing,
 ''' silent-channel detection).
 ''' </summary>
-<Collection("AudioJobs2")>
-Public Class AudioJobs2BatchToolsTests
+<Collection("Audio")>
+Public Class AudioBatchToolsTests
 
     ''' <summary>Music\Lanterns - Harbour Lights (two stereo tracks, a cover) and Music\Surround (a 5.1 track with a silent centre).</summary>
     Private Shared Function MakeMusicTree(pName As String) As String

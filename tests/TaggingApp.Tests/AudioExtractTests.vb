@@ -3,8 +3,8 @@
 ''' from a chosen stream, whole files converted, output tracks tagged and renamed,
 ''' ReplayGain added to the output folder; and the chapter-to-track naming rule.
 ''' </summary>
-<Collection("AudioJobs2")>
-Public Class AudioJobs2ExtractTests
+<Collection("Audio")>
+Public Class AudioExtractTests
     Implements IDisposable
 
     ' The answers given to this class's windows do not reach other tests.

@@ -6,7 +6,7 @@ Imports System.Reflection
 ''' and mkvmerge, probes, reflection access to the screens' private steps, and message boxes that
 ''' are answered (and remembered) as they open.
 ''' </summary>
-Friend Module AudioJobs2Media
+Friend Module AudioMedia
 
     Friend ReadOnly Work As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "audiojobs2-tests-" & Guid.NewGuid().ToString("N"))).FullName
 
@@ -205,6 +205,6 @@ Friend Module AudioJobs2Media
 End Module
 
 ''' <summary>The tests share the settings file and the Windows Forms thread: one at a time.</summary>
-<CollectionDefinition("AudioJobs2", DisableParallelization:=True)>
-Public Class AudioJobs2Collection
+<CollectionDefinition("Audio", DisableParallelization:=True)>
+Public Class AudioCollection
 End Class

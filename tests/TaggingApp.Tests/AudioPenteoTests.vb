@@ -3,8 +3,8 @@
 ''' outputs, outputs renamed, cover embedded; a silent centre added to quad outputs; the
 ''' stereo inputs deleted afterwards; and the folder rule that holds back a folder whose counts differ.
 ''' </summary>
-<Collection("AudioJobs2")>
-Public Class AudioJobs2PenteoTests
+<Collection("Audio")>
+Public Class AudioPenteoTests
 
     Private Shared Function MakeAlbum(pName As String, pStereo As Integer, pQuad As Integer) As String
         Dim lFolder = NewFolder(pName)
@@ -56,8 +56,8 @@ Public Class AudioJobs2PenteoTests
 End Class
 
 ''' <summary>Cover art: the album-art screen finds fanart.tv covers through MusicBrainz and saves the picked one as folder.jpg.</summary>
-<Collection("AudioJobs2")>
-Public Class AudioJobs2AlbumArtTests
+<Collection("Audio")>
+Public Class AudioAlbumArtTests
 
     <Fact>
     Public Sub FindsCoverArtOnTheWebAndSavesItAsFolderJpg()

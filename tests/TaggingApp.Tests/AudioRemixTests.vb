@@ -5,8 +5,8 @@ Imports DevExpress.XtraDiagram
 ''' re-encode; and the rules they rest on (the pan filter built from the matrix editor's lines,
 ''' the Penteo 4.1 fix's channel order, files the chosen remix does not take).
 ''' </summary>
-<Collection("AudioJobs2")>
-Public Class AudioJobs2RemixTests
+<Collection("Audio")>
+Public Class AudioRemixTests
     Implements IDisposable
 
     ' The answers given to this class's windows do not reach other tests.

@@ -5,8 +5,8 @@ Imports VelsaVo
 ''' Artist\Album, Artist\Album folders joined into "Artist - Album"; and the folder-name rule
 ''' they rest on.
 ''' </summary>
-<Collection("AudioJobs2")>
-Public Class AudioJobs2RenameFoldersTests
+<Collection("Audio")>
+Public Class AudioRenameFoldersTests
 
     <Fact>
     Public Sub SplitsArtistAlbumFoldersIntoArtistThenAlbum()

@@ -23,7 +23,7 @@ Public Class ChannelSplitMergeTests
     <Fact>
     Public Sub SideChannelsSplitIntoTheSourceFolderAreRenamedAsRearsWhenAsked()
         ' The screen asks whether to rename the side files: answered Yes, as a user would.
-        AudioJobs2Media.Answer = DialogResult.Yes
+        AudioMedia.Answer = DialogResult.Yes
         OnUiThread(Sub()
             Dim lFile = MakeTone("Live.flac", 2, "-ar 48000 -af aformat=channel_layouts=5.1(side) -sample_fmt s16")
             Using lForm As New frmChannelSplitMerge

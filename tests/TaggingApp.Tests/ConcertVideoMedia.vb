@@ -10,10 +10,10 @@ Friend Module ConcertVideoMedia
 
     Friend ReadOnly CVWork As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "concertvideo-tests-" & Guid.NewGuid().ToString("N"))).FullName
 
-    ''' <summary>Texts of the message boxes shown so far (caption: text); one watcher (AudioJobs2Media) answers them for every test.</summary>
+    ''' <summary>Texts of the message boxes shown so far (caption: text); one watcher (AudioMedia) answers them for every test.</summary>
     Friend ReadOnly Property CVMessages As IEnumerable(Of String)
         Get
-            Return AudioJobs2Media.Messages
+            Return AudioMedia.Messages
         End Get
     End Property
     ''' <summary>The audio stream (from 0) the stream picker chooses.</summary>
@@ -22,7 +22,7 @@ Friend Module ConcertVideoMedia
     Private WithEvents mDialogCloser As New Timer With {.Interval = 100}
 
     Sub New()
-        AudioJobs2Media.Answer = DialogResult.Yes
+        AudioMedia.Answer = DialogResult.Yes
         gAppDataPath = Path.Combine(CVWork, "settings")
         Environment.SetEnvironmentVariable("PATH", AppContext.BaseDirectory & Path.PathSeparator & Environment.GetEnvironmentVariable("PATH"))
         Environment.CurrentDirectory = AppContext.BaseDirectory
@@ -31,7 +31,7 @@ Friend Module ConcertVideoMedia
 
     Private Sub mDialogCloser_Tick(sender As Object, e As EventArgs) Handles mDialogCloser.Tick
         For Each lForm In Application.OpenForms.Cast(Of Form).ToList
-            If AudioJobs2Media.Dialogs.ContainsKey(lForm.GetType.Name) Then Continue For
+            If AudioMedia.Dialogs.ContainsKey(lForm.GetType.Name) Then Continue For
             Select Case lForm.GetType.Name
                 Case "frmSelectAudioStream"
                     Dim lStreams = DirectCast(CVGet(lForm, "mAudioStreamList"), List(Of clsAudioStream))
@@ -52,7 +52,7 @@ Friend Module ConcertVideoMedia
     ''' program's WebServiceURL setting (image addresses) at it.
     ''' </summary>
     Friend Sub CVStartService()
-        AudioJobs2Media.StartStubService()
+        AudioMedia.StartStubService()
         With TaggingApp.IsolatedStorage.ConfigurationManager.GetConfigurationManager("TaggingApp")
             .Write("WebServiceURL", Environment.GetEnvironmentVariable("MMH_STUB_SERVICE_URL"))
             .Persist()
@@ -60,7 +60,7 @@ Friend Module ConcertVideoMedia
     End Sub
 
     Friend Sub CVStopService()
-        AudioJobs2Media.StopStubService()
+        AudioMedia.StopStubService()
     End Sub
 
     Friend Function CVFolder(pName As String) As String
@@ -150,7 +150,7 @@ Friend Module ConcertVideoMedia
 
     ''' <summary>Lets the forms handle their messages until pDone holds (or the time is up).</summary>
     Friend Sub CVPumpUntil(pDone As Func(Of Boolean), Optional pSeconds As Integer = 120)
-        AudioJobs2Media.PumpUntil(pDone, pSeconds)
+        AudioMedia.PumpUntil(pDone, pSeconds)
     End Sub
 
     ''' <summary>Runs a screen's async step (a Task-returning private method) to its end while the forms pump messages.</summary>
@@ -169,7 +169,7 @@ Friend Module ConcertVideoMedia
     End Sub
 
     Friend Function CVShow(Of T As {Form})(pForm As T) As T
-        Return AudioJobs2Media.ShowForm(pForm)
+        Return AudioMedia.ShowForm(pForm)
     End Function
 
 End Module

@@ -31,7 +31,7 @@ Public Class LauncherMenuTests
             lGlobal.Key.SetValue(Nothing, lGlobal.Value)
         Next
         MakeDictionaryOfPropercaseExemptions(gProperCaseWordExemptions)
-        AudioJobs2Media.StopStubService()
+        AudioMedia.StopStubService()
     End Sub
 
     <Fact>
@@ -206,7 +206,7 @@ Public Class LauncherMenuTests
     End Sub
 
     Private Shared Function StartedService() As String
-        AudioJobs2Media.StartStubService()
+        AudioMedia.StartStubService()
         Return Environment.GetEnvironmentVariable("MMH_STUB_SERVICE_URL")
     End Function
 

@@ -124,7 +124,7 @@ Public Class MediaFileChapterEditorTests
         Using lForm = OpenConcert("t51")
             CVSet(lForm, "_Artist", "The Paper Lanterns")
             CVSet(lForm, "_Album", "Live at Harbour Hall")
-            AudioJobs2Media.Dialogs("frmMusicBrainzTagging") = Sub(f)
+            AudioMedia.Dialogs("frmMusicBrainzTagging") = Sub(f)
                                                                    DirectCast(CVGet(f, "cboReleaseFormat"), Control).Text = "All"
                                                                    CVCall(f, "btnFind_Click", Nothing, EventArgs.Empty)
                                                                    CVPumpUntil(Function() CVGet(f, "CurrentRelease") IsNot Nothing AndAlso Not CBool(CVGet(f, "_IsLoading")))

@@ -34,7 +34,7 @@ Public Class ResampleTests
 
     <Fact>
     Public Sub AFolderTreeAddsItsAudioFilesButNotStrayOrHiddenOnes()
-        AudioJobs2Media.Answer = DialogResult.OK
+        AudioMedia.Answer = DialogResult.OK
         MakeTone("song.flac", 1)
         File.WriteAllText(Path.Combine(Folder, "README"), "notes")
         Directory.CreateDirectory(Path.Combine(Folder, ".trash"))

@@ -76,11 +76,11 @@ Public Class TagAndRenameTests
         Using lForm = Open(MakeAlbum("t42paste"))
             Clipboard.SetText("CHAPTER01=00:00:00.000" & vbLf & "CHAPTER01NAME=Intro" & vbLf & "CHAPTER02=00:03:10.000" & vbLf & "CHAPTER02NAME=Encore")
             ' the text editor that opens first is left with Copy
-            AudioJobs2Media.Dialogs("frmRichTextConvertAndEdit") = Sub(f) CVCall(f, "btnCopyTracks_Click", Nothing, EventArgs.Empty)
+            AudioMedia.Dialogs("frmRichTextConvertAndEdit") = Sub(f) CVCall(f, "btnCopyTracks_Click", Nothing, EventArgs.Empty)
             Try
                 CVCall(lForm, "btnPaste_Click", Nothing, EventArgs.Empty)
             Finally
-                AudioJobs2Media.Dialogs.TryRemove("frmRichTextConvertAndEdit", Nothing)
+                AudioMedia.Dialogs.TryRemove("frmRichTextConvertAndEdit", Nothing)
             End Try
             Assert.Equal({"Intro", "Encore"}, Rows(lForm).Select(Function(r) CStr(r("Title"))))
         End Using
