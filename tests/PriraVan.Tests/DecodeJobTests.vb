@@ -1,5 +1,5 @@
 ''' <summary>
-''' P7: an Atmos stream decoded through the Dolby Reference Player (its gst-launch-1.0.exe stand-in
+''' An Atmos stream decoded through the Dolby Reference Player (its gst-launch-1.0.exe stand-in
 ''' in the output folder, gDolbyRefPlayerFolder) the way frmAtmosDecode runs it: clsAtmosFileDecoder,
 ''' then clsWavConverter for the final 24-bit WAV; and the error path of a bad input file.
 ''' </summary>

@@ -1,8 +1,8 @@
 Imports System.Threading
 ''' <summary>
-''' P3: a master file set encoded through dee.exe (the stand-in in the output folder), called the
+''' A master file set encoded through dee.exe (the stand-in in the output folder), called the
 ''' way DolbyEncodeBatchController hands a file to DolbyEncodeFileProcess (the window's own way in
-''' stays behind the licence check); DEE progress parsing and output naming. P10: the process
+''' stays behind the licence check); DEE progress parsing and output naming. The process
 ''' queue window.
 ''' </summary>
 <Collection("Forms")>
@@ -11,7 +11,7 @@ Public Class EncodeJobTests
     ''' <summary>Errors the encode jobs report, shown when a test fails.</summary>
     Private Shared ReadOnly Errors As New Concurrent.ConcurrentQueue(Of String)
 
-    ''' <summary>A 12-channel master file set (as P2 writes it) for "Live Song.wav" in a new folder.</summary>
+    ''' <summary>A 12-channel master file set (as the encoder window writes it) for "Live Song.wav" in a new folder.</summary>
     Private Shared Function MakeMasterSet(pEncodeName As String, ByRef pFolder As String, Optional pSong As String = "Live Song") As String
         pFolder = NewFolder("p3")
         Dim lPrefix = pSong.Replace(" ", "_") & "_" & pEncodeName

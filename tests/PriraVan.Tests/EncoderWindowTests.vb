@@ -1,6 +1,6 @@
 ''' <summary>
-''' Jobs of the encoder window (frmAtmosEncode): P1 encode list, P2 Atmos master file sets, P5
-''' channel layouts, P6 wrapping .mlp files, P9 decoded files handed to the encoder; and the rules
+''' Jobs of the encoder window (frmAtmosEncode): the encode list, Atmos master file sets,
+''' channel layouts, wrapping .mlp files, decoded files handed to the encoder; and the rules
 ''' they rest on (channel-layout choice, the DEE licence refusal).
 ''' </summary>
 <Collection("Forms")>
