@@ -12,7 +12,7 @@ Public Class BatchAlbumArtInfoProcessor
     Private ReadOnly mSupportedsForTagging As String = ".flac .mp3 .wav .wavpack .m4a .mp4 .dsf .ape .aiff .mpc .ogg"
     Private ReadOnly _Directory As DirectoryInfo
     Private _AudioFiles As New List(Of FileInfo)
-    Private _Reports As List(Of LiguleProcessingInfo)
+    Private _Reports As List(Of AlbumArtProcessingInfo)
 
     Public Sub New(pDirectory As DirectoryInfo)
         _Directory = pDirectory
@@ -29,13 +29,13 @@ Public Class BatchAlbumArtInfoProcessor
     ''' </summary>
     Public Async Function ProcessArt(pProcessFresh As Boolean, pExtractEmbeddedArtIfFileMissing As Boolean) As Task
         If _Reports IsNot Nothing AndAlso Not pProcessFresh Then Return
-        _Reports = New List(Of LiguleProcessingInfo)
+        _Reports = New List(Of AlbumArtProcessingInfo)
         If _AudioFiles.Count = 0 OrElse _Directory.Name = "extrafanart" Then Return
 
         Dim lFolderImage As String = Await Task.Run(Function() GetFolderImageText(pExtractEmbeddedArtIfFileMissing))
 
         For Each lFile In _AudioFiles
-            Dim lReport As New LiguleProcessingInfo With {.Folder = _Directory.FullName, .FileName = lFile.FullName,
+            Dim lReport As New AlbumArtProcessingInfo With {.Folder = _Directory.FullName, .FileName = lFile.FullName,
                                                           .Embedded = "No", .FolderImage = lFolderImage}
             Try
                 Using lTagFile As TagLib.File = TagLib.File.Create(lFile.FullName)
@@ -58,8 +58,8 @@ Public Class BatchAlbumArtInfoProcessor
         Next
     End Function
 
-    Public Function CreateLiguleProcessingInfo() As List(Of LiguleProcessingInfo)
-        Return If(_Reports, New List(Of LiguleProcessingInfo))
+    Public Function CreateAlbumArtProcessingInfo() As List(Of AlbumArtProcessingInfo)
+        Return If(_Reports, New List(Of AlbumArtProcessingInfo))
     End Function
 
     ''' <summary>"600x500" (height first) for the folder image, or "No Cover File".</summary>

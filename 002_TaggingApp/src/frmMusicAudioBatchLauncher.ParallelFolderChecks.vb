@@ -10,7 +10,7 @@ Partial Public Class frmMusicAudioBatchLauncher
 
     Private Async Function ProcessAlbumArtDirectoriesAsync(pExtractEmbeddedArtIfFileMissing As Boolean) As Task(Of Boolean)
         ' this subroutine is invoked from ProcessAlbumFoldersTree
-        Dim lligulProcessingReports = Enumerable.Empty(Of LiguleProcessingInfo)()
+        Dim lAllAlbumArtProcessingReports = Enumerable.Empty(Of AlbumArtProcessingInfo)()
         Dim lReportsLock As New Object()
 
         ' create cover art on disk from embedded
@@ -37,10 +37,10 @@ Partial Public Class frmMusicAudioBatchLauncher
                         'do the normalization across all the images of the same dimension
                         Await lBatchProcessor.ProcessArt(pProcessFresh:=True, pExtractEmbeddedArtIfFileMissing).ConfigureAwait(True)
 
-                        Dim lLiguleProcessingReports = lBatchProcessor.CreateLiguleProcessingInfo()
+                        Dim lAlbumArtProcessingReports = lBatchProcessor.CreateAlbumArtProcessingInfo()
                         SyncLock lReportsLock
-                            For Each lLiguleProcessingReport In lLiguleProcessingReports
-                                lligulProcessingReports = lligulProcessingReports.Concat({lLiguleProcessingReport})
+                            For Each lAlbumArtProcessingReport In lAlbumArtProcessingReports
+                                lAllAlbumArtProcessingReports = lAllAlbumArtProcessingReports.Concat({lAlbumArtProcessingReport})
                             Next
                         End SyncLock
 

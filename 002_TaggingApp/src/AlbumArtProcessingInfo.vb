@@ -2,7 +2,7 @@
 ''' The cover-art report for one audio file of a batch: its folder, its name, whether a front cover
 ''' is embedded (with its size) and the folder image found (with its size).
 ''' </summary>
-Public Class LiguleProcessingInfo
+Public Class AlbumArtProcessingInfo
     Public Property Folder As String = ""
     Public Property FileName As String = ""
     Public Property Embedded As String = ""
