@@ -640,8 +640,7 @@ Public Class clsMediaFileFolderProcessor
             If File.Exists($"{pDirectory.FullName}\{mFilePath}") Then
                 Dim xmlDoc As New XmlDocument()
                 xmlDoc.Load($"{pDirectory.FullName}\{mFilePath}")
-                Dim mAlbum As String = xmlDoc.SelectSingleNode("/movie")("year").InnerText().Trim
-                Return mAlbum
+                Return xmlDoc.SelectSingleNode("/movie")("year").InnerText().Trim
             End If
         Catch ex As Exception
 
@@ -657,8 +656,7 @@ Public Class clsMediaFileFolderProcessor
             If File.Exists(System.IO.Path.Combine(pDirectory.FullName, "concert.nfo")) Then
                 Dim xmlDoc As New XmlDocument()
                 xmlDoc.Load(System.IO.Path.Combine(pDirectory.FullName, "concert.nfo"))
-                Dim mAlbum As String = xmlDoc.SelectSingleNode("/musicvideo")("year").InnerText().Trim
-                Return mAlbum
+                Return xmlDoc.SelectSingleNode("/musicvideo")("year").InnerText().Trim
             End If
         Catch ex As Exception
 
@@ -1167,8 +1165,7 @@ Public Class clsMediaFileFolderProcessor
                 Dim mSeparator As String = "  "
                 ' Each track is written as "<track>.<title>" and tracks are joined with two
                 ' spaces, for example "1.Intro  2.Song".
-                Dim mAlbum As String = String.Join(mSeparator, mAlbumProperties.TrackList.Select(Function(s) s.Track.ToString + "." + s.Title))
-                mAlbumProperties.TracksAsText = mAlbum
+                mAlbumProperties.TracksAsText = String.Join(mSeparator, mAlbumProperties.TrackList.Select(Function(s) s.Track.ToString + "." + s.Title))
                 mMediaFolderInfo.AlbumProperties = mAlbumProperties
             Case "TV Series"
                 _TVEpisodesList = New ConcurrentBag(Of EpisodeProperties)(mTVEpisodesList)
