@@ -202,8 +202,7 @@ Public Class clsMusicVideoProcessing
   Private Function GetMediaDuration(pMusicFile As FileInfo) As String
     Try
       Using oMediaInfo As New MediaInfo(pMusicFile.FullName)
-        Dim Duration As String = GetString(oMediaInfo.Get_(StreamKind.Visual, 0, "Duration", InfoKind.Text, InfoKind.Name))
-        Return Duration
+        Return GetString(oMediaInfo.Get_(StreamKind.Visual, 0, "Duration", InfoKind.Text, InfoKind.Name))
       End Using
     Catch ex As Exception
       Return ""
