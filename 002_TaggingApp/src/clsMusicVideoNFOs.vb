@@ -941,10 +941,9 @@ Public Class clsMusicVideoNFOs
                 pWriter.WriteLine("         </video>")
                 AudioStreams = GetInt(MI.Get_(StreamKind.Audio, 0, "StreamCount", InfoKind.Text, InfoKind.Name))
                 AudioFirstCodec = MI.Get_(StreamKind.Audio, 0, "Format", InfoKind.Text, InfoKind.Name)
-                Dim X1 = MI.Get_(StreamKind.Audio, 0, "Format_Version", InfoKind.Text, InfoKind.Name)
-                Dim X2 = MI.Get_(StreamKind.Audio, 0, "Format/Info", InfoKind.Text, InfoKind.Name)
-                Dim X3 = MI.Get_(StreamKind.Audio, 0, "Format_Commercial", InfoKind.Text, InfoKind.Name)
-                AudioNextCodec = X3
+                Dim AudioFormatVersion = MI.Get_(StreamKind.Audio, 0, "Format_Version", InfoKind.Text, InfoKind.Name)
+                Dim AudioFormatInfo = MI.Get_(StreamKind.Audio, 0, "Format/Info", InfoKind.Text, InfoKind.Name)
+                AudioNextCodec = MI.Get_(StreamKind.Audio, 0, "Format_Commercial", InfoKind.Text, InfoKind.Name)
                 ' Maps MediaInfo commercial format names to short labels, e.g. "Dolby TrueHD
                 ' with Dolby Atmos" becomes "Dolby Atmos (TrueHD)"; unknown names pass
                 ' through. The same table is repeated below for later streams, and both must
