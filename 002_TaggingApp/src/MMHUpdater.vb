@@ -46,7 +46,7 @@ Public Class MMHUpdater
         Dim Year As Integer = GetInt(VersionList(0))
         Dim Month As Integer = GetInt(VersionList(1))
         Dim Day As Integer = GetInt(VersionList(2))
-        lNumVersion = GetSingle(Year & "." & VersionList(1).ToString.PadLeft(2, "0"c) & VersionList(2).PadLeft(2, "0"c))
+        lNumVersion = GetSingle(Year & "." & VersionList(1).PadLeft(2, "0"c) & VersionList(2).PadLeft(2, "0"c))
         If gBetaReleaseOptIn AndAlso lVNumeric.ToLower.Contains("beta ") Then 'we should add the beta numbers to the version no
             pVersionString = lVNumeric.Replace(" Beta ", " ", StringComparison.OrdinalIgnoreCase) ' culture-aware Replace is not implemented in Mono 6.8
             If pVersionString.Contains(" ") Then
