@@ -6,7 +6,7 @@ Imports DevExpress.XtraEditors
 ''' ReplayGain text file named at construction: if the tool did not write the file itself, what it
 ''' printed is written there, so RunReplyaGainAndCaptureOutput-style readers always find it.
 ''' </summary>
-Public Class FallbackException
+Public Class ReplayGainReportWriter
     Private ReadOnly _OutputFile As String
 
     Public Sub New(pOutputFile As String)

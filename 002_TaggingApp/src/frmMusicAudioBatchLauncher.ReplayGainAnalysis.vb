@@ -127,7 +127,7 @@ Partial Public Class frmMusicAudioBatchLauncher
     Private Async Function RunReplayGainAndWait(pSelectedFolder As String, pFileType As String) As Task(Of Boolean)
         ' Run the batch file to process all files in the current folder 
         Dim tAudioFilePath As String = Path.Combine(pSelectedFolder, pFileType)
-        Dim invokeWriteToFile = New FallbackException(Path.Combine(pSelectedFolder, "ReplayGain.txt"))
+        Dim invokeWriteToFile = New ReplayGainReportWriter(Path.Combine(pSelectedFolder, "ReplayGain.txt"))
         Dim tBS1770Path = Path.Combine(AppContext.BaseDirectory, "bs1770gain.exe")
         Dim tArgument As String = """" & tAudioFilePath & """" & " --replaygain -f " & """" & Path.Combine(pSelectedFolder, "ReplayGain.txt") & """" & " --unit=ebu"
         ' For a folder C:\Music\A this gives "C:\Music\A\*.flac" --replaygain -f
