@@ -231,7 +231,7 @@ Public Class frmLauncher
         End If
 
         Try
-            XtraFolderBrowserDialog1.DialogStyle = CType(gFolderDialogStyle, FolderBrowserDialogStyle)
+            XtraFolderBrowserDialog1.DialogStyle = gFolderDialogStyle
             If XtraFolderBrowserDialog1.ShowDialog(Me) = DialogResult.OK Then
                 Dim diParentFolder As DirectoryInfo = New DirectoryInfo(XtraFolderBrowserDialog1.SelectedPath)
 
@@ -529,7 +529,7 @@ Public Class frmLauncher
     End Sub
 
     Private Async Sub btnHarvest_Click(sender As Object, e As EventArgs) Handles btnHarvest.Click
-        XtraFolderBrowserDialog1.DialogStyle = CType(gFolderDialogStyle, FolderBrowserDialogStyle)
+        XtraFolderBrowserDialog1.DialogStyle = gFolderDialogStyle
         Dim result As DialogResult = XtraFolderBrowserDialog1.ShowDialog(Me)
         If result = Windows.Forms.DialogResult.OK Then
             Dim clsConverter As New clsConvertToHEVC

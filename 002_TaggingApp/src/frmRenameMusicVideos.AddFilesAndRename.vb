@@ -142,7 +142,7 @@ Partial Public Class frmRenameMusicVideos
 
         Try
 
-            XtraFolderBrowserDialog1.DialogStyle = CType(gFolderDialogStyle, FolderBrowserDialogStyle)
+            XtraFolderBrowserDialog1.DialogStyle = gFolderDialogStyle
             If XtraAddFilesDialog.ShowDialog(Me) = DialogResult.OK Then
 
                 If XtraAddFilesDialog.FileNames.Length > 0 Then

@@ -139,7 +139,7 @@ Public Class frmShowAlbumArtPreferences
             End If
         End If
         Try
-            XtraFolderBrowserDialog1.DialogStyle = CType(gFolderDialogStyle, DevExpress.Utils.CommonDialogs.FolderBrowserDialogStyle)
+            XtraFolderBrowserDialog1.DialogStyle = gFolderDialogStyle
             If XtraFolderBrowserDialog1.ShowDialog(Me) = DialogResult.OK Then
                 mLastFolderSelected = XtraFolderBrowserDialog1.SelectedPath
                 ' The trailing newline puts the next browsed folder on its own line.
