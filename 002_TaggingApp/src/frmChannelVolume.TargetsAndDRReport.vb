@@ -536,7 +536,7 @@ Partial Public Class frmChannelVolume
     Private Sub WriteTracksToDRFile(pDRFileName As String)
 
         'let's write the tracks into the DR file
-        Dim cultureNZ As New CultureInfo("en-US")
+        Dim cultureUS As New CultureInfo("en-US")
         Try
             Using sw As StreamWriter = File.AppendText(pDRFileName)
 
@@ -576,7 +576,7 @@ Partial Public Class frmChannelVolume
 
         'let's write the track dynamic and dc values into the DR file
 
-        Dim cultureNZ As New CultureInfo("en-US")
+        Dim cultureUS As New CultureInfo("en-US")
 
         Try
             Using sw As StreamWriter = File.AppendText(pDRFileName)
