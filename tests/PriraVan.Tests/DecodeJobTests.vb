@@ -8,7 +8,7 @@ Public Class DecodeJobTests
 
     <Fact>
     Public Sub DecodesAnEac3StreamInAnMkvToA24BitWav()
-        Dim lFolder = NewFolder("p7")
+        Dim lFolder = NewFolder("decode")
         Dim lStream = MakeAudio(Path.Combine(lFolder, "film.eac3"), 6, "eac3 -b:a 640k")
         Dim lMkv = Path.Combine(lFolder, "film.mkv")
         Run("ffmpeg", $"-v error -y -f lavfi -i testsrc=duration=6:size=160x120:rate=25 -i ""{lStream}"" -map 0 -map 1 -c:v libx264 -c:a copy ""{lMkv}""")

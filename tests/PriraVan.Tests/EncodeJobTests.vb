@@ -13,7 +13,7 @@ Public Class EncodeJobTests
 
     ''' <summary>A 12-channel master file set (as the encoder window writes it) for "Live Song.wav" in a new folder.</summary>
     Private Shared Function MakeMasterSet(pEncodeName As String, ByRef pFolder As String, Optional pSong As String = "Live Song") As String
-        pFolder = NewFolder("p3")
+        pFolder = NewFolder("encode")
         Dim lPrefix = pSong.Replace(" ", "_") & "_" & pEncodeName
         MakeAudio(Path.Combine(pFolder, pSong & ".wav"), 12)
         MakeAudio(Path.Combine(pFolder, lPrefix & ".atmos.audio"), 12, "pcm_s24le", "-f caf")
@@ -83,7 +83,7 @@ Public Class EncodeJobTests
 
     <Fact>
     Public Sub TheJobXmlStaysWellFormedWithAnAmpersandInTheNames()
-        Dim lFolder = NewFolder("p3 & co")
+        Dim lFolder = NewFolder("encode & co")
         Dim lJob = MakeJob(lFolder, "Simon_&_Garfunkel_X", "Dolby TrueHD", "Simon_&_Garfunkel_X.mlp", "X")
         Dim lProcess As New DolbyEncodeFileProcess
         Dim lXml = CStr(CallPrivate(lProcess, "CreateDEEXMLfile", Path.Combine(AppContext.BaseDirectory, "dee_configTemplate.xml"), lJob.DDEProperties))

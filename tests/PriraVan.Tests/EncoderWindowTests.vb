@@ -8,7 +8,7 @@ Public Class EncoderWindowTests
 
     <Fact>
     Public Sub BuildsTheEncodeListFromAFolderLeavingOutStereoFiles()
-        Dim lFolder = NewFolder("p1")
+        Dim lFolder = NewFolder("encodelist")
         MakeAudio(Path.Combine(lFolder, "concert 712.wav"), 10)
         MakeAudio(Path.Combine(lFolder, "stereo.wav"), 2)
         File.WriteAllText(Path.Combine(lFolder, "notes.txt"), "not audio")
@@ -27,7 +27,7 @@ Public Class EncoderWindowTests
 
     <Fact>
     Public Sub AFolderDroppedOnTheListAddsTheFilesInItsSubfolders()
-        Dim lFolder = NewFolder("p1drop")
+        Dim lFolder = NewFolder("encodelistdrop")
         MakeAudio(Path.Combine(Directory.CreateDirectory(Path.Combine(lFolder, "Disc 1")).FullName, "concert 712.wav"), 10)
         MakeAudio(Path.Combine(lFolder, "stereo.wav"), 2)
         Using lForm = ShowEncoderWindow()
@@ -54,7 +54,7 @@ Public Class EncoderWindowTests
 
     <Fact>
     Public Sub AFileOfAnHourOrMoreShowsItsLengthInMinutes()
-        Dim lFile = Path.Combine(NewFolder("p1hour"), "long concert.wav")
+        Dim lFile = Path.Combine(NewFolder("encodelisthour"), "long concert.wav")
         Run("ffmpeg", $"-v error -y -f lavfi -i anullsrc=r=8000:cl=mono -t 3700 -c:a pcm_u8 ""{lFile}""")
         Using lForm = ShowEncoderWindow()
             Dim lArguments As Object() = {New FileInfo(lFile), "", "", "", ""}
@@ -65,7 +65,7 @@ Public Class EncoderWindowTests
 
     <Fact>
     Public Sub A24ChannelWavWithAnUpperCaseExtensionIsRemixedBesideIt()
-        Dim lFolder = NewFolder("p2remix")
+        Dim lFolder = NewFolder("masterremix")
         Dim lSource = MakeAudio(Path.Combine(lFolder, "Concert.WAV"), 24)
         Using lForm = ShowEncoderWindow()
             Dim lRemixed = Pump(DirectCast(CallPrivate(lForm, "Remix24ChannelWav", lSource, 24), Task(Of String)))
@@ -77,7 +77,7 @@ Public Class EncoderWindowTests
 
     <Fact>
     Public Sub CreatesAnAtmosMasterFileSetFromAWavAndAChannelLayout()
-        Dim lFolder = NewFolder("p2")
+        Dim lFolder = NewFolder("master")
         MakeAudio(Path.Combine(lFolder, "Song. One.wav"), 12)
         Using lForm = ShowEncoderWindow()
             lForm.cboChannelLayouts.Text = "7.1.4"
@@ -138,7 +138,7 @@ Public Class EncoderWindowTests
 
     <Fact>
     Public Sub WrapsAnMlpStreamIntoMkvMp4AndM4a()
-        Dim lFolder = NewFolder("p6")
+        Dim lFolder = NewFolder("mlpwrap")
         MakeAudio(Path.Combine(lFolder, "live_set.mlp"), 6, "truehd -strict -2", "-f truehd")
         Using lForm = ShowEncoderWindow()
             lForm.chkOutputMKV.Checked = True
@@ -153,7 +153,7 @@ Public Class EncoderWindowTests
 
     <Fact>
     Public Sub AFileFromTheDecoderIsAddedToTheEncodeList()
-        Dim lFolder = NewFolder("p9")
+        Dim lFolder = NewFolder("decoded")
         Dim lDecoded = MakeAudio(Path.Combine(lFolder, "decoded.wav"), 12)
         Using lForm = ShowEncoderWindow()
             CallPrivate(lForm, "frmDecoder_AddFileToEncoder", New FileInfo(lDecoded))

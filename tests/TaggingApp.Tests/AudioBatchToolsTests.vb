@@ -40,7 +40,7 @@ Public Class AudioBatchToolsTests
 
     <Fact>
     Public Sub AnalysesWritesAndRemovesReplayGain()
-        Dim lRoot = MakeMusicTree("t17")
+        Dim lRoot = MakeMusicTree("replaygain")
         Dim lSong = Path.Combine(lRoot, "Lanterns - Harbour Lights", "01 Song 1.flac")
         Using lForm = OpenBatchTools(lRoot, Function(f) f.rbtnAnalyzeReplyGain)
             lForm.chkAnalyzeReplayGain.Checked = True
@@ -90,7 +90,7 @@ Public Class AudioBatchToolsTests
 
     <Fact>
     Public Sub ReportsCoverAndDiscArt()
-        Dim lRoot = MakeMusicTree("t18")
+        Dim lRoot = MakeMusicTree("coverart")
         Using lForm = OpenBatchTools(lRoot, Function(f) f.rbtnAnalyzeAlbumArt)
             ClickAndWait(lForm, "btnStartProcessing_Click", "Completed check for Cover Art")
             Assert.Equal({"40x50", "40x50", "No Cover File"}, Rows(lForm).Select(Function(r) CStr(r(3))).OrderBy(Function(s) s).ToArray)
@@ -103,7 +103,7 @@ Public Class AudioBatchToolsTests
 
     <Fact>
     Public Sub ReportsAlbumDrAndCreatesDrFiles()
-        Dim lRoot = NewFolder("t19")
+        Dim lRoot = NewFolder("albumdr")
         Dim lAlbum = Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns - Noise")).FullName
         ' drmeter needs music that changes; a steady sine gives no value.
         Run("ffmpeg", $"-v error -y -f lavfi -i anoisesrc=d=20:r=48000:a=0.3 -af ""volume='0.2+0.8*abs(sin(t))':eval=frame"" -metadata artist=Lanterns -metadata album=Noise ""{Path.Combine(lAlbum, "01 Noise.flac")}""")
@@ -121,7 +121,7 @@ Public Class AudioBatchToolsTests
 
     <Fact>
     Public Sub ReportsMusicBrainzIds()
-        Dim lRoot = MakeMusicTree("t20")
+        Dim lRoot = MakeMusicTree("musicbrainz")
         ' A damaged file before the album's tracks leaves them listed.
         File.WriteAllText(Path.Combine(lRoot, "Lanterns - Harbour Lights", "00 Damaged.flac"), "not audio")
         Using lForm = OpenBatchTools(lRoot, Function(f) f.rbtnMusicBrainzIDs)
@@ -135,7 +135,7 @@ Public Class AudioBatchToolsTests
 
     <Fact>
     Public Sub FindsSilentChannels()
-        Dim lRoot = MakeMusicTree("t21")
+        Dim lRoot = MakeMusicTree("silent")
         Using lForm = OpenBatchTools(lRoot, Function(f) f.rbtnCheckSilentChannels)
             ClickAndWait(lForm, "btnStartProcessing_Click", "Completed check for Silent Channel Check", 300)
             Dim lWide = Rows(lForm).Single(Function(r) CStr(r(1)) = "01 Wide.flac")

@@ -18,7 +18,7 @@ Public Class AudioExtractTests
 
     <Fact>
     Public Sub SplitsAChapteredMkvTagsAndRenamesTheTracksThenAddsReplayGain()
-        Dim lFolder = NewFolder("t24")
+        Dim lFolder = NewFolder("extract")
         Dim lMkv = MakeConcertMkv(Path.Combine(lFolder, "The Paper Lanterns - Live at Harbour Hall.mkv"), {"Intro", "Lamplight", "Harbour Song"})
         ' Without a Title the album comes from the file name.
         Run("mkvpropedit", $"""{lMkv}"" --edit info --delete title")
@@ -64,7 +64,7 @@ Public Class AudioExtractTests
 
     <Fact>
     Public Sub ConvertsWholeFilesToAnotherFormat()
-        Dim lFolder = NewFolder("t25")
+        Dim lFolder = NewFolder("convert")
         ' An upper-case extension too: the source stays and its output gets the new extension.
         Dim lFiles = {MakeAudio(Path.Combine(lFolder, "one.flac"), "5.1", 6, 2), MakeAudio(Path.Combine(lFolder, "two.flac"), "stereo", 2, 2), MakeAudio(Path.Combine(lFolder, "Three.FLAC"), "stereo", 2, 2)}
         Using lForm = ShowForm(New frmConvertMKVtoFLAC)
@@ -85,7 +85,7 @@ Public Class AudioExtractTests
 
     <Fact>
     Public Sub MlpFilesDroppedOnTheGridConvertToM4A()
-        Dim lFolder = NewFolder("t25mlp")
+        Dim lFolder = NewFolder("convertmlp")
         Dim lDropped = {"Side A.mlp", "Side B.mlp"}.Select(Function(n) Path.Combine(lFolder, n)).ToList
         For Each lMlp In lDropped
             Run("ffmpeg", $"-v error -y -f lavfi -i sine=frequency=440:duration=2:sample_rate=48000 -ac 2 -c:a truehd -strict -2 ""{lMlp}""")
@@ -106,7 +106,7 @@ Public Class AudioExtractTests
 
     <Fact>
     Public Sub MpegHFilesGoThroughTheMpegHDecoder()
-        Dim lFolder = NewFolder("t25mpegh")
+        Dim lFolder = NewFolder("convertmpegh")
         Dim lFiles = {"Track one", "Track two"}.Select(Function(n) MakeAudio(Path.Combine(lFolder, n & ".m4a"), "5.1", 6, 2)).ToArray
         ' ffmpeg writes no MPEG-H: the AAC sample entry and its box take MPEG-H's names (mhm1, mhaC),
         ' and MediaInfo reports the stream as MPEG-H 3D Audio.
@@ -130,7 +130,7 @@ Public Class AudioExtractTests
         End Using
         ' The decoder's output for "Same as Input", in a sub-folder named after the layout.
         For Each lName In {"Track one", "Track two"}
-            Assert.StartsWith("48000 ", Probe(Path.Combine(lFolder, "t25mpegh (Same)", lName & ".flac")))
+            Assert.StartsWith("48000 ", Probe(Path.Combine(lFolder, "convertmpegh (Same)", lName & ".flac")))
         Next
     End Sub
 

@@ -26,7 +26,7 @@ Public Class AudioRemixTests
 
     <Fact>
     Public Sub AddsASilentCentreToQuadsAndFolds71To51InParallel()
-        Dim lFolder = NewFolder("t22")
+        Dim lFolder = NewFolder("remix")
         MakeAudio(Path.Combine(lFolder, "01 quad.flac"), "quad", 4)
         MakeAudio(Path.Combine(lFolder, "02 quad.flac"), "quad", 4)
         MakeAudio(Path.Combine(lFolder, "03 seven.flac"), "7.1", 8)
@@ -56,7 +56,7 @@ Public Class AudioRemixTests
 
     <Fact>
     Public Sub ResamplesAndReencodesToEac3OrFlac()
-        Dim lFolder = NewFolder("t23")
+        Dim lFolder = NewFolder("resample")
         MakeAudio(Path.Combine(lFolder, "01 five.flac"), "5.1", 6)
         MakeAudio(Path.Combine(lFolder, "02 quad.flac"), "quad", 4)
         Using lForm = LoadRemixScreen(lFolder, Sub(f) f.chkRemixSpecial.Checked = True)
@@ -108,7 +108,7 @@ Public Class AudioRemixTests
 
     <Fact>
     Public Sub AppliesTheUserMatrixDrawnInTheMatrixEditor()
-        Dim lFolder = NewFolder("t22user")
+        Dim lFolder = NewFolder("remixuser")
         MakeAudio(Path.Combine(lFolder, "01 five.flac"), "5.1", 6)
         MakeAudio(Path.Combine(lFolder, "02 quad.flac"), "quad", 4)
         ' The matrix editor: 5.1 in, stereo out, centre shared by both sides; saved under a name.

@@ -10,7 +10,7 @@ Public Class AudioRenameFoldersTests
 
     <Fact>
     Public Sub SplitsArtistAlbumFoldersIntoArtistThenAlbum()
-        Dim lRoot = NewFolder("t15")
+        Dim lRoot = NewFolder("splitfolders")
         MakeAudio(Path.Combine(Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns - Harbour Lights (2001)")).FullName, "01.flac"), "stereo", 2, 1)
         MakeAudio(Path.Combine(Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns – Second Tide")).FullName, "01.flac"), "stereo", 2, 1)
         Directory.CreateDirectory(Path.Combine(lRoot, "NoSeparatorHere"))
@@ -38,7 +38,7 @@ Public Class AudioRenameFoldersTests
 
     <Fact>
     Public Sub JoinsArtistAndAlbumFoldersIntoOneFolderName()
-        Dim lRoot = NewFolder("t16")
+        Dim lRoot = NewFolder("joinfolders")
         MakeAudio(Path.Combine(Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns", "Harbour Lights")).FullName, "01.flac"), "stereo", 2, 1)
         MakeAudio(Path.Combine(Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns", "Second Tide")).FullName, "01.flac"), "stereo", 2, 1)
         Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns", "Scans"))

@@ -48,7 +48,7 @@ Public Class BatchMusicVideoProcessingTests
 
     <Fact>
     Public Sub CreatesAKodiNfoForEachConcertVideo()
-        Dim lRoot = MakeConcerts("t29", False)
+        Dim lRoot = MakeConcerts("kodinfo", False)
         Dim lLog = RunTools(lRoot, "chkCreateNFOs", Sub(f) f.chkShowDialogIfDataMissing.Checked = False)
         Dim lNfo = File.ReadAllText(Path.Combine(lRoot, Solvang, Solvang & ".nfo"))
         Assert.Contains("<artist>Mira Solvang</artist>", lNfo)
@@ -59,12 +59,12 @@ Public Class BatchMusicVideoProcessingTests
         Assert.Contains("<durationinseconds>24</durationinseconds>", lNfo)
         Assert.Contains("<artist>The Paper Lanterns</artist>", File.ReadAllText(Path.Combine(lRoot, Lanterns, Lanterns & ".nfo")))
         Assert.DoesNotContain("NoTrackNumber", lNfo)
-        Assert.Contains("Warning: Folder: t29 Does Not contain any supported video files", lLog)
+        Assert.Contains("Warning: Folder: kodinfo Does Not contain any supported video files", lLog)
     End Sub
 
     <Fact>
     Public Sub CreatesCueFilesFromTheChapters()
-        Dim lRoot = MakeConcerts("t30", True)
+        Dim lRoot = MakeConcerts("cue", True)
         RunTools(lRoot, "chkCreateCUEs")
         For Each lConcert In {Lanterns, Solvang}
             Dim lCue = File.ReadAllText(Path.Combine(lRoot, lConcert, lConcert & ".cue"))
@@ -76,7 +76,7 @@ Public Class BatchMusicVideoProcessingTests
 
     <Fact>
     Public Sub CreatesM3uPlaylistsWithPlayTimes()
-        Dim lRoot = MakeConcerts("t31", True)
+        Dim lRoot = MakeConcerts("m3u", True)
         RunTools(lRoot, "chkCreateM3Us", Sub(f) f.chkCreateCUEs.Checked = True)
         Dim lM3u = File.ReadAllLines(Path.Combine(lRoot, Solvang & ".m3u"))
         Assert.Equal({"#EXTM3U", "#EXTINF:24," & Solvang, Path.Combine(lRoot, Solvang, Solvang & ".mp4")}, lM3u)
@@ -86,7 +86,7 @@ Public Class BatchMusicVideoProcessingTests
 
     <Fact>
     Public Sub CreatesJRiverSidecars()
-        Dim lRoot = MakeConcerts("t32", False)
+        Dim lRoot = MakeConcerts("jriver", False)
         RunTools(lRoot, "chkCreateJRiverXML")
         Dim lXml = File.ReadAllText(Path.Combine(lRoot, Lanterns, Lanterns & "_mkv_JRSidecar.xml"))
         Assert.Contains("<Field Name=""Album Artist"">The Paper Lanterns</Field>", lXml)
@@ -97,7 +97,7 @@ Public Class BatchMusicVideoProcessingTests
     <Fact>
     Public Sub ScrapesEveryConcertFolderAutomatically()
         CVStartService()
-        Dim lRoot = MakeConcerts("t33", False)
+        Dim lRoot = MakeConcerts("autoscrape", False)
         RunTools(lRoot, "chkScrapeFolders", Sub(f)
                                                 f.chkAutoScrape.Checked = True
                                                 f.chkAutoScrapeOnlyNew.Checked = True

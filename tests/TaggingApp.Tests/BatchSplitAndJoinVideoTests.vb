@@ -35,7 +35,7 @@ Public Class BatchSplitAndJoinVideoTests
 
     <Fact>
     Public Sub SplitsEachChapteredMkvBesideItsSource()
-        Dim lRoot = SplitTwoFolders("t39", "")
+        Dim lRoot = SplitTwoFolders("batchsplit", "")
         For Each lFolder In {"A", "B"}
             Dim lParts = Directory.GetFiles(Path.Combine(lRoot, lFolder), "Output-*.mkv").OrderBy(Function(f) f).ToList
             Assert.Equal(3, lParts.Count)
@@ -46,7 +46,7 @@ Public Class BatchSplitAndJoinVideoTests
     <Fact>
     Public Sub PreferencesSplitInATemporaryFolder()
         Dim lTemporary = CVFolder("temp")
-        Dim lRoot = SplitTwoFolders("t41", lTemporary)
+        Dim lRoot = SplitTwoFolders("splittemp", lTemporary)
         ' Preferences saved while the screen is open (its Preferences item) hold for its next split.
         Using lForm = CVShow(New frmBatchSplitAndJoinVideo)
             lForm.rbtnSplitMKVsIntoChapters.Checked = True
@@ -62,7 +62,7 @@ Public Class BatchSplitAndJoinVideoTests
 
     <Fact>
     Public Sub JoinsEachFolderIntoOneChapteredFileWithACue()
-        Dim lRoot = CVFolder("t40")
+        Dim lRoot = CVFolder("batchjoin")
         ' Aria, imported last, sorts first among the folder groups.
         For Each lConcert In {"ConcertA", "ConcertB", "Aria"}
             Dim lFolder = Directory.CreateDirectory(Path.Combine(lRoot, lConcert)).FullName

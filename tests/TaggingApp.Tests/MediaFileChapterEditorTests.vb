@@ -25,7 +25,7 @@ Public Class MediaFileChapterEditorTests
 
     <Fact>
     Public Sub ShowsTheChaptersAndTheDefaultAudioStream()
-        Using lForm = OpenConcert("t47")
+        Using lForm = OpenConcert("chapters")
             Dim lRows = DirectCast(CVGet(lForm, "mdtFiles"), DataTable).Rows.Cast(Of DataRow)
             Assert.Equal({"Opening Song", "Second Song", "Encore"}, lRows.Select(Function(r) CStr(r("Title"))))
             Assert.Equal({0D, 8D, 16D}, lRows.Select(Function(r) CDec(r("StartTimeDec"))))
@@ -35,7 +35,7 @@ Public Class MediaFileChapterEditorTests
 
     <Fact>
     Public Sub SavesEditedChaptersIntoTheFileAndExportsThem()
-        Using lForm = OpenConcert("t48")
+        Using lForm = OpenConcert("savechapters")
             lForm.GridView1.SetRowCellValue(1, "Title", "Second Song (Live)")
             CVClickAndWait(lForm, "btnSave_Click", "Chapters saved to original file")
             CVClickAndWait(lForm, "btnSaveChapterFile_Click", "Chapter file Saved")
@@ -46,7 +46,7 @@ Public Class MediaFileChapterEditorTests
 
     <Fact>
     Public Sub ADraggedChapterRowMovesToTheRowItIsDroppedOn()
-        Using lForm = OpenConcert("t48drag")
+        Using lForm = OpenConcert("savechaptersdrag")
             Dim lRowAt = Function(pRow As Integer) Enumerable.Range(0, lForm.GridControl1.Height).Select(Function(y) New Drawing.Point(60, y)).First(Function(p) lForm.GridView1.CalcHitInfo(p).RowHandle = pRow)
             Dim lDrop = lForm.GridControl1.PointToScreen(lRowAt(0))
             CVCall(lForm, "GridControl1_DragDrop", lForm.GridControl1, New DragEventArgs(New DataObject(lForm.GridView1.CalcHitInfo(lRowAt(2))), 0, lDrop.X, lDrop.Y, DragDropEffects.Move, DragDropEffects.Move))
@@ -57,7 +57,7 @@ Public Class MediaFileChapterEditorTests
 
     <Fact>
     Public Sub SavesACueWithAnAudioOnlyMka()
-        Using lForm = OpenConcert("t49")
+        Using lForm = OpenConcert("chaptercue")
             CVPickStream = 0
             CVClickAndWait(lForm, "btnSaveCue_Click", "Cue file Saved")
             Dim lFolder = Path.GetDirectoryName(WorkingFile(lForm))
@@ -72,7 +72,7 @@ Public Class MediaFileChapterEditorTests
 
     <Fact>
     Public Sub ACueOfAOneStreamFileIsMadeOnce()
-        Using lForm = OpenConcert("t49one")
+        Using lForm = OpenConcert("chaptercueone")
             Dim lOne = Path.Combine(Path.GetDirectoryName(WorkingFile(lForm)), "Harbour Hall Stereo.mka")
             CVRun("mkvmerge", $"-o ""{lOne}"" --no-video -a 1 ""{WorkingFile(lForm)}""")
             CVSet(lForm, "_FileType", ".mka")
@@ -102,7 +102,7 @@ Public Class MediaFileChapterEditorTests
 
     <Fact>
     Public Sub ChangesTheDefaultAudioStream()
-        Using lForm = OpenConcert("t50")
+        Using lForm = OpenConcert("defaultstream")
             CVPickStream = 1
             CVClickAndWait(lForm, "btnSetAudioStream_Click", "Default Audio Stream saved")
             Assert.Equal("AVC/H.264/MPEG-4p10:0 AC-3:0 AAC:1", MkvTracks(WorkingFile(lForm)))
@@ -121,7 +121,7 @@ Public Class MediaFileChapterEditorTests
     <Fact>
     Public Sub ChapterStartsFromTheTrackLengthsOfAMusicBrainzRelease()
         CVStartService()
-        Using lForm = OpenConcert("t51")
+        Using lForm = OpenConcert("mbchapters")
             CVSet(lForm, "_Artist", "The Paper Lanterns")
             CVSet(lForm, "_Album", "Live at Harbour Hall")
             AudioMedia.Dialogs("frmMusicBrainzTagging") = Sub(f)

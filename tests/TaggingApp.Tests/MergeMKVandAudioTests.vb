@@ -19,7 +19,7 @@ Public Class MergeMKVandAudioTests
 
     <Fact>
     Public Sub MergesEachVideoWithItsFlacIntoMergedMKVs()
-        Dim lFolder = MakePairs("t54", 2)
+        Dim lFolder = MakePairs("merge", 2)
         Using lForm = CVShow(New frmMergeMKVandAudio(False))
             Assert.Equal(2, CVCall(lForm, "ProcessInputFolderMediaFiles", New DirectoryInfo(lFolder)))
             lForm.cboOutputFormat.Text = "MKV"

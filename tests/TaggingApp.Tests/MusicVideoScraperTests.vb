@@ -32,7 +32,7 @@ Public Class MusicVideoScraperTests
 
     <Fact>
     Public Sub ScrapesPicksArtAndSavesTheNfos()
-        Using lForm = ScrapeFolder("t34")
+        Using lForm = ScrapeFolder("scrape")
             Dim lFolder = lForm.CurrentFolderToProcess.FullName
             Pick(lForm, lForm.GalleryControl1)
             Pick(lForm, lForm.GalleryControl3)
@@ -43,7 +43,7 @@ Public Class MusicVideoScraperTests
                               "<plot>The Leeds band plays its first album in full at Harbour Hall, with an encore of new songs.</plot>", "<name>Tom Ferrow</name>"}
                 Assert.Contains(lTag, lNfo)
             Next
-            Assert.Contains("<genre>Rock</genre>", File.ReadAllText(Path.Combine(lFolder, "t34.nfo")))
+            Assert.Contains("<genre>Rock</genre>", File.ReadAllText(Path.Combine(lFolder, "scrape.nfo")))
             For Each lImage In {"folder.jpg", "fanart.jpg", Path.Combine(".actors", "Ada_Kettle.jpg"), Path.Combine(".actors", "Tom_Ferrow.jpg")}
                 Assert.True(New FileInfo(Path.Combine(lFolder, lImage)).Length > 0, lImage)
             Next
@@ -52,7 +52,7 @@ Public Class MusicVideoScraperTests
 
     <Fact>
     Public Sub SavingWithoutAnArtistIsRefused()
-        Using lForm = ScrapeFolder("t36")
+        Using lForm = ScrapeFolder("scrapeart")
             lForm.txtUserArtist.Text = ""
             Dim lCount = CVMessages.Count
             CVCall(lForm, "btnSaveAll_Click", Nothing, EventArgs.Empty)

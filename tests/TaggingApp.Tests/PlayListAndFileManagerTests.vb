@@ -54,7 +54,7 @@ Public Class PlayListAndFileManagerTests
 
     <Fact>
     Public Sub ATrackDoubleClickedInTheMediaFileManagerIsAddedToTheOpenPlaylist()
-        Dim lFolder = CVFolder("t53")
+        Dim lFolder = CVFolder("playlist")
         Dim lTrack = MakeTrack(lFolder, "05 Harbour Song.flac", "Harbour Song")
         SetPrefs("SMusicFolders", lFolder, "SMediaMode", "Music")
         Using lLauncher = New frmLauncher, lManager = CVShow(New frmFileManager), lPlaylist = CVShow(New frmPlayList2)
@@ -88,9 +88,9 @@ Public Class PlayListAndFileManagerTests
     <Fact>
     Public Sub ScansAMusicSourceIntoTheDatabaseAndRewritesAChangedFolder()
         Dim lConfig = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", CVFolder("t55config"))
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", CVFolder("scanconfig"))
         Try
-            Dim lRoot = CVFolder("t55")
+            Dim lRoot = CVFolder("scan")
             Dim lAlbum = Path.Combine(lRoot, "Lanterns", "Harbour Lights (2019)")
             MakeTrack(lAlbum, "01 Song 1.flac", "Song 1")
             MakeTrack(lAlbum, "02 Song 2.flac", "Song 2")
@@ -137,9 +137,9 @@ Public Class PlayListAndFileManagerTests
     <Fact>
     Public Sub ScansATVSeriesWithItsEpisodes()
         Dim lConfig = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", CVFolder("t55tvconfig"))
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", CVFolder("scantvconfig"))
         Try
-            Dim lRoot = CVFolder("t55tv")
+            Dim lRoot = CVFolder("scantv")
             Dim lSeries = Directory.CreateDirectory(Path.Combine(lRoot, "Harbour Watch")).FullName
             For Each lName In {"Harbour Watch S01E01 - Pilot.mkv", "Harbour Watch S01E02 - Storm.mkv"}
                 CVRun("ffmpeg", $"-v error -y -f lavfi -i testsrc=size=64x48:rate=10:duration=2 -f lavfi -i sine=duration=2 -c:v mpeg4 -c:a mp2 ""{Path.Combine(lSeries, lName)}""")
@@ -164,11 +164,11 @@ Public Class PlayListAndFileManagerTests
 
     <Fact>
     Public Sub CopiesASelectedFolderToTheDestination()
-        Dim lRoot = CVFolder("t57")
+        Dim lRoot = CVFolder("filecopy")
         Dim lAlbum = Path.Combine(lRoot, "Lanterns", "Harbour Lights (2019)")
         MakeTrack(lAlbum, "01 Song 1.flac", "Song 1")
         File.WriteAllText(Path.Combine(lAlbum, "notes.txt"), "liner notes")
-        Dim lDest = CVFolder("t57dest")
+        Dim lDest = CVFolder("filecopydest")
         Using lForm = CVShow(New frmFileManager)
             Done(DirectCast(CVCall(lForm, "CopyFolders", lAlbum, lDest, "*.*", lRoot), Task(Of Integer)))
         End Using
@@ -180,7 +180,7 @@ Public Class PlayListAndFileManagerTests
     <Fact>
     Public Sub AFileCopyRecopiesAFileChangedSinceTheLastCopy()
         ' the file-by-file copy used for FAT drives: the source edited an hour after the copy was made
-        Dim lSource = CVFolder("t57src"), lDest = CVFolder("t57fat")
+        Dim lSource = CVFolder("filecopysrc"), lDest = CVFolder("filecopyfat")
         File.WriteAllText(Path.Combine(lSource, "notes.txt"), "new notes")
         File.WriteAllText(Path.Combine(lDest, "notes.txt"), "old notes")
         File.SetLastWriteTime(Path.Combine(lDest, "notes.txt"), Date.Now.AddHours(-1))
@@ -193,10 +193,10 @@ Public Class PlayListAndFileManagerTests
     <Fact>
     Public Sub ItsOwnCsvExportIsAcceptedAndItsFolderRowIsMarked()
         Dim lConfig = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
-        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", CVFolder("t57csvconfig"))
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", CVFolder("filecopycsvconfig"))
         Try
             ' the folders sort otherwise than the grid's artists, so row handles are not table rows
-            Dim lRoot = CVFolder("t57csv"), lCsvFolder = CVFolder("t57csvout")
+            Dim lRoot = CVFolder("filecopycsv"), lCsvFolder = CVFolder("filecopycsvout")
             Dim lAlbum = Path.Combine(lRoot, "A", "Harbour Lights (2019)")
             MakeTrack(lAlbum, "01 Song 1.flac", "Song 1")
             CVRun("ffmpeg", $"-v error -y -f lavfi -i sine=duration=3 -metadata ARTIST=Aardvark -metadata ALBUM=Tide ""{Path.Combine(Directory.CreateDirectory(Path.Combine(lRoot, "Z", "Tide (2020)")).FullName, "01 Tide.flac")}""")

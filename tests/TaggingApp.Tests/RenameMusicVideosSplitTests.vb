@@ -19,7 +19,7 @@ Public Class RenameMusicVideosSplitTests
 
     <Fact>
     Public Sub SplitsAChapteredMkvIntoChapterFiles()
-        Dim lFolder = Split("t37", "MKV", "aac", 0)
+        Dim lFolder = Split("mkvsplit", "MKV", "aac", 0)
         Dim lParts = Directory.GetFiles(lFolder, "Output-*.mkv").OrderBy(Function(f) f).ToList
         Assert.Equal(3, lParts.Count)
         Assert.Equal(8, Duration(lParts(1)))
@@ -28,7 +28,7 @@ Public Class RenameMusicVideosSplitTests
 
     <Fact>
     Public Sub SplitsIntoChapterMp4sWithTheChosenAudioStream()
-        Dim lFolder = Split("t38", "MP4", "aac", 1)
+        Dim lFolder = Split("mp4split", "MP4", "aac", 1)
         Dim lParts = Directory.GetFiles(lFolder, "Output-*.mp4").OrderBy(Function(f) f).ToList
         Assert.Equal(3, lParts.Count)
         Assert.Equal({"h264", "aac,1"}, CVRun("ffprobe", $"-v error -show_entries stream=codec_name,channels -of csv=p=0 ""{lParts(2)}""").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries))

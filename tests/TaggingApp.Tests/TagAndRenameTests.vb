@@ -37,7 +37,7 @@ Public Class TagAndRenameTests
 
     <Fact>
     Public Sub LoadsFilesIntoTheGridAndReplacesTextInTheirTags()
-        Using lForm = Open(MakeAlbum("t42"))
+        Using lForm = Open(MakeAlbum("tags"))
             Assert.Equal({"Song 1", "Song 2"}, Rows(lForm).Select(Function(r) CStr(r("Title"))))
             Assert.Equal("Harbour Lights", CStr(Rows(lForm)(1)("Album")))
             Using lFind As New frmGridFindAndReplace(lForm.GridView1)
@@ -53,7 +53,7 @@ Public Class TagAndRenameTests
 
     <Fact>
     Public Sub LoadsAMatroskaAudioFileWithAnUpperCaseExtension()
-        Dim lFile = Path.Combine(CVFolder("t42mka"), "03 - Harbour Song.MKA")
+        Dim lFile = Path.Combine(CVFolder("tagsmka"), "03 - Harbour Song.MKA")
         CVRun("ffmpeg", $"-v error -y -f lavfi -i sine=duration=2 -c:a flac -metadata TITLE=""Harbour Song"" -f matroska ""{lFile}""")
         Using lForm = Open({lFile})
             Assert.Single(Rows(lForm))
@@ -63,7 +63,7 @@ Public Class TagAndRenameTests
 
     <Fact>
     Public Sub AFolderImportLeavesOutAFileWithoutExtension()
-        Dim lFiles = MakeAlbum("t42folder")
+        Dim lFiles = MakeAlbum("tagsfolder")
         File.WriteAllText(Path.Combine(Path.GetDirectoryName(lFiles(0)), "README"), "notes")
         Using lForm = CVShow(New frmRenameMusicVideos With {.NoSpltMKVOption = True})
             CVAwait(lForm, "ImportFolderFiles", New DirectoryInfo(Path.GetDirectoryName(lFiles(0))))
@@ -73,7 +73,7 @@ Public Class TagAndRenameTests
 
     <Fact>
     Public Sub PastedChapterTextTitlesEachRowFromItsChapterName()
-        Using lForm = Open(MakeAlbum("t42paste"))
+        Using lForm = Open(MakeAlbum("tagspaste"))
             Clipboard.SetText("CHAPTER01=00:00:00.000" & vbLf & "CHAPTER01NAME=Intro" & vbLf & "CHAPTER02=00:03:10.000" & vbLf & "CHAPTER02NAME=Encore")
             ' the text editor that opens first is left with Copy
             AudioMedia.Dialogs("frmRichTextConvertAndEdit") = Sub(f) CVCall(f, "btnCopyTracks_Click", Nothing, EventArgs.Empty)
@@ -88,7 +88,7 @@ Public Class TagAndRenameTests
 
     <Fact>
     Public Sub TheTagEditorTakesTextForTheDiscSubtitleAndNumbersForTheDisc()
-        Using lForm = Open(MakeAlbum("t42sub"))
+        Using lForm = Open(MakeAlbum("tagssub"))
             lForm.UcntrlTagEditor1.LoadTagFromGrid("All")
             Assert.True(lForm.UcntrlTagEditor1.ddtbDisc.NumericOnly)
             Assert.False(lForm.UcntrlTagEditor1.ddtbDiscSubTitle.NumericOnly)
@@ -99,7 +99,7 @@ Public Class TagAndRenameTests
 
     <Fact>
     Public Sub WritesTheGridTagsToTheFile()
-        Dim lFiles = MakeAlbum("t44")
+        Dim lFiles = MakeAlbum("writetags")
         ' and an MP3 of the second song with the same tags: only its title is changed
         Dim lMp3 = Path.ChangeExtension(lFiles(1), ".mp3")
         CVRun("ffmpeg", $"-v error -y -i ""{lFiles(1)}"" ""{lMp3}""")
@@ -122,7 +122,7 @@ Public Class TagAndRenameTests
 
     <Fact>
     Public Sub WritesChapterTitlesAndAlbumTagsIntoAMatroskaFile()
-        Dim lFile = MakeConcertVideo(Path.Combine(CVFolder("t44mkv"), "Harbour Hall.mkv"))
+        Dim lFile = MakeConcertVideo(Path.Combine(CVFolder("writetagsmkv"), "Harbour Hall.mkv"))
         Using lForm = Open({lFile})
             Dim lRows = Rows(lForm)
             Assert.Equal(3, lRows.Count)
@@ -138,7 +138,7 @@ Public Class TagAndRenameTests
 
     <Fact>
     Public Sub RenamesTheFilesFromTheirTags()
-        Dim lFiles = MakeAlbum("t45")
+        Dim lFiles = MakeAlbum("rename")
         Using lForm = Open(lFiles)
             Dim lRow = Rows(lForm)(1)
             lRow("Title") = "Harbour Song"
@@ -153,7 +153,7 @@ Public Class TagAndRenameTests
 
     <Fact>
     Public Sub RefusesTwoFilesWithTheSameNewName()
-        Dim lFiles = MakeAlbum("t45dup")
+        Dim lFiles = MakeAlbum("renamedup")
         Dim lCount = CVMessages.Count
         Using lForm = Open(lFiles)
             For Each lRow In Rows(lForm)
@@ -167,7 +167,7 @@ Public Class TagAndRenameTests
 
     <Fact>
     Public Sub SavesACueSheetForTheAlbum()
-        Dim lFiles = MakeAlbum("t46")
+        Dim lFiles = MakeAlbum("cuesheet")
         Using lForm = Open(lFiles)
             CVCall(lForm, "SaveCueFileForGroupHandle", -1)
         End Using
