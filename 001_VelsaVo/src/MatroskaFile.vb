@@ -758,7 +758,7 @@ Public Class MatroskaFile
                 File.Delete(tmpXMLFileName)
             End If
         Catch ex As Exception
-            RaiseEvent ErrorEvent("Can Not Delete the temporary Chapter file: " & tmpXMLFileName & " - " & ex.Message.ToString)
+            RaiseEvent ErrorEvent("Can Not Delete the temporary Chapter file: " & tmpXMLFileName & " - " & ex.Message)
             Return ""
         End Try
 
@@ -800,7 +800,7 @@ Public Class MatroskaFile
                 Return tmpXMLFileName
             End If
         Catch ex As Exception
-            RaiseEvent ErrorEvent("Error writing temporary Chapter file: " & tmpXMLFileName & " - " & ex.Message.ToString)
+            RaiseEvent ErrorEvent("Error writing temporary Chapter file: " & tmpXMLFileName & " - " & ex.Message)
         End Try
         Return ""
     End Function
@@ -1031,7 +1031,7 @@ Public Class MatroskaFile
                 Return tmpXMLFileName
             End If
         Catch ex As Exception
-            RaiseEvent ErrorEvent("Error writing temporary Tags file: " & tmpXMLFileName & " - " & ex.Message.ToString)
+            RaiseEvent ErrorEvent("Error writing temporary Tags file: " & tmpXMLFileName & " - " & ex.Message)
         End Try
         Return ""
     End Function

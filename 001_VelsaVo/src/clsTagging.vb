@@ -116,7 +116,7 @@ Public Class clsTagging
 
       End If
     Catch ex As Exception
-      RaiseEvent ErrorEvent("Error GetMusicFileTags: " & ex.Message.ToString)
+      RaiseEvent ErrorEvent("Error GetMusicFileTags: " & ex.Message)
     End Try
 
     Return TrackTags
@@ -142,7 +142,7 @@ Public Class clsTagging
         End Using
       End If
     Catch ex As Exception
-      RaiseEvent ErrorEvent("Error GetCoverArtFromMediaFile: " & ex.Message.ToString)
+      RaiseEvent ErrorEvent("Error GetCoverArtFromMediaFile: " & ex.Message)
     End Try
     Return CoverArt
 
@@ -163,7 +163,7 @@ Public Class clsTagging
         End Using
       End If
     Catch ex As Exception
-      RaiseEvent ErrorEvent("Error GetImageFromTagPicture: " & ex.Message.ToString)
+      RaiseEvent ErrorEvent("Error GetImageFromTagPicture: " & ex.Message)
       Return Nothing
     End Try
     Return mImg
@@ -178,7 +178,7 @@ Public Class clsTagging
         Return tagpicture
       End Using
     Catch ex As Exception
-      RaiseEvent ErrorEvent("Error GetTagLibPictureFromByteArray: " & ex.Message.ToString)
+      RaiseEvent ErrorEvent("Error GetTagLibPictureFromByteArray: " & ex.Message)
     End Try
     Return Nothing
   End Function
@@ -220,7 +220,7 @@ Public Class clsTagging
         tagFile.Save()
       End Using
     Catch ex As Exception
-      RaiseEvent ErrorEvent("Error in UpdateTagInMediaFile: " & pMediaFileFullName & ": " & ex.Message.ToString)
+      RaiseEvent ErrorEvent("Error in UpdateTagInMediaFile: " & pMediaFileFullName & ": " & ex.Message)
     End Try
 
   End Sub
@@ -373,7 +373,7 @@ Public Class clsTagging
         End If
       Next
     Catch ex As Exception
-      RaiseEvent ErrorEvent("Error in GetMediaObjects: " & pMusicFile & vbCrLf & ex.Message.ToString)
+      RaiseEvent ErrorEvent("Error in GetMediaObjects: " & pMusicFile & vbCrLf & ex.Message)
     End Try
 
     Return NoOfObjects

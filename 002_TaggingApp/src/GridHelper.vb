@@ -198,7 +198,7 @@ Public Class GridHelper
         Catch ex As Exception
             ' Errors from loading the dialog or applying the edits both end here. The inner
             ' Finally has already ended the grid update.
-            XtraMessageBox.Show("Error loading grid rows into Edit dialog: " + Chr(13) + Chr(10) + ex.Message.ToString)
+            XtraMessageBox.Show("Error loading grid rows into Edit dialog: " + Chr(13) + Chr(10) + ex.Message)
         End Try
     End Sub
 

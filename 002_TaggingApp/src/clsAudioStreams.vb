@@ -328,7 +328,7 @@ Public Class clsAudioStreams
         Catch ex As Exception
             ' Any exception inside the split, such as one from a Nothing property, is shown in a
             ' message box. The method then returns Nothing rather than a partial list.
-            XtraMessageBox.Show("Error getting Audio Sub Streams: " & ex.Message.ToString)
+            XtraMessageBox.Show("Error getting Audio Sub Streams: " & ex.Message)
             Return Nothing
         End Try
     End Function
@@ -592,7 +592,7 @@ Public Class clsAudioStreams
 
             End Select
         Catch ex As Exception
-            XtraMessageBox.Show("Error getting Audio Sub Streams: " & ex.Message.ToString)
+            XtraMessageBox.Show("Error getting Audio Sub Streams: " & ex.Message)
             Return Nothing
         End Try
     End Function

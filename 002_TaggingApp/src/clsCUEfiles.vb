@@ -505,7 +505,7 @@ Public Class clsCUEfiles
 
         Catch ex As Exception
             XtraMessageBox.Show("Error in CreateCUEforAllMediaFilesInFolder: " + lCUEfile + vbNewLine _
-                                + ex.Message.ToString)
+                                + ex.Message)
         End Try
 
 
@@ -531,7 +531,7 @@ Public Class clsCUEfiles
             End Using
         Catch ex As Exception
             XtraMessageBox.Show("Error in WriteHeaderToCUEFile: " + pCUEFileName + vbNewLine _
-                                    + "" + ex.Message.ToString)
+                                    + "" + ex.Message)
         End Try
     End Sub
 
@@ -552,7 +552,7 @@ Public Class clsCUEfiles
 
         Catch ex As Exception
             XtraMessageBox.Show("Error in WriteTrackToCUEFile: " + pCUEFileName + vbNewLine _
-                                    + "" + ex.Message.ToString)
+                                    + "" + ex.Message)
 
         End Try
     End Sub
@@ -777,7 +777,7 @@ Public Class clsCUEfiles
             End Using
         Catch ex As Exception
             XtraMessageBox.Show("Error in WriteHeaderToSingleFileCUEFile: " + pCUEFileName + vbNewLine _
-                                    + "" + ex.Message.ToString)
+                                    + "" + ex.Message)
         End Try
     End Sub
 
@@ -798,7 +798,7 @@ Public Class clsCUEfiles
 
         Catch ex As Exception
             XtraMessageBox.Show("Error in WriteTrackToSingleFileCUEFile: " + pCUEFileName + vbNewLine _
-                                    + "" + ex.Message.ToString)
+                                    + "" + ex.Message)
 
         End Try
     End Sub

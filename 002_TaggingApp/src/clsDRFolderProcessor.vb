@@ -58,7 +58,7 @@ Public Class clsDRFolderProcessor
             End If
         Catch ex As Exception
             ' Each writer catches its own errors, so this handler only sees failures outside them.
-            XtraMessageBox.Show("Error in Exporting DR file (CreateDRFileForAlbum): " & DRFile & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error in Exporting DR file (CreateDRFileForAlbum): " & DRFile & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -89,7 +89,7 @@ Public Class clsDRFolderProcessor
                 sw.WriteLine("--------------------------------------------------------------------------------")
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error in WriteHeaderToDRFile: " & pDRFileName & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error in WriteHeaderToDRFile: " & pDRFileName & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -115,7 +115,7 @@ Public Class clsDRFolderProcessor
                 Next
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error in WriteTracksToDRFile: " & pDRFileName & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error in WriteTracksToDRFile: " & pDRFileName & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -172,7 +172,7 @@ Public Class clsDRFolderProcessor
 
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error in WriteTracksLevelsToDRFile: " & pDRFileName & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error in WriteTracksLevelsToDRFile: " & pDRFileName & vbCrLf & ex.Message)
         End Try
     End Sub
 
@@ -225,7 +225,7 @@ Public Class clsDRFolderProcessor
                 sw.Write(Environment.NewLine)
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error in WriteFooterToDRFile: " & pDRFileName & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error in WriteFooterToDRFile: " & pDRFileName & vbCrLf & ex.Message)
         End Try
     End Sub
 

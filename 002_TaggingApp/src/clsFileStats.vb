@@ -202,7 +202,7 @@ Public Class clsFileStats
         Catch ex As Exception
             ' _Duration was cleared first, and any fields set before the failure keep their new
             ' values.
-            XtraMessageBox.Show("Error getting media file codec data: " & pMusicFileName & vbNewLine & ex.Message.ToString)
+            XtraMessageBox.Show("Error getting media file codec data: " & pMusicFileName & vbNewLine & ex.Message)
         End Try
         Exit Sub
     End Sub

@@ -590,7 +590,7 @@ Public Class clsJRiverXMLfiles
                 Exit Sub
             End If
         Catch ex As Exception
-            XtraMessageBox.Show("Error deleting NFO file: " & pFullName & " - " & ex.Message.ToString, "Error",
+            XtraMessageBox.Show("Error deleting NFO file: " & pFullName & " - " & ex.Message, "Error",
                                 MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
@@ -634,7 +634,7 @@ Public Class clsJRiverXMLfiles
                 End If
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error writing: " & pFullName & " file - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error writing: " & pFullName & " file - " & ex.Message)
         End Try
     End Sub
 
@@ -645,7 +645,7 @@ Public Class clsJRiverXMLfiles
                 Exit Sub
             End If
         Catch ex As Exception
-            XtraMessageBox.Show("Error finding NFO file: " & pNFOName & " - " & ex.Message.ToString, "Error",
+            XtraMessageBox.Show("Error finding NFO file: " & pNFOName & " - " & ex.Message, "Error",
                                 MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 

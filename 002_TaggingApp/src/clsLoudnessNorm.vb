@@ -126,7 +126,7 @@ Public Class clsLoudnessNorm
                 pBitDepth = modUtils.GetInt(vCodec.Get_(StreamKind.Audio, 0, "BitDepth", InfoKind.Text, InfoKind.Name))
             End Using
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error getting media file codec data: " & pMusicFileName & vbCrLf & ex.Message.ToString)
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error getting media file codec data: " & pMusicFileName & vbCrLf & ex.Message)
         End Try
 
     End Sub

@@ -145,7 +145,7 @@ Public Class clsMediaFileFolderProcessor
             End If
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error in GetArtDimensions:" + pDirectory.Name + "\" + mFileName + ControlChars.NewLine + ex.Message.ToString)
+            XtraMessageBox.Show("Error in GetArtDimensions:" + pDirectory.Name + "\" + mFileName + ControlChars.NewLine + ex.Message)
         End Try
         Return arMediaImages
     End Function
@@ -494,7 +494,7 @@ Public Class clsMediaFileFolderProcessor
                 Next
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error in GetMediaObjects: " + pMusicFile + ControlChars.NewLine + ex.Message.ToString)
+            XtraMessageBox.Show("Error in GetMediaObjects: " + pMusicFile + ControlChars.NewLine + ex.Message)
         End Try
         Return 0
     End Function
@@ -842,7 +842,7 @@ Public Class clsMediaFileFolderProcessor
             mMediaDuration = mMediaFolderInfo.Duration
             mNoOfMediaFiles = mMediaFolderInfo.NoOfMediaFiles
         Catch ex As Exception
-            XtraMessageBox.Show("Error in ProcessFolderMediaFilesAsync:" + pDirectory.Name + ControlChars.NewLine + ex.Message.ToString)
+            XtraMessageBox.Show("Error in ProcessFolderMediaFilesAsync:" + pDirectory.Name + ControlChars.NewLine + ex.Message)
         End Try
 
         Dim mMediaFileTypes As String = ""
@@ -868,7 +868,7 @@ Public Class clsMediaFileFolderProcessor
                     Next
                 End If
             Catch ex As Exception
-                XtraMessageBox.Show("Error processing MakeSpaceDelimitedStrings:" + pDirectory.Name + ControlChars.NewLine + ex.Message.ToString)
+                XtraMessageBox.Show("Error processing MakeSpaceDelimitedStrings:" + pDirectory.Name + ControlChars.NewLine + ex.Message)
             End Try
 
             Dim mParentDirectoryName As String = pDirectory.Parent.Name
@@ -1144,12 +1144,12 @@ Public Class clsMediaFileFolderProcessor
                     End Select
 
                 Catch ex As Exception
-                    XtraMessageBox.Show("Error in ProcessFolderMediaFiles TO DO set dummy info for folder: " + pDirectory.Name + ")" + ControlChars.NewLine + ex.Message.ToString)
+                    XtraMessageBox.Show("Error in ProcessFolderMediaFiles TO DO set dummy info for folder: " + pDirectory.Name + ")" + ControlChars.NewLine + ex.Message)
                     mTags.Album = pDirectory.Name
                     mTags.Title = RemoveLeadingNumbers(Replace(mMediaFile.Name, mExtension, ""))
                 End Try
             Catch ex As Exception
-                XtraMessageBox.Show("Error in ProcessFolderMediaFiles:" + pDirectory.Name + ControlChars.NewLine + ex.Message.ToString)
+                XtraMessageBox.Show("Error in ProcessFolderMediaFiles:" + pDirectory.Name + ControlChars.NewLine + ex.Message)
             End Try
 
             If mCancelProcessing Then

@@ -361,7 +361,7 @@ Public Class clsMusicVideoNFOs
                 File.Delete(Path.Combine(pDirectory, NFOFileName))
             End If
         Catch ex As Exception
-            RaiseEvent NFOWarningMessage("Error deleting NFO file: " & Path.Combine(pDirectory, NFOFileName) & " - " & ex.Message.ToString)
+            RaiseEvent NFOWarningMessage("Error deleting NFO file: " & Path.Combine(pDirectory, NFOFileName) & " - " & ex.Message)
             Exit Sub
         End Try
 
@@ -405,7 +405,7 @@ Public Class clsMusicVideoNFOs
             End Using
             RaiseEvent NFOCreated(NFOFileName)
         Catch ex As Exception
-            RaiseEvent NFOWarningMessage("Error writing: " & Path.Combine(pDirectory, NFOFileName) & " file - " & ex.Message.ToString)
+            RaiseEvent NFOWarningMessage("Error writing: " & Path.Combine(pDirectory, NFOFileName) & " file - " & ex.Message)
         End Try
     End Sub
     Public Sub ProcessMusicDirectory(pDirectory As DirectoryInfo)
@@ -710,7 +710,7 @@ Public Class clsMusicVideoNFOs
                 File.Delete(Path.Combine(pDirectory, NFOFileName))
             End If
         Catch ex As Exception
-            RaiseEvent NFOWarningMessage("Error deleting NFO file: " & Path.Combine(pDirectory, NFOFileName) & " - " & ex.Message.ToString)
+            RaiseEvent NFOWarningMessage("Error deleting NFO file: " & Path.Combine(pDirectory, NFOFileName) & " - " & ex.Message)
             Exit Sub
         End Try
 
@@ -753,7 +753,7 @@ Public Class clsMusicVideoNFOs
             End Using
             RaiseEvent NFOCreated(NFOFileName)
         Catch ex As Exception
-            RaiseEvent NFOWarningMessage("Error writing: " & Path.Combine(pDirectory, NFOFileName) & " file - " & ex.Message.ToString)
+            RaiseEvent NFOWarningMessage("Error writing: " & Path.Combine(pDirectory, NFOFileName) & " file - " & ex.Message)
         End Try
 
     End Sub
@@ -767,7 +767,7 @@ Public Class clsMusicVideoNFOs
                 File.Delete(nfoPath)
             End If
         Catch ex As Exception
-            XtraMessageBox.Show("Error deleting existing NFO file: " & nfoPath & " - " & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error deleting existing NFO file: " & nfoPath & " - " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
 
@@ -795,7 +795,7 @@ Public Class clsMusicVideoNFOs
             End Using
             Return True
         Catch ex As Exception
-            XtraMessageBox.Show("Error writing: " & nfoPath & " file - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error writing: " & nfoPath & " file - " & ex.Message)
             Return False
         End Try
     End Function
@@ -812,7 +812,7 @@ Public Class clsMusicVideoNFOs
                 Exit Sub
             End If
         Catch ex As Exception
-            XtraMessageBox.Show("Error deleting NFO file: " & nfoPath & " - " & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error deleting NFO file: " & nfoPath & " - " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         If pArtist = "ACDC" Then
@@ -849,7 +849,7 @@ Public Class clsMusicVideoNFOs
                 End If
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error writing: " & nfoPath & " file - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error writing: " & nfoPath & " file - " & ex.Message)
         End Try
     End Sub
 
@@ -1017,7 +1017,7 @@ Public Class clsMusicVideoNFOs
         Try
             If Not File.Exists(pNFOName) Then Exit Sub
         Catch ex As Exception
-            XtraMessageBox.Show("Error finding NFO file: " & pNFOName & " - " & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error finding NFO file: " & pNFOName & " - " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         ' Each call loads, edits and saves the file separately.
@@ -1102,7 +1102,7 @@ Public Class clsMusicVideoNFOs
             RaiseEvent NFOCreated(filePath)
             Application.DoEvents()
         Catch ex As Exception
-            RaiseEvent NFOWarningMessage("Error writing: " & filePath & " file - " & ex.Message.ToString)
+            RaiseEvent NFOWarningMessage("Error writing: " & filePath & " file - " & ex.Message)
         End Try
     End Sub
 

@@ -231,7 +231,7 @@ Public Class clsMusicVideoProcessing
           File.Delete(mPlaylistFileName)
         End If
       Catch ex As Exception
-        XtraMessageBox.Show("Can not Delete Playlist file: " & mPlaylistFileName & " - " & ex.Message.ToString)
+        XtraMessageBox.Show("Can not Delete Playlist file: " & mPlaylistFileName & " - " & ex.Message)
         Exit Sub
       End Try
 
@@ -265,7 +265,7 @@ Public Class clsMusicVideoProcessing
       ' Only recorded when the whole file was written without an exception.
       mPlayListFilesCreatedList.Add(mPlaylistFileName)
     Catch ex As Exception
-      XtraMessageBox.Show("Error writing Playlist file: " & mPlaylistFileName & " - " & ex.Message.ToString)
+      XtraMessageBox.Show("Error writing Playlist file: " & mPlaylistFileName & " - " & ex.Message)
     End Try
 
   End Sub
@@ -346,7 +346,7 @@ Public Class clsMusicVideoProcessing
           File.Delete(mPlaylistFileName)
         End If
       Catch ex As Exception
-        XtraMessageBox.Show("Can not Delete Playlist file: " & mPlaylistFileName & " - " & ex.Message.ToString)
+        XtraMessageBox.Show("Can not Delete Playlist file: " & mPlaylistFileName & " - " & ex.Message)
         Exit Sub
       End Try
 
@@ -411,7 +411,7 @@ Public Class clsMusicVideoProcessing
       ' Only recorded when the whole file was written without an exception.
       mPlayListFilesCreatedList.Add(mPlaylistFileName)
     Catch ex As Exception
-      XtraMessageBox.Show("Error writing Playlist file: " & mPlaylistFileName & " - " & ex.Message.ToString)
+      XtraMessageBox.Show("Error writing Playlist file: " & mPlaylistFileName & " - " & ex.Message)
     End Try
 
   End Sub

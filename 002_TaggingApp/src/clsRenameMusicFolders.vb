@@ -139,7 +139,7 @@ Public Class clsRenameMusicFolders
                     End If
                 End If
             Catch ex As Exception
-                DevExpress.XtraEditors.XtraMessageBox.Show("Error Renaming Album Folder to: " & sAlbumName & " " & ex.Message.ToString)
+                DevExpress.XtraEditors.XtraMessageBox.Show("Error Renaming Album Folder to: " & sAlbumName & " " & ex.Message)
             End Try
         End If
 

@@ -572,7 +572,7 @@ Public Class clsWavConverter
                 Directory.SetCurrentDirectory(pOutputFolder)
             End If
         Catch ex As Exception
-            XtraMessageBox.Show("Error in RunFFmpegSplitToMonWavs: " & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error in RunFFmpegSplitToMonWavs: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Directory.SetCurrentDirectory(lstrCurrentFolder)
             Return False
         End Try

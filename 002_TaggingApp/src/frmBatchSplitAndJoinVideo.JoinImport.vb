@@ -453,7 +453,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
             End Using
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error writing: " & pFileName & " file - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error writing: " & pFileName & " file - " & ex.Message)
         End Try
 
     End Sub
@@ -463,7 +463,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
             'Check if it already exists and if true delete and recreate
             If IO.File.Exists(pChapterFileName) Then IO.File.Delete(pChapterFileName)
         Catch ex As Exception
-            XtraMessageBox.Show("Can Not Delete the temporary Chapter file: " & pChapterFileName & " - " & ex.Message.ToString)
+            XtraMessageBox.Show("Can Not Delete the temporary Chapter file: " & pChapterFileName & " - " & ex.Message)
             Return False
         End Try
 
@@ -519,7 +519,7 @@ Partial Public Class frmBatchSplitAndJoinVideo
             Return True
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error writing temporay Chapter file: " & pChapterFileName & " - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error writing temporay Chapter file: " & pChapterFileName & " - " & ex.Message)
             Return False
         End Try
 

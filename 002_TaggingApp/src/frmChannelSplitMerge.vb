@@ -300,7 +300,7 @@ Public Class frmChannelSplitMerge
                             Try
                                 XtraDialog.Show(New ErrorListDialog(_SplitFileErrorList), "Errors & Warnings")
                             Catch ex As Exception
-                                XtraMessageBox.Show("Error in Displaying Error List: " & vbCrLf & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                                XtraMessageBox.Show("Error in Displaying Error List: " & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             End Try
                         End If
                     Else
@@ -473,7 +473,7 @@ Public Class frmChannelSplitMerge
             Try
                 XtraDialog.Show(New ErrorListDialog(_SplitFileErrorList), "Errors & Warnings")
             Catch ex As Exception
-                XtraMessageBox.Show("Error in Displaying Error List: " & vbCrLf & ex.Message.ToString)
+                XtraMessageBox.Show("Error in Displaying Error List: " & vbCrLf & ex.Message)
             End Try
         End If
     End Sub
@@ -570,7 +570,7 @@ Public Class frmChannelSplitMerge
             Next
             Return True
         Catch ex As Exception
-            XtraMessageBox.Show("Error in CheckLoadedSplitFilesAreValid:" & ex.Message.ToString)
+            XtraMessageBox.Show("Error in CheckLoadedSplitFilesAreValid:" & ex.Message)
         End Try
 
     End Function
@@ -669,7 +669,7 @@ Public Class frmChannelSplitMerge
                 Try
                     XtraDialog.Show(New ErrorListDialog(_MergeFileErrorList), "Errors & Warnings")
                 Catch ex As Exception
-                    XtraMessageBox.Show("Error in Displaying Error List: " & vbCrLf & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    XtraMessageBox.Show("Error in Displaying Error List: " & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
             End If
 
@@ -728,7 +728,7 @@ Public Class frmChannelSplitMerge
             Try
                 XtraDialog.Show(New ErrorListDialog(_MergeFileErrorList), "Errors & Warnings")
             Catch ex As Exception
-                XtraMessageBox.Show("Error in Displaying Error List: " & vbCrLf & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                XtraMessageBox.Show("Error in Displaying Error List: " & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
 
@@ -934,7 +934,7 @@ Public Class frmChannelSplitMerge
 
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error in GetMediaChannels: " & pFileName & vbCrLf & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error in GetMediaChannels: " & pFileName & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return 0
         End Try
     End Function
@@ -1157,7 +1157,7 @@ Public Class frmChannelSplitMerge
             Me.ProgressBarSplit.Visible = False
             Return True
         Catch ex As Exception
-            XtraMessageBox.Show("Error in SplitFilesToMonoWavs:" & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error in SplitFilesToMonoWavs:" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
     End Function
@@ -1182,7 +1182,7 @@ Public Class frmChannelSplitMerge
                 Directory.SetCurrentDirectory(pOutputFolder)
             End If
         Catch ex As Exception
-            XtraMessageBox.Show("Error in RunFFmpegSplitToMonWavs: " & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error in RunFFmpegSplitToMonWavs: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Directory.SetCurrentDirectory(lCurrentDirectory)
             Return False
         End Try
@@ -1249,7 +1249,7 @@ Public Class frmChannelSplitMerge
             Me.ProgressBarMerge.Visible = False
             Return True
         Catch ex As Exception
-            XtraMessageBox.Show("Error in MergeFiles:" & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error in MergeFiles:" & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Me.ProgressBarMerge.Visible = False
             Return False
         End Try
@@ -1263,7 +1263,7 @@ Public Class frmChannelSplitMerge
             ' folder.
             Directory.SetCurrentDirectory(pFolderName)
         Catch ex As Exception
-            XtraMessageBox.Show("Error in RunFFmpegAndCreateMergedFile: " & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error in RunFFmpegAndCreateMergedFile: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Directory.SetCurrentDirectory(lCurrentDirectory)
             Return False
         End Try

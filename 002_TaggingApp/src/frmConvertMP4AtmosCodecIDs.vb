@@ -213,7 +213,7 @@ Public Class frmConvertMP4AtmosCodecIDs
                 CodecID = GetString(mi.Get_(StreamKind.Audio, 0, "CodecID", InfoKind.Text, InfoKind.Name))
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error in GetMediaChannels: " & pMusicFile & ControlChars.NewLine & ex.Message.ToString)
+            XtraMessageBox.Show("Error in GetMediaChannels: " & pMusicFile & ControlChars.NewLine & ex.Message)
         End Try
         Return CodecID
     End Function

@@ -457,7 +457,7 @@ Public Class frmCopyPenteoTags
 
         Catch ex As Exception
 
-            XtraMessageBox.Show("Error adding Album folder info: " & pFullFolderName & " - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error adding Album folder info: " & pFullFolderName & " - " & ex.Message)
         End Try
 
     End Sub
@@ -974,7 +974,7 @@ Public Class frmCopyPenteoTags
             Try
                 IO.File.Delete(File.FullName)
             Catch ex As Exception
-                XtraMessageBox.Show("Error Deleting .wav file: " & File.FullName & vbNewLine & ex.Message.ToString)
+                XtraMessageBox.Show("Error Deleting .wav file: " & File.FullName & vbNewLine & ex.Message)
             End Try
             Application.DoEvents()
         Next
@@ -993,7 +993,7 @@ Public Class frmCopyPenteoTags
                 Try
                     IO.File.Delete(File.FullName)
                 Catch ex As Exception
-                    XtraMessageBox.Show("Error Deleting stereo file: " & File.FullName & vbNewLine & ex.Message.ToString)
+                    XtraMessageBox.Show("Error Deleting stereo file: " & File.FullName & vbNewLine & ex.Message)
                 End Try
                 Application.DoEvents()
             End If
@@ -1077,7 +1077,7 @@ Public Class frmCopyPenteoTags
                             End If
                             Application.DoEvents()
                         Catch ex As Exception
-                            XtraMessageBox.Show("Error In ProcessPenteoFiles (ReTagArt) :   " & flacFile.FullName & vbNewLine & ex.Message.ToString)
+                            XtraMessageBox.Show("Error In ProcessPenteoFiles (ReTagArt) :   " & flacFile.FullName & vbNewLine & ex.Message)
                         End Try
                     End If
                     mFile.Save()
@@ -1156,7 +1156,7 @@ Public Class frmCopyPenteoTags
                         myFile.MoveTo(IO.Path.Combine(myFile.Directory.FullName, mNewName))
                     End If
                 Catch ex As Exception
-                    XtraMessageBox.Show("Error Renaming file: " & myFile.FullName & " to: " & vbNewLine & Path.Combine(myFile.Directory.FullName, mNewName) & vbNewLine & ex.Message.ToString)
+                    XtraMessageBox.Show("Error Renaming file: " & myFile.FullName & " to: " & vbNewLine & Path.Combine(myFile.Directory.FullName, mNewName) & vbNewLine & ex.Message)
                 End Try
                 Application.DoEvents()
             Next
@@ -1248,7 +1248,7 @@ Public Class frmCopyPenteoTags
                             End If
                             Application.DoEvents()
                         Catch ex As Exception
-                            XtraMessageBox.Show("Error in ProcessPenteoFiles (ReTagArt): " & myFile.FullName & vbNewLine & ex.Message.ToString)
+                            XtraMessageBox.Show("Error in ProcessPenteoFiles (ReTagArt): " & myFile.FullName & vbNewLine & ex.Message)
                         End Try
                     End If
                     mFile.Save()
@@ -1331,7 +1331,7 @@ Public Class frmCopyPenteoTags
                         myFile.MoveTo(IO.Path.Combine(myFile.Directory.FullName, mNewName))
                     End If
                 Catch ex As Exception
-                    XtraMessageBox.Show("Error Renaming file: " & myFile.FullName & " to: " & vbNewLine & Path.Combine(myFile.Directory.FullName, mNewName) & vbNewLine & ex.Message.ToString)
+                    XtraMessageBox.Show("Error Renaming file: " & myFile.FullName & " to: " & vbNewLine & Path.Combine(myFile.Directory.FullName, mNewName) & vbNewLine & ex.Message)
                 End Try
                 iCurrentWav += 1
                 Application.DoEvents()
@@ -1394,7 +1394,7 @@ Public Class frmCopyPenteoTags
                 Return MakeArtistAndTitleString(mArtist, mTitle)
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error in MakeNewFileName: " & pFullFilePathName & vbNewLine & ex.Message.ToString)
+            XtraMessageBox.Show("Error in MakeNewFileName: " & pFullFilePathName & vbNewLine & ex.Message)
         End Try
 
         Return MakeArtistAndTitleString(mArtist, mTitle)
@@ -1470,14 +1470,14 @@ Public Class frmCopyPenteoTags
         Try
             mSourceFile = TagLib.File.Create(pSourceFile)
         Catch ex As Exception
-            XtraMessageBox.Show("Error opening media file (CopyTags): " & pSourceFile & " " & ex.Message.ToString)
+            XtraMessageBox.Show("Error opening media file (CopyTags): " & pSourceFile & " " & ex.Message)
             Return 0
         End Try
         Dim mDestinationFile As TagLib.File
         Try
             mDestinationFile = TagLib.File.Create(pDestinationFile)
         Catch ex As Exception
-            XtraMessageBox.Show("Error opening media file (CopyTags): " & pDestinationFile & " " & ex.Message.ToString)
+            XtraMessageBox.Show("Error opening media file (CopyTags): " & pDestinationFile & " " & ex.Message)
             Return 0
         End Try
 
@@ -1509,7 +1509,7 @@ Public Class frmCopyPenteoTags
                             mDestinationFile.Tag.AlbumArtists = {mLabel}
                         End If
                     Catch ex As Exception
-                        XtraMessageBox.Show("Error in CopyTags: " & pDestinationFile & vbNewLine & ex.Message.ToString)
+                        XtraMessageBox.Show("Error in CopyTags: " & pDestinationFile & vbNewLine & ex.Message)
                     End Try
                 End If
                 mDestinationFile.Tag.Album = GetString(pRow("Album")).Trim
@@ -1579,7 +1579,7 @@ Public Class frmCopyPenteoTags
                     Application.DoEvents()
 
                 Catch ex As Exception
-                    XtraMessageBox.Show("Error in CopyTags (ReTagArt): " & pDestinationFile & vbNewLine & ex.Message.ToString)
+                    XtraMessageBox.Show("Error in CopyTags (ReTagArt): " & pDestinationFile & vbNewLine & ex.Message)
                 End Try
             End If
 
@@ -1635,7 +1635,7 @@ Public Class frmCopyPenteoTags
                 Return MI.Get_(StreamKind.Audio, 0, "Channel(s)", InfoKind.Text, InfoKind.Name)
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error in GetMediaChannels: " & pMusicFile.FullName & vbNewLine & ex.Message.ToString)
+            XtraMessageBox.Show("Error in GetMediaChannels: " & pMusicFile.FullName & vbNewLine & ex.Message)
         End Try
         Return "0"
 
@@ -1726,7 +1726,7 @@ Public Class frmCopyPenteoTags
             Try
                 mDestinationFile = TagLib.File.Create(pFileName)
             Catch ex As Exception
-                XtraMessageBox.Show("Error opening media file: " & pFileName & " " & ex.Message.ToString)
+                XtraMessageBox.Show("Error opening media file: " & pFileName & " " & ex.Message)
                 Exit Sub
             End Try
             Try
@@ -1748,7 +1748,7 @@ Public Class frmCopyPenteoTags
             Try
                 mDestinationFile = TagLib.File.Create(pFileName)
             Catch ex As Exception
-                XtraMessageBox.Show("Error opening media file: " & pFileName & " " & ex.Message.ToString)
+                XtraMessageBox.Show("Error opening media file: " & pFileName & " " & ex.Message)
                 Exit Sub
             End Try
             Try
@@ -1943,7 +1943,7 @@ Public Class frmCopyPenteoTags
 
         Catch ex As Exception
 
-            XtraMessageBox.Show("Error loading grid rows into Edit dialog: " & vbNewLine & ex.Message.ToString)
+            XtraMessageBox.Show("Error loading grid rows into Edit dialog: " & vbNewLine & ex.Message)
         End Try
 
 

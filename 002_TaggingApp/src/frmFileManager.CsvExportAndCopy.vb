@@ -33,7 +33,7 @@ Partial Public Class frmFileManager
                 File.Delete(Path.Combine(_CSVExportFolder, mCSVFileName))
             End If
         Catch ex As Exception
-            XtraMessageBox.Show("Error deleting CSV file: " & Path.Combine(_CSVExportFolder, mCSVFileName) & " " & ex.Message.ToString)
+            XtraMessageBox.Show("Error deleting CSV file: " & Path.Combine(_CSVExportFolder, mCSVFileName) & " " & ex.Message)
             Return
         End Try
         mImportingCSVFile = False
@@ -88,7 +88,7 @@ Partial Public Class frmFileManager
                             mCSVWriter.Close()
                         Catch ex As Exception
                             XtraMessageBox.Show("Error writing: " & Path.Combine(_CSVExportFolder, vExportFileName) & " file - " &
-                                                ex.Message.ToString)
+                                                ex.Message)
                         End Try
                     End If
                 Else
@@ -191,7 +191,7 @@ Partial Public Class frmFileManager
                 sw.Write(Environment.NewLine)
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error writing: " & Path.Combine(_CSVExportFolder, mCSVFileName) & " file - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error writing: " & Path.Combine(_CSVExportFolder, mCSVFileName) & " file - " & ex.Message)
         End Try
     End Sub
     Private Sub bSource_Click(sender As Object, e As EventArgs) Handles btnBrowse.Click

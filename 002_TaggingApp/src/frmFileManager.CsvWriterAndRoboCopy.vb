@@ -43,7 +43,7 @@ Public Class CSVWriter
 
         Catch ex As Exception
             ' A failed row is reported and skipped; later calls still try to write.
-            XtraMessageBox.Show("Error writing: " & System.IO.Path.Combine(_CSVExportFolder, _CSVFileName) & " file - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error writing: " & System.IO.Path.Combine(_CSVExportFolder, _CSVFileName) & " file - " & ex.Message)
         End Try
 
     End Sub

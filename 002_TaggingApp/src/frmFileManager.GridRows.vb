@@ -114,7 +114,7 @@ Partial Public Class frmFileManager
             Dim lDesDrive As New DriveInfo(lDirDestDrive.Root.Name)
             Return lDesDrive.TotalFreeSpace - pSourceSpaceRequired
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error checking available Drive space. " & ex.Message.ToString())
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error checking available Drive space. " & ex.Message)
             Return 0
         End Try
     End Function
@@ -216,7 +216,7 @@ Partial Public Class frmFileManager
 
             End If
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding Album folder info " & pFolderInfo.Folder & " - " & ex.Message.ToString())
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding Album folder info " & pFolderInfo.Folder & " - " & ex.Message)
         End Try
     End Function
 
@@ -233,7 +233,7 @@ Partial Public Class frmFileManager
                 GridControl1.BeginInvoke(Sub() _mdtFiles.Rows.Remove(row))
             Next
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error removing AlbumTracks " & mFolderName & " - " & ex.Message.ToString())
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error removing AlbumTracks " & mFolderName & " - " & ex.Message)
         End Try
     End Sub
 
@@ -292,7 +292,7 @@ Partial Public Class frmFileManager
                 End Try
             End If
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding Music Video folder info " & pFolderInfo.Folder & " - " & ex.Message.ToString())
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding Music Video folder info " & pFolderInfo.Folder & " - " & ex.Message)
         End Try
 
     End Function
@@ -397,7 +397,7 @@ Partial Public Class frmFileManager
             End Try
 
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding Movies folder info " & pFolderInfo.Folder & " - " & ex.Message.ToString())
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding Movies folder info " & pFolderInfo.Folder & " - " & ex.Message)
         End Try
 
     End Sub
@@ -468,7 +468,7 @@ Partial Public Class frmFileManager
             End Try
 
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding TV Series folder info " & pFolderInfo.Folder & " - " & ex.Message.ToString())
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding TV Series folder info " & pFolderInfo.Folder & " - " & ex.Message)
         End Try
 
     End Function
@@ -485,7 +485,7 @@ Partial Public Class frmFileManager
                 GridControl1.BeginInvoke(Sub() _mdtVideoFiles.Rows.Remove(row))
             Next
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error removing AlbumTracks " & mFolderName & " - " & ex.Message.ToString())
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error removing AlbumTracks " & mFolderName & " - " & ex.Message)
         End Try
     End Sub
 
@@ -501,7 +501,7 @@ Partial Public Class frmFileManager
                 GridControl1.BeginInvoke(Sub() _mdtEpisodeFiles.Rows.Remove(row))
             Next
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error removing AlbumTracks " & mFolderName & " - " & ex.Message.ToString())
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error removing AlbumTracks " & mFolderName & " - " & ex.Message)
         End Try
 
     End Sub
@@ -541,7 +541,7 @@ Partial Public Class frmFileManager
             ' The row is added on the UI thread because _mdtFiles is changed only there.
             GridControl1.BeginInvoke(Sub() _mdtFiles.Rows.Add(newRow))
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding Album track info " & pFileName & " - " & ex.Message.ToString())
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding Album track info " & pFileName & " - " & ex.Message)
         End Try
     End Sub
 
@@ -570,7 +570,7 @@ Partial Public Class frmFileManager
 
             GridControl1.BeginInvoke(Sub() _mdtVideoFiles.Rows.Add(lRow))
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding media file info " & pFileName & " - " & ex.Message.ToString())
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding media file info " & pFileName & " - " & ex.Message)
         End Try
     End Sub
 
@@ -601,7 +601,7 @@ Partial Public Class frmFileManager
             End With
             GridControl1.BeginInvoke(Sub() _mdtEpisodeFiles.Rows.Add(lRow))
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding episode media file info " & pEpisode.FileName & " - " & ex.Message.ToString())
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding episode media file info " & pEpisode.FileName & " - " & ex.Message)
         End Try
     End Sub
 

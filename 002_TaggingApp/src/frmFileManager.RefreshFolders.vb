@@ -173,7 +173,7 @@ Partial Public Class frmFileManager
         Catch ex As Exception
             ' No return here, so a failure while removing records still goes on to the new-folder
             ' pass.
-            XtraMessageBox.Show($"Error Checking deleted/renamed {mMEDIATYPE_MODE} media folders:{ex.Message.ToString}")
+            XtraMessageBox.Show($"Error Checking deleted/renamed {mMEDIATYPE_MODE} media folders:{ex.Message}")
         End Try
 
         '************** Check for new or added folders
@@ -290,7 +290,7 @@ Partial Public Class frmFileManager
             End If
 
         Catch ex As Exception
-            XtraMessageBox.Show($"Error Checking for new {mMEDIATYPE_MODE} media folders:{ex.Message.ToString}")
+            XtraMessageBox.Show($"Error Checking for new {mMEDIATYPE_MODE} media folders:{ex.Message}")
         End Try
 
         If mCancelProcessing = True Then
@@ -349,7 +349,7 @@ Partial Public Class frmFileManager
             End If
 
         Catch ex As Exception
-            XtraMessageBox.Show($"Error Checking for changed {mMEDIATYPE_MODE} media folders:{ex.Message.ToString}")
+            XtraMessageBox.Show($"Error Checking for changed {mMEDIATYPE_MODE} media folders:{ex.Message}")
         End Try
 
         ' This is reached only when no cancel was seen, even if one of the passes reported an

@@ -23,7 +23,7 @@ Partial Public Class frmFileManager
         Catch ex As Exception
             ' A clearing error stops here, so the movies are not inserted again beside the old
             ' rows.
-            XtraMessageBox.Show("Error adding in SaveMoviesToDatabase (table refresh) " & ex.Message.ToString)
+            XtraMessageBox.Show("Error adding in SaveMoviesToDatabase (table refresh) " & ex.Message)
             Exit Sub
         End Try
 
@@ -73,7 +73,7 @@ Partial Public Class frmFileManager
 
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error adding in SaveMoviesToDatabase " & ex.Message.ToString)
+            XtraMessageBox.Show("Error adding in SaveMoviesToDatabase " & ex.Message)
         End Try
 
     End Sub
@@ -97,7 +97,7 @@ Partial Public Class frmFileManager
             End Using
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error adding in SaveTVSeriesToDatabase (table refresh) " & ex.Message.ToString)
+            XtraMessageBox.Show("Error adding in SaveTVSeriesToDatabase (table refresh) " & ex.Message)
             Exit Sub
         End Try
 
@@ -213,7 +213,7 @@ Partial Public Class frmFileManager
                         Catch ex As Exception
                             ' An error here shows a message and moves on to the next series, so
                             ' one series does not stop the rebuild.
-                            XtraMessageBox.Show("Error adding in SaveTVSeriesToDatabase " & ex.Message.ToString)
+                            XtraMessageBox.Show("Error adding in SaveTVSeriesToDatabase " & ex.Message)
                             db.ChangeTracker.Entries().ToList().ForEach(Sub(entry) entry.State = EntityState.Detached)
                         End Try
                     End If
@@ -224,7 +224,7 @@ Partial Public Class frmFileManager
             End Using
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error adding in SaveTVSeriesToDatabase " & ex.Message.ToString)
+            XtraMessageBox.Show("Error adding in SaveTVSeriesToDatabase " & ex.Message)
         End Try
 
     End Sub

@@ -48,7 +48,7 @@ Partial Public Class frmFileManager
                 _dbcmd.SaveChanges()
             End Using
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding in SaveAlbumsToDatabase (table refresh) " & ex.Message.ToString())
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding in SaveAlbumsToDatabase (table refresh) " & ex.Message)
             Exit Sub
         End Try
 
@@ -92,7 +92,7 @@ Partial Public Class frmFileManager
                     _dbcmd.SaveChanges()
                     myAlbumFKey = myAlbum.AlbumId
                 Catch ex As Exception
-                    DevExpress.XtraEditors.XtraMessageBox.Show("Error adding in SaveAlbumsToDatabase " & ex.Message.ToString())
+                    DevExpress.XtraEditors.XtraMessageBox.Show("Error adding in SaveAlbumsToDatabase " & ex.Message)
                     _dbcmd.ChangeTracker.Entries().ToList().ForEach(Sub(entry) entry.State = Microsoft.EntityFrameworkCore.EntityState.Detached)
                     ProgressBar1.Increment(1)
                     Application.DoEvents()
@@ -154,7 +154,7 @@ Partial Public Class frmFileManager
                         End If
 
                     Catch ex As Exception
-                        DevExpress.XtraEditors.XtraMessageBox.Show("Error adding in SaveAlbumsToDatabase " & ex.Message.ToString())
+                        DevExpress.XtraEditors.XtraMessageBox.Show("Error adding in SaveAlbumsToDatabase " & ex.Message)
                     End Try
                 End If
                 ' The bar advances once per folder row, whether or not that row saved. DoEvents
@@ -185,7 +185,7 @@ Partial Public Class frmFileManager
                 _dbcmd.SaveChanges()
             End Using
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding in SaveMusicVideosToDatabase (table refresh) " & ex.Message.ToString())
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding in SaveMusicVideosToDatabase (table refresh) " & ex.Message)
             Exit Sub
         End Try
 
@@ -272,7 +272,7 @@ Partial Public Class frmFileManager
                                 _dbcmd.SaveChanges()
                             End If
                         Catch ex As Exception
-                            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding in SaveAlbumsToDatabase " & ex.Message.ToString())
+                            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding in SaveAlbumsToDatabase " & ex.Message)
                         End Try
                     End If
 
@@ -282,7 +282,7 @@ Partial Public Class frmFileManager
 
             End Using
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding in SaveMusicVideosToDatabase " & ex.Message.ToString())
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error adding in SaveMusicVideosToDatabase " & ex.Message)
         End Try
 
     End Sub

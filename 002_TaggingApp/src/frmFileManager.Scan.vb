@@ -66,7 +66,7 @@ Partial Public Class frmFileManager
                 End If
                 Call mCSVWriter.UpdateCSVfile("Album Artist", "Artist", "Album", "Title", "Year", "Codec", "Bitrate", "Full File Path", "")
             Catch ex As Exception
-                XtraMessageBox.Show("Error deleting CSV file: " & System.IO.Path.Combine(_CSVExportFolder, "MusicTracklog.csv") & vbNewLine & ex.Message.ToString)
+                XtraMessageBox.Show("Error deleting CSV file: " & System.IO.Path.Combine(_CSVExportFolder, "MusicTracklog.csv") & vbNewLine & ex.Message)
                 Exit Sub
             End Try
         End If

@@ -134,7 +134,7 @@ Partial Public Class frmFileManager
                 mDB.Database.Migrate()
             End If
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error creating the MMH Media database: " & vbCrLf & mDB.DbPath & vbCrLf & ex.Message.ToString)
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error creating the MMH Media database: " & vbCrLf & mDB.DbPath & vbCrLf & ex.Message)
         End Try
         ' The saved window layout is restored before the preferences are read and the controls are
         ' filled.

@@ -379,7 +379,7 @@ Partial Public Class frmMPEGHDecoder
                 Return GetInt(media.Get_(StreamKind.Audio, 0, "Channel(s)", InfoKind.Text, InfoKind.Name))
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error in GetMediaChannels: " & pMusicFile & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error in GetMediaChannels: " & pMusicFile & vbCrLf & ex.Message)
         End Try
         Return 0
     End Function
@@ -405,7 +405,7 @@ Partial Public Class frmMPEGHDecoder
                 End If
             Next
         Catch ex As Exception
-            XtraMessageBox.Show("Error in GetMediaObjects: " & pMusicFile & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error in GetMediaObjects: " & pMusicFile & vbCrLf & ex.Message)
         End Try
         Return nObjects
     End Function

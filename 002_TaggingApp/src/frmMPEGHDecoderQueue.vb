@@ -66,7 +66,7 @@ Public Class frmMPEGHDecoderQueue
       retVal = True
 
     Catch ex As Exception
-      XtraMessageBox.Show("Error in LoadEncodeJobToQueue: " & vbCrLf & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+      XtraMessageBox.Show("Error in LoadEncodeJobToQueue: " & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
       retVal = False
     End Try
 
@@ -259,7 +259,7 @@ Public Class frmMPEGHDecoderQueue
 
     Catch ex As Exception
       queueFailed = True
-      XtraMessageBox.Show("Error in btnStart_Click: " & vbCrLf & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+      XtraMessageBox.Show("Error in btnStart_Click: " & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
     End Try
 
     btnStopProcessing.Enabled = False

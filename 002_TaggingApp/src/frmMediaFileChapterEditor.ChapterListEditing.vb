@@ -417,7 +417,7 @@ Partial Public Class frmMediaFileChapterEditor
                 System.IO.File.Delete(tempEmptyChapterFile)
             End If
         Catch ex As Exception
-            XtraMessageBox.Show("Can Not Delete the temporary Chapter file: " & tempEmptyChapterFile & " - " & ex.Message.ToString())
+            XtraMessageBox.Show("Can Not Delete the temporary Chapter file: " & tempEmptyChapterFile & " - " & ex.Message)
             Return False
         End Try
 
@@ -448,7 +448,7 @@ Partial Public Class frmMediaFileChapterEditor
             End Using
             Return True
         Catch ex As Exception
-            XtraMessageBox.Show("Error writing temporary Chapter file: " & tempEmptyChapterFile & " - " & ex.Message.ToString())
+            XtraMessageBox.Show("Error writing temporary Chapter file: " & tempEmptyChapterFile & " - " & ex.Message)
         End Try
         Return False
     End Function

@@ -319,7 +319,7 @@ Partial Public Class frmMediaFileChapterEditor
             XtraMessageBox.Show("Cue file Saved (and chapterless mka file created: " & lCUEfilename)
          End If
       Catch ex As Exception
-         XtraMessageBox.Show("Error writing CUE file: " & lCUEfilename & " - " & ex.Message.ToString)
+         XtraMessageBox.Show("Error writing CUE file: " & lCUEfilename & " - " & ex.Message)
          Return False
       End Try
 

@@ -23,7 +23,7 @@ Partial Public Class frmMediaFileChapterEditor
             XtraMessageBox.Show("Chapters saved to original file", "Information", MessageBoxButtons.OK)
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error: " & ex.Message.ToString)
+            XtraMessageBox.Show("Error: " & ex.Message)
         End Try
 
         Return True
@@ -52,7 +52,7 @@ Partial Public Class frmMediaFileChapterEditor
             Return lResult
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error in SaveMP4Chapters: " & ex.Message.ToString)
+            XtraMessageBox.Show("Error in SaveMP4Chapters: " & ex.Message)
         End Try
 
         Return False

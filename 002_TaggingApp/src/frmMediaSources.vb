@@ -351,7 +351,7 @@ Public Class frmMediaSources
                 File.Delete(filename)
             End If
         Catch ex As Exception
-            XtraMessageBox.Show("Error deleting CSV file: " & filename & " " & ex.Message.ToString)
+            XtraMessageBox.Show("Error deleting CSV file: " & filename & " " & ex.Message)
             Exit Sub
         End Try
 
@@ -393,7 +393,7 @@ Public Class frmMediaSources
 
             sw.Close()
         Catch ex As Exception
-            XtraMessageBox.Show("Error writing: " & pFileName & " file - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error writing: " & pFileName & " file - " & ex.Message)
             Throw
         End Try
     End Sub

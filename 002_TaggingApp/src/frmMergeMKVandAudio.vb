@@ -414,7 +414,7 @@ Public Class frmMergeMKVandAudio
                 NewRow.SetColumnError(0, SanityCheckErrors)
             End If
         Catch ex As Exception
-            XtraMessageBox.Show("Error adding file info: " & pMKVFileName & " - " & pAudioFileName & " pair" & ex.Message.ToString)
+            XtraMessageBox.Show("Error adding file info: " & pMKVFileName & " - " & pAudioFileName & " pair" & ex.Message)
         End Try
 
     End Sub
@@ -590,7 +590,7 @@ Public Class frmMergeMKVandAudio
             Output = String.Format("{0}Ch {1}", Channels, Info)
             GetMediaAudioInfo = Output.Trim
         Catch ex As Exception
-            XtraMessageBox.Show("Error in GetMediaChannels: " & pMediaFile.FullName & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error in GetMediaChannels: " & pMediaFile.FullName & vbCrLf & ex.Message)
             Return ""
         End Try
 
@@ -610,7 +610,7 @@ Public Class frmMergeMKVandAudio
                 Return Res
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error in GetMediaVideoRes: " & pMediaFile.FullName & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error in GetMediaVideoRes: " & pMediaFile.FullName & vbCrLf & ex.Message)
         End Try
         Return ""
 
@@ -677,7 +677,7 @@ Public Class frmMergeMKVandAudio
             Next
             XtraMessageBox.Show(Me, "Completed")
         Catch ex As Exception
-            XtraMessageBox.Show(Me, "Error in btnConvert_Click: " & ex.Message.ToString)
+            XtraMessageBox.Show(Me, "Error in btnConvert_Click: " & ex.Message)
         End Try
         ProgressBarControl1.Visible = False
     End Sub
@@ -729,7 +729,7 @@ Public Class frmMergeMKVandAudio
             OutputPath = System.IO.Path.Combine(MergedFolder, aFileInfo.Name.Replace(aFileInfo.Extension, _OutputExtension))
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error in MergeFilePairs: Cannot create folder: " & vbCrLf & System.IO.Path.Combine(MovieFolder, "MergedMKVs") & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error in MergeFilePairs: Cannot create folder: " & vbCrLf & System.IO.Path.Combine(MovieFolder, "MergedMKVs") & vbCrLf & ex.Message)
             Return False
         End Try
         Application.DoEvents()
@@ -742,7 +742,7 @@ Public Class frmMergeMKVandAudio
                 File.Delete(OutputPath)
             End If
         Catch ex As Exception
-            XtraMessageBox.Show("Error in MergeFilePairs: " & OutputMKVFileName & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error in MergeFilePairs: " & OutputMKVFileName & vbCrLf & ex.Message)
             Return False
         End Try
 
@@ -837,7 +837,7 @@ Public Class frmMergeMKVandAudio
             Application.DoEvents()
             Return True
         Catch ex As Exception
-            XtraMessageBox.Show("Error in MergesFilePairs: " & OutputMKVFileName & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error in MergesFilePairs: " & OutputMKVFileName & vbCrLf & ex.Message)
             Return False
         End Try
 

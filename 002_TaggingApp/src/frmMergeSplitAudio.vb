@@ -330,7 +330,7 @@ Public Class frmMergeSplitAudio
 
             Return lNewRow
         Catch ex As Exception
-            XtraMessageBox.Show("Error adding new file to grid folder info: " & pFileName & " - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error adding new file to grid folder info: " & pFileName & " - " & ex.Message)
             Return Nothing
         End Try
     End Function
@@ -609,7 +609,7 @@ Public Class frmMergeSplitAudio
                 End If
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error writing: " & pFileName & " file - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error writing: " & pFileName & " file - " & ex.Message)
         End Try
 
     End Sub
@@ -631,7 +631,7 @@ Public Class frmMergeSplitAudio
                 End If
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error writing: " & pFileName & " file - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error writing: " & pFileName & " file - " & ex.Message)
         End Try
 
     End Sub
@@ -773,7 +773,7 @@ Public Class frmMergeSplitAudio
         Try
             fileToTag = TagLib.File.Create(pMediaFileFullName)
         Catch ex As Exception
-            XtraMessageBox.Show("Error opening media file: " & pMediaFileFullName & " " & ex.Message.ToString)
+            XtraMessageBox.Show("Error opening media file: " & pMediaFileFullName & " " & ex.Message)
             Exit Sub
         End Try
 

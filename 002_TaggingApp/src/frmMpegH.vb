@@ -126,7 +126,7 @@ Public Class frmMpegH
                 Return GetInt(mDetails.Get_(StreamKind.Audio, 0, "Channel(s)", InfoKind.Text, InfoKind.Name))
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error in GetMediaChannels: " & pMusicFile & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error in GetMediaChannels: " & pMusicFile & vbCrLf & ex.Message)
         End Try
         Return 0
     End Function
@@ -149,7 +149,7 @@ Public Class frmMpegH
                 End If
             Next
         Catch ex As Exception
-            XtraMessageBox.Show("Error in GetMediaObjects: " & pMusicFile & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error in GetMediaObjects: " & pMusicFile & vbCrLf & ex.Message)
         End Try
         Return mNumberObjects
     End Function

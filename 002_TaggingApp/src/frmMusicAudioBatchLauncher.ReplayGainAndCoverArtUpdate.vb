@@ -417,7 +417,7 @@ Partial Public Class frmMusicAudioBatchLauncher
                 End If
                 lFlacFile.Dispose()
             Catch ex As Exception
-                XtraMessageBox.Show("Error reading ReplayGain info from: " & pFileName & " " & ex.Message.ToString)
+                XtraMessageBox.Show("Error reading ReplayGain info from: " & pFileName & " " & ex.Message)
             End Try
         End If
     End Sub
@@ -448,7 +448,7 @@ Partial Public Class frmMusicAudioBatchLauncher
                 pBitdDepth = GetInt(lotinfo.Get_(StreamKind.Audio, 0, "BitDepth", InfoKind.Text, InfoKind.Name))
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error getting media file codec data: " & pMusicFileName & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error getting media file codec data: " & pMusicFileName & vbCrLf & ex.Message)
         End Try
     End Sub
 

@@ -318,7 +318,7 @@ Public Class frmMusicBrainzTagging
             End If
 
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error in GetAlbumTracks: " & ex.Message.ToString)
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error in GetAlbumTracks: " & ex.Message)
 
         End Try
 
@@ -384,7 +384,7 @@ Public Class frmMusicBrainzTagging
                 End If
             End If
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error in Saving Art to the album folder: " & ex.Message.ToString)
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error in Saving Art to the album folder: " & ex.Message)
         End Try
     End Sub
 
@@ -802,7 +802,7 @@ Public Class frmMusicBrainzTagging
                 End If
 
             Catch ex As Exception
-                DevExpress.XtraEditors.XtraMessageBox.Show("Error in GetReleaseByMusicBrainzReleaseID: " & ex.Message.ToString)
+                DevExpress.XtraEditors.XtraMessageBox.Show("Error in GetReleaseByMusicBrainzReleaseID: " & ex.Message)
             End Try
 
         Else

@@ -221,7 +221,7 @@ Public Class frmMusicFolderRename
             Application.DoEvents()
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error adding Album folder info: " & pCurrent & " - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error adding Album folder info: " & pCurrent & " - " & ex.Message)
         End Try
     End Sub
     
@@ -365,7 +365,7 @@ Public Class frmMusicFolderRename
                 Application.DoEvents()
 
             Catch ex As Exception
-                XtraMessageBox.Show("Error adding Album folder info: " & pDirectory.Parent.FullName & " - " & ex.Message.ToString)
+                XtraMessageBox.Show("Error adding Album folder info: " & pDirectory.Parent.FullName & " - " & ex.Message)
             End Try
         End If
     End Sub

@@ -37,7 +37,7 @@ Partial Public Class frmMusicVideoScraper2
             ' writing, it is False.
             Return lvResults.Count > 0 AndAlso Not lvResults.Contains(False)
         Catch ex As Exception
-            XtraMessageBox.Show("Error in Saving Concert Art to file: " & ex.Message.ToString)
+            XtraMessageBox.Show("Error in Saving Concert Art to file: " & ex.Message)
             Return False
         End Try
     End Function
@@ -58,7 +58,7 @@ Partial Public Class frmMusicVideoScraper2
                 End If
             Next
         Catch ex As Exception
-            XtraMessageBox.Show("Error in GetImageURLForPerformer: " & ex.Message.ToString)
+            XtraMessageBox.Show("Error in GetImageURLForPerformer: " & ex.Message)
             Return ""
         End Try
         Return ""
@@ -223,7 +223,7 @@ Partial Public Class frmMusicVideoScraper2
 
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error in Saving Art to the album folder: " & ex.Message.ToString)
+            XtraMessageBox.Show("Error in Saving Art to the album folder: " & ex.Message)
         End Try
 
     End Sub
@@ -309,7 +309,7 @@ Partial Public Class frmMusicVideoScraper2
                 Return True
 
             Catch ex As Exception
-                XtraMessageBox.Show("Error saving file: " & Path.Combine(lvMediaFolder, "folder.jpg") & vbNewLine & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                XtraMessageBox.Show("Error saving file: " & Path.Combine(lvMediaFolder, "folder.jpg") & vbNewLine & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
             End Try
         ElseIf pGCI.Caption = "fanart.jpg" Or pGCI.Caption = "Fanart" Then
@@ -321,7 +321,7 @@ Partial Public Class frmMusicVideoScraper2
                 Return True
 
             Catch ex As Exception
-                XtraMessageBox.Show("Error saving file: " & Path.Combine(lvMediaFolder, "fanart.jpg") & vbNewLine & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                XtraMessageBox.Show("Error saving file: " & Path.Combine(lvMediaFolder, "fanart.jpg") & vbNewLine & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
             End Try
         Else
@@ -340,7 +340,7 @@ Partial Public Class frmMusicVideoScraper2
                 pGCI.ImageOptions.Image.Save(Path.Combine(lvPerformerImagePath, lvFileName & ".jpg"), System.Drawing.Imaging.ImageFormat.Jpeg)
                 Return True
             Catch ex As Exception
-                XtraMessageBox.Show("Error saving file: " & Path.Combine(lvPerformerImagePath, lvFileName & ".jpg") & vbNewLine & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                XtraMessageBox.Show("Error saving file: " & Path.Combine(lvPerformerImagePath, lvFileName & ".jpg") & vbNewLine & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
             End Try
 
@@ -460,7 +460,7 @@ Partial Public Class frmMusicVideoScraper2
             Return True
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error Loading concert.nfo file. Cannot display current nfo tags" & vbNewLine & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error Loading concert.nfo file. Cannot display current nfo tags" & vbNewLine & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
 

@@ -84,7 +84,7 @@ Partial Public Class frmMusicVideoScraper2
             Await LoadArtistsMetaDataAndImages(mMovie)
         Catch ex As Exception
             Me.MarqueeProgressBarControl1.Visible = False
-            XtraMessageBox.Show("Error Loading Metadata: " & ex.Message.ToString)
+            XtraMessageBox.Show("Error Loading Metadata: " & ex.Message)
 
         End Try
         Me.MarqueeProgressBarControl1.Visible = False

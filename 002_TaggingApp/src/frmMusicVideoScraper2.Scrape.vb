@@ -145,7 +145,7 @@ Partial Public Class frmMusicVideoScraper2
                 MarqueeProgressBarControl1.Visible = False
                 ' In batch mode, load errors are not shown, so a run is not halted by a dialog.
                 If mScrapingInBatchMode = False Then
-                    XtraMessageBox.Show("Error Loading Metadata: " & ex.Message.ToString)
+                    XtraMessageBox.Show("Error Loading Metadata: " & ex.Message)
                 End If
             End Try
 
@@ -249,14 +249,14 @@ Partial Public Class frmMusicVideoScraper2
             Catch ex As Exception
                 MarqueeProgressBarControl1.Visible = False
                 If mScrapingInBatchMode = False Then
-                    XtraMessageBox.Show("Error Loading Metadata: " & ex.Message.ToString)
+                    XtraMessageBox.Show("Error Loading Metadata: " & ex.Message)
                 End If
             End Try
 
         Catch ex As Exception
             MarqueeProgressBarControl1.Visible = False
             If mScrapingInBatchMode = False Then
-                XtraMessageBox.Show("Error in ScrapeConcert: " & ex.Message.ToString)
+                XtraMessageBox.Show("Error in ScrapeConcert: " & ex.Message)
             End If
         End Try
 

@@ -654,7 +654,7 @@ Partial Public Class frmMusicVideoScraper2
 
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error in Saving Concert.nfo: " & ex.Message.ToString)
+            XtraMessageBox.Show("Error in Saving Concert.nfo: " & ex.Message)
             Return False
         End Try
 

@@ -336,7 +336,7 @@ Public Class frmReSample
                 ' Get the metadata from the file now..
                 tagFile = TagLib.File.Create(New TagLib.File.LocalFileAbstraction(pFullFilePathName))
             Catch ex As Exception
-                XtraMessageBox.Show("Error opening media file: " & pFullFilePathName & " " & ex.Message.ToString)
+                XtraMessageBox.Show("Error opening media file: " & pFullFilePathName & " " & ex.Message)
                 pTitle = ""
                 pAlbumName = ""
                 GetArtistName = ""
@@ -426,7 +426,7 @@ Public Class frmReSample
             pSamplingRate = ""
             pChannels = ""
             pPlayTimeSecs = ""
-            XtraMessageBox.Show("Error getting Audio sample rate: " & ex.Message.ToString)
+            XtraMessageBox.Show("Error getting Audio sample rate: " & ex.Message)
         End Try
 
     End Sub

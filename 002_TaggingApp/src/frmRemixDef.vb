@@ -880,7 +880,7 @@ Public Class frmRemixDef
             End If
         Catch ex As Exception
             ' A failed save shows the message and keeps the dialog open.
-            XtraMessageBox.Show("Error Saving Channel Mapping to file: " & " " & ex.Message.ToString)
+            XtraMessageBox.Show("Error Saving Channel Mapping to file: " & " " & ex.Message)
             Exit Sub
         End Try
 
@@ -1256,7 +1256,7 @@ Public Class frmRemixDef
 
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error Restoring Channel Mapping to file: " & " " & ex.Message.ToString)
+            XtraMessageBox.Show("Error Restoring Channel Mapping to file: " & " " & ex.Message)
         End Try
 
     End Sub

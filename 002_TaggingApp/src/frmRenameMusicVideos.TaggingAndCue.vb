@@ -517,7 +517,7 @@ Partial Public Class frmRenameMusicVideos
 
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error writing CUE file: " + pCUEFileName + " - " + ex.Message.ToString)
+            XtraMessageBox.Show("Error writing CUE file: " + pCUEFileName + " - " + ex.Message)
 
         End Try
 
@@ -558,7 +558,7 @@ Partial Public Class frmRenameMusicVideos
             End Using
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error writing: " + pCUEFileName + " file - " + ex.Message.ToString)
+            XtraMessageBox.Show("Error writing: " + pCUEFileName + " file - " + ex.Message)
         End Try
 
     End Sub

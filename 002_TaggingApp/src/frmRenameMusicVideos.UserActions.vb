@@ -36,7 +36,7 @@ Partial Public Class frmRenameMusicVideos
                 End If
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error writing: " & pCUEFileName & " file - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error writing: " & pCUEFileName & " file - " & ex.Message)
         End Try
     End Sub
 
@@ -197,7 +197,7 @@ Partial Public Class frmRenameMusicVideos
             End If
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error: " & ex.Message.ToString())
+            XtraMessageBox.Show("Error: " & ex.Message)
         End Try
     End Sub
 

@@ -389,7 +389,7 @@ Public Class frmShowAlbumArt
 
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error in Saving Art to the album folder: " + ex.Message.ToString)
+            XtraMessageBox.Show("Error in Saving Art to the album folder: " + ex.Message)
         End Try
 
     End Sub

@@ -95,7 +95,7 @@ Public Class frmTagMultiEdit
             End If
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error in LoadGridFields: " & vbNewLine & ex.Message.ToString)
+            XtraMessageBox.Show("Error in LoadGridFields: " & vbNewLine & ex.Message)
         End Try
     End Sub
 

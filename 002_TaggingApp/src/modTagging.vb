@@ -119,7 +119,7 @@ Module modTagging
         Catch ex As Exception
             ' On any error the partly filled tags are still returned, so callers never receive
             ' Nothing from this function.
-            XtraMessageBox.Show("Error GetMusicFileTags: " & ex.Message.ToString)
+            XtraMessageBox.Show("Error GetMusicFileTags: " & ex.Message)
         End Try
         Return fileTags
     End Function
@@ -161,7 +161,7 @@ Module modTagging
                 End Using
             End If
         Catch ex As Exception
-            XtraMessageBox.Show("Error GetImageFromTagPicture: : " & ex.Message.ToString)
+            XtraMessageBox.Show("Error GetImageFromTagPicture: : " & ex.Message)
             Return Nothing
         End Try
         Return lAlbumArt
@@ -177,7 +177,7 @@ Module modTagging
                 GetImageFromByteArray = CType(lImage.Clone(), System.Drawing.Image)
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error GetImageFromByteArray: : " & ex.Message.ToString)
+            XtraMessageBox.Show("Error GetImageFromByteArray: : " & ex.Message)
             Return Nothing
         End Try
     End Function
@@ -190,7 +190,7 @@ Module modTagging
                 Return strm.ToArray
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error GetByteArrayFromImage: : " & ex.Message.ToString)
+            XtraMessageBox.Show("Error GetByteArrayFromImage: : " & ex.Message)
             Return Nothing
         End Try
     End Function
@@ -213,7 +213,7 @@ Module modTagging
                 }
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error GetTagLibPictureFromByteArray: : " & ex.Message.ToString)
+            XtraMessageBox.Show("Error GetTagLibPictureFromByteArray: : " & ex.Message)
             Return Nothing
         End Try
     End Function
@@ -260,7 +260,7 @@ Module modTagging
                     tagFile.Save()
                 End Using
             Catch ex As Exception
-                XtraMessageBox.Show("Error in UpdateTagInMediaFile: " & pMediaFileFullName & ": " & ex.Message.ToString)
+                XtraMessageBox.Show("Error in UpdateTagInMediaFile: " & pMediaFileFullName & ": " & ex.Message)
             End Try
         End If
     End Sub
@@ -492,7 +492,7 @@ Module modTagging
                 Next
             End Using
         Catch ex As Exception
-            XtraMessageBox.Show("Error in GetMediaObjects: " & pMusicFile & vbNewLine & ex.Message.ToString)
+            XtraMessageBox.Show("Error in GetMediaObjects: " & pMusicFile & vbNewLine & ex.Message)
         End Try
         Return 0
     End Function
@@ -627,7 +627,7 @@ Module modTagging
             End Using
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error in CopyTags: " & pDestinationFile & ": " & ex.Message.ToString)
+            XtraMessageBox.Show("Error in CopyTags: " & pDestinationFile & ": " & ex.Message)
         End Try
     End Sub
 

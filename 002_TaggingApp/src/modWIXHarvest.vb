@@ -58,7 +58,7 @@ Module modWIXHarvest
             _objWriter.Dispose()
         Catch ex As Exception
             If _objWriter IsNot Nothing Then _objWriter.Close()
-            XtraMessageBox.Show("Error in HarvestFileForFolder: " & _OutputFileName & " file - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error in HarvestFileForFolder: " & _OutputFileName & " file - " & ex.Message)
         End Try
     End Sub
 
@@ -95,7 +95,7 @@ Module modWIXHarvest
             End If
         Catch ex As Exception
             ' A failed entry is reported and the next file is still written.
-            XtraMessageBox.Show("Error writing: " & pFileName & " file - " & ex.Message.ToString)
+            XtraMessageBox.Show("Error writing: " & pFileName & " file - " & ex.Message)
         End Try
     End Sub
 

@@ -171,7 +171,7 @@ Public Class uctrlChannelDelays
             MI = Nothing
             Application.DoEvents()
         Catch ex As Exception
-            XtraMessageBox.Show("Error getting media file codec data: " & pMusicFileName & ControlChars.NewLine & ex.Message.ToString)
+            XtraMessageBox.Show("Error getting media file codec data: " & pMusicFileName & ControlChars.NewLine & ex.Message)
         End Try
     End Sub
     Private Function ConvertTomSecs(pInput As Integer) As Single

@@ -742,7 +742,7 @@ Public Class clsWavConverter
                 Directory.SetCurrentDirectory(pOutputFolder)
             End If
         Catch ex As Exception
-            XtraMessageBox.Show("Error in RunFFmpegSplitToMonWavs: " & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error in RunFFmpegSplitToMonWavs: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Directory.SetCurrentDirectory(CurrentFolder)
             Return False
         End Try

@@ -637,7 +637,7 @@ Public Class frmAtmosDecode
             End Using
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error in GetMediaChannels: " & pMusicFile & vbCrLf & ex.Message.ToString)
+            XtraMessageBox.Show("Error in GetMediaChannels: " & pMusicFile & vbCrLf & ex.Message)
         End Try
         Return 0
     End Function

@@ -334,7 +334,7 @@ Partial Public Class frmAtmosEncode
                     Directory.CreateDirectory(IO.Path.Combine(FileIO.SpecialDirectories.Temp, "MMH"))
                 End If
             Catch ex As Exception
-                DevExpress.XtraEditors.XtraMessageBox.Show("Error creating temp folder: " & IO.Path.Combine(FileIO.SpecialDirectories.Temp, "MMH") & vbCrLf & ex.Message.ToString(), "Error",
+                DevExpress.XtraEditors.XtraMessageBox.Show("Error creating temp folder: " & IO.Path.Combine(FileIO.SpecialDirectories.Temp, "MMH") & vbCrLf & ex.Message, "Error",
                                                             MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Return False
             End Try

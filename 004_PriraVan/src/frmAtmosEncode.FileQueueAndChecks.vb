@@ -348,7 +348,7 @@ Partial Public Class frmAtmosEncode
             pChannels = ""
             pDuration = ""
 
-            XtraMessageBox.Show("Error in GetMediaInfo: " & ex.Message.ToString)
+            XtraMessageBox.Show("Error in GetMediaInfo: " & ex.Message)
         End Try
 
         ' A non-empty Dolby_Atmos_Metadata field is what marks the file as ADM BWF in the grid.
@@ -490,7 +490,7 @@ Partial Public Class frmAtmosEncode
             Return True
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error in Checking ValidChannel Count" & vbNewLine & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error in Checking ValidChannel Count" & vbNewLine & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         Return False
@@ -579,7 +579,7 @@ Partial Public Class frmAtmosEncode
             End If
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error creating file: " & pOutputFileName & vbNewLine & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error creating file: " & pOutputFileName & vbNewLine & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
 
@@ -634,7 +634,7 @@ Partial Public Class frmAtmosEncode
             Return True
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error creating file: " & pOutputFileName & vbNewLine & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error creating file: " & pOutputFileName & vbNewLine & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
 

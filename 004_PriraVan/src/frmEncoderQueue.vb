@@ -78,7 +78,7 @@ Public Class frmEncoderQueue
 
         Catch ex As Exception
 
-            XtraMessageBox.Show("Error in LoadEncodeJobToQueue: " & vbCrLf & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error in LoadEncodeJobToQueue: " & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
             Return False
 

@@ -19,7 +19,7 @@ Module modEncoding
             ' deleted, nothing is written.
             If File.Exists(lDeeXMLFile) Then File.Delete(lDeeXMLFile)
         Catch ex As Exception
-            XtraMessageBox.Show("Error creating file: " & lDeeXMLFile & vbCrLf & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error creating file: " & lDeeXMLFile & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return ""
         End Try
 
@@ -77,7 +77,7 @@ Module modEncoding
             Return lDeeXMLFile
 
         Catch ex As Exception
-            XtraMessageBox.Show("Error creating file: " & lDeeXMLFile & vbCrLf & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error creating file: " & lDeeXMLFile & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         Return ""
@@ -112,7 +112,7 @@ Module modEncoding
         Catch ex As Exception
             ' A last field shorter than two characters, or a Nothing input, lands here. Any other
             ' field count returns "" silently. Either way [ENDTIME] is left empty.
-            XtraMessageBox.Show("Error in ValidatesEndTime:" & vbCrLf & ex.Message.ToString, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            XtraMessageBox.Show("Error in ValidatesEndTime:" & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
         Return ""

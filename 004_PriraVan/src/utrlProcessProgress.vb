@@ -57,7 +57,7 @@ Public Class utrlProcessProgress
 
             End If
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show("Error in getting folder name: " & vbCrLf & ex.Message.ToString())
+            DevExpress.XtraEditors.XtraMessageBox.Show("Error in getting folder name: " & vbCrLf & ex.Message)
         End Try
     End Sub
 End Class
