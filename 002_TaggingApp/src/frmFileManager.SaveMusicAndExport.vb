@@ -254,7 +254,7 @@ Partial Public Class frmFileManager
                                             {
                                                 .MusicVideoId = myMusicVideoFKey,
                                                 .FileName = drTrackRecord("FileName"),
-                                                .Runtime = GetSingle(dr("Runtime")),
+                                                .Runtime = GetSingle(drTrackRecord("Runtime")),
                                                 .VideoCodec = GetString(drTrackRecord("VideoCodec")),
                                                 .AudioCodec = GetString(drTrackRecord("AudioCodec")),
                                                 .MediaDate = DateOnly.FromDateTime(drTrackRecord("Date"))

@@ -3,6 +3,7 @@
 ''' choose, a track double-clicked in the Media File Manager. Media File Manager (frmFileManager):
 ''' a music source scanned into the database, a changed album folder rewritten in place and a renamed one
 ''' stored under its new name, a TV series scanned with its episodes,
+''' a music video folder scanned with its files,
 ''' a selected folder copied to the destination, a changed file copied again by the file-by-file copy and the
 ''' program's own CSV export imported as a selection; and the rules they rest on.
 ''' </summary>
@@ -210,6 +211,32 @@ Public Class PlayListAndFileManagerTests
                 ' as the import does for each folder of the CSV
                 Assert.True(CBool(CVCall(lForm, "FindFolderNameInGrid", lAlbum)), String.Join(" / ", CVMessages))
                 Assert.Equal(lAlbum, DirectCast(CVGet(lForm, "_mdtFolders"), DataTable).Rows.Cast(Of DataRow).Single(Function(r) r("Copied").ToString = "Found")("Folder"))
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", lConfig)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ScansAMusicVideoFolderWithEachFileItsOwnRuntime()
+        Dim lConfig = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", CVFolder("scanmvconfig"))
+        Try
+            Dim lRoot = CVFolder("scanmv")
+            Dim lConcert = Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns - Harbour Hall (2019)")).FullName
+            For Each lFile In {"01 Opening.mkv|2", "02 Encore.mkv|4"}
+                CVRun("ffmpeg", $"-v error -y -f lavfi -i testsrc=size=64x48:rate=10:duration={lFile.Split("|"c)(1)} -f lavfi -i sine=duration={lFile.Split("|"c)(1)} -c:v mpeg4 -c:a mp2 ""{Path.Combine(lConcert, lFile.Split("|"c)(0))}""")
+            Next
+            SetPrefs("SMusicVideoFolders", lRoot, "SMediaMode", "Music Videos")
+            Using lForm = CVShow(New frmFileManager)
+                lForm.chkAddFolderFiles.Checked = True
+                Assert.Equal("Music Videos", lForm.cboSetSourceType.Text)
+                CVCall(lForm, "btnScan_Click", Nothing, EventArgs.Empty)
+                CVPumpUntil(Function() Not lForm.btnCancel.Enabled AndAlso lForm.lblProgressInfo.Text = "")
+            End Using
+            Using lDb As New MMHDatabase.MediaContext
+                Dim lRuntimes = lDb.MusicVideoFiles.ToList.OrderBy(Function(f) f.FileName).Select(Function(f) CInt(f.Runtime)).ToList
+                Assert.True({2, 4}.SequenceEqual(lRuntimes), "runtimes " & String.Join(", ", lRuntimes) & "; messages: " & String.Join(" / ", CVMessages))
             End Using
         Finally
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", lConfig)
