@@ -259,184 +259,191 @@ Partial Public Class frmFileManager
                     ' filter so a rejected column name can be seen.
                     XtraMessageBox.Show("Error creating Music Report: Filter: " & GridView1.FilterPanelText.Replace("Codec", "Audio") & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End Try
-            ' Unlike the two music cases, this case has no Try block. An exception from a bad
-            ' filter or a missing column goes out of the click handler.
+            ' As in the two music cases, an error from a bad filter or a missing column is shown
+            ' with the filter text rather than raised out of the click handler.
             Case "Movies"
-                Dim connectionParameters As New SQLiteConnectionParameters With {.FileName = mDB.DbPath, .Password = ""}
-                Dim DS As New SqlDataSource(connectionParameters)
-                ' Plot, NFOinfo, Poster, PosterSize, Fanart and FanartSize are selected for
-                ' display only, and no parameters are declared for them.
-                Dim query As SelectQuery = SelectQueryFluentBuilder.AddTable("Movies").SelectColumns(
-                                                                                                                     "MovieName",
-                                                                                                                     "Year",
-                                                                                                                     "Genre",
-                                                                                                                     "Cast",
-                                                                                                                     "Directed",
-                                                                                                                     "Plot",
-                                                                                                                     "IMDB",
-                                                                                                                     "Runtime",
-                                                                                                                     "NFOinfo",
-                                                                                                                     "Video",
-                                                                                                                     "Audio",
-                                                                                                                     "Media",
-                                                                                                                     "MediaSize",
-                                                                                                                     "MediaDate",
-                                                                                                                     "Folder",
-                                                                                                                     "Source",
-                                                                                                                     "Poster",
-                                                                                                                     "PosterSize",
-                                                                                                                     "Fanart",
-                                                                                                                     "FanartSize").Build("Movies")
+                Try
+                    Dim connectionParameters As New SQLiteConnectionParameters With {.FileName = mDB.DbPath, .Password = ""}
+                    Dim DS As New SqlDataSource(connectionParameters)
+                    ' Plot, NFOinfo, Poster, PosterSize, Fanart and FanartSize are selected for
+                    ' display only, and no parameters are declared for them.
+                    Dim query As SelectQuery = SelectQueryFluentBuilder.AddTable("Movies").SelectColumns(
+                                                                                                                         "MovieName",
+                                                                                                                         "Year",
+                                                                                                                         "Genre",
+                                                                                                                         "Cast",
+                                                                                                                         "Directed",
+                                                                                                                         "Plot",
+                                                                                                                         "IMDB",
+                                                                                                                         "Runtime",
+                                                                                                                         "NFOinfo",
+                                                                                                                         "Video",
+                                                                                                                         "Audio",
+                                                                                                                         "Media",
+                                                                                                                         "MediaSize",
+                                                                                                                         "MediaDate",
+                                                                                                                         "Folder",
+                                                                                                                         "Source",
+                                                                                                                         "Poster",
+                                                                                                                         "PosterSize",
+                                                                                                                         "Fanart",
+                                                                                                                         "FanartSize").Build("Movies")
 
-                ' The parameter names match the Movies column names, so a ?Name reference resolves
-                ' to the same field the filter uses.
-                query.Parameters.Add(New QueryParameter With {
-                                        .Name = "MovieName",
-                                        .Type = GetType(Expression),
-                                        .Value = New Expression("?MovieName", GetType(String))
-                                        })
-                query.Parameters.Add(New QueryParameter With {
-                                        .Name = "Year",
-                                        .Type = GetType(Expression),
-                                        .Value = New Expression("?Year", GetType(String))
-                                        })
-                query.Parameters.Add(New QueryParameter With {
-                                        .Name = "Genre",
-                                        .Type = GetType(Expression),
-                                        .Value = New Expression("?Genre", GetType(String))
-                                        })
+                    ' The parameter names match the Movies column names, so a ?Name reference resolves
+                    ' to the same field the filter uses.
+                    query.Parameters.Add(New QueryParameter With {
+                                            .Name = "MovieName",
+                                            .Type = GetType(Expression),
+                                            .Value = New Expression("?MovieName", GetType(String))
+                                            })
+                    query.Parameters.Add(New QueryParameter With {
+                                            .Name = "Year",
+                                            .Type = GetType(Expression),
+                                            .Value = New Expression("?Year", GetType(String))
+                                            })
+                    query.Parameters.Add(New QueryParameter With {
+                                            .Name = "Genre",
+                                            .Type = GetType(Expression),
+                                            .Value = New Expression("?Genre", GetType(String))
+                                            })
 
-                query.Parameters.Add(New QueryParameter With {
-                                        .Name = "Cast",
-                                        .Type = GetType(Expression),
-                                        .Value = New Expression("?Cast", GetType(String))
-                                        })
-                query.Parameters.Add(New QueryParameter With {
-                                        .Name = "Directed",
-                                        .Type = GetType(Expression),
-                                        .Value = New Expression("?Directed", GetType(String))
-                                        })
-                query.Parameters.Add(New QueryParameter With {
-                                        .Name = "IMDB",
-                                        .Type = GetType(Expression),
-                                        .Value = New Expression("?IMDB", GetType(String))
-                                        })
-                ' Runtime is an Integer here, while the music Duration is a Single.
-                query.Parameters.Add(New QueryParameter With {
-                                         .Name = "Runtime",
-                                         .Type = GetType(Expression),
-                                         .Value = New Expression("?Runtime", GetType(Integer))
-                                         })
-                query.Parameters.Add(New QueryParameter With {
-                                         .Name = "Video",
-                                         .Type = GetType(Expression),
-                                         .Value = New Expression("?Video", GetType(String))
-                                         })
-                query.Parameters.Add(New QueryParameter With {
-                                         .Name = "Audio",
-                                         .Type = GetType(Expression),
-                                         .Value = New Expression("?Audio", GetType(String))
-                                         })
-                query.Parameters.Add(New QueryParameter With {
-                                         .Name = "Media",
-                                         .Type = GetType(Expression),
-                                         .Value = New Expression("?Media", GetType(String))
-                                         })
-                query.Parameters.Add(New QueryParameter With {
-                                         .Name = "MediaSize",
-                                         .Type = GetType(Expression),
-                                         .Value = New Expression("?MediaSize", GetType(Single))
-                                         })
-                query.Parameters.Add(New QueryParameter With {
-                                         .Name = "MediaDate",
-                                         .Type = GetType(Expression),
-                                         .Value = New Expression("?MediaDate", GetType(DateOnly))
-                                         })
-                query.Parameters.Add(New QueryParameter With {
-                                         .Name = "Folder",
-                                         .Type = GetType(Expression),
-                                         .Value = New Expression("?Folder", GetType(String))
-                                         })
-                query.Parameters.Add(New QueryParameter With {
-                                         .Name = "Source",
-                                         .Type = GetType(Expression),
-                                         .Value = New Expression("?Source", GetType(String))
-                                         })
+                    query.Parameters.Add(New QueryParameter With {
+                                            .Name = "Cast",
+                                            .Type = GetType(Expression),
+                                            .Value = New Expression("?Cast", GetType(String))
+                                            })
+                    query.Parameters.Add(New QueryParameter With {
+                                            .Name = "Directed",
+                                            .Type = GetType(Expression),
+                                            .Value = New Expression("?Directed", GetType(String))
+                                            })
+                    query.Parameters.Add(New QueryParameter With {
+                                            .Name = "IMDB",
+                                            .Type = GetType(Expression),
+                                            .Value = New Expression("?IMDB", GetType(String))
+                                            })
+                    ' Runtime is an Integer here, while the music Duration is a Single.
+                    query.Parameters.Add(New QueryParameter With {
+                                             .Name = "Runtime",
+                                             .Type = GetType(Expression),
+                                             .Value = New Expression("?Runtime", GetType(Integer))
+                                             })
+                    query.Parameters.Add(New QueryParameter With {
+                                             .Name = "Video",
+                                             .Type = GetType(Expression),
+                                             .Value = New Expression("?Video", GetType(String))
+                                             })
+                    query.Parameters.Add(New QueryParameter With {
+                                             .Name = "Audio",
+                                             .Type = GetType(Expression),
+                                             .Value = New Expression("?Audio", GetType(String))
+                                             })
+                    query.Parameters.Add(New QueryParameter With {
+                                             .Name = "Media",
+                                             .Type = GetType(Expression),
+                                             .Value = New Expression("?Media", GetType(String))
+                                             })
+                    query.Parameters.Add(New QueryParameter With {
+                                             .Name = "MediaSize",
+                                             .Type = GetType(Expression),
+                                             .Value = New Expression("?MediaSize", GetType(Single))
+                                             })
+                    query.Parameters.Add(New QueryParameter With {
+                                             .Name = "MediaDate",
+                                             .Type = GetType(Expression),
+                                             .Value = New Expression("?MediaDate", GetType(DateOnly))
+                                             })
+                    query.Parameters.Add(New QueryParameter With {
+                                             .Name = "Folder",
+                                             .Type = GetType(Expression),
+                                             .Value = New Expression("?Folder", GetType(String))
+                                             })
+                    query.Parameters.Add(New QueryParameter With {
+                                             .Name = "Source",
+                                             .Type = GetType(Expression),
+                                             .Value = New Expression("?Source", GetType(String))
+                                             })
 
-                ' The filter text is used unchanged, so every grid column in the filter must have
-                ' the same name as a column in the Movies table.
-                query.FilterString = GridView1.FilterPanelText
+                    ' The filter text is used unchanged, so every grid column in the filter must have
+                    ' the same name as a column in the Movies table.
+                    query.FilterString = GridView1.FilterPanelText
 
-                DS.Queries.Add(query)
+                    DS.Queries.Add(query)
 
 
-                Dim R As New XtraReportMovies
-                R.DataSource = DS
-                ' This must equal the name given to Build("Movies").
-                R.DataMember = "Movies"
+                    Dim R As New XtraReportMovies
+                    R.DataSource = DS
+                    ' This must equal the name given to Build("Movies").
+                    R.DataMember = "Movies"
 
-                ' The sort is by title, then year, so films with the same title are listed in year
-                ' order.
-                Dim band = TryCast(R.Bands(BandKind.Detail), DetailBand)
-                band.SortFields.Clear()
-                band.SortFields.Add(New GroupField("MovieName"))
-                band.SortFields.Add(New GroupField("Year"))
+                    ' The sort is by title, then year, so films with the same title are listed in year
+                    ' order.
+                    Dim band = TryCast(R.Bands(BandKind.Detail), DetailBand)
+                    band.SortFields.Clear()
+                    band.SortFields.Add(New GroupField("MovieName"))
+                    band.SortFields.Add(New GroupField("Year"))
 
-                Dim printTool As DevExpress.XtraPrinting.PrintTool
-                printTool = New DevExpress.XtraReports.UI.ReportPrintTool(R, False)
+                    Dim printTool As DevExpress.XtraPrinting.PrintTool
+                    printTool = New DevExpress.XtraReports.UI.ReportPrintTool(R, False)
 
-                ' Invoke the Print Preview dialog. 
-                printTool.ShowPreview()
+                    ' Invoke the Print Preview dialog. 
+                    printTool.ShowPreview()
+                Catch ex As Exception
+                    XtraMessageBox.Show("Error creating Movies Report: Filter: " & GridView1.FilterPanelText & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Try
 
-            ' This case has no Try block either, so a bad filter or a missing column raises out of
-            ' the handler.
+            ' Here too an error from the filter or a missing column is shown in a message.
             Case "TV Series"
 
-                Dim connectionParameters As New SQLiteConnectionParameters With {.FileName = mDB.DbPath, .Password = ""}
-                Dim DS As New SqlDataSource(connectionParameters)
-                ' The table name, the name passed to Build and R.DataMember must all be
-                ' "TVSeriesList".
-                Dim query As SelectQuery = SelectQueryFluentBuilder.AddTable("TVSeriesList").SelectColumns("TVSeriesName",
-                                                                                                       "Genre",
-                                                                                                   "Cast",
-                                                                                                          "Plot",
-                                                                                                          "IMDB",
-                                                                                                          "Runtime",
-                                                                                                                 "Episodes",
-                                                                                                                 "EpisodesAsText",
-                                                                                                                     "Video",
-                                                                                                                 "Audio",
-                                                                                                         "Media",
-                                                                                                 "MediaSize",
-                                                                                                  "MediaDate",
-                                                                                                  "Folder",
-                                                                                                  "Source",
-                                                                                                  "Poster",
-                                                                                                  "PosterSize",
-                                                                                                  "Fanart",
-                                                                                                  "FanartSize").Build("TVSeriesList")
+                Try
+                    Dim connectionParameters As New SQLiteConnectionParameters With {.FileName = mDB.DbPath, .Password = ""}
+                    Dim DS As New SqlDataSource(connectionParameters)
+                    ' The table name, the name passed to Build and R.DataMember must all be
+                    ' "TVSeriesList".
+                    Dim query As SelectQuery = SelectQueryFluentBuilder.AddTable("TVSeriesList").SelectColumns("TVSeriesName",
+                                                                                                           "Genre",
+                                                                                                       "Cast",
+                                                                                                              "Plot",
+                                                                                                              "IMDB",
+                                                                                                              "Runtime",
+                                                                                                                     "Episodes",
+                                                                                                                     "EpisodesAsText",
+                                                                                                                         "Video",
+                                                                                                                     "Audio",
+                                                                                                             "Media",
+                                                                                                     "MediaSize",
+                                                                                                      "MediaDate",
+                                                                                                      "Folder",
+                                                                                                      "Source",
+                                                                                                      "Poster",
+                                                                                                      "PosterSize",
+                                                                                                      "Fanart",
+                                                                                                      "FanartSize").Build("TVSeriesList")
 
-                ' The filter text is used unchanged, so grid column names must match TVSeriesList
-                ' columns. No query parameters are declared for this table.
-                query.FilterString = GridView1.FilterPanelText
+                    ' The filter text is used unchanged, so grid column names must match TVSeriesList
+                    ' columns. No query parameters are declared for this table.
+                    query.FilterString = GridView1.FilterPanelText
 
-                DS.Queries.Add(query)
+                    DS.Queries.Add(query)
 
-                Dim R As New XtraReportTVSeries
-                R.DataSource = DS
-                R.DataMember = "TVSeriesList"
+                    Dim R As New XtraReportTVSeries
+                    R.DataSource = DS
+                    R.DataMember = "TVSeriesList"
 
-                ' Series are sorted by name only, so rows with the same name keep the order the
-                ' data source returns them in.
-                Dim band = TryCast(R.Bands(BandKind.Detail), DetailBand)
-                band.SortFields.Clear()
-                band.SortFields.Add(New GroupField("TVSeriesName"))
+                    ' Series are sorted by name only, so rows with the same name keep the order the
+                    ' data source returns them in.
+                    Dim band = TryCast(R.Bands(BandKind.Detail), DetailBand)
+                    band.SortFields.Clear()
+                    band.SortFields.Add(New GroupField("TVSeriesName"))
 
-                Dim printTool As DevExpress.XtraPrinting.PrintTool
-                printTool = New DevExpress.XtraReports.UI.ReportPrintTool(R, False)
+                    Dim printTool As DevExpress.XtraPrinting.PrintTool
+                    printTool = New DevExpress.XtraReports.UI.ReportPrintTool(R, False)
 
-                ' Invoke the Print Preview dialog. 
-                printTool.ShowPreview()
+                    ' Invoke the Print Preview dialog. 
+                    printTool.ShowPreview()
+                Catch ex As Exception
+                    XtraMessageBox.Show("Error creating TV Series Report: Filter: " & GridView1.FilterPanelText & vbCrLf & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                End Try
         End Select
 
     End Sub

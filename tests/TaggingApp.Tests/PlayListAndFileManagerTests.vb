@@ -3,7 +3,7 @@
 ''' choose, a track double-clicked in the Media File Manager. Media File Manager (frmFileManager):
 ''' a music source scanned into the database, a changed album folder rewritten in place and a renamed one
 ''' stored under its new name, a TV series scanned with its episodes,
-''' a music video folder scanned with its files,
+''' a music video folder scanned with its files, the report printed for a grid filter,
 ''' a selected folder copied to the destination, a changed file copied again by the file-by-file copy and the
 ''' program's own CSV export imported as a selection; and the rules they rest on.
 ''' </summary>
@@ -237,6 +237,35 @@ Public Class PlayListAndFileManagerTests
             Using lDb As New MMHDatabase.MediaContext
                 Dim lRuntimes = lDb.MusicVideoFiles.ToList.OrderBy(Function(f) f.FileName).Select(Function(f) CInt(f.Runtime)).ToList
                 Assert.True({2, 4}.SequenceEqual(lRuntimes), "runtimes " & String.Join(", ", lRuntimes) & "; messages: " & String.Join(" / ", CVMessages))
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", lConfig)
+        End Try
+    End Sub
+
+    ''' <summary>The text of the report preview that Print opens for the grid's filter (Nothing if none opened).</summary>
+    Private Shared Function PrintedReport(pForm As frmFileManager, pFilter As String) As String
+        pForm.GridView1.ActiveFilterString = pFilter
+        CVCall(pForm, "btnPrint_Click", Nothing, EventArgs.Empty)
+        Dim lPreview = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Text.EndsWith("Print Preview"))
+        If lPreview Is Nothing Then Return Nothing
+        Dim lText = lPreview.Controls.OfType(Of TextBox).Single.Text
+        lPreview.Close()
+        Return lText
+    End Function
+
+    <Fact>
+    Public Sub PrintWithAFilterTheMoviesTableCannotTakeShowsAnError()
+        Dim lConfig = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", CVFolder("printmoviesconfig"))
+        Try
+            SetPrefs("SMovieFolders", CVFolder("printmovies"), "SMediaMode", "Movies")
+            Using lForm = CVShow(New frmFileManager)
+                Assert.Equal("Movies", lForm.cboSetSourceType.Text)
+                Dim lCount = CVMessages.Count
+                ' a Begins With filter on the grid's Movie column (MovieName in the table)
+                Assert.Null(PrintedReport(lForm, "StartsWith([Movie], 'Harbour')"))
+                Assert.Contains(CVMessages.Skip(lCount), Function(m) m.Contains("Error creating Movies Report"))
             End Using
         Finally
             Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", lConfig)
