@@ -125,7 +125,7 @@ Partial Public Class frmFileManager
                     ' must match table columns. The grid's Album and Codec columns map to
                     ' AlbumName and Audio; every other column name in the filter is passed through
                     ' unchanged.
-                    query.FilterString = GridView1.ActiveFilterString.Replace("Album", "AlbumName").Replace("Codec", "Audio")
+                    query.FilterString = GridView1.ActiveFilterString.Replace("[Album]", "[AlbumName]").Replace("[Codec]", "[Audio]")
 
                     ' The query must be added to the data source before the report is bound,
                     ' because the DataMember lookup searches this collection.
@@ -232,7 +232,7 @@ Partial Public Class frmFileManager
 
                     ' Only the Album to AlbumName mapping applies for music videos. Any other grid
                     ' column named in the filter must match a MusicVideos column as is.
-                    query.FilterString = GridView1.ActiveFilterString.Replace("Album", "AlbumName")
+                    query.FilterString = GridView1.ActiveFilterString.Replace("[Album]", "[AlbumName]")
 
                     DS.Queries.Add(query)
 

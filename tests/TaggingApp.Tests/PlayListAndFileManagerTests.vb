@@ -255,6 +255,29 @@ Public Class PlayListAndFileManagerTests
     End Function
 
     <Fact>
+    Public Sub PrintsTheMusicAlbumsOfAGridFilterOnAnAlbumNamedAlbum()
+        Dim lConfig = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", CVFolder("printconfig"))
+        Try
+            Dim lRoot = CVFolder("print")
+            For Each lAlbum In {"Harbour Album", "Tide"}
+                Dim lFolder = Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns", lAlbum)).FullName
+                CVRun("ffmpeg", $"-v error -y -f lavfi -i sine=duration=2 -metadata ARTIST=Lanterns -metadata ALBUM=""{lAlbum}"" -metadata TITLE=Song ""{Path.Combine(lFolder, "01 Song.flac")}""")
+            Next
+            SetPrefs("SMusicFolders", lRoot, "SMediaMode", "Music")
+            Using lForm = CVShow(New frmFileManager)
+                lForm.chkAddFolderFiles.Checked = False
+                CVCall(lForm, "btnScan_Click", Nothing, EventArgs.Empty)
+                CVPumpUntil(Function() Not lForm.btnCancel.Enabled AndAlso lForm.lblProgressInfo.Text = "")
+                Dim lReport = PrintedReport(lForm, "[Album] = 'Harbour Album'")
+                Assert.True(lReport IsNot Nothing AndAlso lReport.Contains("Harbour Album") AndAlso Not lReport.Contains("Tide"), "report: " & lReport & "; messages: " & String.Join(" / ", CVMessages))
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", lConfig)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub PrintWithAFilterTheMoviesTableCannotTakeShowsAnError()
         Dim lConfig = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", CVFolder("printmoviesconfig"))
