@@ -106,8 +106,11 @@ Partial Public Class frmFileManager
             If System.IO.Directory.Exists(sourceDirectory) Then
 
                 listOfTasks.Add(Task.Run(Async Function()
-                                             Await ProcessMediaDirectoriesForSourceAsync(sourceDirectory, _NoOfMediaDirTasks)
-                                             semaphore.Release() ' Release after processing
+                                             Try
+                                                 Await ProcessMediaDirectoriesForSourceAsync(sourceDirectory, _NoOfMediaDirTasks)
+                                             Finally
+                                                 semaphore.Release() ' Release after processing, also after an error
+                                             End Try
                                          End Function))
                 If mCancelProcessing Then Exit For
             Else
@@ -146,9 +149,12 @@ Partial Public Class frmFileManager
                 Await semaphore.WaitAsync() ' Wait for permission to process
                 If mCancelProcessing Then Exit For
                 listOfTasks.Add(Task.Run(Async Function()
-                                             ' Execute processing logic here
-                                             Await ProcessMediaFilesForFolderAsync(clsfolder)
-                                             semaphore.Release() ' Release after processing
+                                             Try
+                                                 ' Execute processing logic here
+                                                 Await ProcessMediaFilesForFolderAsync(clsfolder)
+                                             Finally
+                                                 semaphore.Release() ' Release after processing, also after an error
+                                             End Try
                                              Return
                                          End Function))
                 If mCancelProcessing Then Exit For
@@ -188,9 +194,12 @@ Partial Public Class frmFileManager
                 Await semaphore.WaitAsync() ' Wait for permission to process
                 If mCancelProcessing Then Exit For
                 listOfTasks.Add(Task.Run(Async Function()
-                                             ' Execute processing logic here
-                                             Await ProcessMediaFilesForFolderAsync(clsFolder)
-                                             semaphore.Release() ' Release after processing
+                                             Try
+                                                 ' Execute processing logic here
+                                                 Await ProcessMediaFilesForFolderAsync(clsFolder)
+                                             Finally
+                                                 semaphore.Release() ' Release after processing, also after an error
+                                             End Try
                                              Return
                                          End Function))
 
