@@ -164,7 +164,7 @@ Partial Public Class frmFileManager
             If UpdateByID = True Then
 
                 lAlbumKey = 0
-                lRow = _mdtFolders.Select("ID=" & lFolderInfo.ID).FirstOrDefault
+                lRow = GridControl1.Invoke(Function() _mdtFolders.Select("ID=" & lFolderInfo.ID).FirstOrDefault)
                 If lRow IsNot Nothing Then
                     lAlbumKey = GetInt(lRow("AlbumKey"))
                     ' The removal is posted to the UI thread and runs later. The key is therefore
@@ -227,7 +227,7 @@ Partial Public Class frmFileManager
 
             ' The key is joined into the filter text as a number. Matching rows are collected
             ' first and then removed one by one through queued UI-thread calls.
-            lRows = _mdtFiles.Select("AlbumFKey=" & pAlbumKey)
+            lRows = GridControl1.Invoke(Function() _mdtFiles.Select("AlbumFKey=" & pAlbumKey))
             For lCount = 0 To lRows.Count - 1
                 Dim row As DataRow = lRows(lCount)
                 GridControl1.BeginInvoke(Sub() _mdtFiles.Rows.Remove(row))
@@ -255,7 +255,7 @@ Partial Public Class frmFileManager
                 Dim lRow As DataRow
 
                 lFolderKey = 0
-                lRow = _mdtFolders.Select("ID=" & lFolderInfo.ID).FirstOrDefault
+                lRow = GridControl1.Invoke(Function() _mdtFolders.Select("ID=" & lFolderInfo.ID).FirstOrDefault)
                 If lRow IsNot Nothing Then
                     lFolderKey = GetInt(lRow("FolderKey"))
                     GridControl1.BeginInvoke(Sub() _mdtFolders.Rows.Remove(lRow))
@@ -306,7 +306,7 @@ Partial Public Class frmFileManager
             Dim lFolderInfo As clsMediaFolderInfo = pFolderInfo
 
             If UpdateByID = True Then
-                Dim lRow As DataRow = _mdtFolders.Select("ID=" & lFolderInfo.ID).FirstOrDefault
+                Dim lRow As DataRow = GridControl1.Invoke(Function() _mdtFolders.Select("ID=" & lFolderInfo.ID).FirstOrDefault)
                 If lRow IsNot Nothing Then
                     GridControl1.BeginInvoke(Sub() _mdtFolders.Rows.Remove(lRow))
 
@@ -420,7 +420,7 @@ Partial Public Class frmFileManager
                 Dim lRow As DataRow
 
                 lFolderKey = 0
-                lRow = _mdtFolders.Select("ID=" & lFolderInfo.ID).FirstOrDefault
+                lRow = GridControl1.Invoke(Function() _mdtFolders.Select("ID=" & lFolderInfo.ID).FirstOrDefault)
                 If lRow IsNot Nothing Then
                     lFolderKey = GetInt(lRow("FolderKey"))
                     GridControl1.BeginInvoke(Sub() _mdtFolders.Rows.Remove(lRow))
@@ -479,7 +479,7 @@ Partial Public Class frmFileManager
             Dim lRows() As DataRow
             Dim lCount As Integer
 
-            lRows = _mdtVideoFiles.Select("FileFKey=" & pFolderKey)
+            lRows = GridControl1.Invoke(Function() _mdtVideoFiles.Select("FileFKey=" & pFolderKey))
             For lCount = 0 To lRows.Length - 1
                 Dim row As DataRow = lRows(lCount)
                 GridControl1.BeginInvoke(Sub() _mdtVideoFiles.Rows.Remove(row))
@@ -495,7 +495,7 @@ Partial Public Class frmFileManager
             Dim lRows() As DataRow
             Dim lCount As Integer
 
-            lRows = _mdtEpisodeFiles.Select("FileFKey=" & pFolderKey)
+            lRows = GridControl1.Invoke(Function() _mdtEpisodeFiles.Select("FileFKey=" & pFolderKey))
             For lCount = 0 To lRows.Length - 1
                 Dim row As DataRow = lRows(lCount)
                 GridControl1.BeginInvoke(Sub() _mdtEpisodeFiles.Rows.Remove(row))
