@@ -178,9 +178,9 @@ Partial Public Class frmFileManager
                 Return lAlbumKey
             Else
 
-                ' The row is built off the UI thread while detached. Only the Add that changes the
-                ' bound table is marshalled to the grid's thread.
-                Dim lNewRow As DataRow = _mdtFolders.NewRow
+                ' The row is created on the grid's thread, where the queued adds and removes change
+                ' the table, and filled here while detached. The Add is marshalled there too.
+                Dim lNewRow As DataRow = GridControl1.Invoke(Function() _mdtFolders.NewRow)
                 With lFolderInfo
                     lNewRow("AlbumKey") = .AlbumKey
                     lNewRow("Artist") = .AlbumProperties.Artist
@@ -264,7 +264,7 @@ Partial Public Class frmFileManager
                 Return lFolderKey
             Else
 
-                Dim lNewRow As DataRow = _mdtFolders.NewRow
+                Dim lNewRow As DataRow = GridControl1.Invoke(Function() _mdtFolders.NewRow)
                 With lFolderInfo
                     lNewRow("Artist") = .AlbumProperties.Artist
                     lNewRow("Album") = .AlbumProperties.Album
@@ -360,7 +360,7 @@ Partial Public Class frmFileManager
                 End If
             Else
 
-                Dim lNewRow As DataRow = _mdtFolders.NewRow
+                Dim lNewRow As DataRow = GridControl1.Invoke(Function() _mdtFolders.NewRow)
                 With lFolderInfo
                     lNewRow("Movie") = .Movie.Title
                     lNewRow("Year") = .Movie.Year
@@ -432,7 +432,7 @@ Partial Public Class frmFileManager
 
             Else
 
-                Dim lNewRow As DataRow = _mdtFolders.NewRow
+                Dim lNewRow As DataRow = GridControl1.Invoke(Function() _mdtFolders.NewRow)
                 With lFolderInfo
 
                     lNewRow("TVSeries") = .TVSeries.Title
@@ -526,7 +526,7 @@ Partial Public Class frmFileManager
                              pDuration As Single)
         Try
 
-            Dim newRow As DataRow = _mdtFiles.NewRow
+            Dim newRow As DataRow = GridControl1.Invoke(Function() _mdtFiles.NewRow)
             newRow("AlbumFKey") = pAlbumKey
             newRow("FileName") = pFileName
             newRow("Title") = pTitle
@@ -559,7 +559,7 @@ Partial Public Class frmFileManager
                             pTitle As String)
         Try
 
-            Dim lRow As DataRow = _mdtVideoFiles.NewRow
+            Dim lRow As DataRow = GridControl1.Invoke(Function() _mdtVideoFiles.NewRow)
             lRow("FileFKey") = pFolderKey
             lRow("FileName") = pFileName
             lRow("Title") = pTitle
@@ -581,7 +581,7 @@ Partial Public Class frmFileManager
                             pEpisode As EpisodeProperties)
         Try
 
-            Dim lRow As DataRow = _mdtEpisodeFiles.NewRow
+            Dim lRow As DataRow = GridControl1.Invoke(Function() _mdtEpisodeFiles.NewRow)
             With pEpisode
                 lRow("FileFKey") = pFolderKey
                 lRow("FileName") = .FileName
