@@ -103,8 +103,8 @@ Public Class clsAlbumArtFolderProcessor
     ''' <summary>
     ''' Each call yields at most one row, for the first supported file that is read without error.
     ''' It returns Nothing when cancelled, for "extrafanart", or when no row is produced. In check
-    ''' mode the row is folder, file, embedded status and folder-image text; in write mode it is
-    ''' folder, file and update result.
+    ''' mode the row is folder, file, embedded status and folder-image text; in write mode every
+    ''' supported file is tagged and the row is folder, file and update result.
     ''' </summary>
     Public Async Function ProcessAlbumArtMediaFilesAsync(pDirectory As DirectoryInfo, pExtractEmbeddedArtIfFileMissing As Boolean) As Task(Of List(Of String))
 
@@ -147,6 +147,7 @@ Public Class clsAlbumArtFolderProcessor
 
         _CurrentFolder = pDirectory.FullName
         Dim ImageText As String = ""
+        Dim _WriteResult As List(Of String) = Nothing
 
         For Each fi As System.IO.FileInfo In pDirectory.GetFiles("*.*").OrderByNatural(Function(x) x.Name, Nothing)
             If fi.Extension.Trim <> "" AndAlso mSupportedsForTagging.Contains(fi.Extension.Trim.ToLower) = True Then
@@ -228,7 +229,7 @@ Public Class clsAlbumArtFolderProcessor
                             _ResultList.Add(nextFile)
                             _ResultList.Add(_albumResult)
                             Await Task.Delay(10)
-                            Return _ResultList
+                            If _WriteResult Is Nothing Then _WriteResult = _ResultList
                         Catch ex As Exception
 
                         End Try
@@ -244,7 +245,7 @@ Public Class clsAlbumArtFolderProcessor
 
         ''Await files in order
         Await Task.Delay(10)
-        Return Nothing
+        Return _WriteResult
     End Function
 
     Public Async Function ProcessAlbumDiscArtMediaFilesAsync(pDirectory As DirectoryInfo) As Task(Of List(Of String))

@@ -102,6 +102,18 @@ Public Class AudioBatchToolsTests
     End Sub
 
     <Fact>
+    Public Sub WriteModeEmbedsTheFolderCoverInEveryTrack()
+        Dim lAlbum = Path.Combine(MakeMusicTree("writeart"), "Lanterns - Harbour Lights")
+        Dim lProcessor As New clsAlbumArtFolderProcessor With {.OnlyCheckForMissingArt = False}
+        Dim lTask = lProcessor.ProcessAlbumArtMediaFilesAsync(New DirectoryInfo(lAlbum), False)
+        PumpUntil(Function() lTask.IsCompleted, 60)
+        Assert.Equal("Updated (folder.jpg)", lTask.Result(2))
+        For Each lTrack In Directory.GetFiles(lAlbum, "*.flac")
+            Assert.Contains("type: 3 (Cover (front))", Run("metaflac", $"--list --block-type=PICTURE ""{lTrack}"""))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub ReportsAlbumDrAndCreatesDrFiles()
         Dim lRoot = NewFolder("albumdr")
         Dim lAlbum = Directory.CreateDirectory(Path.Combine(lRoot, "Lanterns - Noise")).FullName
