@@ -1009,7 +1009,9 @@ Public Class frmCopyPenteoTags
         ' lowest count are inputs and all others are outputs. Example: ten 2-channel and ten
         ' 6-channel files give ten inputs and ten outputs. With 2, 4 and 6 channel files, both the
         ' 4 and 6 channel files are outputs. When every file has the same count, all are inputs
-        ' and the output list is empty. The start value 8 is only ever lowered, so if every file
+        ' and the output list is empty, unless that count is above 2: a folder left with only
+        ' multichannel files (its stereo inputs deleted) has only outputs, which are then
+        ' updated from the grid. The start value 8 is only ever lowered, so if every file
         ' has more than 8 channels, none equals it and all go to outputs. A file whose channel
         ' read fails counts as 0 and becomes the only input.
         Dim mLowestChannelCount As Integer = 8 'to later determine which files are the inputs
@@ -1034,6 +1036,10 @@ Public Class frmCopyPenteoTags
                 mListOfOutputFiles.Add(item)
             End If
         Next
+        If mListOfOutputFiles.Count = 0 AndAlso mLowestChannelCount > 2 Then
+            mListOfOutputFiles = mListOfInputFiles
+            mListOfInputFiles = New List(Of MusicFileInfo)
+        End If
 
 
     End Sub

@@ -53,6 +53,22 @@ Public Class AudioPenteoTests
         Assert.Equal(3, Directory.GetFiles(lUneven, "*.flac").Length)
     End Sub
 
+    <Fact>
+    Public Sub TagsAFolderOfOnlyPenteoOutputsFromTheGrid()
+        Dim lAlbum = MakeAlbum("Lanterns - Outputs Only", 0, 2)
+        Using lForm = ShowForm(New frmCopyPenteoTags(False))
+            CallPrivate(lForm, "ProcessFolderFiles", New DirectoryInfo(lAlbum))
+            Dim lRows = DirectCast(GetPrivate(lForm, "mdtFolders"), DataTable).Rows
+            Assert.Equal("No stereo Input files exist.", lRows(0)("Errors"))
+            lRows(0)("Album") = "Harbour Lights"
+            ClickAndWait(lForm, "btnConvert_Click", "Completed 1 folders")
+        End Using
+        For Each lOut In Directory.GetFiles(lAlbum, "*.flac")
+            Assert.Equal("Harbour Lights", FlacTag(lOut, "ALBUM"))
+            Assert.Contains("type: 3 (Cover (front))", Run("metaflac", $"--list --block-type=PICTURE ""{lOut}"""))
+        Next
+    End Sub
+
 End Class
 
 ''' <summary>Cover art: the album-art screen finds fanart.tv covers through MusicBrainz and saves the picked one as folder.jpg.</summary>
