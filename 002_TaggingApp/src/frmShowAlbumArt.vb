@@ -214,7 +214,7 @@ Public Class frmShowAlbumArt
                             pSize = pCoverFile & " (" & pImage.Height.ToString & "x" & pImage.Width.ToString & ")"
                             Dim pText As String = pFolderPath.Replace("{", "(")
                             pText = pText.Replace("}", ")")
-                            Dim pItem As New GalleryItem(pImage, pSize, pText)
+                            Dim pItem As New GalleryItem(New Bitmap(pImage), pSize, pText)
                             pItem.Tag = pFolderPath + "\" & pCoverFile
                             GalleryControl1.Gallery.Groups(0).Items.Add(pItem)
                         End Using
@@ -233,7 +233,7 @@ Public Class frmShowAlbumArt
                             pSize = pDiscFile & " (" & pImage.Height.ToString & "x" & pImage.Width.ToString & ")"
                             Dim pText As String = pFolderPath.Replace("{", "(")
                             pText = pText.Replace("}", ")")
-                            Dim pItem As New GalleryItem(pImage, pSize, pText)
+                            Dim pItem As New GalleryItem(New Bitmap(pImage), pSize, pText)
                             pItem.Tag = pFolderPath + "\" & pDiscFile
                             GalleryControl1.Gallery.Groups(1).Items.Add(pItem)
                         End Using

@@ -104,4 +104,24 @@ Public Class AudioAlbumArtTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub SavesACoverFoundInAnotherFolderAsFolderJpg()
+        Dim lOther = NewFolder("Lanterns Covers")
+        Dim lFolder = NewFolder("Lamplight")
+        ' The screen joins a folder and its cover with "\"; without MONO_IOMAP that path is this one file name.
+        Run("convert", $"-size 70x60 xc:navy ""{lOther}\folder.jpg""")
+        Dim lSaved As String = ""
+        Using lArt = New frmShowAlbumArt("")
+            AddHandler lArt.CoverArtSaved, Sub(s) lSaved = s
+            ShowForm(lArt)
+            lArt.AlbumFolder = lOther
+            lArt.AlbumFolder = lFolder
+            Dim lCover = lArt.GalleryControl1.Gallery.Groups(0).Items(0)
+            Assert.Equal("folder.jpg (60x70)", lCover.Caption)
+            CallPrivate(lArt, "GalleryControlClient1_MouseDoubleClick", lArt.GalleryControl1, New DevExpress.XtraBars.Ribbon.GalleryItemClickEventArgs(lArt.GalleryControl1.Gallery, lCover))
+        End Using
+        Assert.True(File.Exists(Path.Combine(lFolder, "folder.jpg")), String.Join(" / ", Messages))
+        Assert.Equal("60x70", lSaved)
+    End Sub
+
 End Class
