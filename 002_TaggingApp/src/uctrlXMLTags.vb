@@ -56,6 +56,8 @@ Public Class uctrlXMLTags
             Application.DoEvents()
 
             If vControl IsNot Nothing Then
+                vControl.TagName = vChildNode.Name
+                vControl.TagValue = vChildNode.InnerText
                 ' Grows to the last row's bottom: with 22 px rows, the third ends at 44 + 22 = 66.
                 Me.Height = vControl.Top + vControl.Height
             End If

@@ -51,6 +51,18 @@ Public Class MusicVideoScraperTests
     End Sub
 
     <Fact>
+    Public Sub TagRowsShowTheNamesAndValuesOfTheNodesChildren()
+        Dim lDoc As New Xml.XmlDocument
+        lDoc.LoadXml("<musicvideo><artist>The Paper Lanterns</artist><year>2015</year></musicvideo>")
+        Using lTags As New uctrlXMLTags
+            lTags.AddTagControl(lDoc.DocumentElement)
+            Dim lRows = lTags.Controls.OfType(Of uctrlXMLtag).Where(Function(r) r.Name.StartsWith("mFile")).ToList
+            Assert.Equal({"artist", "year"}, lRows.Select(Function(r) r.TagName).ToArray)
+            Assert.Equal({"The Paper Lanterns", "2015"}, lRows.Select(Function(r) r.TagValue).ToArray)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SavingWithoutAnArtistIsRefused()
         Using lForm = ScrapeFolder("scrapeart")
             lForm.txtUserArtist.Text = ""
