@@ -500,7 +500,7 @@ Public Class clsJRiverXMLfiles
                 Dim lines As String() = File.ReadAllLines(Path.Combine(pDirectory.FullName, "concert.nfo"))
                 For Each line In lines
                     If (line.Contains("<" & pKey & ">")) Then
-                        pResult = line.Trim.Replace("<" & pKey & ">", "").Replace("</" & pKey & ">", "")
+                        pResult = GetCleanXMLstring(line.Trim.Replace("<" & pKey & ">", "").Replace("</" & pKey & ">", ""))
                         Exit For
                     End If
                 Next
@@ -612,11 +612,11 @@ Public Class clsJRiverXMLfiles
                     sw.Write(Environment.NewLine)
                     sw.Write("<musicvideo>")
                     sw.Write(Environment.NewLine)
-                    sw.Write("   <title>" & pTitle & "</title>")
+                    sw.Write("   <title>" & GetEscapedXMLstring(pTitle) & "</title>")
                     sw.Write(Environment.NewLine)
-                    sw.Write("   <artist>" & pArtist & "</artist>")
+                    sw.Write("   <artist>" & GetEscapedXMLstring(pArtist) & "</artist>")
                     sw.Write(Environment.NewLine)
-                    sw.Write("   <album>" & pAlbum & "</album>")
+                    sw.Write("   <album>" & GetEscapedXMLstring(pAlbum) & "</album>")
                     sw.Write(Environment.NewLine)
 
                     ' The tmdbid element is written only when an id is given. Callers in this
@@ -625,9 +625,9 @@ Public Class clsJRiverXMLfiles
                         sw.Write("   <tmdbid>" & ptmdbid & "</tmdbid>")
                         sw.Write(Environment.NewLine)
                     End If
-                    sw.Write("   <year>" & pYear & "</year>")
+                    sw.Write("   <year>" & GetEscapedXMLstring(pYear) & "</year>")
                     sw.Write(Environment.NewLine)
-                    sw.Write("   <genre>" & pGenre & "</genre>")
+                    sw.Write("   <genre>" & GetEscapedXMLstring(pGenre) & "</genre>")
                     sw.Write(Environment.NewLine)
                     sw.Write("</musicvideo>")
                     sw.Write(Environment.NewLine)

@@ -95,6 +95,22 @@ Public Class BatchMusicVideoProcessingTests
     End Sub
 
     <Fact>
+    Public Sub AnArtistWithAnAmpersandKeepsTheNfoAndSidecarValid()
+        Dim lRoot = CVFolder("jriveramp")
+        Dim lConcert = "Salt & Pepper - Live at Harbour Hall (2015)"
+        Dim lFolder = Directory.CreateDirectory(Path.Combine(lRoot, lConcert)).FullName
+        MakeConcertVideo(Path.Combine(lFolder, lConcert & ".mkv"))
+        RunTools(lRoot, "chkCreateJRiverXML")
+        Dim lNfo As New Xml.XmlDocument
+        lNfo.Load(Path.Combine(lFolder, "concert.nfo"))
+        Assert.Equal("Salt & Pepper", lNfo.SelectSingleNode("/musicvideo/artist").InnerText)
+        ' A second run reads the artist back from concert.nfo.
+        RunTools(lRoot, "chkCreateJRiverXML")
+        Dim lXml = File.ReadAllText(Path.Combine(lFolder, lConcert & "_mkv_JRSidecar.xml"))
+        Assert.Contains("<Field Name=""Album Artist"">Salt &amp; Pepper</Field>", lXml)
+    End Sub
+
+    <Fact>
     Public Sub ScrapesEveryConcertFolderAutomatically()
         CVStartService()
         Dim lRoot = MakeConcerts("autoscrape", False)
