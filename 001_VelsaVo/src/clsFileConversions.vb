@@ -89,6 +89,16 @@ Public Class clsFileConversions
 
 
     ''' <summary>
+    ''' The container's own number of audio stream pStreamNo (counted among the audio streams):
+    ''' "StreamOrder" is mkvextract's track ID, "ID" is MP4Box's track ID.
+    ''' </summary>
+    Private Function GetAudioStreamTrackID(pFileName As String, pStreamNo As Integer, pField As String) As Integer
+        Using MI As New MediaInfo(pFileName)
+            Return GetInt(MI.Get_(StreamKind.Audio, pStreamNo, pField, InfoKind.Text, InfoKind.Name))
+        End Using
+    End Function
+
+    ''' <summary>
     ''' Always returns True, even after a failure. Errors surface only through ErrorEvent, and a
     ''' grid row is added only when every step succeeds.
     ''' </summary>
@@ -214,9 +224,9 @@ Public Class clsFileConversions
                         If vExt = ".mkv" Or vExt = ".mka" Then
                             vUsingTracksOption = True
                             ' This is mkvextract syntax: source file, then "tracks ID:output". The
-                            ' ID passed here is SelectedStream, the same number ffmpeg uses as an
-                            ' audio-only index.
-                            vMediaOptions = $"""{vFullFileName}"" tracks ""{pFile.SelectedStream}:{vOutputFileName}"""
+                            ' ID counts all the file's tracks (MediaInfo's StreamOrder), while
+                            ' SelectedStream counts audio streams only.
+                            vMediaOptions = $"""{vFullFileName}"" tracks ""{GetAudioStreamTrackID(vFullFileName, pFile.SelectedStream, "StreamOrder")}:{vOutputFileName}"""
                         Else
                             vMediaOptions = $"-i ""{vFullFileName}"" -map 0:a:{vSelectedTrack} -c:a copy ""{vOutputFileName}"""
 
@@ -237,7 +247,7 @@ Public Class clsFileConversions
                         vOutputFileName = ChangeExtension(vFullFileName, ".truehd")
                         If vExt = ".mkv" Or vExt = ".mka" Then
                             vUsingTracksOption = True
-                            vMediaOptions = $"""{vFullFileName}"" tracks ""{pFile.SelectedStream}:{vOutputFileName}"""
+                            vMediaOptions = $"""{vFullFileName}"" tracks ""{GetAudioStreamTrackID(vFullFileName, pFile.SelectedStream, "StreamOrder")}:{vOutputFileName}"""
                         Else
                             vMediaOptions = $"-i ""{vFullFileName}"" -map 0:a:{vSelectedTrack} -c:a copy ""{vOutputFileName}"""
                         End If

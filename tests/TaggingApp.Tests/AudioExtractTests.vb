@@ -105,6 +105,27 @@ Public Class AudioExtractTests
     End Sub
 
     <Fact>
+    Public Sub MlpOutputOfVideoFilesTakesTheirTrueHDTrack()
+        ' Concert videos: the video track comes ahead of the TrueHD audio.
+        Dim lFolder = NewFolder("mlpvideo")
+        Dim lFiles = {"Show A.mkv", "Show B.mkv"}.Select(Function(n) Path.Combine(lFolder, n)).ToArray
+        For Each lFile In lFiles
+            Run("ffmpeg", $"-v error -y -f lavfi -i testsrc=d=3 -f lavfi -i sine=d=3 -ac 6 -c:v libx264 -c:a truehd -strict -2 ""{lFile}""")
+        Next
+        Using lForm = ShowForm(New frmConvertMKVtoFLAC)
+            lForm.cboOutputFormat.Text = "MLP"
+            SetPrivate(lForm, "_OutputMode", "MLP")
+            Dim lTask = DirectCast(CallPrivate(lForm, "ProcessMultipleFileConversions", CObj(lFiles)), Task(Of Boolean))
+            PumpUntil(Function() lTask.IsCompleted)
+            Assert.True(lTask.Result)
+            lForm.Close()
+        End Using
+        For Each lFile In lFiles
+            Assert.Equal("truehd,6", Run("ffprobe", $"-v error -show_entries stream=codec_name,channels -of csv=p=0 ""{Path.ChangeExtension(lFile, ".mlp")}""").Trim)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub MpegHFilesGoThroughTheMpegHDecoder()
         Dim lFolder = NewFolder("convertmpegh")
         Dim lFiles = {"Track one", "Track two"}.Select(Function(n) MakeAudio(Path.Combine(lFolder, n & ".m4a"), "5.1", 6, 2)).ToArray
