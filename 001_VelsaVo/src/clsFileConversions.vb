@@ -233,10 +233,10 @@ Public Class clsFileConversions
                         End If
                     ElseIf vAudioCodec = "mlpa" And (vExt = ".m4a" Or vExt = ".mp4") Then
                         vIsUsingMP4Box = True
-                        ' MP4Box numbers tracks from 1 while SelectedStream counts from 0, so
-                        ' stream 0 is passed as track 1. The output is given as a bare file name
+                        ' MP4Box takes the track's own ID (MediaInfo's ID), while SelectedStream
+                        ' counts audio streams only. The output is given as a bare file name
                         ' next to the folder passed to the runner, not as a full path.
-                        vMediaOptions = $"-raw {pFile.SelectedStream + 1}:output=""{ChangeExtension(oSourceFileInfo.Name, ".mlp")}"" ""{vFullFileName}"""
+                        vMediaOptions = $"-raw {GetAudioStreamTrackID(vFullFileName, pFile.SelectedStream, "ID")}:output=""{ChangeExtension(oSourceFileInfo.Name, ".mlp")}"" ""{vFullFileName}"""
                     Else
                         vMediaOptions = $"-i ""{vFullFileName}"" -map 0:a:{vSelectedTrack} -strict -2 ""{vOutputFileName}"""
                     End If
@@ -255,7 +255,7 @@ Public Class clsFileConversions
                         If vExt = ".m4a" Or vExt = ".mp4" Then
                             vOutputFileName = ChangeExtension(vFullFileName, ".mlp")
                             vIsUsingMP4Box = True
-                            vMediaOptions = $"-raw {pFile.SelectedStream + 1}:output=""{ChangeExtension(oSourceFileInfo.Name, ".mlp")}"" ""{vFullFileName}"""
+                            vMediaOptions = $"-raw {GetAudioStreamTrackID(vFullFileName, pFile.SelectedStream, "ID")}:output=""{ChangeExtension(oSourceFileInfo.Name, ".mlp")}"" ""{vFullFileName}"""
 
                         End If
                     ElseIf vAudioCodec = "A_DTS" Then

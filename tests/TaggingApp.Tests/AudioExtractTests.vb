@@ -106,9 +106,9 @@ Public Class AudioExtractTests
 
     <Fact>
     Public Sub MlpOutputOfVideoFilesTakesTheirTrueHDTrack()
-        ' Concert videos: the video track comes ahead of the TrueHD audio.
+        ' Concert videos: the video track comes ahead of the TrueHD audio (in MP4 too).
         Dim lFolder = NewFolder("mlpvideo")
-        Dim lFiles = {"Show A.mkv", "Show B.mkv"}.Select(Function(n) Path.Combine(lFolder, n)).ToArray
+        Dim lFiles = {"Show A.mkv", "Show B.mkv", "Show C.mp4"}.Select(Function(n) Path.Combine(lFolder, n)).ToArray
         For Each lFile In lFiles
             Run("ffmpeg", $"-v error -y -f lavfi -i testsrc=d=3 -f lavfi -i sine=d=3 -ac 6 -c:v libx264 -c:a truehd -strict -2 ""{lFile}""")
         Next
