@@ -252,8 +252,8 @@ Public Class DolbyDecodeFileProcess
         ElseIf extension = ".eac3" Then
             Await Me.RunAtmosDecoderNew(_InputFileName, "eac3", _DecoderSetting.ChannelConfigID, _DecoderSetting.DialNorm)
         ElseIf extension = ".thd" Or extension = ".truehd" Then
-            ' For .thd and .truehd input, the extract step moves the source file itself into the
-            ' temp folder as .mlp. The file is gone from its original location afterwards.
+            ' For .thd and .truehd input, the extract step copies the source file into the temp
+            ' folder as .mlp; the source stays where it is.
             Dim NewName As String = Await RunMKVExtractToMLP(_InputFileName, 0)
             If NewName <> "" Then
                 Await Me.RunAtmosDecoderNew(NewName, "mlp", _DecoderSetting.ChannelConfigID, "")
@@ -400,7 +400,7 @@ Public Class DolbyDecodeFileProcess
             Dim vNewFileName As String = vFI.Name.Replace(vFI.Extension, "").Replace(" ", "_") & ".truehd"
             Dim vNewFile As String = RemoveIllegalFileNameCharacters(vFI.Name.Replace(vFI.Extension, "") & ".mlp")
             If vFI.Extension.ToLower = ".thd" Or vFI.Extension.ToLower = ".truehd" Then
-                FileMove(pInputFile, Path.Combine(_TempFolder, vNewFile), True)
+                File.Copy(pInputFile, Path.Combine(_TempFolder, vNewFile), True)
                 Return Path.Combine(_TempFolder, vNewFile)
             End If
             If File.Exists(vNewFileName) Then File.Delete(vNewFileName)

@@ -36,6 +36,20 @@ Public Class DecodeJobTests
     End Sub
 
     <Fact>
+    Public Sub DecodingATrueHDStreamFileKeepsTheFile()
+        Dim lFolder = NewFolder("thd")
+        Dim lStreams = {MakeAudio(Path.Combine(lFolder, "side a.thd"), 6, "truehd -strict -2", "-f truehd"),
+                        MakeAudio(Path.Combine(lFolder, "side b.truehd"), 6, "truehd -strict -2", "-f truehd")}
+        Dim lDecoder As New clsAtmosFileDecoder
+        For Each lStream In lStreams
+            Assert.True(Pump(lDecoder.DecodeFileAsync(lStream, 0, "TrueHD", 0, "", 7, 16)))
+            Assert.InRange(Pump(lDecoder.GetMaxPeakVolumeAsync(lStream)), -30D, 0D)
+            ' The stream is the user's own file: it stays where it was.
+            Assert.True(File.Exists(lStream), lStream)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub AutoGainAppliesTheGainTheWindowWorkedOutForTheFolder()
         ' The window hands over the finished gain (target minus the folder's loudest peak) in
         ' AutolGainTarget; the file's own peak must not be taken off again.
