@@ -353,7 +353,11 @@ Public Class DolbyDecodeFileProcess
             Dim vParams As String
             If vFI.Extension.ToLower = ".m4a" Or vFI.Extension.ToLower = ".mp4" Then
                 vEXE = "mp4box.exe"
-                vParams = $"-raw 1:output=""{vNewFileName}"" ""{pInputFile}"""
+                ' MP4Box takes the track's own ID (MediaInfo's ID), while pStream counts audio
+                ' streams only.
+                Using MI As New MediaInfo(pInputFile)
+                    vParams = $"-raw {GetInt(MI.Get_(StreamKind.Audio, pStream, "ID", InfoKind.Text, InfoKind.Name))}:output=""{vNewFileName}"" ""{pInputFile}"""
+                End Using
 
             Else
                 vParams = $"-i ""{pInputFile}"" -map 0:a:{pStream} -acodec copy ""{vNewFileName}"""

@@ -50,6 +50,21 @@ Public Class DecodeJobTests
     End Sub
 
     <Fact>
+    Public Sub DecodesTheTrueHDStreamOfAnMp4Video()
+        ' The video track comes ahead of the TrueHD audio; the window hands over audio stream 0.
+        Dim lFolder = NewFolder("mp4")
+        Dim lStream = MakeAudio(Path.Combine(lFolder, "concert.thd"), 6, "truehd -strict -2", "-f truehd")
+        Dim lMp4 = Path.Combine(lFolder, "concert.mp4")
+        Run("ffmpeg", $"-v error -y -f lavfi -i testsrc=duration=6:size=160x120:rate=25 -i ""{lStream}"" -map 0 -map 1 -c:v libx264 -c:a copy -strict -2 ""{lMp4}""")
+        Dim lDecoder As New clsAtmosFileDecoder
+        Dim lErrors As New Concurrent.ConcurrentQueue(Of String)
+        AddHandler lDecoder.DecodeError, Sub(e) lErrors.Enqueue(e)
+        Assert.True(Pump(lDecoder.DecodeFileAsync(lMp4, 0, "TrueHD", 0, "", 7, 16)))
+        Assert.Empty(lErrors)
+        Assert.InRange(Pump(lDecoder.GetMaxPeakVolumeAsync(lMp4)), -30D, 0D)
+    End Sub
+
+    <Fact>
     Public Sub AutoGainAppliesTheGainTheWindowWorkedOutForTheFolder()
         ' The window hands over the finished gain (target minus the folder's loudest peak) in
         ' AutolGainTarget; the file's own peak must not be taken off again.
