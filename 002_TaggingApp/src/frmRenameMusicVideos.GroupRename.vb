@@ -81,11 +81,10 @@ Partial Public Class frmRenameMusicVideos
                     lNewFilePath = Path.Combine(rowSelected("folder"), rowSelected("NewName").ToString)
                     If lOriginalFilePath <> lNewFilePath Then
                         Try
-                            ' File.Move without an overwrite flag throws when the target exists,
-                            ' so an existing file with the new name is deleted first and gets
-                            ' replaced by the renamed file.
+                            ' An existing file with the new name (such as another row's file when
+                            ' names are swapped) is kept: this row is reported and not renamed.
                             If File.Exists(lNewFilePath) AndAlso Not String.Equals(lOriginalFilePath, lNewFilePath, StringComparison.OrdinalIgnoreCase) Then
-                                File.Delete(lNewFilePath)
+                                Throw New IOException("A file with the new name already exists")
                             End If
                             File.Move(lOriginalFilePath, lNewFilePath)
                             ' Runs only after the move succeeds, so the row keeps naming the file

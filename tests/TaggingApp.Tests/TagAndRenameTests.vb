@@ -166,6 +166,25 @@ Public Class TagAndRenameTests
     End Sub
 
     <Fact>
+    Public Sub SwappedNewNamesKeepEveryFile()
+        Dim lFiles = MakeAlbum("renameswap")
+        Dim lSongs = lFiles.Select(Function(f) File.ReadAllBytes(f)).ToList
+        Dim lCount = CVMessages.Count
+        Using lForm = Open(lFiles)
+            ' Each file is to take the other's name.
+            Dim lNames = lFiles.Select(Function(f) Path.GetFileName(f)).ToList
+            For Each lRow In Rows(lForm)
+                lRow("NewName") = lNames(1 - lNames.IndexOf(CStr(lRow("Original"))))
+            Next
+            CVCall(lForm, "RenameFilesByGroupHandle", -1)
+        End Using
+        Assert.Contains(CVMessages.Skip(lCount), Function(m) m.Contains("already exists"))
+        For i = 0 To 1
+            Assert.True(File.Exists(lFiles(i)) AndAlso lSongs(i).SequenceEqual(File.ReadAllBytes(lFiles(i))), "lost or replaced: " & lFiles(i))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub SavesACueSheetForTheAlbum()
         Dim lFiles = MakeAlbum("cuesheet")
         Using lForm = Open(lFiles)
