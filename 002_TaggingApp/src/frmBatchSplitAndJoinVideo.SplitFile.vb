@@ -57,8 +57,9 @@ Partial Public Class frmBatchSplitAndJoinVideo
 
         Dim lExePath As String = Me._PathToMkvMergeExe
         ' mkvmerge numbers each split part after this base name, so the "Output*.mkv" search in
-        ' MoveAllOutputFiles must stay in step with it.
-        Dim lArguments As String = "--priority highest -o """ & Path.Combine(pOutputPath, "Output.mkv") & """ --split chapters:all """ & pSelectedFile & """ --no-chapters"
+        ' MoveAllOutputFiles must stay in step with it. The source name in it keeps the parts of
+        ' two sources in one folder apart.
+        Dim lArguments As String = "--priority highest -o """ & Path.Combine(pOutputPath, "Output-" & Path.GetFileNameWithoutExtension(pSelectedFile) & ".mkv") & """ --split chapters:all """ & pSelectedFile & """ --no-chapters"
 
         ' Runs mkvmerge off the UI thread; the Await resumes here only once it finishes.
         Dim lTask As New Task(Sub() Me.RunExeBG(lExePath, lArguments), TaskCreationOptions.PreferFairness Or TaskCreationOptions.LongRunning)

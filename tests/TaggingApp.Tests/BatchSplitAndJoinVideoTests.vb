@@ -61,6 +61,24 @@ Public Class BatchSplitAndJoinVideoTests
     End Sub
 
     <Fact>
+    Public Sub TwoMkvsOfOneFolderKeepTheirOwnParts()
+        ' Beside the sources, then through a temporary folder.
+        For Each lTemporary In {"", CVFolder("splitonefoldertemp")}
+            UseTemporaryFolder(lTemporary)
+            Dim lFolder = CVFolder("splitonefolder")
+            MakeConcertVideo(Path.Combine(lFolder, "Lanterns.mkv"))
+            MakeConcertVideo(Path.Combine(lFolder, "Solvang.mkv"))
+            Using lForm = CVShow(New frmBatchSplitAndJoinVideo)
+                lForm.rbtnSplitMKVsIntoChapters.Checked = True
+                CVCall(lForm, "ImportSplitFolderFiles", New DirectoryInfo(lFolder), True)
+                CVClickAndWait(lForm, "btnConvert_Click", "Completed 2 source files")
+            End Using
+            Assert.Equal(6, Directory.GetFiles(lFolder, "Output-*.mkv").Length)
+        Next
+        UseTemporaryFolder("")
+    End Sub
+
+    <Fact>
     Public Sub JoinsEachFolderIntoOneChapteredFileWithACue()
         Dim lRoot = CVFolder("batchjoin")
         ' Aria, imported last, sorts first among the folder groups.
