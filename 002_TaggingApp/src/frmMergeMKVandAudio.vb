@@ -488,9 +488,9 @@ Public Class frmMergeMKVandAudio
 
     ''' <summary>
     ''' Blocks the calling thread until the program exits. It is only called from the worker tasks
-    ''' below.
+    ''' below. Returns the program's exit code, or -1 if it could not be run.
     ''' </summary>
-    Private Sub RunExeBG(pExePathAndName As String, pCommandLineArgs As String)
+    Private Function RunExeBG(pExePathAndName As String, pCommandLineArgs As String) As Integer
         Dim StartInfo As System.Diagnostics.ProcessStartInfo
         Dim myProcess As Process
         Try
@@ -502,14 +502,16 @@ Public Class frmMergeMKVandAudio
                 .StartInfo = StartInfo}
             myProcess.Start()
             myProcess.WaitForExit()
+            RunExeBG = myProcess.ExitCode
             myProcess.Close()
             myProcess.Dispose()
 
         Catch ex As Exception
             XtraMessageBox.Show("Error running external program: MKVmerge " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Return -1
         End Try
 
-    End Sub
+    End Function
 
     Private Function GetFileByNameSortOrder(ByVal pDirectory As IO.DirectoryInfo,
                                                     ByVal pType As String,
@@ -814,7 +816,7 @@ Public Class frmMergeMKVandAudio
                             AudioStreamNo += 1
                         Next
                         If cmd.Contains("--edit") Then
-                            Success = Await RunMKVpropeditExeAndWait(cmd)
+                            Success = Success And (Await RunMKVpropeditExeAndWait(cmd))
                         End If
                     End If
 
@@ -835,7 +837,8 @@ Public Class frmMergeMKVandAudio
                 Success = Await RunFFMpegExeAndWait(MyCommand)
             End If
             Application.DoEvents()
-            Return True
+            If Not Success Then XtraMessageBox.Show("Error in MergesFilePairs: " & OutputMKVFileName & vbCrLf & "The merge failed")
+            Return Success
         Catch ex As Exception
             XtraMessageBox.Show("Error in MergesFilePairs: " & OutputMKVFileName & vbCrLf & ex.Message)
             Return False
@@ -847,29 +850,28 @@ Public Class frmMergeMKVandAudio
         Dim MyCommand As String
         MyCommand = Path.Combine(System.AppContext.BaseDirectory, "mkvmerge.exe")
         ' LongRunning gives the blocking WaitForExit in RunExeBG its own thread, so the UI thread
-        ' is free while awaiting.
-        Dim RunTask As New Task(Sub() RunExeBG(MyCommand, pCommandLineArgs), TaskCreationOptions.PreferFairness Or TaskCreationOptions.LongRunning)
+        ' is free while awaiting. Exit code 1 means warnings only; 2 means an error.
+        Dim RunTask As New Task(Of Integer)(Function() RunExeBG(MyCommand, pCommandLineArgs), TaskCreationOptions.PreferFairness Or TaskCreationOptions.LongRunning)
         RunTask.Start()
-        Await RunTask
-        Return True
+        Dim ExitCode As Integer = Await RunTask
+        Return ExitCode = 0 OrElse ExitCode = 1
     End Function
 
     Private Async Function RunMKVpropeditExeAndWait(pCommandLineArgs As String) As Task(Of Boolean)
         Dim MyCommand As String
         MyCommand = Path.Combine(System.AppContext.BaseDirectory, "mkvpropedit.exe")
-        Dim RunTask As New Task(Sub() RunExeBG(MyCommand, pCommandLineArgs), TaskCreationOptions.PreferFairness Or TaskCreationOptions.LongRunning)
+        Dim RunTask As New Task(Of Integer)(Function() RunExeBG(MyCommand, pCommandLineArgs), TaskCreationOptions.PreferFairness Or TaskCreationOptions.LongRunning)
         RunTask.Start()
-        Await RunTask
-        Return True
+        Dim ExitCode As Integer = Await RunTask
+        Return ExitCode = 0 OrElse ExitCode = 1
     End Function
 
     Private Async Function RunFFMpegExeAndWait(pCommandLineArgs As String) As Task(Of Boolean)
         Dim MyCommand As String
         MyCommand = Path.Combine(System.AppContext.BaseDirectory, "ffmpeg.exe")
-        Dim RunTask As New Task(Sub() RunExeBG(MyCommand, pCommandLineArgs), TaskCreationOptions.PreferFairness Or TaskCreationOptions.LongRunning)
+        Dim RunTask As New Task(Of Integer)(Function() RunExeBG(MyCommand, pCommandLineArgs), TaskCreationOptions.PreferFairness Or TaskCreationOptions.LongRunning)
         RunTask.Start()
-        Await RunTask
-        Return True
+        Return (Await RunTask) = 0
     End Function
 
     Private Async Sub btnChannelVolume_Click(sender As Object, e As EventArgs) Handles btnChannelVolume.Click

@@ -33,6 +33,23 @@ Public Class MergeMKVandAudioTests
     End Sub
 
     <Fact>
+    Public Sub APairThatCannotBeMergedIsReported()
+        For Each lFormat In {"MKV", "MP4"}
+            Dim lFolder = MakePairs("mergefail", 2)
+            File.WriteAllText(Path.Combine(lFolder, "02 Encore.flac"), "not a FLAC file")
+            Dim lCount = CVMessages.Count
+            Using lForm = CVShow(New frmMergeMKVandAudio(False))
+                Assert.Equal(2, CVCall(lForm, "ProcessInputFolderMediaFiles", New DirectoryInfo(lFolder)))
+                lForm.cboOutputFormat.Text = lFormat
+                CVClickAndWait(lForm, "btnConvert_Click", "Completed")
+            End Using
+            Dim lErrors = CVMessages.Skip(lCount).Where(Function(m) m.Contains("Error")).ToList
+            Assert.Single(lErrors)
+            Assert.Contains("02 Encore.mkv", lErrors(0))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub AFolderWithMoreVideosThanFlacsIsRefused()
         Dim lFolder = MakePairs("uneven", 1)
         Dim lCount = CVMessages.Count
