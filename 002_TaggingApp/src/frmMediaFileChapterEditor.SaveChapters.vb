@@ -20,13 +20,13 @@ Partial Public Class frmMediaFileChapterEditor
                 Return True
             End If
 
-            XtraMessageBox.Show("Chapters saved to original file", "Information", MessageBoxButtons.OK)
+            XtraMessageBox.Show("Chapters could not be saved to original file", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         Catch ex As Exception
             XtraMessageBox.Show("Error: " & ex.Message)
         End Try
 
-        Return True
+        Return False
 
     End Function
 

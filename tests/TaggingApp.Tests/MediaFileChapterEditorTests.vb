@@ -45,6 +45,19 @@ Public Class MediaFileChapterEditorTests
     End Sub
 
     <Fact>
+    Public Sub AFailedSaveIsReportedAsFailed()
+        Using lForm = OpenConcert("savechaptersfail")
+            lForm.GridView1.SetRowCellValue(1, "Title", "Second Song (Live)")
+            ' After it was opened, the file was replaced by one that mkvpropedit cannot edit.
+            File.WriteAllText(WorkingFile(lForm), "not a Matroska file")
+            Dim lCount = CVMessages.Count
+            CVClickAndWait(lForm, "btnSave_Click", "Chapters could not be saved")
+            Assert.DoesNotContain(CVMessages.Skip(lCount), Function(m) m.Contains("Chapters saved"))
+            Assert.False(CBool(CVAwait(lForm, "SaveChaptersAndTags")))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub ADraggedChapterRowMovesToTheRowItIsDroppedOn()
         Using lForm = OpenConcert("savechaptersdrag")
             Dim lRowAt = Function(pRow As Integer) Enumerable.Range(0, lForm.GridControl1.Height).Select(Function(y) New Drawing.Point(60, y)).First(Function(p) lForm.GridView1.CalcHitInfo(p).RowHandle = pRow)
