@@ -157,6 +157,8 @@ Public Class frmLauncher
             "WXI",
             SkinSvgPalette.WXICompact.Sharpness)
                 End Select
+            ElseIf pSkinStyleName = "DevExpress Style" OrElse pSkinStyleName = "DevExpress Dark Style" Then
+                UserLookAndFeel.Default.SetSkinStyle(pSkinStyleName)
             Else
                 UserLookAndFeel.Default.SetSkinStyle(
             "WXI",

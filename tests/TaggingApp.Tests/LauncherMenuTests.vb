@@ -159,8 +159,11 @@ Public Class LauncherMenuTests
             Dim lBar = CType(Member(lLauncher, "Bar2"), DevExpress.XtraBars.Bar)
             Dim lMenu = lBar.ItemLinks.Select(Function(l) l.Item).OfType(Of DevExpress.XtraBars.BarSubItem).Single(Function(s) s.Caption = "Skin Colours")
             Assert.Equal(7, lMenu.ItemLinks.Count)
+            ' Windows Light and Windows Dark are the DevExpress skins of those names.
             lMenu.ItemLinks.Single(Function(l) l.Item.Caption = "Windows Light").Item.PerformClick()
-            Assert.Equal(DevExpress.LookAndFeel.SkinSvgPalette.WXICompact.Darkness.Name, DevExpress.LookAndFeel.UserLookAndFeel.Default.ActiveSvgPaletteName)
+            Assert.Equal("DevExpress Style", DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName)
+            lMenu.ItemLinks.Single(Function(l) l.Item.Caption = "Windows Dark").Item.PerformClick()
+            Assert.Equal("DevExpress Dark Style", DevExpress.LookAndFeel.UserLookAndFeel.Default.SkinName)
             lLauncher.Close()
         End Using
         ' The stored skin, which Preferences show, stays a name of their list.
