@@ -341,7 +341,13 @@ Public Class clsJRiverXMLfiles
     ''' </summary>
     Private Sub ProcessDirectoryTree(pDirectory As DirectoryInfo)
         ' Here you can do whatever you want with the directory and its files
-        ProcessMusicDirectory(pDirectory)
+        ' A folder that cannot be read, such as one with access denied, is reported and
+        ' skipped, and the walk goes on with the next folder.
+        Try
+            ProcessMusicDirectory(pDirectory)
+        Catch ex As UnauthorizedAccessException
+            RaiseEvent NFOWarningMessage("Folder: " & pDirectory.Name & " Not processed - " & ex.Message)
+        End Try
 
         ' Recursion step
 

@@ -144,7 +144,13 @@ Public Class clsMusicVideoNFOs
     End Sub
 
     Private Sub ProcessDirectoryTree(pDirectory As DirectoryInfo)
-        ProcessMusicDirectory(pDirectory)
+        ' A folder that cannot be read, such as one with access denied, is reported and
+        ' skipped, and the walk goes on with the next folder.
+        Try
+            ProcessMusicDirectory(pDirectory)
+        Catch ex As UnauthorizedAccessException
+            RaiseEvent NFOWarningMessage("Folder: " & pDirectory.Name & " Not processed - " & ex.Message)
+        End Try
 
         ' Errors listing subfolders, such as access denied, are swallowed and end the walk of
         ' this branch only.

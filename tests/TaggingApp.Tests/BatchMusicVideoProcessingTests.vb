@@ -111,6 +111,24 @@ Public Class BatchMusicVideoProcessingTests
     End Sub
 
     <Fact>
+    Public Sub AFolderThatCannotBeReadIsSkippedAndTheOtherConcertsAreDone()
+        ' Access is denied only to a user other than root (root reads the folder anyway).
+        Dim lRoot = MakeConcerts("locked", True)
+        Dim lLocked = Directory.CreateDirectory(Path.Combine(lRoot, "A Locked Folder")).FullName
+        CVRun("chmod", $"000 ""{lLocked}""")
+        Try
+            Dim lCount = CVMessages.Count
+            RunTools(lRoot, "chkCreateNFOs")
+            RunTools(lRoot, "chkCreateJRiverXML")
+            Assert.DoesNotContain(CVMessages.Skip(lCount), Function(m) m.Contains("denied"))
+            Assert.True(File.Exists(Path.Combine(lRoot, Solvang, Solvang & ".nfo")))
+            Assert.True(File.Exists(Path.Combine(lRoot, Solvang, Solvang & "_mp4_JRSidecar.xml")))
+        Finally
+            CVRun("chmod", $"755 ""{lLocked}""")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ScrapesEveryConcertFolderAutomatically()
         CVStartService()
         Dim lRoot = MakeConcerts("autoscrape", False)
