@@ -126,8 +126,8 @@ Public Class clsJRiverXMLfiles
 			Dim lFolder As String = lpFileDetails.Directory.FullName
 			Dim lExtension As String = lpFileDetails.Extension.ToLower
 			' The lower-cased extension becomes part of the sidecar name, so "song.mkv" maps to
-			' "song_mkv_JRSidecar.xml" in the same folder.
-			Dim lXMLfilename As String = lpFileDetails.Name.Replace(lExtension, lExtension.Replace(".", "_")) & "_JRSidecar.xml"
+			' "song_mkv_JRSidecar.xml" in the same folder, and so does "song.MKV".
+			Dim lXMLfilename As String = lpFileDetails.Name.Replace(lpFileDetails.Extension, lExtension.Replace(".", "_")) & "_JRSidecar.xml"
 			Return IO.Path.Combine(lFolder, lXMLfilename)
 		Catch ex As Exception
 			' An unusable path gives "", so File.Exists on the result is False.

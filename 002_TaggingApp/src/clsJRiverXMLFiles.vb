@@ -87,8 +87,8 @@ Public Class clsJRiverXMLfiles
             pMediaFolder = mediaFileInfo.Directory.FullName
             pExtension = mediaFileInfo.Extension.ToLower
             ' The extension's dot becomes an underscore so sidecars for files that share a base
-            ' name stay separate. For example, "Live.mkv" becomes "Live_mkv_JRSidecar.xml".
-            pMediaFileName = mediaFileInfo.Name.Replace(pExtension, pExtension.Replace(".", "_"))
+            ' name stay separate. For example, "Live.mkv" and "Live.MKV" become "Live_mkv_JRSidecar.xml".
+            pMediaFileName = mediaFileInfo.Name.Replace(mediaFileInfo.Extension, pExtension.Replace(".", "_"))
             Return Path.Combine(pMediaFolder, pMediaFileName & "_JRSidecar.xml")
         Catch ex As Exception
             ' An empty name here makes DoesXMLFileExistFoMediaFile return False, because

@@ -111,6 +111,17 @@ Public Class BatchMusicVideoProcessingTests
     End Sub
 
     <Fact>
+    Public Sub AVideoWithAnUpperCaseExtensionGetsTheDocumentedSidecarName()
+        Dim lRoot = CVFolder("jriverupper")
+        Dim lFolder = Directory.CreateDirectory(Path.Combine(lRoot, Lanterns)).FullName
+        Dim lVideo = MakeConcertVideo(Path.Combine(lFolder, "01.Opening.MKV"), False)
+        RunTools(lRoot, "chkCreateJRiverXML")
+        Assert.True(File.Exists(Path.Combine(lFolder, "01.Opening_mkv_JRSidecar.xml")))
+        ' The tag reader finds it under the same name.
+        Assert.Equal("The Paper Lanterns", GetMusicFileTags(lVideo).AlbumArtist)
+    End Sub
+
+    <Fact>
     Public Sub AFolderThatCannotBeReadIsSkippedAndTheOtherConcertsAreDone()
         ' Access is denied only to a user other than root (root reads the folder anyway).
         Dim lRoot = MakeConcerts("locked", True)
