@@ -252,8 +252,8 @@ Public Class clsMusicVideoNFOs
                     New clsNFOtag With {.TagName = "album", .TagValue = mConcertName},
                     New clsNFOtag With {.TagName = "title", .TagValue = mArtist & ": " & mConcertName},
                     New clsNFOtag With {.TagName = "tbmid", .TagValue = mTMDBID},
-                    New clsNFOtag With {.TagName = "year", .TagValue = folderYear},
-                    New clsNFOtag With {.TagName = "genre", .TagValue = folderGenre}
+                    New clsNFOtag With {.TagName = "year", .TagValue = mYear},
+                    New clsNFOtag With {.TagName = "genre", .TagValue = mGenre}
                 }
                 CreateConcertNfoFileNew(pDirectory.FullName, mtags)
             Else
@@ -289,8 +289,8 @@ Public Class clsMusicVideoNFOs
                     New clsNFOtag With {.TagName = "artist", .TagValue = mArtist},
                     New clsNFOtag With {.TagName = "album", .TagValue = mConcertName},
                     New clsNFOtag With {.TagName = "title", .TagValue = mArtist & ": " & mConcertName},
-                    New clsNFOtag With {.TagName = "year", .TagValue = folderYear},
-                    New clsNFOtag With {.TagName = "genre", .TagValue = folderGenre}
+                    New clsNFOtag With {.TagName = "year", .TagValue = mYear},
+                    New clsNFOtag With {.TagName = "genre", .TagValue = mGenre}
                 }
             CreateConcertNfoFileNew(pDirectory.FullName, mtags)
         End If

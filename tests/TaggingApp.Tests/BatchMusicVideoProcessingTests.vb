@@ -111,6 +111,28 @@ Public Class BatchMusicVideoProcessingTests
     End Sub
 
     <Fact>
+    Public Sub TheYearAndGenreTypedForAFolderWithoutConcertNfoAreWrittenToIt()
+        Dim lRoot = CVFolder("typedyear")
+        Dim lFolder = Directory.CreateDirectory(Path.Combine(lRoot, "Mira Solvang - Northern Lights Tour")).FullName
+        MakeConcertVideo(Path.Combine(lFolder, "01.Opening.mkv"), False)
+        ' "Scrape?" is answered No, then the folder-data dialog is saved with a year and genre typed in.
+        Dialogs("frmMusicVideoInfo") = Sub(f)
+                                           DirectCast(f, frmMusicVideoInfo).txtYear.Text = "2019"
+                                           DirectCast(f, frmMusicVideoInfo).txtGenre.Text = "Pop"
+                                           CVCall(f, "btnCopyTracks_Click", Nothing, EventArgs.Empty)
+                                       End Sub
+        AudioMedia.Answer = DialogResult.No
+        Try
+            Call New clsMusicVideoNFOs().ProcessMusicDirectoryNew(New DirectoryInfo(lFolder))
+        Finally
+            AudioMedia.Answer = DialogResult.Yes
+        End Try
+        Dim lNfo = File.ReadAllText(Path.Combine(lFolder, "concert.nfo"))
+        Assert.Contains("<year>2019</year>", lNfo)
+        Assert.Contains("<genre>Pop</genre>", lNfo)
+    End Sub
+
+    <Fact>
     Public Sub AVideoWithAnUpperCaseExtensionGetsTheDocumentedSidecarName()
         Dim lRoot = CVFolder("jriverupper")
         Dim lFolder = Directory.CreateDirectory(Path.Combine(lRoot, Lanterns)).FullName
