@@ -307,7 +307,7 @@ Partial Public Module modUtils
                 Dim strLines As String() = File.ReadAllLines(Path.Combine(pDirectory.FullName, "concert.nfo"), Text.Encoding.UTF8)
                 For Each vLine As String In strLines
                     If vLine.Contains("<" & pKey & ">") Then
-                        strReturn = vLine.Trim.Replace("<" & pKey & ">", "").Replace("</" & pKey & ">", "")
+                        strReturn = GetCleanXMLstring(vLine.Trim.Replace("<" & pKey & ">", "").Replace("</" & pKey & ">", ""))
                         Exit For
                     End If
                 Next
@@ -356,7 +356,7 @@ Partial Public Module modUtils
                 Dim strLines As String() = File.ReadAllLines(pNFOFullFileNmae, Text.Encoding.UTF8)
                 For Each vLine As String In strLines
                     If vLine.Contains("<" & pKey & ">") Then
-                        strReturn = vLine.Trim.Replace("<" & pKey & ">", "").Replace("</" & pKey & ">", "")
+                        strReturn = GetCleanXMLstring(vLine.Trim.Replace("<" & pKey & ">", "").Replace("</" & pKey & ">", ""))
                         GetValueFromNFOFile = strReturn
                         Exit Function
                     End If

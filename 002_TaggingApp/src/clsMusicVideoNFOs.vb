@@ -578,7 +578,7 @@ Public Class clsMusicVideoNFOs
                     ' Plain text search, so only the first occurrence counts: with several
                     ' genre lines the first one wins. The element must sit on a single line.
                     If l.Contains("<" & pKey & ">") Then
-                        rvalue = l.Trim.Replace("<" & pKey & ">", "").Replace("</" & pKey & ">", "")
+                        rvalue = GetCleanXMLstring(l.Trim.Replace("<" & pKey & ">", "").Replace("</" & pKey & ">", ""))
                         Exit For
                     End If
                 Next
@@ -751,7 +751,7 @@ Public Class clsMusicVideoNFOs
                     sw.WriteLine("<?xml version=""1.0"" encoding=""UTF-8"" standalone=""yes""?>")
                     sw.WriteLine("<musicvideo>")
                     If pTrack <> "NoTrackNumber" Then WriteSimpleTagTagWithData(sw, "track", pTrack)
-                    WriteSimpleTagTagWithData(sw, "title", GetEscapedXMLstring(songTitle))
+                    WriteSimpleTagTagWithData(sw, "title", songTitle)
                     CopyTagsFromConcertNFOfile(sw, pDirectory)
                     AddCodecTags(sw, pVideoFile)
                     sw.WriteLine("</musicvideo>")
@@ -860,11 +860,13 @@ Public Class clsMusicVideoNFOs
     End Sub
 
     Private Sub WriteSimpleTagTagWithData(pWriter As StreamWriter, pTag As String, pValue As String)
+        ' The value is written XML-escaped, e.g. "Salt & Pepper" as "Salt &amp; Pepper"; the
+        ' line readers below take it back with GetCleanXMLstring.
         Select Case pTag
             Case "name", "role", "thumb"
-                pWriter.WriteLine("       <" & pTag & ">" & pValue & "</" & pTag & ">")
+                pWriter.WriteLine("       <" & pTag & ">" & GetEscapedXMLstring(pValue) & "</" & pTag & ">")
             Case Else
-                pWriter.WriteLine("    <" & pTag & ">" & pValue & "</" & pTag & ">")
+                pWriter.WriteLine("    <" & pTag & ">" & GetEscapedXMLstring(pValue) & "</" & pTag & ">")
         End Select
 
     End Sub
@@ -1381,7 +1383,7 @@ Public Class clsMusicVideoNFOs
 
             If endIndex >= 0 Then
                 ' Extract and return the text between the start and end tags
-                Return pInputText.Substring(startIndex, endIndex - startIndex)
+                Return GetCleanXMLstring(pInputText.Substring(startIndex, endIndex - startIndex))
             End If
         End If
 
@@ -1414,7 +1416,7 @@ Public Class clsMusicVideoNFOs
 
             If endIndex >= 0 Then
                 ' Extract and return the text between the start and end tags
-                Return pInputText.Substring(startIndex, endIndex - startIndex)
+                Return GetCleanXMLstring(pInputText.Substring(startIndex, endIndex - startIndex))
             End If
         End If
 

@@ -111,6 +111,22 @@ Public Class BatchMusicVideoProcessingTests
     End Sub
 
     <Fact>
+    Public Sub AnArtistWithAnAmpersandGivesValidKodiNfosThatReadBackTheSame()
+        Dim lRoot = CVFolder("nfoamp")
+        Dim lConcert = "Salt & Pepper - Live at Harbour Hall (2015)"
+        Dim lFolder = Directory.CreateDirectory(Path.Combine(lRoot, lConcert)).FullName
+        MakeConcertVideo(Path.Combine(lFolder, lConcert & ".mkv"))
+        RunTools(lRoot, "chkCreateNFOs")
+        For Each lName In {"concert.nfo", lConcert & ".nfo"}
+            Dim lNfo As New Xml.XmlDocument
+            lNfo.Load(Path.Combine(lFolder, lName))
+            Assert.Equal("Salt & Pepper", lNfo.SelectSingleNode("/musicvideo/artist").InnerText)
+        Next
+        ' The CUE run and the scraper read the artist back from concert.nfo this way.
+        Assert.Equal("Salt & Pepper", New clsMusicVideoNFOs().GetValueFromNFO(New DirectoryInfo(lFolder), "artist", ""))
+    End Sub
+
+    <Fact>
     Public Sub TheYearAndGenreTypedForAFolderWithoutConcertNfoAreWrittenToIt()
         Dim lRoot = CVFolder("typedyear")
         Dim lFolder = Directory.CreateDirectory(Path.Combine(lRoot, "Mira Solvang - Northern Lights Tour")).FullName
