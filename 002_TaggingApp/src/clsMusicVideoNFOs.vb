@@ -1050,7 +1050,7 @@ Public Class clsMusicVideoNFOs
                 ' Item returns the first child with that name, so only the first of repeated
                 ' elements changes. A missing element raises NullReferenceException, which is
                 ' caught and handled by appending a new element below.
-                NFOdoc.SelectSingleNode("/musicvideo").Item(pKey).InnerText = GetEscapedXMLstring(GetString(pValue))
+                NFOdoc.SelectSingleNode("/musicvideo").Item(pKey).InnerText = GetString(pValue)
                 NFOdoc.Save(pNFOfile)
                 Exit Sub
             End If
@@ -1064,7 +1064,7 @@ Public Class clsMusicVideoNFOs
             ' The new element is appended at the end of /musicvideo. If the root is missing,
             ' AppendChild throws and the value is not written.
             Dim NFOewNode = NFOdoc.CreateNode("element", pKey, "")
-            NFOewNode.InnerText = GetEscapedXMLstring(GetString(pValue))
+            NFOewNode.InnerText = GetString(pValue)
             NFOnode.AppendChild(NFOewNode)
             NFOdoc.Save(pNFOfile)
         Catch ex As Exception
