@@ -446,10 +446,9 @@ Public Class clsChannelVolumes
         Dim lList As New List(Of Decimal)
         Try
             For Each lDecimalValue In pList
-                ' A peak of exactly 0 is dropped as well, so it cannot set the maximum.
-                If lDecimalValue <> 0 Then
-                    lList.Add(lDecimalValue)
-                End If
+                ' Peaks are in dB, so a peak of 0 is full scale and counts like any other.
+                ' Silent channels (read as 0) are already left out by GetMaxPeak's RMS test.
+                lList.Add(lDecimalValue)
             Next
             ' Max throws on an empty list; the catch turns that into 0.
             Return lList.Max

@@ -132,6 +132,28 @@ Public Class ChannelVolumeTests
     End Sub
 
     <Fact>
+    Public Sub NormaliseCountsAChannelThatPeaksAtFullScale()
+        OnUiThread(Sub()
+            ' A master whose right channel reaches full scale (a peak of 0.00 dB) and whose left
+            ' channel peaks 6 dB lower.
+            Dim lFile = Path.Combine(Folder, "fullscale.flac")
+            Run("ffmpeg", "-v error -y -f lavfi -i ""aevalsrc=0.5*sin(440*2*PI*t)|sin(440*2*PI*t):s=44100:d=5"" -sample_fmt s16 """ & lFile & """")
+            Using lHost As New Form
+                lHost.Show()
+                Dim lPanel = LoadPanel(lHost, lFile)
+                Assert.Equal(0D, lPanel.GetChannelControl(2).Peak)
+                Assert.True(lPanel.GetChannelControl(2).RMS < 0)
+
+                ' Normalise to -1 dB, as the Calculate Norm Gain button does: the full-scale
+                ' channel sets the gain, so both channels go down by 1 dB and none clips.
+                lPanel.SetGainTargets(-1D, 1D, 1D, 1D, False)
+                Assert.Equal(-1D, lPanel.GetChannelControl(1).Gain)
+                Assert.Equal(-1D, lPanel.GetChannelControl(2).Gain)
+            End Using
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TagsCopiedToAGainedFileLeaveOutItsReplayGain()
         ' The gained file carries the source's tags as ffmpeg wrote them, ReplayGain included.
         Dim lTags = "-ar 44100 -sample_fmt s16 -metadata TITLE=Kept -metadata REPLAYGAIN_TRACK_GAIN=""-7.00 dB"" -metadata REPLAYGAIN_ALBUM_GAIN=""-6.50 dB"""
