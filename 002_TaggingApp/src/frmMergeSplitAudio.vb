@@ -692,7 +692,10 @@ Public Class frmMergeSplitAudio
         If nudNoOfChapters.Value > ltoAdd Then
 
             For I = 1 To Convert.ToInt32(nudNoOfChapters.Value - ltoAdd)
-                mdtFileData.Rows.Add(mdtFileData.Rows.Count + 1, Nothing, Nothing)
+                ' The chapter number goes in Title, as for detected tracks; Order comes from _LastIndex
+                ' so the new rows are listed (and taken off again) after the existing ones.
+                mdtFileData.Rows.Add(Nothing, Nothing, CStr(mdtFileData.Rows.Count + 1), Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, _LastIndex)
+                _LastIndex += 1
             Next
 
         ElseIf nudNoOfChapters.Value < ltoAdd Then

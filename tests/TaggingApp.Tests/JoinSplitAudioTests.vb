@@ -123,6 +123,35 @@ Public Class JoinSplitAudioTests
     End Sub
 
     <Fact>
+    Public Sub ChaptersAddedByCountAreNumberedAfterTheTracksAndTakenOffAgain()
+        OnUiThread(Sub()
+            Using lForm As New frmMergeSplitAudio
+                lForm.Show()
+                Application.DoEvents()
+                ' Two tracks of a CUE sheet, listed as Add CUE lists them.
+                CallMember(lForm, "AddFileInfoToGrid", "album.flac", Folder, "Opening", "The Band", TimeSpan.Zero, "Live", "The Band", "1999", "Rock", ".flac", 0, 1D)
+                CallMember(lForm, "AddFileInfoToGrid", "album.flac", Folder, "Closing", "The Band", TimeSpan.FromSeconds(4.5), "Live", "The Band", "1999", "Rock", ".flac", 0, 2D)
+                Dim lShown = Function() Enumerable.Range(0, lForm.GridView1.DataRowCount).Select(Function(h) lForm.GridView1.GetDataRow(h)).ToList
+
+                lForm.nudNoOfChapters.Value = 4
+                CallMember(lForm, "btnApplyNoOfChapters_Click", Nothing, EventArgs.Empty)
+                Application.DoEvents()
+                ' The new chapters are numbered in the title, as detected tracks are, and are
+                ' listed after the tracks; no file name is made up for them.
+                Assert.Equal({"Opening", "Closing", "3", "4"}, lShown().Select(Function(r) r("Title").ToString))
+                Assert.Equal({"album.flac", "album.flac", "", ""}, lShown().Select(Function(r) r("FileName").ToString))
+
+                ' Back to two chapters: the two added rows go, the tracks stay.
+                lForm.nudNoOfChapters.Value = 2
+                CallMember(lForm, "btnApplyNoOfChapters_Click", Nothing, EventArgs.Empty)
+                Application.DoEvents()
+                Assert.Equal({"Opening", "Closing"}, lShown().Select(Function(r) r("Title").ToString))
+                lForm.Close()
+            End Using
+                   End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CueSheetThatCannotBeReadGivesFalse()
         Assert.False(New clsCUEfile().ProcessCUEtoGetTracks(Path.Combine(Folder, "missing.cue")))
     End Sub
