@@ -419,7 +419,7 @@ Public Class frmMusicBrainzTagging
     ''' Lengths for chapters come from disc 1 of CurrentRelease, not from the edited track list.
     ''' </summary>
     Private Sub btnCopyTracks_Click(sender As Object, e As EventArgs) Handles btnCopyTracks.Click
-        If _IsLoading Then Exit Sub
+        If _IsLoading OrElse CurrentRelease Is Nothing Then Exit Sub
 
         If _InCreateChaptersMode Then
             _ChapterLengthsList = New List(Of Integer)
@@ -760,6 +760,7 @@ Public Class frmMusicBrainzTagging
         mArtist = ArtistName
 
         Me._ReleaseList.Clear()
+        Me.CurrentRelease = Nothing
         Me.ClearLbxTracks()
         Me.lblNoOfTracks.Text = ""
         Me._ArtistsList = New List(Of ArtistMBInfo)

@@ -223,4 +223,56 @@ Public Class AudioExtractTests
         Assert.Single(Text.RegularExpressions.Regex.Matches(lInfo, "\[CHAPTER\]"))
     End Sub
 
+    ''' <summary>Finds the Lamplight releases (all formats) in the MusicBrainz window and waits for the first one to load.</summary>
+    Private Shared Function FindLamplight(pForm As frmMusicBrainzTagging) As frmMusicBrainzTagging
+        ' The window is driven here, not by an answer another test left for it.
+        Dialogs.TryRemove("frmMusicBrainzTagging", Nothing)
+        pForm.Artist = "The Paper Lanterns"
+        pForm.Album = "Lamplight"
+        ShowForm(pForm)
+        pForm.cboReleaseFormat.Text = "All"
+        CallPrivate(pForm, "btnFind_Click", Nothing, EventArgs.Empty)
+        PumpUntil(Function() GetPrivate(pForm, "CurrentRelease") IsNot Nothing AndAlso Not CBool(GetPrivate(pForm, "_IsLoading")), 60)
+        Return pForm
+    End Function
+
+    <Fact>
+    Public Sub CopyTagsAfterAReleaseLookupFailedCopiesNothing()
+        Dim lUrlBefore = Environment.GetEnvironmentVariable("MMH_STUB_SERVICE_URL")
+        StartStubService()
+        Try
+            Using lForm = FindLamplight(New frmMusicBrainzTagging(True, True))
+                ' The service is gone when the second release is picked: its lookup fails.
+                Dim lUrl = Environment.GetEnvironmentVariable("MMH_STUB_SERVICE_URL")
+                StopStubService()
+                Environment.SetEnvironmentVariable("MMH_STUB_SERVICE_URL", lUrl)
+                Dim lCount = Messages.Count
+                lForm.lbxReleases.SelectedIndex = 1
+                PumpUntil(Function() Messages.Skip(lCount).Any(Function(m) m.Contains("Error in GetAlbumInfo")) AndAlso GetPrivate(lForm, "CurrentRelease") Is Nothing, 30)
+                CallPrivate(lForm, "btnCopyTracks_Click", Nothing, EventArgs.Empty)
+                Assert.Null(lForm.SelectedRelease)
+            End Using
+        Finally
+            StopStubService()
+            Environment.SetEnvironmentVariable("MMH_STUB_SERVICE_URL", lUrlBefore)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub AMistypedReleaseIdLeavesNoEarlierReleaseToCopy()
+        StartStubService()
+        Try
+            Using lForm = FindLamplight(New frmMusicBrainzTagging(True, True))
+                Dim lCount = Messages.Count
+                lForm.TextAlbum.Text = "04be3d86-0459-415d-98d5-f03da601a699"
+                CallPrivate(lForm, "btnFind_Click", Nothing, EventArgs.Empty)
+                PumpUntil(Function() Messages.Skip(lCount).Any(Function(m) m.Contains("Error in GetReleaseByMusicBrainzReleaseID")), 30)
+                CallPrivate(lForm, "btnCopyTracks_Click", Nothing, EventArgs.Empty)
+                Assert.Null(lForm.SelectedRelease)
+            End Using
+        Finally
+            StopStubService()
+        End Try
+    End Sub
+
 End Class
