@@ -455,7 +455,7 @@ Public Class frmShowAlbumArt
         mStopProcessing = False
         btnStopSearching.Enabled = True
         MarqueeProgressBarControl1.Visible = True
-        Await GetArtist(cboAlbumArtist.Text.Trim)
+        Await GetArtist(pScrapeArtist)
         ' When several artists are found the search pauses. Choosing one in the dropdown fires
         ' cboAlbumArtist_SelectedIndexChanged, which continues the lookup.
         If cboAlbumArtist.Properties.Items.Count > 1 Then

@@ -105,6 +105,24 @@ Public Class AudioAlbumArtTests
     End Sub
 
     <Fact>
+    Public Sub AnArtistPickedFromTheArtistListIsFoundByTheNextSearch()
+        StartStubService()
+        Try
+            Using lArt = New frmShowAlbumArt("")
+                ' The artist box as it reads after picking the artist from its list: name | country, disambiguation.
+                lArt.Artist = New ArtistMBInfo("The Paper Lanterns", "GB", "indie pop band from Leeds", "8859c37e-026c-4416-be07-3d5c87ea353d").ToString
+                lArt.Album = "Lamplight"
+                ShowForm(lArt)
+                CallPrivate(lArt, "OnActivated", EventArgs.Empty)
+                CallPrivate(lArt, "btnScrape_Click", Nothing, EventArgs.Empty)
+                PumpUntil(Function() lArt.lbxReleases.Items.OfType(Of clsListBoxRelease).Any(Function(r) r.ReleaseGroupID = "d6095421-2889-44df-89b8-25e02a00ae5b"), 30)
+            End Using
+        Finally
+            StopStubService()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SavesACoverFoundInAnotherFolderAsFolderJpg()
         Dim lOther = NewFolder("Lanterns Covers")
         Dim lFolder = NewFolder("Lamplight")
